@@ -1,0 +1,4 @@
+<Serializable()> _
+Public Class clsTimestamp
+    Public Property timestamp As String
+End Class

@@ -1,0 +1,56 @@
+Partial Class frmComposites
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents btnAccept As System.Windows.Forms.Button
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents pnlNutrietDisplay As System.Windows.Forms.Panel
+    Friend WithEvents cboMill As System.Windows.Forms.ComboBox
+    Friend WithEvents lblSelectMill As System.Windows.Forms.Label
+    Friend WithEvents oMenu As System.Windows.Forms.ToolStrip
+    Friend WithEvents mnuNewComposite As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuCompositeAnalysisRpt As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuDelete As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuCancel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents grpFeedDetails As System.Windows.Forms.GroupBox
+    Friend WithEvents grdFeedDetails As System.Windows.Forms.DataGridView
+    Friend WithEvents grpInputOutput As System.Windows.Forms.GroupBox
+    Friend WithEvents oStatusStrip As System.Windows.Forms.StatusStrip
+    Friend WithEvents mnuImport As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuExport As System.Windows.Forms.ToolStripButton
+    Friend WithEvents pnlNavigation As System.Windows.Forms.Panel
+    Friend WithEvents btnLast As System.Windows.Forms.Button
+    Friend WithEvents btnNext As System.Windows.Forms.Button
+    Friend WithEvents btnPrevious As System.Windows.Forms.Button
+    Friend WithEvents btnFirst As System.Windows.Forms.Button
+    Friend WithEvents numTotaWeight As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblTotalWt As System.Windows.Forms.Label
+    Friend WithEvents chkSetAmount As System.Windows.Forms.CheckBox
+    Friend WithEvents cboPassword As System.Windows.Forms.ComboBox
+    Friend WithEvents chkIsLocked As System.Windows.Forms.CheckBox
+    Friend WithEvents txtPrice As System.Windows.Forms.TextBox
+    Friend WithEvents chkEditPrice As System.Windows.Forms.CheckBox
+    Friend WithEvents pnlCompositeName As System.Windows.Forms.Panel
+    Friend WithEvents lblStatus As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents txtComposite As System.Windows.Forms.TextBox
+    Friend WithEvents lblComposition As System.Windows.Forms.Label
+    Friend WithEvents optDisplayAsFed As System.Windows.Forms.RadioButton
+    Friend WithEvents lblDisplayValue As System.Windows.Forms.Label
+    Friend WithEvents optAsDM As System.Windows.Forms.RadioButton
+    Friend WithEvents lblCompositecode As System.Windows.Forms.Label
+    Friend WithEvents lblCompCodeToDisplay As System.Windows.Forms.Label
+    Friend WithEvents btnSelectComposite As System.Windows.Forms.Button
+    Friend WithEvents tabFeed As System.Windows.Forms.TabControl
+    Friend WithEvents tabPageFeeds As System.Windows.Forms.TabPage
+    Friend WithEvents btnAddFeedToComposite As System.Windows.Forms.Button
+    Friend WithEvents lblMill As System.Windows.Forms.Label
+    Friend WithEvents cboMillForMaster As System.Windows.Forms.ComboBox
+    Friend WithEvents grdMasterFeedbank As System.Windows.Forms.DataGridView
+    Friend WithEvents cboFeedTypes As System.Windows.Forms.ComboBox
+    Friend WithEvents txtSearchFor As System.Windows.Forms.TextBox
+    Friend WithEvents lblFeed_Type As System.Windows.Forms.Label
+    Friend WithEvents lblSearchFor As System.Windows.Forms.Label
+    Friend WithEvents tabPageOutput As System.Windows.Forms.TabPage
+    Friend WithEvents grdOutput As System.Windows.Forms.DataGridView
+    Friend WithEvents optBoth As System.Windows.Forms.RadioButton
+End Class
