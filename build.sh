@@ -1,0 +1,17 @@
+#!/bin/bash
+# Builds every part that is in the build, then runs all tests under Mono and Xvfb.
+# Usage: ./build.sh          build and test
+#        ./build.sh build    build only
+set -e
+cd "$(dirname "$0")"
+dotnet build All.slnx -nologo -v:q -clp:ErrorsOnly
+[ "$1" = "build" ] && exit 0
+export MONO_IOMAP=all LANG=C.UTF-8
+RUNNER=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+cd tests/bin/Debug/net48
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$RUNNER" Tests.dll -noshadow -parallel none -noappdomain 2>&1 | tee /tmp/xunit.out
+rc=${PIPESTATUS[0]}
+tot=$(grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*' /tmp/xunit.out | tail -1)
+t=$(echo "$tot" | sed 's/Total: \([0-9]*\).*/\1/'); f=$(echo "$tot" | sed 's/.*Failed: \([0-9]*\).*/\1/'); s=$(echo "$tot" | sed 's/.*Skipped: \([0-9]*\)/\1/')
+[ -n "$t" ] && echo "$((t-f-s)) passed, $f failed, $s skipped"
+exit $rc
