@@ -3,8 +3,7 @@ Imports System.Windows.Forms
 ''' Row stepping for a DataGridView that skips hidden rows. Every public move swallows its errors
 ''' through cException instead of raising them to the caller.
 ''' </summary>
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None), _
-ComClass(cGridNavigate.ClassId, cGridNavigate.InterfaceId, cGridNavigate.EventsId)> _
+<ComClass(cGridNavigate.ClassId, cGridNavigate.InterfaceId, cGridNavigate.EventsId)> _
 Public Class cGridNavigate
 
     Public Const ClassId As String = "AE83C015-C309-4003-A0F6-B471F3E2E149"

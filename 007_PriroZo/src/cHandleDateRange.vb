@@ -1,8 +1,7 @@
 ''' <summary>
 ''' Holds a date-range choice and financial-year bounds for COM and .NET callers.
 ''' </summary>
-<ComClass(cHandleDateRange.ClassId, cHandleDateRange.InterfaceId, cHandleDateRange.EventsId), _
-System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
+<ComClass(cHandleDateRange.ClassId, cHandleDateRange.InterfaceId, cHandleDateRange.EventsId)> _
 Public Class cHandleDateRange
 
     Public Const ClassId As String = "8F9DC189-38CB-4784-8B38-89E266EB9D67"

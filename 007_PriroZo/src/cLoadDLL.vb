@@ -4,8 +4,7 @@ Imports System.IO
 ''' Loads an add-in assembly from DLLPath and creates ClassName from it, but only if the assembly's
 ''' root namespace matches RootNamespace.
 ''' </summary>
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None), _
-ComClass(cLoadDLL.ClassId, cLoadDLL.InterfaceId, cLoadDLL.EventsId)> _
+<ComClass(cLoadDLL.ClassId, cLoadDLL.InterfaceId, cLoadDLL.EventsId)> _
 Public Class cLoadDLL
 
 

@@ -5,7 +5,7 @@ Imports PriroZo.mGlobal
 ''' mocException.HandleException and are not rethrown.
 ''' </summary>
 Public Class frmReportSetup
-    Private mocException As New ZenroMex.cException
+    Private mocException As New cException
 
     ''' <summary>
     ''' Kept apart from the display labels, which show only name and size. WriteValues needs the

@@ -68,7 +68,7 @@ Public Class ClsLangMaint
     Dim ChgFlg As Short
   End Structure
   Private mMessageRcd() As MessageRcd
-  Public WriteOnly Property Exception() As cException
+  Friend WriteOnly Property Exception() As cException
     Set(ByVal value As cException)
       moException = value
     End Set

@@ -128,7 +128,7 @@ Public Class frmLangDefSetup
             mbAddNew = False
             mobjLangMaint = New ClsLangMaint
             miModeOfOperation = mobjLangMaint.ModeOfOperation
-            If miModeOfOperation = eModeOfOperation.ForLanguageSelection Then
+            If miModeOfOperation = ClsLangMaint.OperationMode.iSelection Then
                 Me.Text = "Language Selection"
                 fraLangDefinition.Visible = False
                 mnuAdd.Visible = False
@@ -150,7 +150,7 @@ Public Class frmLangDefSetup
             FillLanguages()
             SetInitialState()
 
-            If miModeOfOperation = eModeOfOperation.ForLanguageSelection Then
+            If miModeOfOperation = ClsLangMaint.OperationMode.iSelection Then
                 ' Done last because ClearAllValues, called from SetInitialState, blanks
                 ' cboLanguage.
                 cboLanguage.Text = msCurrentLanguage
@@ -270,7 +270,7 @@ Public Class frmLangDefSetup
 
             ' In selection mode only the chosen ID is remembered; it is applied when Accept is
             ' clicked.
-            If miModeOfOperation = eModeOfOperation.ForLanguageSetup Then
+            If miModeOfOperation = ClsLangMaint.OperationMode.iSetup Then
                 With mobjLangMaint
                     For nIndex = 1 To .TotalLanguages
                         ' Takes the first stored definition whose ID matches.
@@ -418,7 +418,7 @@ Public Class frmLangDefSetup
         mnuAdd.Enabled = True
         txtLangName.Enabled = False
         cmdChangeFont.Enabled = False
-        If miModeOfOperation = eModeOfOperation.ForLanguageSelection Then
+        If miModeOfOperation = ClsLangMaint.OperationMode.iSelection Then
             mnuAccept.Enabled = True
         End If
 
@@ -494,7 +494,7 @@ Public Class frmLangDefSetup
         Try
 
 
-            If miModeOfOperation = eModeOfOperation.ForLanguageSetup Then
+            If miModeOfOperation = ClsLangMaint.OperationMode.iSetup Then
                 bSuccess = True
                 If mbAddNew Then
                     ' If user clicks language for which the definition already exists. Then dont allow
@@ -598,7 +598,7 @@ Public Class frmLangDefSetup
             mbHideAddLangButton = Value
         End Set
     End Property
-    Public WriteOnly Property Exception() As ZenroMex.cException
+    Friend WriteOnly Property Exception() As ZenroMex.cException
         Set(ByVal Value As ZenroMex.cException)
             moException = Value
 

@@ -22,7 +22,7 @@ Public Class frmLangMaint
     ''' <summary>
     ''' Replaces the handler that receives every exception caught on this form.
     ''' </summary>
-    Public WriteOnly Property Exception() As cException
+    Friend WriteOnly Property Exception() As cException
         Set(ByVal value As cException)
             moException = value
         End Set
@@ -52,14 +52,14 @@ Public Class frmLangMaint
                     mobjLangMaint.AddLanguageId()
                     mobjLangMaint.MessageId(mobjLangMaint.MessageCount) = CShort(drData("Id"))
                     mobjLangMaint.Message(mobjLangMaint.MessageCount) = "" & drData("Message")
-                    mobjLangMaint.Date(mobjLangMaint.MessageCount) = CDate(drData("Date"))
+                    mobjLangMaint.MessageDate(mobjLangMaint.MessageCount) = CDate(drData("Date"))
                 Next drData
             End If
             If Not dtModfiedRows Is Nothing Then
                 bSave = True
                 For Each drData In dtModfiedRows.Rows
                     mobjLangMaint.Message(CInt(drData("ID"))) = drData("Message").ToString()
-                    mobjLangMaint.Date(CInt(drData("ID"))) = CDate(drData("Date"))
+                    mobjLangMaint.MessageDate(CInt(drData("ID"))) = CDate(drData("Date"))
                 Next drData
             End If
             ' AcceptChanges clears the row states, so the next GetChanges returns only edits made
@@ -1305,8 +1305,8 @@ Public Class frmLangMaint
             Dim sFileName As String = String.Concat(mobjLangMaint.ProgramID, mobjLangMaint.LanguageID)
 
             With objExcel
-                .Colnames(0) = .GetLanguageName(msMessage_LangId)
-                .Colnames(1) = .GetLanguageName(msCompareMessage_LangId)
+                .LangNames(0) = .GetLanguageName(msMessage_LangId)
+                .LangNames(1) = .GetLanguageName(msCompareMessage_LangId)
                 .ExcelExportPath = String.Concat(Application.StartupPath, "\", sFileName, ".xls")
                 If (.SendDataToExcel(objDataSet, 1, 1, cExcel.EnumExcelExportOptions.ShowOnly) = True) Then
                 Else

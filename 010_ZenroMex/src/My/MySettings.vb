@@ -67,4 +67,13 @@ Namespace My
             End Set
         End Property
     End Class
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
+    Friend Module MySettingsProperty
+        Friend ReadOnly Property Settings() As Global.ZenroMex.My.MySettings
+            Get
+                Return Global.ZenroMex.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
