@@ -1,4 +1,4 @@
-Public Class cException
+Friend Class cException
 
     ''' <summary>
     ''' By default errors are logged but no message box is shown.

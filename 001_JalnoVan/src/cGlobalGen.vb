@@ -1,4 +1,4 @@
-Public Class cGlobalGen
+Friend Class cGlobalGen
 
     ''' <summary>
     ''' vTemp must not be Nothing; empty or unparsable text returns Date's default value.

@@ -918,10 +918,10 @@ Public Class cIngredientImportExport
                                 If xIngredientItemHead.ChildNodes.Item(iNalCount).Name = msConst_NutrientAnalysis Then
                                     ReDim Preserve muTempIngredientHeader.uNutrients(xIngredientItemHead.ChildNodes.Count)
                                     ' If the element has attributes but none named itemNumber,
-                                    ' Item returns Nothing and .Value throws, which rejects the
+                                    ' ItemOf returns Nothing and .Value throws, which rejects the
                                     ' whole ingredient.
                                     If xIngredientItemHead.ChildNodes.Item(iNalCount).Attributes.Count > 0 Then
-                                        muTempIngredientHeader.uNutrients(iNalCount).sNutrientNo = xIngredientItemHead.ChildNodes.Item(iNalCount).Attributes.Item(msConst_itemNumber).Value
+                                        muTempIngredientHeader.uNutrients(iNalCount).sNutrientNo = xIngredientItemHead.ChildNodes.Item(iNalCount).Attributes.ItemOf(msConst_itemNumber).Value
                                     End If
                                     For iNutVaues As Integer = 0 To xIngredientItemHead.ChildNodes.Item(iNalCount).ChildNodes.Count - 1
                                         Dim xNutValue As Xml.XmlNode = xIngredientItemHead.ChildNodes.Item(iNalCount).ChildNodes.Item(iNutVaues)
@@ -1134,6 +1134,7 @@ Public Class cIngredientImportExport
             iWriter.WriteEndDocument()
             iWriter.Flush()
             iWriter.Close()
+            bReturn = True
 
         Catch ex As Exception
             moException.HandleException(ex)
