@@ -7,11 +7,14 @@ cd "$(dirname "$0")"
 dotnet build All.slnx -nologo -v:q -clp:ErrorsOnly
 [ "$1" = "build" ] && exit 0
 export MONO_IOMAP=all LANG=C.UTF-8
-RUNNER=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 cd tests/bin/Debug/net48
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$RUNNER" Tests.dll -noshadow -parallel none -noappdomain 2>&1 | tee /tmp/xunit.out
+# The runner is copied beside the tests, so that Application.StartupPath is the program folder.
+cp -u ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* .
+OUT=$(mktemp)
+# A modal message box would wait for ever under Xvfb: the run is bounded.
+timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24" mono xunit.console.exe Tests.dll -noshadow -parallel none -noappdomain 2>&1 | tee $OUT
 rc=${PIPESTATUS[0]}
-tot=$(grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*' /tmp/xunit.out | tail -1)
+tot=$(grep -o 'Total: [0-9]*, Errors: [0-9]*, Failed: [0-9]*, Skipped: [0-9]*' $OUT | tail -1)
 t=$(echo "$tot" | sed 's/Total: \([0-9]*\).*/\1/'); f=$(echo "$tot" | sed 's/.*Failed: \([0-9]*\).*/\1/'); s=$(echo "$tot" | sed 's/.*Skipped: \([0-9]*\)/\1/')
 [ -n "$t" ] && echo "$((t-f-s)) passed, $f failed, $s skipped"
 exit $rc

@@ -113,7 +113,7 @@ Public Class cCheckDBVersion
                     ' 1.3, so the next If takes the older-database path. Example: stored 1.4 with
                     ' 1.3 expected is rewritten to 1.2 and then reported as out of date.
                     sSql = "UPDATE DBInfo SET DBValue =" & "'" & 1.2 & "'" & " WHERE DBKey =" & moGlobalGen.QuotedString("DBVersion")
-                    moDatabse.ExecuteQuery(CommandType.Update, sSql)
+                    moDatabse.ExecuteQuery(CommandType.ExecuteNonQuery, sSql)
                     If moDatabse.ErrorMsg = "" Then
                     End If
                     moDatabse.CloseConnection()
@@ -137,13 +137,13 @@ Public Class cCheckDBVersion
                     ' There is no WHERE clause, so every feed row is set to purchased, including
                     ' rows already set.
                     sSql = "UPDATE Feeds SET Purchased =True"
-                    moDatabse.ExecuteQuery(CommandType.Update, sSql)
+                    moDatabse.ExecuteQuery(CommandType.ExecuteNonQuery, sSql)
                     If moDatabse.ErrorMsg = "" Then
                     End If
 
                     ' Same rule for composite feeds, run on the same open connection.
                     sSql = "UPDATE CompositeFeeds SET Purchased =True"
-                    moDatabse.ExecuteQuery(CommandType.Update, sSql)
+                    moDatabse.ExecuteQuery(CommandType.ExecuteNonQuery, sSql)
                     If moDatabse.ErrorMsg = "" Then
                     End If
 
@@ -151,7 +151,7 @@ Public Class cCheckDBVersion
                     ' the stored value.
                     If nDBVersion >= 1.6 Then
                         sSql = "UPDATE DBInfo SET DBValue =" & "'" & nCurrentVersion & "'" & " WHERE DBKey =" & moGlobalGen.QuotedString("DBVersion")
-                        moDatabse.ExecuteQuery(CommandType.Update, sSql)
+                        moDatabse.ExecuteQuery(CommandType.ExecuteNonQuery, sSql)
                         If moDatabse.ErrorMsg = "" Then
                         End If
                     End If
@@ -285,7 +285,7 @@ Public Class cCheckDBVersion
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("AlterFeedsTbl")
                     ' Concatenating with "" turns a missing key, Nothing or DBNull, into an empty
                     ' string, so the guard below treats it as not done.
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     ' Case and surrounding spaces are ignored. Any value other than TRUE,
                     ' including a missing key, runs the upgrade.
@@ -294,7 +294,7 @@ Public Class cCheckDBVersion
                         ' The copy covers all rows and must come before the drop; dropping first
                         ' would lose every ID.
                         sSelect = "UPDATE Feeds SET JALNENEX_SourceID = JALNENEX_ID"
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -307,7 +307,7 @@ Public Class cCheckDBVersion
                         ' JALNENEX_ID in place for the next run.
                         If bReturnVal Then
                             sSelect = "ALTER TABLE Feeds DROP COLUMN JALNENEX_ID"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -393,13 +393,13 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("AlterCompositeFeedsTblMFAMTS_ID")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
 
                         ' Covers all rows and must run before the drop below.
                         sSelect = "UPDATE CompositeFeeds SET JALNENEX_SourceID = JALNENEX_ID"
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -411,7 +411,7 @@ Public Class cCheckDBVersion
                         ' Dropped only after a successful copy.
                         If bReturnVal Then
                             sSelect = "ALTER TABLE CompositeFeeds DROP COLUMN JALNENEX_ID"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -486,13 +486,13 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("Display_Nutrient_Specs")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
 
                         ' The copy covers all rows and overwrites any existing Display_Formula.
                         sSelect = "UPDATE Feeds SET Display_Formula = Display_Nutrient_Specs"
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -504,7 +504,7 @@ Public Class cCheckDBVersion
                         ' Dropped only after the copy succeeded.
                         If bReturnVal Then
                             sSelect = "ALTER TABLE Feeds DROP COLUMN Display_Nutrient_Specs"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -581,12 +581,12 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("TAGBlank")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
 
                         sSelect = "UPDATE Feeds SET TAG_ID = '' WHERE TAG_ID IS NULL"
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -596,7 +596,7 @@ Public Class cCheckDBVersion
                         End If
 
                         sSelect = "UPDATE CompositeFeeds SET TAG_ID = '' WHERE TAG_ID IS NULL"
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -666,12 +666,12 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("JALNENEXSourceNameDate")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
                         ' Update the created date column in feeds and compositefeeds table
                         sSelect = "UPDATE Feeds SET JALNENEX_SourceID = 'NONE' where JALNENEX_SourceID IS NULL"
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -683,7 +683,7 @@ Public Class cCheckDBVersion
                         If bReturnVal Then
                             ' Runs only if the SourceID default succeeded.
                             sSelect = "UPDATE Feeds SET JALNENEX_Name = 'NONE' where JALNENEX_Name IS NULL"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -698,7 +698,7 @@ Public Class cCheckDBVersion
                                 sSelect = "UPDATE Feeds SET JALNENEX_CreateDate = '1/1/1900' where JALNENEX_CreateDate IS NULL"
                             End If
 
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -772,13 +772,13 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("CompFeedsJALNENEXSourceNameDate")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
                         ' Update the created date column in feeds and compositefeeds table
                         sSelect = "UPDATE CompositeFeeds SET JALNENEX_SourceID = 'NONE' where JALNENEX_SourceID = ''"
                         ' Only empty strings become 'NONE'.
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -789,7 +789,7 @@ Public Class cCheckDBVersion
 
                         If bReturnVal Then
                             sSelect = "UPDATE CompositeFeeds SET JALNENEX_Name = 'NONE' where JALNENEX_Name = ''"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -803,7 +803,7 @@ Public Class cCheckDBVersion
                             ' The fixed date text '1/1/1900' is the placeholder for a missing
                             ' create date.
                             sSelect = "UPDATE CompositeFeeds SET JALNENEX_CreateDate = '1/1/1900' where JALNENEX_CreateDate IS NULL"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -877,12 +877,12 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("TAGProductType")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
 
                         sSelect = "UPDATE CompositeFeeds SET Product_Type = 'Supplement' where Product_Type is null"
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -956,12 +956,12 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("ProductTypeInFeeds")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
 
                         sSelect = "UPDATE Feeds SET Product_Type = 'Supplement' WHERE Product_Type IS NULL"
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -1035,14 +1035,14 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("NewNutValues")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
 
                         sSelect = "UPDATE Feeds_Chemical_II SET CP_NPN = 0,BMD=0,Sulfamethazine=0,Laidlomycin=0,Poloxalene=0,Ractopamine=0,Menadione=0,Vit_C=0,Riboflavin=0,PantothenicAcid=0,Pyridoxine=0,FolicAcid=0,Vit_B12=0 where CP_NPN is null and BMD is null and Sulfamethazine is null and Laidlomycin is null and Poloxalene is null and Ractopamine is null and Menadione is null and Vit_C is null and Riboflavin is null and PantothenicAcid is null and Pyridoxine is null and FolicAcid is null and Vit_B12 is null"
                         ' A row changes only when all thirteen columns are null. A row with any
                         ' one of them set keeps its nulls in the rest.
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -1054,7 +1054,7 @@ Public Class cCheckDBVersion
                         ' The composite table is updated only after the Feeds table succeeded.
                         If bReturnVal Then
                             sSelect = "UPDATE CompositeFeeds_Chemical_II SET CP_NPN = 0,BMD=0,Sulfamethazine=0,Laidlomycin=0,Poloxalene=0,Ractopamine=0,Menadione=0,Vit_C=0,Riboflavin=0,PantothenicAcid=0,Pyridoxine=0,FolicAcid=0,Vit_B12=0 where CP_NPN is null and BMD is null and Sulfamethazine is null and Laidlomycin is null and Poloxalene is null and Ractopamine is null and Menadione is null and Vit_C is null and Riboflavin is null and PantothenicAcid is null and Pyridoxine is null and FolicAcid is null and Vit_B12 is null"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1130,7 +1130,7 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("AlterDHAEPAF")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
                         ' Check if there are any records in Feeds table before dropping the column
@@ -1138,7 +1138,7 @@ Public Class cCheckDBVersion
                         sSelect = "SELECT COUNT(*) FROM Feeds"
                         ' With no feeds, the copies are skipped and the columns are dropped
                         ' straight away.
-                        nvCount = moGlobalGen.CInt1(.ExecuteQuery(CommandType.Select, sSelect))
+                        nvCount = moGlobalGen.CInt1(.ExecuteQuery(CommandType.ExecuteScalar, sSelect))
                         If nvCount > 0 Then
                             'update the DHA column values from feeds_chemical_II to feeds_chemical because the column data type was mistaken in feeds_chemcial table
                             sSelect = "UPDATE Feeds_Chemical INNER JOIN Feeds_Chemical_II " & _
@@ -1146,7 +1146,7 @@ Public Class cCheckDBVersion
                                               " SET Feeds_Chemical.DHA = Feeds_Chemical_II.DHA"
                             ' Joined on Mill_ID, SourceID, FeedName and Source. Rows without a
                             ' match in Feeds_Chemical_II keep their DHA.
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1162,7 +1162,7 @@ Public Class cCheckDBVersion
                                                   " SET Feeds_Chemical.EPA = Feeds_Chemical_II.EPA"
                                 ' The EPA copy runs only after the DHA copy succeeded, using the
                                 ' same join.
-                                .ExecuteQuery(CommandType.Update, sSelect)
+                                .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                                 If .ErrorMsg = "" Then
                                     bReturnVal = True
                                 Else
@@ -1180,7 +1180,7 @@ Public Class cCheckDBVersion
                         ' columns for the next run.
                         If bReturnVal Then
                             sSelect = "ALTER TABLE Feeds_Chemical_II DROP COLUMN DHA"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1192,7 +1192,7 @@ Public Class cCheckDBVersion
 
                         If bReturnVal Then
                             sSelect = "ALTER TABLE Feeds_Chemical_II DROP COLUMN EPA"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1268,7 +1268,7 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("AlterDHAEPAC")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
                         'Check if there are any records in the Feeds table and then update the values
@@ -1276,7 +1276,7 @@ Public Class cCheckDBVersion
                         sSelect = "SELECT COUNT(*) FROM Feeds"
                         ' The gate counts Feeds, not CompositeFeeds. With Feeds empty, the
                         ' composite values are not copied before the drop.
-                        nvCount = moGlobalGen.CInt1(.ExecuteQuery(CommandType.Select, sSelect))
+                        nvCount = moGlobalGen.CInt1(.ExecuteQuery(CommandType.ExecuteScalar, sSelect))
                         If nvCount > 0 Then
 
                             ' The join uses seven key columns, including composite and ingredient
@@ -1284,7 +1284,7 @@ Public Class cCheckDBVersion
                             sSelect = "UPDATE CompositeFeeds_Chemical INNER JOIN CompositeFeeds_Chemical_II " & _
                                       " ON (CompositeFeeds_Chemical.Mill_ID = CompositeFeeds_Chemical_II.Mill_ID) AND (CompositeFeeds_Chemical.SourceID = CompositeFeeds_Chemical_II.SourceID) AND (CompositeFeeds_Chemical.CompositeName = CompositeFeeds_Chemical_II.CompositeName) AND (CompositeFeeds_Chemical.FeedMill_ID = CompositeFeeds_Chemical_II.FeedMill_ID) And (CompositeFeeds_Chemical.FeedSourceID = CompositeFeeds_Chemical_II.FeedSourceID) AND (CompositeFeeds_Chemical.FeedName = CompositeFeeds_Chemical_II.FeedName) AND (CompositeFeeds_Chemical.Source = CompositeFeeds_Chemical_II.Source) " & _
                                       " SET CompositeFeeds_Chemical.DHA = CompositeFeeds_Chemical_II.DHA"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1297,7 +1297,7 @@ Public Class cCheckDBVersion
                                 sSelect = "UPDATE CompositeFeeds_Chemical INNER JOIN CompositeFeeds_Chemical_II " & _
                                           " ON (CompositeFeeds_Chemical.Mill_ID = CompositeFeeds_Chemical_II.Mill_ID) AND (CompositeFeeds_Chemical.SourceID = CompositeFeeds_Chemical_II.SourceID) AND (CompositeFeeds_Chemical.CompositeName = CompositeFeeds_Chemical_II.CompositeName) AND (CompositeFeeds_Chemical.FeedMill_ID = CompositeFeeds_Chemical_II.FeedMill_ID) And (CompositeFeeds_Chemical.FeedSourceID = CompositeFeeds_Chemical_II.FeedSourceID) AND (CompositeFeeds_Chemical.FeedName = CompositeFeeds_Chemical_II.FeedName) AND (CompositeFeeds_Chemical.Source = CompositeFeeds_Chemical_II.Source) " & _
                                           " SET CompositeFeeds_Chemical.EPA = CompositeFeeds_Chemical_II.EPA"
-                                .ExecuteQuery(CommandType.Update, sSelect)
+                                .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                                 If .ErrorMsg = "" Then
                                     bReturnVal = True
                                 Else
@@ -1311,7 +1311,7 @@ Public Class cCheckDBVersion
                         End If
                         If bReturnVal Then
                             sSelect = "ALTER TABLE CompositeFeeds_Chemical_II DROP COLUMN DHA"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1323,7 +1323,7 @@ Public Class cCheckDBVersion
 
                         If bReturnVal Then
                             sSelect = "ALTER TABLE CompositeFeeds_Chemical_II DROP COLUMN EPA"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1402,10 +1402,10 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("2DHA Updated")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("2EPA Updated")
-                    sDBEPAValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBEPAValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     ' Runs only when neither key is TRUE. If just one of the two flags is present,
                     ' both conversions are skipped.
@@ -1417,7 +1417,7 @@ Public Class cCheckDBVersion
                         ' (TFA_EE/100 × EE) × 100. Example: DHA 0.5, TFA_EE 80 and EE 5 give 0.5 /
                         ' 4 × 100 = 12.5. The WHERE clause keeps a zero divisor out, and a null in
                         ' any of the three factors leaves the row unchanged.
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -1432,7 +1432,7 @@ Public Class cCheckDBVersion
                             ' factors non-zero, so they are not reset here. Nulls match neither
                             ' statement and stay null.
                             sSelect = "UPDATE Feeds_Chemical SET DHA = 0 WHERE (TFA_EE = 0 or DHA = 0 or EE = 0)"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1445,7 +1445,7 @@ Public Class cCheckDBVersion
                             sSelect = "UPDATE Feeds_Chemical  SET EPA = ((EPA / ((TFA_EE/100)* EE)) * 100) WHERE TFA_EE <> 0 and EPA <> 0 and EE <> 0"
                             ' Same conversion for EPA. Example: EPA 0.2, TFA_EE 50 and EE 4 give
                             ' 0.2 / 2 × 100 = 10.
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1457,7 +1457,7 @@ Public Class cCheckDBVersion
                             ' Zero rule for EPA, run after its conversion for the same reason as
                             ' the DHA reset.
                             sSelect = "UPDATE Feeds_Chemical SET EPA = 0 WHERE (TFA_EE = 0 or EPA = 0 or EE = 0)"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1542,17 +1542,17 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("CompositeFeedDHA Updated")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("CompositeFeedEPA Updated")
-                    sDBEPAValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBEPAValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" And UCase(sDBEPAValue.Trim) <> "TRUE" Then
 
                         'Query to combine the DHA nutrients from Percent EE to Percent TFA 
                         sSelect = "UPDATE CompositeFeeds_Chemical SET DHA = ((DHA / ((TFA_EE/100)* EE)) * 100) WHERE TFA_EE <> 0 and DHA <> 0 and EE <> 0"
                         ' As for feeds: DHA 0.5 with TFA_EE 80 and EE 5 becomes 12.5.
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -1565,7 +1565,7 @@ Public Class cCheckDBVersion
                             ' Follows the conversion. Converted rows have non-zero factors and are
                             ' not reset to 0.
                             sSelect = "UPDATE CompositeFeeds_Chemical SET DHA = 0 WHERE (TFA_EE = 0 or DHA = 0 or EE = 0)"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1576,7 +1576,7 @@ Public Class cCheckDBVersion
 
                             'Updating percent TFa for EPA
                             sSelect = "UPDATE CompositeFeeds_Chemical  SET EPA = ((EPA / ((TFA_EE/100)* EE)) * 100) WHERE TFA_EE <> 0 and EPA <> 0 and EE <> 0"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1586,7 +1586,7 @@ Public Class cCheckDBVersion
                             End If
 
                             sSelect = "UPDATE CompositeFeeds_Chemical SET EPA = 0 WHERE (TFA_EE = 0 or EPA = 0 or EE = 0)"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1670,16 +1670,16 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("C18_4_ID Updated")
-                    sDBC18_4_IDFAsDiffer = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBC18_4_IDFAsDiffer = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("DHA_ID Updated")
-                    sDBDHA_IDFAsDiffer = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBDHA_IDFAsDiffer = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("EPA_ID Updated")
-                    sDBEPA_IDFAsDiffer = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBEPA_IDFAsDiffer = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("DPA_ID Updated")
-                    sDBDPA_IDFAsDiffer = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBDPA_IDFAsDiffer = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     ' All four keys must be other than TRUE. Any one of them set skips the whole
                     ' step.
@@ -1688,7 +1688,7 @@ Public Class cCheckDBVersion
                         ' There is no WHERE clause, so every row's four ID columns are
                         ' overwritten, including values already present.
                         sSelect = "UPDATE Feeds_Chemical SET C18_4_ID = OtherLipid_ID,DHA_ID = OtherLipid_ID,EPA_ID = OtherLipid_ID,DPA_ID = OtherLipid_ID"
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -1700,7 +1700,7 @@ Public Class cCheckDBVersion
                         If bReturnVal Then
                             ' Runs only after the Feeds table succeeded.
                             sSelect = "UPDATE CompositeFeeds_Chemical SET C18_4_ID = OtherLipid_ID,DHA_ID = OtherLipid_ID,EPA_ID = OtherLipid_ID,DPA_ID = OtherLipid_ID"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1795,14 +1795,14 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("DefaultNutValuesDensity")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
 
                         sSelect = "UPDATE Feeds_Chemical SET C18_4 = 0,DPA=0 where C18_4 is null and DPA is null"
                         ' A row changes only when both C18_4 and DPA are null; a row with just one
                         ' null keeps it.
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                         If .ErrorMsg = "" Then
                             bReturnVal = True
                         Else
@@ -1814,7 +1814,7 @@ Public Class cCheckDBVersion
                         If bReturnVal Then
                             sSelect = "UPDATE Feeds_Chemical_II SET Calibrate_Starch = 0,Calibrate_Fiber=0,GPN=0,FPN=0 where Calibrate_Starch is null and Calibrate_Fiber is null and GPN is null and FPN is null"
                             ' Same all-null rule across the four calibration columns.
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1828,7 +1828,7 @@ Public Class cCheckDBVersion
                             'set default density value as 0 for all the records in compositeFeeds table.
                             sSelect = "UPDATE CompositeFeeds SET Density=0 where Density is null"
                             ' Density is filled on its own, on null only.
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1840,7 +1840,7 @@ Public Class cCheckDBVersion
 
                         If bReturnVal Then
                             sSelect = "UPDATE CompositeFeeds_Chemical SET C18_4 = 0,DPA=0 where C18_4 is null and DPA is null"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1852,7 +1852,7 @@ Public Class cCheckDBVersion
 
                         If bReturnVal Then
                             sSelect = "UPDATE CompositeFeeds_Chemical_II SET Calibrate_Starch = 0,Calibrate_Fiber=0,GPN=0,FPN=0 where Calibrate_Starch is null and Calibrate_Fiber is null and GPN is null and FPN is null"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1929,14 +1929,14 @@ Public Class cCheckDBVersion
 
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("2OtherLipidValues")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
                         'update the otherlipid value in Feeds table 
                         sSelect = "UPDATE Feeds_Chemical SET OtherLipid = (100 - (C12_0 + C14_0 + C16_0+ C16_1 + C18_0 + C18_1_Trans + C18_1_Cis + C18_2+ C18_3 + C18_4 + DHA + EPA + DPA))"
                         ' Example: fatty acids summing to 92.5 give OtherLipid 7.5. Every row is
                         ' recomputed, and a null in any summed column makes the result null.
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
 
                         If .ErrorMsg = "" Then
                             bReturnVal = True
@@ -1952,7 +1952,7 @@ Public Class cCheckDBVersion
                             ' not matched.
                             sSelect = "UPDATE Feeds_Chemical SET OtherLipid = 0 WHERE OtherLipid <= 0"
 
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1968,7 +1968,7 @@ Public Class cCheckDBVersion
                             ' Composite recompute with the same formula, followed by the same
                             ' clamp to 0.
                             sSelect = "UPDATE CompositeFeeds_Chemical SET OtherLipid = (100 - (C12_0 + C14_0 + C16_0+ C16_1 + C18_0 + C18_1_Trans + C18_1_Cis + C18_2+ C18_3 + C18_4 + DHA + EPA + DPA))"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -1981,7 +1981,7 @@ Public Class cCheckDBVersion
                         If bReturnVal Then
 
                             sSelect = "UPDATE CompositeFeeds_Chemical SET OtherLipid = 0 WHERE OtherLipid <= 0"
-                            .ExecuteQuery(CommandType.Update, sSelect)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
                             If .ErrorMsg = "" Then
                                 bReturnVal = True
                             Else
@@ -2064,7 +2064,7 @@ Public Class cCheckDBVersion
                 If .OpenConnection Then
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("AllowZeroLength")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
                         ' ADOX works through an ADODB connection, so a second connection is opened
@@ -2174,7 +2174,7 @@ Public Class cCheckDBVersion
 
                     ' Log the Execution
                     sSelect = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("DisplayFormulaCF")
-                    sDBValue = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
                         'update the Display_Formula column value in Compositefeeds table for already added composite feed as per feed
@@ -2182,7 +2182,7 @@ Public Class cCheckDBVersion
                                   " SET CompositeFeeds.Display_Formula = Feeds.Display_Formula"
                         ' CompositeName is matched against Feeds.FeedName. Composites without a
                         ' feed of the same name keep their value.
-                        .ExecuteQuery(CommandType.Update, sSelect)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
 
                         If .ErrorMsg = "" Then
                             bReturnVal = True
@@ -2268,7 +2268,7 @@ Public Class cCheckDBVersion
 
             With moDatabse
                 If .OpenConnection Then
-                    sVersion = "" & .ExecuteQuery(CommandType.Select, sSelect)
+                    sVersion = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     ' Form the Version with . in place of , as  CSng1 conversion results in error
                     sTempVersion = sVersion

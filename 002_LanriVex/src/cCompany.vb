@@ -382,7 +382,7 @@ Public Class cCompany
             With cInit.Database
                 If .OpenConnection() = True Then
                     bConnectionOpen = True
-                    .ExecuteQuery(mCommonGlobals.CommandType.Text, sSQLQuery)
+                    .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQLQuery)
                     If .ErrorMsg = "" Then
                         bSuccess = True
                     Else

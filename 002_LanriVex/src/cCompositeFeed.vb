@@ -34,7 +34,7 @@ Partial Public Class cCompositeFeed
 
 #Region "Properties"
 
-    Default Public Property FeedMarkedAsDelete(ByVal iFeedIndex As Integer) As Boolean
+    Public Property FeedMarkedAsDelete(ByVal iFeedIndex As Integer) As Boolean
         Get
             ' With an out-of-range index the property name is never assigned, so the getter
             ' returns the type's default (False or 0) rather than raising an error.
@@ -241,7 +241,7 @@ Partial Public Class cCompositeFeed
 
 #Region "Function - Delete Feed"
 
-    Friend Function DeleteFeed(ByVal sFeedName As String, ByVal sSourceID As String, ByVal sMillID As String) As Boolean
+    Friend Overloads Function DeleteFeed(ByVal sFeedName As String, ByVal sSourceID As String, ByVal sMillID As String) As Boolean
         Dim bAllOk As Boolean = False
         Dim sSQLQueryStr As String = ""
         Dim lAffectedRec As String = ""

@@ -74,7 +74,7 @@ Partial Public Class cComposite_Master
 
                     ' The header row takes feed 0's name, IDs and amount but no FdIndex. Only
                     ' rows written in the loop below carry FdIndex.
-                    .Item(msField_FeedName) = mColMasterComposites(iCompIndex).oCompFeedDetails.Item(0)
+                    .Item(msField_FeedName) = mColMasterComposites(iCompIndex).oCompFeedDetails.FeedName(0)
                     .Item(msField_FeedSourceID) = mColMasterComposites(iCompIndex).oCompFeedDetails.FeedSourceID(0)
                     .Item(msField_FeedMillID) = mColMasterComposites(iCompIndex).oCompFeedDetails.FeedMillID(0)
                     .Item(msField_DMPercentage) = mColMasterComposites(iCompIndex).oCompFeedDetails.FeedAmount_DM(0)
@@ -100,7 +100,7 @@ Partial Public Class cComposite_Master
                         sSearchString = msField_CompName & " = " & moGlobalGen.QuotedString(CompositeName(iCompIndex), False) & " AND " & _
                                       msField_MillID & " = " & moGlobalGen.QuotedString(CompositeMillID(iCompIndex), False) & " AND " & _
                                       msField_SourceID & " = " & moGlobalGen.QuotedString(CompositeSourceID(iCompIndex), False) & " AND " & _
-                                      msField_FeedName & " = " & moGlobalGen.QuotedString(.Item(iFeedIndex), False) & " And " & _
+                                      msField_FeedName & " = " & moGlobalGen.QuotedString(.FeedName(iFeedIndex), False) & " And " & _
                                       msField_FeedMillID & " = " & moGlobalGen.QuotedString(.FeedMillID(iFeedIndex), False) & " AND " & _
                                       msField_FeedSourceID & " = " & moGlobalGen.QuotedString(.FeedSourceID(iFeedIndex), False)
 
@@ -120,7 +120,7 @@ Partial Public Class cComposite_Master
                         .Item(msField_CompName) = CompositeName(iCompIndex)
                         .Item(msField_SourceID) = CompositeSourceID(iCompIndex)
                         .Item(msField_MillID) = CompositeMillID(iCompIndex)
-                        .Item(msField_FeedName) = mColMasterComposites(iCompIndex).oCompFeedDetails.Item(iFeedIndex)
+                        .Item(msField_FeedName) = mColMasterComposites(iCompIndex).oCompFeedDetails.FeedName(iFeedIndex)
                         .Item(msField_FeedSourceID) = mColMasterComposites(iCompIndex).oCompFeedDetails.FeedSourceID(iFeedIndex)
                         .Item(msField_FeedMillID) = mColMasterComposites(iCompIndex).oCompFeedDetails.FeedMillID(iFeedIndex)
                         .Item(msField_DMPercentage) = mColMasterComposites(iCompIndex).oCompFeedDetails.FeedAmount_DM(iFeedIndex)

@@ -84,7 +84,7 @@ Partial Public Class cComposite_Master
                                     ' Otherwise the composite is marked as having no working
                                     ' price.
                                     If moGlobalGen.cBool1("" & oExisting_CompositeData(0)(msIWP)) = True Then
-                                        Me.CompositeWorkingPrice(lCompositeIndex) = oExisting_CompositeData(0)("WorkingPrice")
+                                        Me.CompositePrice(lCompositeIndex) = oExisting_CompositeData(0)("WorkingPrice")
                                         Me.IsWorkingPriceSet(lCompositeIndex) = True
                                     Else
                                         Me.IsWorkingPriceSet(lCompositeIndex) = False

@@ -83,7 +83,7 @@ Partial Public Class cComposite_Master
                     ' Only the first mill flagged default, in list order, is taken.
                     If oDefaultMill.IsMillSetAsDefault(nFor) = True Then
                         '-Get what is configured as Default----
-                        msDefaultMill = oDefaultMill.Item(nFor)
+                        msDefaultMill = oDefaultMill.MillID(nFor)
                         ''Exit once the default is found
                         Exit For
                     End If
@@ -113,7 +113,7 @@ Partial Public Class cComposite_Master
                 For nFor = 0 To oDefaultProduct.NoOfProductTypes - 1
                     If oDefaultProduct.IsProductTypeSetAsDefault(nFor) = True Then
                         '-Get what is configured as Default----
-                        msDefaultProductType = oDefaultProduct.Item(nFor)
+                        msDefaultProductType = oDefaultProduct.ProductTypeID(nFor)
                         ''Exit once the default is found
                         Exit For
                     End If

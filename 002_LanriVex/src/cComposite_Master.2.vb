@@ -454,7 +454,7 @@ Partial Public Class cComposite_Master
             oDBCompositeFeed = New cDatabase
             With oDBCompositeFeed
 
-                .DatabaseType = DataSourceType.enumMicrosoftAccess
+                .DatabaseType = DataSourceType.Access
                 .OpenConnectionToReadData = True
                 .MDBPath = msJALNENEXLibraryPath
                 .DatabasePassword = "YOUR_DB_PASSWORD"

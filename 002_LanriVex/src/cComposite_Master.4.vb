@@ -479,7 +479,7 @@ Partial Public Class cComposite_Master
     ''' <param name="sSourceId"></param>
     ''' <returns></returns>
     ''' <remarks>It will return true if composite is already existing in database else it will return false.</remarks>
-    Public Function IsCompositeExits(ByVal sCompositeName As String, ByVal sMillName As String, ByVal sSourceId As String) As Boolean
+    Public Overloads Function IsCompositeExits(ByVal sCompositeName As String, ByVal sMillName As String, ByVal sSourceId As String) As Boolean
         Dim iCount As Integer = 0
         Dim sSelectQuery As String = ""
         Dim bFunctionReturnValue As Boolean = False
@@ -494,7 +494,7 @@ Partial Public Class cComposite_Master
                 If .OpenConnection Then
                     ' Concatenating with "" turns a Nothing or DBNull result into a string before
                     ' conversion.
-                    iCount = Me.moGlobalGen.CInt1("" & .ExecuteQuery(mCommonGlobals.CommandType.dbSelect, sSelectQuery))
+                    iCount = Me.moGlobalGen.CInt1("" & .ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sSelectQuery))
                     If iCount > 0 Then
                         bFunctionReturnValue = True
                     End If
@@ -566,7 +566,7 @@ Partial Public Class cComposite_Master
                             ' are filled from the feed key. Azure SQL receives the three key
                             ' values as strings. Any other database type deletes nothing and
                             ' returns False.
-                            If cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.dbSQLServer2000 Then
+                            If cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.SQLServer Then
                                 oTable = oFeed.GetCloneTableForFeedsDeleted
                                 oRowComposite = oTable.NewRow
                                 With oRowComposite
@@ -577,7 +577,7 @@ Partial Public Class cComposite_Master
                                 End With
                                 oTable.Rows.Add(oRowComposite)
                                 bFunctionReturnValue = oFeed.DeleteMasterFeeds(oTable)
-                            ElseIf cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.dbAzureSQL Then
+                            ElseIf cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.SQLServer Then
                                 bFunctionReturnValue = oFeed.DeleteMasterFeeds("" & oCompFilter(0)(msField_FeedName), "" & oCompFilter(0)(msField_FeedSourceID), "" & oCompFilter(0)(msField_FeedMillID))
                             End If
                             ' The in-memory row is marked deleted whatever the database delete

@@ -116,7 +116,7 @@ Partial Public Class cComposite_Master
                                         ' Feeds match on name, mill and source, trimmed and
                                         ' compared in upper case, so spacing and case differences
                                         ' still match.
-                                        If .Feed(iFdCount).Trim().ToUpper = oMasterFeeds.Feed(iCount).Trim().ToUpper And _
+                                        If .FeedName(iFdCount).Trim().ToUpper = oMasterFeeds.FeedName(iCount).Trim().ToUpper And _
                                                 .FeedMillID(iFdCount).Trim().ToUpper = oMasterFeeds.FeedMillID(iCount).Trim().ToUpper And _
                                                 .FeedSourceID(iFdCount).Trim().ToUpper = oMasterFeeds.FeedSourceID(iCount).Trim().ToUpper Then
                                             .FeedChemicalComponent(iFdCount) = oMasterFeeds.FeedChemicalComponent(iCount)
@@ -251,7 +251,7 @@ Partial Public Class cComposite_Master
                                         For iFdCount As Integer = 0 To .NoOfFeedsInComposites()
 
 
-                                            If .Feed(iFdCount).Trim().ToUpper = oMasterFeeds.Feed(iCount).Trim().ToUpper And _
+                                            If .FeedName(iFdCount).Trim().ToUpper = oMasterFeeds.FeedName(iCount).Trim().ToUpper And _
                                                     .FeedMillID(iFdCount).Trim().ToUpper = oMasterFeeds.FeedMillID(iCount).Trim().ToUpper And _
                                                     .FeedSourceID(iFdCount).Trim().ToUpper = oMasterFeeds.FeedSourceID(iCount).Trim().ToUpper Then
                                                 .FeedChemicalComponent(iFdCount) = oMasterFeeds.FeedChemicalComponent(iCount)

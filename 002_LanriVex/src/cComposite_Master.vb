@@ -107,7 +107,7 @@ Partial Public Class cComposite_Master
     ''' <summary>
     ''' sets the edit status of the composite
     ''' </summary>
-    Default Public WriteOnly Property IsCompositeEdited(ByVal iCompIndex As Integer) As Boolean
+    Public WriteOnly Property IsCompositeEdited(ByVal iCompIndex As Integer) As Boolean
         Set(ByVal value As Boolean)
             ' Invalid indexes are ignored without any error or message, as in all the indexed
             ' setters of this class.
@@ -379,7 +379,7 @@ Partial Public Class cComposite_Master
     ''' <param name="sCompositeSourceID">source id of the composite to be deleted</param>
     ''' <returns>True if composite is deleted successfully else fasle</returns>
     ''' <remarks></remarks>
-    Public Function DeleteComposite(ByVal sCompositeName As String, ByVal sCompositeMillID As String, ByVal sCompositeSourceID As String) As Boolean
+    Public Overloads Function DeleteComposite(ByVal sCompositeName As String, ByVal sCompositeMillID As String, ByVal sCompositeSourceID As String) As Boolean
         Dim bReturnValue As Boolean = False
         Dim sSQL As String = ""
         Dim bConnIsOpen As Boolean = False
@@ -651,7 +651,7 @@ Partial Public Class cComposite_Master
     ''' <param name="sCompositeSourceID">source id of the composite</param>
     ''' <returns>true if compoite is added to the main feedbank else false</returns>
     ''' <remarks></remarks>
-    Public Function AddComposite(ByRef iCompIndex As Integer, ByVal sCompositeName As String, ByVal sCompositeMillID As String, ByVal sCompositeSourceID As String) As Boolean
+    Public Overloads Function AddComposite(ByRef iCompIndex As Integer, ByVal sCompositeName As String, ByVal sCompositeMillID As String, ByVal sCompositeSourceID As String) As Boolean
         Dim bReturnValue As Boolean = False
         Try
             ' The base method takes the source ID before the mill ID, which is the reverse of this

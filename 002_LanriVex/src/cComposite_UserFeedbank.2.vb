@@ -47,7 +47,7 @@ Partial Public Class cComposite_UserFeedbank
 					oFeed.FeedName(intIdx) = CompositeName(iIndex)
 					oFeed.FeedSourceID(intIdx) = strCriteria
 					oFeed.FeedMillID(intIdx) = CompositeMillID(iIndex)
-                    oFeed.FeedPrice(intIdx) = Me.daCompWorkingPrice(iIndex)
+                    oFeed.FeedPrice(intIdx) = Me.CompositePrice(iIndex)
                     oFeed.FeedPassword(intIdx) = CompositePasswordLable(iIndex)
                     oFeed.FeedType(intIdx) = "Composite"
                     oFeed.LastEditedBy(intIdx) = cInit.CurrentLoggedInUser
@@ -57,9 +57,9 @@ Partial Public Class cComposite_UserFeedbank
                     oFeed.FeedNote(intIdx) = CompositeNotes(iIndex)
                     oFeed.FeedChemicalComponent(intIdx) = mColUserFeedbankComposites(iIndex).oFeedChemicalComp
                     If IsWorkingPriceSet(iIndex) Then
-                        oFeed.IsWorkingPriceSet(intIdx) = True
+                        oFeed.IsFeedHasIndependentWkgPrice(intIdx) = True
                     Else
-                        oFeed.IsWorkingPriceSet(intIdx) = False
+                        oFeed.IsFeedHasIndependentWkgPrice(intIdx) = False
                     End If
 
                     ' IsFeedLockedForEditing is set to the opposite of IsCompositeLocked.

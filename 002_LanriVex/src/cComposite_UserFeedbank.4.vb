@@ -38,7 +38,7 @@ Partial Public Class cComposite_UserFeedbank
           Me.moGlobalGen.QuotedString(Me.CompositeName(iCompIndex), False) & "," & _
           Me.moGlobalGen.QuotedString(cCompany.CompanyId, False) & "," & _
           Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.FeedSourceID(iFeedIndex), False) & "," & _
-          Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.Item(iFeedIndex), False) & "," & _
+          Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.FeedName(iFeedIndex), False) & "," & _
           Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.FeedMillID(iFeedIndex), False) & "," & _
           Me.moGlobalGen.QuotedString(CStr(0), False) & "," & _
           Me.moGlobalGen.QuotedString(CStr(0), False) & "," & _
@@ -102,7 +102,7 @@ Partial Public Class cComposite_UserFeedbank
                 ", CompositeName= " & Me.moGlobalGen.QuotedString(Me.CompositeName(iCompIndex), False) & _
                 ", FeedSource = " & Me.moGlobalGen.QuotedString(cCompany.CompanyId, False) & _
                 ", FeedSourceID= " & Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.FeedSourceID(iFeedIndex), False) & _
-                ", FeedName= " & Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.Item(iFeedIndex), False) & _
+                ", FeedName= " & Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.FeedName(iFeedIndex), False) & _
                 ", FeedMill_ID= " & Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.FeedMillID(iFeedIndex), False) & _
             ", MinCompAmt= " & Me.moGlobalGen.QuotedString(CStr(0), False) & ", MaxCompAmt= " & Me.moGlobalGen.QuotedString(CStr(0), False) & _
             ", LDC_DefaultAmt= " & Me.moGlobalGen.QuotedString(CStr(oFeedChemicalComponent.Optimize_LDC_Default), False) & _
@@ -159,7 +159,7 @@ Partial Public Class cComposite_UserFeedbank
             " AND  Mill_ID = " & Me.moGlobalGen.QuotedString(Me.CompositeSource(iCompIndex), False) & _
             " AND  FeedSource = " & Me.moGlobalGen.QuotedString(cCompany.CompanyId, False) & _
             " And  FeedSourceID = " & Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.FeedSourceID(iFeedIndex), False) & _
-            " AND  FeedName = " & Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.Item(iFeedIndex), False) & _
+            " AND  FeedName = " & Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.FeedName(iFeedIndex), False) & _
             "AND FeedMill_ID= " & Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.FeedMillID(iFeedIndex), False)
       End If
       ' This clears only the local reference. The component object stays in the composite's feed

@@ -111,7 +111,7 @@ Partial Public Class cComposite_UserFeedbank
                                 moGlobalGen.QuotedString(Me.CompositeName(iCompIndex)) & "," & _
                                 moGlobalGen.QuotedString(cCompany.CompanyId) & "," & _
                                 moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedSourceID(iFeedIndex)) & "," & _
-                                moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.Item(iFeedIndex)) & "," & _
+                                moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedName(iFeedIndex)) & "," & _
                                 moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedMillID(iFeedIndex)) & "," & _
                                 moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedType(iFeedIndex)) & "," & _
                                 moGlobalGen.QuotedString(sLastUpdateDate) & "," & _
@@ -145,7 +145,7 @@ Partial Public Class cComposite_UserFeedbank
                                 moGlobalGen.QuotedString(Me.CompositeName(iCompIndex)) & "," & _
                                 moGlobalGen.QuotedString(cCompany.CompanyId) & "," & _
                                 moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedSourceID(iFeedIndex)) & "," & _
-                                moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.Item(iFeedIndex)) & "," & _
+                                moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedName(iFeedIndex)) & "," & _
                                 moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedMillID(iFeedIndex)) & "," & _
                                 moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedType(iFeedIndex)) & "," & _
                                 moGlobalGen.QuotedString(sLastUpdateDate) & "," & _
@@ -192,7 +192,7 @@ Partial Public Class cComposite_UserFeedbank
                                     " Mill_ID  = " & moGlobalGen.QuotedString(Me.CompositeMillID(iCompIndex)) & ", compositeName = " & moGlobalGen.QuotedString(Me.CompositeName(iCompIndex)) & "," & _
                                     " FeedSource = " & moGlobalGen.QuotedString(cCompany.CompanyId) & "," & _
                                     " FeedSourceID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedSourceID(iFeedIndex)) & "," & _
-                                    " FeedName = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.Item(iFeedIndex)) & "," & _
+                                    " FeedName = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedName(iFeedIndex)) & "," & _
                                     " FeedMill_ID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedMillID(iFeedIndex)) & "," & _
                                     " FeedType = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedType(iFeedIndex)) & "," & _
                                     " LastUpdateDate = " & moGlobalGen.QuotedString(sLastUpdateDate) & "," & _
@@ -213,7 +213,7 @@ Partial Public Class cComposite_UserFeedbank
                                     " AND  CompositeName = " & moGlobalGen.QuotedString(Me.CompositeName(iCompIndex)) & _
                                     " AND  FeedSource = " & moGlobalGen.QuotedString(cCompany.CompanyId) & _
                                     " And  FeedSourceID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedSourceID(iFeedIndex)) & _
-                                    " AND  FeedName = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.Item(iFeedIndex)) & _
+                                    " AND  FeedName = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedName(iFeedIndex)) & _
                                     "AND  FeedMill_ID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedMillID(iFeedIndex))
                 ElseIf Me.mnFeedBankVersion >= 12 Then
                     ' The SET list repeats the older layout and then adds the lab, identifier,
@@ -227,7 +227,7 @@ Partial Public Class cComposite_UserFeedbank
                                   " Mill_ID  = " & moGlobalGen.QuotedString(Me.CompositeMillID(iCompIndex)) & ", compositeName = " & moGlobalGen.QuotedString(Me.CompositeName(iCompIndex)) & "," & _
                                   " FeedSource = " & moGlobalGen.QuotedString(cCompany.CompanyId) & "," & _
                                   " FeedSourceID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedSourceID(iFeedIndex)) & "," & _
-                                  " FeedName = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.Item(iFeedIndex)) & "," & _
+                                  " FeedName = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedName(iFeedIndex)) & "," & _
                                   " FeedMill_ID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedMillID(iFeedIndex)) & "," & _
                                    " FeedType = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedType(iFeedIndex)) & "," & _
                                   " LastUpdateDate = " & moGlobalGen.QuotedString(sLastUpdateDate) & "," & _
@@ -263,7 +263,7 @@ Partial Public Class cComposite_UserFeedbank
                                   " AND  CompositeName = " & moGlobalGen.QuotedString(Me.CompositeName(iCompIndex)) & _
                                   " AND  FeedSource = " & moGlobalGen.QuotedString(cCompany.CompanyId) & _
                                   " And  FeedSourceID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedSourceID(iFeedIndex)) & _
-                                  " AND  FeedName = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.Item(iFeedIndex)) & _
+                                  " AND  FeedName = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedName(iFeedIndex)) & _
                                   "AND  FeedMill_ID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedMillID(iFeedIndex))
                 End If
 

@@ -80,7 +80,7 @@ Partial Public Class cComposite_UserFeedbank
                     moGlobalGen.QuotedString(Me.CompositeName(iCompIndex), False) & "," & _
                     moGlobalGen.QuotedString(cCompany.CompanyId, False) & "," & _
                     moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.FeedSourceID(iFeedIndex), False) & "," & _
-                    moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.Item(iFeedIndex), False) & "," & _
+                    moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.FeedName(iFeedIndex), False) & "," & _
                     moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.FeedMillID(iFeedIndex), False) & ")"
 
             Else
@@ -94,7 +94,7 @@ Partial Public Class cComposite_UserFeedbank
                     "CompositeName= " & moGlobalGen.QuotedString(CompositeName(iCompIndex), False) & ", " & _
                     "FeedSource = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & ", " & _
                     "FeedSourceID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.FeedSourceID(iFeedIndex), False) & ", " & _
-                    "FeedName= " & moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.Item(iFeedIndex), False) & ", " & _
+                    "FeedName= " & moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.FeedName(iFeedIndex), False) & ", " & _
                     "FeedMill_ID= " & moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.FeedMillID(iFeedIndex), False) & " " & _
                     "WHERE Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & " AND  " & _
                        "SourceID = " & moGlobalGen.QuotedString(CompositeSourceID(iCompIndex), False) & " AND  " & _
@@ -102,7 +102,7 @@ Partial Public Class cComposite_UserFeedbank
                        "CompositeName = " & moGlobalGen.QuotedString(CompositeName(iCompIndex), False) & " AND  " & _
                        "FeedSource = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & " AND  " & _
                        "FeedSourceID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.FeedSourceID(iFeedIndex), False) & " AND  " & _
-                       "FeedName= " & moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.Item(iFeedIndex), False) & " AND  " & _
+                       "FeedName= " & moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.FeedName(iFeedIndex), False) & " AND  " & _
                        "FeedMill_ID= " & moGlobalGen.QuotedString(mColUserFeedbankComposites(iCompIndex).oFeeds.FeedMillID(iFeedIndex), False)
             End If
             ' Reached only after the whole statement string has been built.

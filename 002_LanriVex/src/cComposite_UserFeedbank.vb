@@ -92,7 +92,7 @@ Partial Public Class cComposite_UserFeedbank
         End Set
     End Property
 
-    Default Public WriteOnly Property CompositeChemicalComponent(ByVal iCompIndex As Integer) As Object
+    Public WriteOnly Property CompositeChemicalComponent(ByVal iCompIndex As Integer) As Object
         Set(ByVal oCompositeChemicalComponent As Object)
             ' An index that fails ValidateCompositeIndex is silently ignored, and no error is
             ' raised or recorded.
@@ -185,7 +185,7 @@ Partial Public Class cComposite_UserFeedbank
     ''' <summary>
     ''' Delete composite
     ''' </summary>
-    Public Function DeleteComposite(ByVal sCompositeName As String, ByVal sCompositeMillID As String, ByVal sCompositeSourceID As String) As Boolean
+    Public Overloads Function DeleteComposite(ByVal sCompositeName As String, ByVal sCompositeMillID As String, ByVal sCompositeSourceID As String) As Boolean
         Dim bDeletionFlag As Boolean = False
         Dim sSQLDeleteComposite As String = ""
         Dim bCompositeFound As Boolean = False
@@ -478,7 +478,7 @@ Partial Public Class cComposite_UserFeedbank
     ''' Returns True when at least one row has the same name, mill ID and source ID. A failed
     ''' connection also returns False, so it looks the same as "not found".
     ''' </summary>
-    Public Function IsCompositeExits(ByVal sCompositeName As String, ByVal sMillName As String, ByVal sSourceId As String) As Boolean
+    Public Overloads Function IsCompositeExits(ByVal sCompositeName As String, ByVal sMillName As String, ByVal sSourceId As String) As Boolean
         Dim bIsCompositeExits As Boolean = False
         Dim sSQLToGetComposites As String = ""
         Dim iNumberOfCompositesExit As Integer = 0
@@ -550,14 +550,14 @@ Partial Public Class cComposite_UserFeedbank
                     bAddCompositeFlag = False
                     bCompositeNumberSaved = False
                     ' Progress text names the composite and the first item of the feedbank.
-                    RaiseEvent DisplayMessage("Saving composite : -" & CompositeName(iComposite) & " To User Feedbank -" & oUserFeedbank.Item(0))
+                    RaiseEvent DisplayMessage("Saving composite : -" & CompositeName(iComposite) & " To User Feedbank -" & oUserFeedbank.FeedbankName(0))
                     For iFeedNo = 0 To mColUserFeedbankComposites.Item(iComposite).oFeeds.NoOfFeedsInComposites - 1
 
                         ' One filter matches the header row by composite and feed keys, using the
                         ' company ID as both Source and FeedSource. The same text is reused as the
                         ' WHERE clause for all five tables, so each of them needs every column
                         ' named here.
-                        sSearchString = " CompositeName=" & moGlobalGen.QuotedString(CompositeName(iComposite)) & " AND Source = " & moGlobalGen.QuotedString(cCompany.CompanyId) & " AND SourceID = " & moGlobalGen.QuotedString(CompositeSourceID(iComposite)) & " AND FeedName=" & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iComposite).oFeeds.Item(iFeedNo)) & " AND FeedSource = " & moGlobalGen.QuotedString(cCompany.CompanyId) & " AND FeedSourceID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iComposite).oFeeds.FeedSourceID(iFeedNo))
+                        sSearchString = " CompositeName=" & moGlobalGen.QuotedString(CompositeName(iComposite)) & " AND Source = " & moGlobalGen.QuotedString(cCompany.CompanyId) & " AND SourceID = " & moGlobalGen.QuotedString(CompositeSourceID(iComposite)) & " AND FeedName=" & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iComposite).oFeeds.FeedName(iFeedNo)) & " AND FeedSource = " & moGlobalGen.QuotedString(cCompany.CompanyId) & " AND FeedSourceID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iComposite).oFeeds.FeedSourceID(iFeedNo))
                         drCompDetailtoAdd = moComposite_Header.Select(sSearchString)
                         If drCompDetailtoAdd IsNot Nothing Then
                             If drCompDetailtoAdd.Length > 0 Then
@@ -661,7 +661,7 @@ Partial Public Class cComposite_UserFeedbank
                             oDatabase.CommitTrans()
                             ' The changed feedbank file is logged only after a commit, never after
                             ' a rollback.
-                            Call cInit.UserLog.AddChangedFileToLog(oUserFeedbank.Item(0))
+                            Call cInit.UserLog.AddChangedFileToLog(oUserFeedbank.FeedbankName(0))
                         Else
                             oDatabase.RollbackTrans()
                         End If

@@ -277,7 +277,7 @@ Public Class cFeedTypes
                 If oDatabase.OpenConnection Then
                     ' Failures here are reported through ErrorMsg, which is checked below, rather
                     ' than by an exception.
-                    oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Cmd_SQLText, sSQL)
+                    oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
                     If oDatabase.ErrorMsg.Trim = "" Then
                         bOK = True
@@ -344,7 +344,7 @@ Public Class cFeedTypes
             sSQL = "SELECT COUNT(*) FROM FeedType WHERE FeedType_ID= " & moGlobalGen.QuotedString(sFeedTypeIDToCheck, False)
             Dim oDatabase As PriroZo.cDatabase = LanriVex.cInit.Database
             If oDatabase.OpenConnection Then
-                iCount = moGlobalGen.CInt1("" & oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Cmd_SQLScalar, sSQL))
+                iCount = moGlobalGen.CInt1("" & oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL))
                 oDatabase.CloseConnection()
             End If
             oDatabase = Nothing

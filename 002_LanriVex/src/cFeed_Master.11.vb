@@ -39,7 +39,7 @@ Partial Public Class cFeed_Master
 
             ' The record is fetched once for the whole block. An exception while fetching it, for
             ' example from the index, is caught below and gives False.
-            With get_FeedChemicalComponent(iIndex)
+            With FeedChemicalComponent(iIndex)
                 ' When oDataRow is Nothing, no field is assigned.
                 If (Not oDataRow Is Nothing) Then
                     ' Values are stored as read when the display unit is metric or conversion is
@@ -205,7 +205,7 @@ Partial Public Class cFeed_Master
                                                   ByVal iIndex As Integer) As Boolean
         Dim bRetVal As Boolean = False
         Try
-            With get_FeedChemicalComponent(iIndex)
+            With FeedChemicalComponent(iIndex)
 
                 ' A Nothing row leaves the IDs as they were and still returns True.
                 If (Not oDataRow Is Nothing) Then
@@ -251,7 +251,7 @@ Partial Public Class cFeed_Master
         ' returns True.
         Dim bRetVal As Boolean = False
         Try
-            With get_FeedChemicalComponent(iIndex)
+            With FeedChemicalComponent(iIndex)
                 If (Not oDataRow Is Nothing) Then
                     .BioAvails_Ca = moGlobalGen.CSng1("" & oDataRow(msBioAvails_Ca))
                     .BioAvails_CL = moGlobalGen.CSng1("" & oDataRow(msBioAvails_Cl))
@@ -299,7 +299,7 @@ Partial Public Class cFeed_Master
         Dim bRetVal As Boolean = False
 
         Try
-            With get_FeedChemicalComponent(iFeedChemIndex)
+            With FeedChemicalComponent(iFeedChemIndex)
                 If (Not oDataRow Is Nothing) Then
                     .AA_ARG = moGlobalGen.CSng1("" & oDataRow(msAA_ARG))
                     .AA_HIS = moGlobalGen.CSng1("" & oDataRow(msAA_HIS))

@@ -13,7 +13,7 @@ Partial Public Class cFeed_Master
 
 		Try
 
-			oDataRow(msFeedName) = Me.Item(iFeedIndex)
+			oDataRow(msFeedName) = Me.FeedName(iFeedIndex)
 			oDataRow(msMill_ID) = Me.FeedMillID(iFeedIndex)
 			oDataRow(msSourceID) = Me.FeedSourceID(iFeedIndex)
 
@@ -129,7 +129,7 @@ Partial Public Class cFeed_Master
 
 		Try
 
-			oDataRow(msFeedName) = Me.Item(iFeedIndex)
+			oDataRow(msFeedName) = Me.FeedName(iFeedIndex)
 			oDataRow(msMill_ID) = Me.FeedMillID(iFeedIndex)
 			oDataRow(msSourceID) = Me.FeedSourceID(iFeedIndex)
 
@@ -177,7 +177,7 @@ Partial Public Class cFeed_Master
 
 		Try
 
-			oDataRow(msFeedName) = Me.Item(iFeedIndex)
+			oDataRow(msFeedName) = Me.FeedName(iFeedIndex)
 			oDataRow(msMill_ID) = Me.FeedMillID(iFeedIndex)
 			oDataRow(msSourceID) = Me.FeedSourceID(iFeedIndex)
 

@@ -42,7 +42,7 @@ Partial Public Class cFeed_Master
     Private Function UpdateChemicalComponents_Mycotoxin(ByRef oDataRow As DataRow, ByVal iIndex As Integer) As Boolean
         UpdateChemicalComponents_Mycotoxin = False
         Try
-            With get_FeedChemicalComponent(iIndex)
+            With FeedChemicalComponent(iIndex)
                 oDataRow.Item(msMycotoxin_Aflatoxin_B1) = .Mycotoxin_Aflatoxin_B1
                 oDataRow.Item(msMycotoxin_Aflatoxin_B2) = .Mycotoxin_Aflatoxin_B2
                 oDataRow.Item(msMycotoxin_Aflatoxin_G1) = .Mycotoxin_Aflatoxin_G1

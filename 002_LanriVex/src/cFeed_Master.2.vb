@@ -525,7 +525,7 @@ Partial Public Class cFeed_Master
 
                 ' Concatenating with "" turns a Nothing query result into an empty string before
                 ' CInt1 converts it.
-                iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.iSQLTEXT, sSqlString))
+                iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlString))
 
                 If iFeedCount > 0 Then
                     bDataFound = True
@@ -536,7 +536,7 @@ Partial Public Class cFeed_Master
                 If bDataFound Then
                     sSqlString = "SELECT COUNT(Name) FROM Feeds_Data_1" & sWhereClause
 
-                    iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.iSQLTEXT, sSqlString))
+                    iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlString))
                     If iFeedCount > 0 Then
                         bDataFound = True
                     Else
@@ -548,7 +548,7 @@ Partial Public Class cFeed_Master
                 If bDataFound Then
                     sSqlString = "SELECT COUNT(Name) FROM Feeds_Data_2" & sWhereClause
 
-                    iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.iSQLTEXT, sSqlString))
+                    iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlString))
                     If iFeedCount > 0 Then
                         bDataFound = True
                     Else
@@ -559,7 +559,7 @@ Partial Public Class cFeed_Master
                 If bDataFound Then
                     sSqlString = "SELECT COUNT(Name) FROM Feeds_Data_3" & sWhereClause
 
-                    iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.iSQLTEXT, sSqlString))
+                    iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlString))
                     If iFeedCount > 0 Then
                         bDataFound = True
                     Else
@@ -570,7 +570,7 @@ Partial Public Class cFeed_Master
                 If bDataFound Then
                     sSqlString = "SELECT COUNT(Name) FROM Default_Jalnenex" & sWhereClause
 
-                    iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.iSQLTEXT, sSqlString))
+                    iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlString))
                     If iFeedCount > 0 Then
                         bDataFound = True
                     Else
@@ -622,7 +622,7 @@ Partial Public Class cFeed_Master
             If odb.OpenConnection() Then
                 bIsConnectionOnHere = True
                 sSqlString = "SELECT COUNT(Name) FROM Feeds" & sWhereClause
-                iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.iSQLTEXT, sSqlString))
+                iFeedCount = moGlobalGen.CInt1("" & odb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlString))
 
                 If iFeedCount > 0 Then
                     bDataFound = True
@@ -660,7 +660,7 @@ Partial Public Class cFeed_Master
             Dim odbFeedExist As PriroZo.cDatabase = cInit.Database
             sSqlString = "SELECT COUNT(Name) FROM " & sTableName & sWhereClause
 
-            iFeedCount = moGlobalGen.CInt1("" & odbFeedExist.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.iSQLTEXT, sSqlString))
+            iFeedCount = moGlobalGen.CInt1("" & odbFeedExist.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlString))
             If iFeedCount > 0 Then
                 bDataFound = True
             Else
@@ -690,7 +690,7 @@ Partial Public Class cFeed_Master
     ''' <history>
     ''' 6/2/2005	Created
     ''' </history>
-    Public Function AddFeed(ByRef iFeedIndex As Integer, ByVal sFeedName As String, ByVal sSourceID As String, ByVal sMillID As String) As Boolean
+    Public Overloads Function AddFeed(ByRef iFeedIndex As Integer, ByVal sFeedName As String, ByVal sSourceID As String, ByVal sMillID As String) As Boolean
 
         Dim bDataFound As Boolean = False
         Dim udtTempFeed As MasterFeeds

@@ -55,7 +55,7 @@ Partial Public Class cFeed_Master
             With cInit.Database
 
                 If .OpenConnection() Then
-                    If (cInit.Database.DatabaseType = DataSourceType.Sql) Then
+                    If (cInit.Database.DatabaseType = DataSourceType.SQLServer) Then
                         If Not IsNothing(moFeed_Data3) Then
                             If (moFeed_Data3.Columns.Contains("Mill_ID1")) Then
                                 'gets error without this code when deleting a composite bc it has a null value
@@ -124,7 +124,7 @@ Partial Public Class cFeed_Master
                                             .Item(msMill_ID) = FeedMillID(iFeedCount).Trim
                                             ' LastUpdateDate is set only in Feeds_Data_1, and only
                                             ' on SQL databases whose table has that column.
-                                            If (cInit.Database.DatabaseType = DataSourceType.Sql) Then
+                                            If (cInit.Database.DatabaseType = DataSourceType.SQLServer) Then
                                                 If (moFeed_Data1.Columns.Contains(msLastUpdateDate)) Then
                                                     .Item(msLastUpdateDate) = Date.Now
                                                 End If
@@ -565,7 +565,7 @@ Partial Public Class cFeed_Master
                                     ' On SQL, columns 3 to 5 carry the name, source ID and mill ID
                                     ' now on screen, alongside the stored values in columns 0 to
                                     ' 2.
-                                    If (cInit.Database.DatabaseType = DataSourceType.Sql) Then
+                                    If (cInit.Database.DatabaseType = DataSourceType.SQLServer) Then
                                         rowCompositeToUpdate.Item(3) = Me(iFeedCount).Trim
                                         rowCompositeToUpdate.Item(4) = FeedSourceID(iFeedCount).Trim
                                         rowCompositeToUpdate.Item(5) = FeedMillID(iFeedCount).Trim
@@ -707,16 +707,16 @@ Partial Public Class cFeed_Master
                 ' function returns False. When called from SaveFeedDetails they run inside the
                 ' transaction begun there.
                 sDeleteQuery = " DELETE FROM Feeds_Data_1 WHERE " & sWhereCondition
-                .ExecuteQuery(mCommonGlobals.CommandType.Text, sDeleteQuery)
+                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sDeleteQuery)
                 If .ErrorMsg = "" Then
                     sDeleteQuery = " DELETE  FROM Feeds_Data_2 WHERE " & sWhereCondition
-                    .ExecuteQuery(mCommonGlobals.CommandType.Text, sDeleteQuery)
+                    .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sDeleteQuery)
                     If .ErrorMsg = "" Then
                         sDeleteQuery = " DELETE  FROM Feeds_Data_3 WHERE " & sWhereCondition
-                        .ExecuteQuery(mCommonGlobals.CommandType.Text, sDeleteQuery)
+                        .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sDeleteQuery)
                         If .ErrorMsg = "" Then
                             sDeleteQuery = " DELETE  FROM Default_Jalnenex WHERE " & sWhereCondition
-                            .ExecuteQuery(mCommonGlobals.CommandType.Text, sDeleteQuery)
+                            .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sDeleteQuery)
                             If .ErrorMsg = "" Then
                                 bDeleteSuccess = True
                                 ' The DELETE condition is reused as a DataTable filter, so the

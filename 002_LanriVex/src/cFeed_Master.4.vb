@@ -6,7 +6,7 @@ Imports System.Collections.ObjectModel
 Partial Public Class cFeed_Master
     Inherits cFeed
 
-    Public muaMasterFeeds As New Collection(Of MasterFeeds)
+    Private muaMasterFeeds As New Collection(Of MasterFeeds)
     Public muarFeeds As New Collection(Of String)
     Public msFeedSearchString As String = ""
     Public msErrorMessage As String = ""
@@ -524,10 +524,10 @@ Partial Public Class cFeed_Master
                                 .CompositeSourceID(iNewCompositeIndex) = oDT_CompositesToAdd.Rows(iCount)(2).ToString.Trim
                                 .CompositeMillID(iNewCompositeIndex) = oDT_CompositesToAdd.Rows(iCount)(1).ToString.Trim
                             End If
-                            .CompositeAsFed(iNewCompositeIndex) = True
+                            .CalculationMode = cComposite_Master.CalculationAsPer.AsFed
                             ' Price, lock, working price flag and ids come from the moFeed_Header
                             ' row chosen by FeedIndex, not from the source composite.
-                            .CompositePrice_AsFed(iNewCompositeIndex) = moGlobalGen.CSng1("" & moFeed_Header.Rows(iFeedIndex)(msFeedPrice))
+                            .CompositePrice(iNewCompositeIndex) = moGlobalGen.CSng1("" & moFeed_Header.Rows(iFeedIndex)(msFeedPrice))
                             .IsCompositeLocked(iNewCompositeIndex) = moGlobalGen.cBool1("" & moFeed_Header.Rows(iFeedIndex)(msFeedUnlockable))
                             .IsWorkingPriceSet(iNewCompositeIndex) = moGlobalGen.cBool1("" & moFeed_Header.Rows(iFeedIndex)(msFeedIWP))
                             ' Top level composites take their notes from the header row. Nested

@@ -214,7 +214,7 @@ Partial Public Class cFeed_Master
 
                             ' Every composite fetched is marked changed, even one that lost no
                             ' member, so all of them are saved.
-                            oComposites.ChangeProperty(iCompsiteIndex) = True
+                            oComposites.IsCompositeEdited(iCompsiteIndex) = True
 
                         Next
 
@@ -275,7 +275,7 @@ Partial Public Class cFeed_Master
                                                moGlobalGen.QuotedString(oComposites.CompositeSourceID(iCompsiteIndex), False)
 
 
-                            oComposites.ChangeProperty(iCompsiteIndex) = True
+                            oComposites.IsCompositeEdited(iCompsiteIndex) = True
                             bAtLeastOneFeedChnageFound = True
                         Next
 
@@ -404,7 +404,7 @@ Partial Public Class cFeed_Master
                 ' Under Access the header columns can come back as Feeds.Name, Feeds.SourceID and
                 ' Feeds.Mill_ID; they are renamed to the bare names that the filters in this class
                 ' use.
-                If cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.AccessDatabase Then
+                If cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.Access Then
                     If moFeed_Header.Columns.Contains(msTable_Feeds + "." + msFeedName) = True Then
                         moFeed_Header.Columns.Item(msTable_Feeds + "." + msFeedName).ColumnName = msFeedName
                     End If
@@ -609,7 +609,7 @@ Partial Public Class cFeed_Master
     ''' True if success
     ''' False if fails
     ''' </returns>
-    Private Function DeleteFeed(ByVal sFeedName As String, ByVal sSourceID As String, ByVal sMillID As String) As Boolean
+    Private Overloads Function DeleteFeed(ByVal sFeedName As String, ByVal sSourceID As String, ByVal sMillID As String) As Boolean
         Dim bReturnStatus As Boolean = False
         Dim sSQLstring As String = ""
         Dim sFilterCriteria As String = ""
@@ -636,17 +636,17 @@ Partial Public Class cFeed_Master
             RaiseEvent DisplayMessage(GetLangString(skMSG_Deleting) + sFeedName + "," + sMillID + "," + sSourceID)
 
             ' Under Access only Feeds_Data_3 and Feeds are deleted by statement here.
-            If cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.AccessDatabase Then
+            If cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.Access Then
 
                 With cInit.Database
                     sSQLstring = "DELETE FROM Feeds_Data_3 WHERE Name=" + moGlobalGen.QuotedString(sFeedName, False) + " AND SourceID=" + moGlobalGen.QuotedString(sSourceID, False) + " AND Mill_ID=" + moGlobalGen.QuotedString(sMillID, False)
-                    .ExecuteQuery(mCommonGlobals.CommandType.DeleteData, sSQLstring)
+                    .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQLstring)
                     cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
 
                     If .ErrorMsg = "" Then
 
                         sSQLstring = "DELETE FROM Feeds WHERE Name=" + moGlobalGen.QuotedString(sFeedName, False) + " AND SourceID=" + moGlobalGen.QuotedString(sSourceID, False) + " AND Mill_ID=" + moGlobalGen.QuotedString(sMillID, False)
-                        .ExecuteQuery(mCommonGlobals.CommandType.DeleteData, sSQLstring)
+                        .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQLstring)
                         cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
                         If .ErrorMsg = "" Then
                             bReturnStatus = True
@@ -663,20 +663,20 @@ Partial Public Class cFeed_Master
                 ' tables stay deleted.
                 With cInit.Database
                     sSQLstring = "DELETE FROM Default_Jalnenex WHERE Name=" + moGlobalGen.QuotedString(sFeedName, False) + " AND SourceID=" + moGlobalGen.QuotedString(sSourceID, False) + " AND Mill_ID=" + moGlobalGen.QuotedString(sMillID, False)
-                    .ExecuteQuery(mCommonGlobals.CommandType.DeleteData, sSQLstring)
+                    .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQLstring)
 
                     If .ErrorMsg = "" Then
                         sSQLstring = "DELETE FROM Feeds_Data_1 WHERE Name=" + moGlobalGen.QuotedString(sFeedName, False) + " AND SourceID=" + moGlobalGen.QuotedString(sSourceID, False) + " AND Mill_ID=" + moGlobalGen.QuotedString(sMillID, False)
-                        .ExecuteQuery(mCommonGlobals.CommandType.DeleteData, sSQLstring)
+                        .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQLstring)
                         If .ErrorMsg = "" Then
                             sSQLstring = "DELETE FROM Feeds_Data_2 WHERE Name=" + moGlobalGen.QuotedString(sFeedName, False) + " AND SourceID=" + moGlobalGen.QuotedString(sSourceID, False) + " AND Mill_ID=" + moGlobalGen.QuotedString(sMillID, False)
-                            .ExecuteQuery(mCommonGlobals.CommandType.DeleteData, sSQLstring)
+                            .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQLstring)
                             If .ErrorMsg = "" Then
                                 sSQLstring = "DELETE FROM Feeds_Data_3 WHERE Name=" + moGlobalGen.QuotedString(sFeedName, False) + " AND SourceID=" + moGlobalGen.QuotedString(sSourceID, False) + " AND Mill_ID=" + moGlobalGen.QuotedString(sMillID, False)
-                                .ExecuteQuery(mCommonGlobals.CommandType.DeleteData, sSQLstring)
+                                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQLstring)
                                 If .ErrorMsg = "" Then
                                     sSQLstring = "DELETE FROM Feeds WHERE Name=" + moGlobalGen.QuotedString(sFeedName, False) + " AND SourceID=" + moGlobalGen.QuotedString(sSourceID, False) + " AND Mill_ID=" + moGlobalGen.QuotedString(sMillID, False)
-                                    .ExecuteQuery(mCommonGlobals.CommandType.DeleteData, sSQLstring)
+                                    .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQLstring)
                                     If .ErrorMsg = "" Then
                                         bReturnStatus = True
                                         cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)

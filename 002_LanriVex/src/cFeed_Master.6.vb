@@ -293,7 +293,7 @@ Partial Public Class cFeed_Master
                 ' joined tables share. The Contains check skips the rename once it has already
                 ' been done.
                 If bRenameColumn Then
-                    If cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.MICROSOFT_ACCESS Then
+                    If cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.Access Then
                         If moFeed_Header.Columns.Contains(msFeedName) = False Then
                             moFeed_Header.Columns("Feeds.Name").ColumnName = msFeedName
                             moFeed_Header.Columns("Feeds.SourceID").ColumnName = msSourceID
@@ -347,7 +347,7 @@ Partial Public Class cFeed_Master
             If System.IO.File.Exists(msDataabsePath) Then
                 oDatabase = New cDatabase
                 With oDatabase
-                    .DatabaseType = mCommonGlobals.DataSourceType.MICROSOFT_ACCESS
+                    .DatabaseType = mCommonGlobals.DataSourceType.Access
                     .MDBPath = msDataabsePath
                     .OpenConnectionToReadData = True
                     .DatabasePassword = mGlobal.gsLibraryFeedbankPassword

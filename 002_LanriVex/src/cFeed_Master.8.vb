@@ -127,7 +127,7 @@ Partial Public Class cFeed_Master
                     ' once its change flags are cleared.
                     oMasterFeeds = muaMasterFeeds(iFeeds)
 
-                    Feed(iFeeds) = "" & DataRow.Item(msFeedName)
+                    FeedName(iFeeds) = "" & DataRow.Item(msFeedName)
                     FeedMillID(iFeeds) = "" & DataRow.Item(msMill_ID)
                     FeedSourceID(iFeeds) = "" & DataRow.Item(msSourceID)
                     FeedType(iFeeds) = "" & DataRow.Item(msFeedType)
@@ -294,7 +294,7 @@ Partial Public Class cFeed_Master
                         ' A feed is identified by Name, Mill_ID and SourceID together. This same
                         ' filter selects its rows in every detail table, and only the first match
                         ' is used.
-                        sWhereClause = "Name=" & moGlobalGen.QuotedString(Feed(iFeeds), False) & " AND Mill_ID = " & moGlobalGen.QuotedString(Me.FeedMillID(iFeeds), False) & " AND SourceID = " & moGlobalGen.QuotedString(Me.FeedSourceID(iFeeds), False)
+                        sWhereClause = "Name=" & moGlobalGen.QuotedString(FeedName(iFeeds), False) & " AND Mill_ID = " & moGlobalGen.QuotedString(Me.FeedMillID(iFeeds), False) & " AND SourceID = " & moGlobalGen.QuotedString(Me.FeedSourceID(iFeeds), False)
 
                         DataRows = moFeed_Data1.Select(sWhereClause)
                         DataRows3 = moFeed_Data3.Select(sWhereClause)
@@ -453,7 +453,7 @@ Partial Public Class cFeed_Master
 
                             ' The composite table names its key columns FeedName, FeedMill_ID and
                             ' FeedSourceID, not Name, Mill_ID and SourceID.
-                            sWhereClause = " FeedName =" & moGlobalGen.QuotedString(Feed(iFeeds), False) & " AND FeedMill_ID  = " & moGlobalGen.QuotedString(Me.FeedMillID(iFeeds), False) & _
+                            sWhereClause = " FeedName =" & moGlobalGen.QuotedString(FeedName(iFeeds), False) & " AND FeedMill_ID  = " & moGlobalGen.QuotedString(Me.FeedMillID(iFeeds), False) & _
                                                    " AND FeedSourceID = " & moGlobalGen.QuotedString(Me.FeedSourceID(iFeeds), False)
 
                             DataRowsFormula = moCompositeAsFeed.Select(sWhereClause)

@@ -22,7 +22,7 @@ Partial Public Class cFeed_Master
         Dim sValue As Single = 0.0
         Dim sValue_new_scale As Single = 0.0
         Try
-            With Me.get_FeedChemicalComponent(iIndex)
+            With Me.FeedChemicalComponent(iIndex)
 
 
                 ' Prefixing each cell with "" turns a DBNull cell into an empty string before
@@ -160,7 +160,7 @@ Partial Public Class cFeed_Master
         Dim bAns As Boolean = False
 
         Try
-            With Me.get_FeedChemicalComponent(iIndex)
+            With Me.FeedChemicalComponent(iIndex)
 
                 If (oDataRow Is Nothing = False) Then
                     .Protine_ADIP = moGlobalGen.CSng1("" & oDataRow(msProtine_ADIP))
@@ -196,7 +196,7 @@ Partial Public Class cFeed_Master
         Dim sValue As Single = 0.0
 
         Try
-            With Me.get_FeedChemicalComponent(iIndex)
+            With Me.FeedChemicalComponent(iIndex)
                 If (oDataRow Is Nothing = False) Then
                     .Vit_Biotin = moGlobalGen.CSng1("" & oDataRow(msVit_Biotin))
                     .Vit_Choline = moGlobalGen.CSng1("" & oDataRow(msVit_Choline))
@@ -281,7 +281,7 @@ Partial Public Class cFeed_Master
         Dim bAns As Boolean = False
 
         Try
-            With Me.get_FeedChemicalComponent(iIndex)
+            With Me.FeedChemicalComponent(iIndex)
 
                 If (oDataRow Is Nothing = False) Then
                     .Mineral_Calcium = moGlobalGen.CSng1("" & oDataRow(msMineral_Calcium))
@@ -329,7 +329,7 @@ Partial Public Class cFeed_Master
         Dim bAns As Boolean = False
 
         Try
-            With Me.get_FeedChemicalComponent(iIndex)
+            With Me.FeedChemicalComponent(iIndex)
                 If (oDataRow Is Nothing = False) Then
                     .CHO_Acetic = moGlobalGen.CSng1("" & oDataRow(msCHO_Acetic))
                     .CHO_ADF = moGlobalGen.CSng1("" & oDataRow(msCHO_ADF))

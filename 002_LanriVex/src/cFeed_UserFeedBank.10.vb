@@ -221,7 +221,7 @@ Partial Public Class cFeed_UserFeedBank
                 If bIsValidateData = False Then
                     'Add MILL_ID column to all Feedbank tables
                     sSQL = "ALTER TABLE " & msTable_Feeds & " ADD COLUMN Mill_ID TEXT (255)"
-                    .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                    .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     ' Each ALTER runs only while ErrorMsg is still empty. After the first failure,
                     ' the remaining ALTERs and all the UPDATEs are skipped, and the method returns
                     ' False.
@@ -229,23 +229,23 @@ Partial Public Class cFeed_UserFeedBank
                         ' Feeds_Chemical and the other companion tables get the same column as
                         ' Feeds. Only Feeds was tested for it above.
                         sSQL = "ALTER TABLE Feeds_Chemical ADD COLUMN Mill_ID TEXT (255)"
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     End If
                     If .ErrorMsg = "" Then
                         sSQL = "ALTER TABLE Feeds_DefaultJalnenex ADD COLUMN Mill_ID TEXT (255)"
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     End If
                     If .ErrorMsg = "" Then
                         sSQL = "ALTER TABLE CompositeFeeds ADD COLUMN Mill_ID TEXT (255)"
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     End If
                     If .ErrorMsg = "" Then
                         sSQL = "ALTER TABLE CompositeFeeds_Chemical ADD COLUMN Mill_ID TEXT (255)"
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     End If
                     If .ErrorMsg = "" Then
                         sSQL = "ALTER TABLE CompositeFeeds_DefaultJalnenex ADD COLUMN Mill_ID TEXT (255)"
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     End If
 
                     'Update MILL_ID
@@ -257,22 +257,22 @@ Partial Public Class cFeed_UserFeedBank
                         ' Every existing row gets the same value, whatever GetDefaultMill
                         ' returned. That includes the case where no mill is marked as default.
                         sSQL = "UPDATE " & msTable_Feeds & " SET Mill_ID=" & moGlobalGen.QuotedString(sMill, False)
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
                         sSQL = "UPDATE Feeds_Chemical SET Mill_ID=" & moGlobalGen.QuotedString(sMill, False)
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
                         sSQL = "UPDATE Feeds_DefaultJalnenex SET Mill_ID=" & moGlobalGen.QuotedString(sMill, False)
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
                         sSQL = "UPDATE CompositeFeeds SET Mill_ID=" & moGlobalGen.QuotedString(sMill, False)
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
                         sSQL = "UPDATE CompositeFeeds_Chemical SET Mill_ID=" & moGlobalGen.QuotedString(sMill, False)
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
                         sSQL = "UPDATE CompositeFeeds_DefaultJalnenex SET Mill_ID=" & moGlobalGen.QuotedString(sMill, False)
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Normal, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
                         ' The six UPDATEs are not checked one by one. Only ErrorMsg after the last
                         ' of them decides whether the upgrade reports success.

@@ -50,10 +50,10 @@ Partial Public Class cFeed_UserFeedBank
                     Else
                         Dim loMasterFeedBank As New cFeed_Master()
                         loMasterFeedBank.SourceToGetFeeds = SourceForFeed.FromFeedList
-                        loMasterFeedBank.FeedListToGetFeeds = lUserFeedBank.FeedListAssociatedWithFeedbank
-                        loMasterFeedBank.FeedbankName = lUserFeedBank.FeedbankName
+                        loMasterFeedBank.FeedListToGetFeeds = lUserFeedBank.FeedListAssociatedWithFeedbank(0)
+                        loMasterFeedBank.FeedbankName = lUserFeedBank.FeedbankName(0)
 
-                        If lUserFeedBank.FeedListAssociatedWithFeedbank <> "" Then
+                        If lUserFeedBank.FeedListAssociatedWithFeedbank(0) <> "" Then
                             ' Existing feeds and composites are removed before the refill from the
                             ' master. If the removal fails, this bank is skipped with no message.
                             If DeleteAllFeedsAndcompositeFromUserFeedbank(lUserFeedBank) = True Then
@@ -163,7 +163,7 @@ Partial Public Class cFeed_UserFeedBank
                             If nCompFeedCounter = 0 Then
                                 msErrorMessage = mGlobal.GetLangString(187)
                             End If
-                            msErrorMessage = String.Concat(msErrorMessage, vbCrLf & vbTab, mGlobal.GetLangString(188), lUserFeedBank.FeedbankName)
+                            msErrorMessage = String.Concat(msErrorMessage, vbCrLf & vbTab, mGlobal.GetLangString(188), lUserFeedBank.FeedbankName(0))
 
                             nCompFeedCounter += 1
                         End If
@@ -263,7 +263,7 @@ Partial Public Class cFeed_UserFeedBank
     ''' <summary>
     ''' Deletes the Feed from UserFeedbank.
     ''' </summary>
-    Public Function DeleteFeed(ByVal sFeedName As String, ByVal sSourceID As String, ByVal sMillID As String) As Boolean
+    Public Overloads Function DeleteFeed(ByVal sFeedName As String, ByVal sSourceID As String, ByVal sMillID As String) As Boolean
         ' Deletes one feed from the Feeds, Feeds_Chemical, Feeds_DefaultJalnenex and
         ' Feeds_Chemical_II tables. Each delete runs only after the previous one reported no
         ' error, and no transaction wraps them. Returns True only if all four succeed.
@@ -477,10 +477,10 @@ Partial Public Class cFeed_UserFeedBank
             ' The four cached tables are created together from the user feed bank schema on first
             ' use. Later calls only clear their rows, so all four must be set or all Nothing.
             If moFeed_Header Is Nothing Then
-                moFeed_Header = GetBlankDataTable(msTable_Feeds, moUserFeedbankDatabase, "")
-                moFeed_ChemicalComponents = GetBlankDataTable(msTable_Feeds_Chemical, moUserFeedbankDatabase, "")
-                moFeed_ChemicalComponents_II = GetBlankDataTable(msTable_Feeds_Chemical_II, moUserFeedbankDatabase, "")
-                moFeed_DefaultJalnenex = GetBlankDataTable(msTable_Feeds_DefAmounts, moUserFeedbankDatabase, "")
+                moFeed_Header = cInit.GetBlankDataTable(msTable_Feeds, moUserFeedbankDatabase, "")
+                moFeed_ChemicalComponents = cInit.GetBlankDataTable(msTable_Feeds_Chemical, moUserFeedbankDatabase, "")
+                moFeed_ChemicalComponents_II = cInit.GetBlankDataTable(msTable_Feeds_Chemical_II, moUserFeedbankDatabase, "")
+                moFeed_DefaultJalnenex = cInit.GetBlankDataTable(msTable_Feeds_DefAmounts, moUserFeedbankDatabase, "")
             Else
                 moFeed_Header.Rows.Clear()
                 moFeed_ChemicalComponents.Rows.Clear()
@@ -543,7 +543,7 @@ Partial Public Class cFeed_UserFeedBank
 
                         If Me.FeedType(nCompFeedId) <> "Composite" Then
                             blRetainSolve = False
-                            RaiseEvent DisplayMessage(GetLangString(208) & Space(1) & Me.FeedName(nCompFeedId) & GetLangString(209) & oUserFeedbank.FeedbankName)
+                            RaiseEvent DisplayMessage(GetLangString(208) & Space(1) & Me.FeedName(nCompFeedId) & GetLangString(209) & oUserFeedbank.FeedbankName(0))
                             ' All SQL strings are generated before any of them runs. Nothing is
                             ' executed unless every generator returned True. When
                             ' mbSaveFeedDetails is False, only the Feeds statement is needed.
@@ -629,7 +629,7 @@ Partial Public Class cFeed_UserFeedBank
                                     .CommitTrans()
                                     ' The bank is recorded as changed once for each committed
                                     ' feed.
-                                    cInit.UserLog.AddChangedFileToLog(oUserFeedbank.FeedbankName)
+                                    cInit.UserLog.AddChangedFileToLog(oUserFeedbank.FeedbankName(0))
                                 Else
                                     .RollbackTrans()
                                 End If
@@ -725,7 +725,7 @@ Partial Public Class cFeed_UserFeedBank
                     If mbSaveFromFeedList Then
                         ' One summary block is produced per feed bank: text 201, the bank name,
                         ' then the tab-indented list of committed feeds.
-                        msFeedListSavedMessage = String.Concat(msFeedListSavedMessage, vbCrLf, GetLangString(201), oUserFeedbank.FeedbankName, vbCrLf, oSbFeedNames.ToString())
+                        msFeedListSavedMessage = String.Concat(msFeedListSavedMessage, vbCrLf, GetLangString(201), oUserFeedbank.FeedbankName(0), vbCrLf, oSbFeedNames.ToString())
                         oSbFeedNames.ToString()
                     End If
                 End If

@@ -97,7 +97,7 @@ Partial Public Class cFeed_UserFeedBank
                     moGlobalGen.QuotedString(cCompany.CompanyId, False) & "," & _
                     moGlobalGen.QuotedString(Me.FeedSourceID(iFeedIndex), False) & "," & _
                     moGlobalGen.QuotedString(Me.FeedMillID(iFeedIndex), False) & "," & _
-                    moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & "," & _
+                    moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & "," & _
                     moGlobalGen.QuotedString(oFeed.General_DM, False) & "," & _
                     moGlobalGen.QuotedString(oFeed.General_Conc, False) & "," & _
                     moGlobalGen.QuotedString(oFeed.General_Forage, False) & "," & _
@@ -271,7 +271,7 @@ Partial Public Class cFeed_UserFeedBank
                      " Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & "," & _
                      " SourceID = " & moGlobalGen.QuotedString(Me.FeedSourceID(iFeedIndex), False) & "," & _
                      " Mill_ID = " & moGlobalGen.QuotedString(Me.FeedMillID(iFeedIndex), False) & "," & _
-                     " FeedName= " & moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & "," & _
+                     " FeedName= " & moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & "," & _
                      " DM=" & moGlobalGen.QuotedString(oFeed.General_DM, False) & "," & _
                      " Conc=" & moGlobalGen.QuotedString(oFeed.General_Conc, False) & "," & _
                      " Forage=" & moGlobalGen.QuotedString(oFeed.General_Forage, False) & "," & _
@@ -370,7 +370,7 @@ Partial Public Class cFeed_UserFeedBank
                      " Flavor=" & moGlobalGen.QuotedString(oFeed.ADDITIVES_Flavor, False) & "" & _
                      " WHERE Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & " AND " & _
                      " SourceID = " & moGlobalGen.QuotedString(Me.FeedSourceID(iFeedIndex), False) & " AND " & _
-                     " FeedName = " & moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & " AND " & _
+                     " FeedName = " & moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & " AND " & _
                      " Mill_ID = " & moGlobalGen.QuotedString(Me.FeedMillID(iFeedIndex), False) & ""
 
                 ' This statement writes the remaining columns: digestion rates, intestinal
@@ -385,7 +385,7 @@ Partial Public Class cFeed_UserFeedBank
                 " Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & "," & _
                 " SourceID = " & moGlobalGen.QuotedString(Me.FeedSourceID(iFeedIndex), False) & "," & _
                 " Mill_ID = " & moGlobalGen.QuotedString(Me.FeedMillID(iFeedIndex), False) & "," & _
-                 " FeedName= " & moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & "," & _
+                 " FeedName= " & moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & "," & _
                  " CHO_A1_kd=" & moGlobalGen.QuotedString(oFeed.Rates_CHO_A1_kd, False) & "," & _
                  " CHO_A2_kd=" & moGlobalGen.QuotedString(oFeed.Rates_CHO_A2_kd, False) & "," & _
                  " CHO_A3_kd=" & moGlobalGen.QuotedString(oFeed.Rates_CHO_A3_kd, False) & "," & _
@@ -451,7 +451,7 @@ Partial Public Class cFeed_UserFeedBank
                  " NEl_3X = " & moGlobalGen.QuotedString(NEL_3X, False) & _
                  " WHERE Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & " AND " & _
                  " SourceID = " & moGlobalGen.QuotedString(Me.FeedSourceID(iFeedIndex), False) & " AND " & _
-                 " FeedName = " & moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & " AND " & _
+                 " FeedName = " & moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & " AND " & _
                  " Mill_ID = " & moGlobalGen.QuotedString(Me.FeedMillID(iFeedIndex), False) & ""
             End If
 

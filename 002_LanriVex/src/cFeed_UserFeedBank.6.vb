@@ -28,7 +28,7 @@ Partial Public Class cFeed_UserFeedBank
             If bAdd Then
                 sFeedsChemicalCompIIISQL = "INSERT INTO Feeds_Chemical_III (FeedName," & _
                                             "Source,SourceID,Mill_ID) VALUES (" & _
-                                            moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & "," & _
+                                            moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & "," & _
                                             moGlobalGen.QuotedString(cCompany.CompanyId, False) & "," & _
                                             moGlobalGen.QuotedString(FeedSourceID(iFeedIndex), False) & "," & _
                                             moGlobalGen.QuotedString(FeedMillID(iFeedIndex), False) & ")"
@@ -40,10 +40,10 @@ Partial Public Class cFeed_UserFeedBank
                                 " Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & ", " & _
                                                                 "SourceID = " & moGlobalGen.QuotedString(FeedSourceID(iFeedIndex), False) & ", " & _
                                                                 "Mill_ID = " & moGlobalGen.QuotedString(FeedMillID(iFeedIndex), False) & ", " & _
-                                                                "FeedName= " & moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & " WHERE " & _
+                                                                "FeedName= " & moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & " WHERE " & _
                                                                 "Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & " And " & _
                                                                 " SourceID = " & moGlobalGen.QuotedString(FeedSourceID(iFeedIndex), False) & _
-                                                                " And " & " FeedName = " & moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & _
+                                                                " And " & " FeedName = " & moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & _
                                                                 " And " & " Mill_ID = " & moGlobalGen.QuotedString(FeedMillID(iFeedIndex), False)
             End If
             moFeedChemicalComp = Nothing
@@ -169,7 +169,7 @@ Partial Public Class cFeed_UserFeedBank
                     " VALUES (" & moGlobalGen.QuotedString(cCompany.CompanyId, False) & "," & _
                                   moGlobalGen.QuotedString(FeedSourceID(iFeedIndex), False) & "," & _
                                   moGlobalGen.QuotedString(FeedMillID(iFeedIndex), False) & "," & _
-                                  moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & "," & _
+                                  moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & "," & _
                                   moGlobalGen.QuotedString(CStr(FeedType(iFeedIndex)), False) & "," & _
                                   moGlobalGen.QuotedString(CStr(sLastUpdtDate), False) & "," & _
                                   moGlobalGen.QuotedString(CStr(sPriceLastUpdtDate), False) & "," & _
@@ -195,7 +195,7 @@ Partial Public Class cFeed_UserFeedBank
                                             " VALUES (" & moGlobalGen.QuotedString(cCompany.CompanyId, False) & "," & _
                                                               moGlobalGen.QuotedString(FeedSourceID(iFeedIndex), False) & "," & _
                                                               moGlobalGen.QuotedString(FeedMillID(iFeedIndex), False) & "," & _
-                                                              moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & "," & _
+                                                              moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & "," & _
                                                               moGlobalGen.QuotedString(CStr(FeedType(iFeedIndex)), False) & "," & _
                                                               moGlobalGen.QuotedString(CStr(sLastUpdtDate), False) & "," & _
                                                               moGlobalGen.QuotedString(CStr(sPriceLastUpdtDate), False) & "," & _
@@ -232,7 +232,7 @@ Partial Public Class cFeed_UserFeedBank
                     sHeaderSQL = " UPDATE Feeds Set " & " Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & ", " & _
                                             " SourceID = " & moGlobalGen.QuotedString(FeedSourceID(iFeedIndex), False) & ", " & _
                                             " Mill_ID = " & moGlobalGen.QuotedString(FeedMillID(iFeedIndex), False) & ", " & _
-                                            "FeedName = " & moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & ", " & _
+                                            "FeedName = " & moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & ", " & _
                                             " FeedType = " & moGlobalGen.QuotedString(FeedType(iFeedIndex), False) & ", " & _
                                             " BasePrice = " & moGlobalGen.QuotedString(CStr(nBasePrice), False) & ", " & _
                                             " WorkingPrice = " & moGlobalGen.QuotedString(CStr(nBasePrice), False) & ", " & _
@@ -250,7 +250,7 @@ Partial Public Class cFeed_UserFeedBank
                                             "Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & " And " & _
                                             " SourceID = " & moGlobalGen.QuotedString(FeedSourceID(iFeedIndex), False) & _
                                             " And " & _
-                                            " FeedName = " & moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & _
+                                            " FeedName = " & moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & _
                                             " And " & _
                                             " Mill_ID = " & moGlobalGen.QuotedString(FeedMillID(iFeedIndex), False)
                 Else 'version 12
@@ -259,7 +259,7 @@ Partial Public Class cFeed_UserFeedBank
                     sHeaderSQL = " UPDATE Feeds Set " & " Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & ", " & _
                                         " SourceID = " & moGlobalGen.QuotedString(FeedSourceID(iFeedIndex), False) & ", " & _
                                             " Mill_ID = " & moGlobalGen.QuotedString(FeedMillID(iFeedIndex), False) & ", " & _
-                                            "FeedName = " & moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & ", " & _
+                                            "FeedName = " & moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & ", " & _
                                             " FeedType = " & moGlobalGen.QuotedString(FeedType(iFeedIndex), False) & ", " & _
                                             " BasePrice = " & moGlobalGen.QuotedString(CStr(nBasePrice), False) & ", " & _
                                             " WorkingPrice = " & moGlobalGen.QuotedString(CStr(nBasePrice), False) & ", " & _
@@ -291,7 +291,7 @@ Partial Public Class cFeed_UserFeedBank
                                             "Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & " And " & _
                                             " SourceID = " & moGlobalGen.QuotedString(FeedSourceID(iFeedIndex), False) & _
                                             " And " & _
-                                            " FeedName = " & moGlobalGen.QuotedString(Me.Item(iFeedIndex), False) & _
+                                            " FeedName = " & moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & _
                                             " And " & _
                                             " Mill_ID = " & moGlobalGen.QuotedString(FeedMillID(iFeedIndex), False)
                 End If

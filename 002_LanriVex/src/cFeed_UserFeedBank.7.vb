@@ -271,7 +271,7 @@ Partial Public Class cFeed_UserFeedBank
 
                     'General
                     'this is a defined index in solver 4.0
-                    Me.Item(iFeedCtr) = "" & DataRow.Item(msFeedName)
+                    Me.FeedName(iFeedCtr) = "" & DataRow.Item(msFeedName)
                     FeedMillID(iFeedCtr) = "" & DataRow.Item(msMill_ID)
                     FeedSource(iFeedCtr) = "" & DataRow.Item("Source")
                     FeedSourceID(iFeedCtr) = "" & DataRow.Item(msSourceID)
@@ -353,7 +353,7 @@ Partial Public Class cFeed_UserFeedBank
                     'Chemical composition
 
                     'Select correct chemical category row
-                    sSearchCriteria = "FeedName=" & moGlobalGen.QuotedString(Me.Item(iFeedCtr), False) & " AND Source = " & moGlobalGen.QuotedString(FeedSource(iFeedCtr), False) & " AND Mill_ID = " & moGlobalGen.QuotedString(FeedMillID(iFeedCtr), False) & " AND SourceID = " & moGlobalGen.QuotedString(FeedSourceID(iFeedCtr), False)
+                    sSearchCriteria = "FeedName=" & moGlobalGen.QuotedString(Me.FeedName(iFeedCtr), False) & " AND Source = " & moGlobalGen.QuotedString(FeedSource(iFeedCtr), False) & " AND Mill_ID = " & moGlobalGen.QuotedString(FeedMillID(iFeedCtr), False) & " AND SourceID = " & moGlobalGen.QuotedString(FeedSourceID(iFeedCtr), False)
 
                     dataRowsFeedChemical = moFeed_ChemicalComponents.Select(sSearchCriteria)
                     odrFeedChemical_II = moFeed_ChemicalComponents_II.Select(sSearchCriteria)

@@ -460,7 +460,7 @@ Partial Public Class cFeed_UserFeedBank
     Private mlMaxCounter As Long
     Private moCompositesToGet As DataTable
     Private moCompositeToGetDetail As DataTable
-    Public Event DisplayMessage(ByVal sMessage As String)
+    Public Event DisplayMessage As DisplayMessageEventHandler
     Private moUserFeedbankDatabase As cDatabase
     Private moLogDetls As cLogDetails
     Friend WriteOnly Property SaveFeedAsComposite() As Boolean
@@ -561,7 +561,7 @@ Partial Public Class cFeed_UserFeedBank
     ''' Adds a feed through the base class, then appends a matching entry with default flags to
     ''' the local list. Returns True when the base add succeeded.
     ''' </summary>
-    Public Function AddFeed(ByRef iFeedIndex As Integer, sFeedName As String, sSourceID As String,
+    Public Overloads Function AddFeed(ByRef iFeedIndex As Integer, sFeedName As String, sSourceID As String,
                             sMillID As String, sSource As String) As Boolean
 
         Dim bReturnVal As Boolean = False

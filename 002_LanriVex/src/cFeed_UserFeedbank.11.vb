@@ -91,11 +91,11 @@ Partial Public Class cFeed_UserFeedBank
                                                     oMasterCompositeDataset.CompositeMillID(iCompositeCounter), oMasterCompositeDataset.CompositeSourceID(iCompositeCounter), _
                                                     cCompany.CompanyId)
                         oCompositeBank.CompositePasswordLable(iNoOfCompositesInDetailFeedbank) = oMasterCompositeDataset.CompositePasswordLable(iCompositeCounter)
-                        oCompositeBank.Item(iNoOfCompositesInDetailFeedbank) = oMasterCompositeDataset.Item(iCompositeCounter)
+                        oCompositeBank.CompositePrice(iNoOfCompositesInDetailFeedbank) = oMasterCompositeDataset.CompositePrice(iCompositeCounter)
                         oCompositeBank.IsCompositeLocked(iNoOfCompositesInDetailFeedbank) = Not oMasterCompositeDataset.IsCompositeLocked(iCompositeCounter)
                         oCompositeBank.IsWorkingPriceSet(iNoOfCompositesInDetailFeedbank) = oMasterCompositeDataset.IsWorkingPriceSet(iCompositeCounter)
                         oCompositeBank.CompositeNotes(iNoOfCompositesInDetailFeedbank) = oMasterCompositeDataset.CompositeNotes(iCompositeCounter)
-                        oCompositeBank.Item(iNoOfCompositesInDetailFeedbank) = oMasterCompositeDataset.CompositeChemicalComponent_DM(iCompositeCounter)
+                        oCompositeBank.CompositeChemicalComponent(iNoOfCompositesInDetailFeedbank) = oMasterCompositeDataset.CompositeChemicalComponent_DM(iCompositeCounter)
                         oCompositeBank.CompositeLab(iNoOfCompositesInDetailFeedbank) = oMasterCompositeDataset.CompositeLab(iCompositeCounter)
                         oCompositeBank.CompositeLabSampleID(iNoOfCompositesInDetailFeedbank) = oMasterCompositeDataset.CompositeLabSampleID(iCompositeCounter)
                         oCompositeBank.CompositeSubmissionDate(iNoOfCompositesInDetailFeedbank) = oMasterCompositeDataset.CompositeSubmissionDate(iCompositeCounter)
@@ -127,7 +127,7 @@ Partial Public Class cFeed_UserFeedBank
                         ' zero ingredients adds no feeds.
                         For iFeedCounter = 0 To oMasterCompositeDataset.NoOfFeedsInComposites(iCompositeCounter) - 1
                             oCompositeBank.AddFeedInComposite(iNoOfCompositesInDetailFeedbank, iNoOfFeedsInComposites, _
-                                                              oMasterCompositeDataset.FeedDetails(iCompositeCounter).Item(iFeedCounter), _
+                                                              oMasterCompositeDataset.FeedDetails(iCompositeCounter).FeedName(iFeedCounter), _
                                                               oMasterCompositeDataset.FeedDetails(iCompositeCounter).FeedMillID(iFeedCounter), _
                                                               oMasterCompositeDataset.FeedDetails(iCompositeCounter).FeedSourceID(iFeedCounter))
                             oCompositeBank.FeedDetails(iNoOfCompositesInDetailFeedbank).FeedType(iFeedCounter) = oMasterCompositeDataset.FeedDetails(iCompositeCounter).FeedType(iFeedCounter)
@@ -195,7 +195,7 @@ Partial Public Class cFeed_UserFeedBank
                                 oCompositeToCollectDetail = oCompositeToGetDetail.Clone()
                                 oTempRow = oCompositeToCollectDetail.NewRow()
                                 With oTempRow
-                                    .Item("Name") = oMasterCompositeDataset.FeedDetails(iCompositeCounter).Item(iFeedCounter)
+                                    .Item("Name") = oMasterCompositeDataset.FeedDetails(iCompositeCounter).FeedName(iFeedCounter)
                                     .Item(msMill_ID) = oMasterCompositeDataset.FeedDetails(iCompositeCounter).FeedMillID(iFeedCounter)
                                     .Item(msSourceID) = oMasterCompositeDataset.FeedDetails(iCompositeCounter).FeedSourceID(iFeedCounter)
                                 End With
@@ -255,23 +255,23 @@ Partial Public Class cFeed_UserFeedBank
                             sQuery = "DELETE FROM Feeds_DefaultJalnenex"
                             ' Detail tables are emptied before Feeds, so that no detail row is
                             ' left pointing at a removed Feeds row.
-                            .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                            .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                             ' Failure is read from ErrorMsg rather than from a return value. The
                             ' chain stops at the first delete that sets it.
                             If (.ErrorMsg = "") Then
                                 sQuery = "DELETE FROM Feeds_Chemical_III"
-                                .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                 If (.ErrorMsg = "") Then
                                     sQuery = "DELETE FROM Feeds_Chemical_II"
-                                    .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                                    .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                     If (.ErrorMsg = "") Then
                                         sQuery = "DELETE FROM Feeds_Chemical"
-                                        .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                                        .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                         If (.ErrorMsg = "") Then
                                             sQuery = "DELETE FROM Feeds"
-                                            .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                                            .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                             If (.ErrorMsg = "") Then
-                                                .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                                                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                                 bAllFeedsDeleted = True
                                             End If
                                         End If
@@ -285,21 +285,21 @@ Partial Public Class cFeed_UserFeedBank
                                 ' The same child-before-parent order is used for the composite
                                 ' tables.
                                 sQuery = "DELETE FROM CompositeFeeds_DefaultJalnenex"
-                                .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                 If (.ErrorMsg = "") Then
                                     sQuery = "DELETE FROM CompositeFeeds_Chemical_III"
-                                    .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                                    .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                     If (.ErrorMsg = "") Then
                                         sQuery = "DELETE FROM CompositeFeeds_Chemical_II"
-                                        .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                                        .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                         If (.ErrorMsg = "") Then
                                             sQuery = "DELETE FROM CompositeFeeds_Chemical"
-                                            .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                                            .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                             If (.ErrorMsg = "") Then
                                                 sQuery = "DELETE FROM CompositeFeeds"
-                                                .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                                                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                                 If (.ErrorMsg = "") Then
-                                                    .ExecuteQuery(mCommonGlobals.CommandType.Text, sQuery)
+                                                    .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                                     bAllFeedsDeleted = True
                                                 End If
                                             End If

@@ -570,7 +570,7 @@ Public Class cFeedbank
                                             "Expiration_Date=#" & dtExpireDate.Month & "/" & dtExpireDate.Day & "/" & dtExpireDate.Year & "#," & _
                                             "Feedbank_Version=" & iVersion
                                         End If
-                                        oDatabase.ExecuteQuery(CommandType.SQLScript, sSQL)
+                                        oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                                         If oDatabase.ErrorMsg = "" Then
                                             'Adding file changed to the log file
                                             cInit.UserLog.AddChangedFileToLog(moFeedbanksTable.Rows(iRowCount).Item(msFeedbank_Name))
@@ -675,7 +675,7 @@ Public Class cFeedbank
                 ReDim Preserve moFeedbank_Property(iFeedbankPropertiesIndex)
 
                 oDatabase = New cDatabase
-                oDatabase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.MDB
+                oDatabase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
                 oDatabase.MDBPath = cInit.DefaultUserFeedbankPath
                 oDatabase.ProviderString = ""
                 oDatabase.DatabasePassword = gsUserFeedbankPassword
@@ -692,7 +692,7 @@ Public Class cFeedbank
                         'Get the user feedbank properties for the new added feedbank
                         oDatabase = New cDatabase
 
-                        oDatabase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.MDB
+                        oDatabase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
                         oDatabase.MDBPath = sUserFeedbankPath
                         oDatabase.DatabaseName = System.IO.Path.GetFileName(sUserFeedbankPath)
                         oDatabase.OpenConnectionToReadData = True
@@ -826,7 +826,7 @@ Public Class cFeedbank
                 'If feedbank is not present in the default location, create the new user feedbank.
                 If Not bEntryBankExists Then
                     oDatabase = New cDatabase
-                    oDatabase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.MDB
+                    oDatabase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
                     oDatabase.MDBPath = cInit.DefaultUserFeedbankPath
                     oDatabase.ProviderString = ""
                     oDatabase.DatabasePassword = gsUserFeedbankPassword
@@ -849,7 +849,7 @@ Public Class cFeedbank
                     'Get the user feedbank properties for the new added feedbank
                     oDatabase = New cDatabase
 
-                    oDatabase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.MDB
+                    oDatabase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
                     oDatabase.MDBPath = sUserFeedbankPath
                     oDatabase.DatabaseName = System.IO.Path.GetFileName(sUserFeedbankPath)
                     oDatabase.OpenConnectionToReadData = True
@@ -928,7 +928,7 @@ Public Class cFeedbank
                             bDbBeginTrans = True
                             ' The registry row is deleted inside a transaction. It is committed
                             ' only if the file is then moved to the backup folder.
-                            .ExecuteQuery(CommandType.SQLScript, sSQL)
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                             If .ErrorMsg = "" Then
                                 sFeedbankPath = "" & moFeedbanksTable.Rows(0).Item(msFeedbank_Path)
                                 ' An empty path or a missing file leaves bOK False, so the
@@ -1008,7 +1008,7 @@ Public Class cFeedbank
 
             oDatabase = moFeedbankConnections(iFeedbankIndex + 1)
             If oDatabase.OpenConnection Then
-                dtLastUpdateDate = moGlobalGen.cDate1("" & oDatabase.ExecuteQuery(CommandType.SQLQuery, sSQL))
+                dtLastUpdateDate = moGlobalGen.cDate1("" & oDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSQL))
                 oDatabase.CloseConnection()
             End If
             ' dtTemp is never assigned, so this tests for the default Date value. If no feed date
@@ -1078,7 +1078,7 @@ Public Class cFeedbank
             If bFileOK Then
                 oDatabase = New cDatabase
                 With oDatabase
-                    .DatabaseType = PriroZo.mCommonGlobals.DataSourceType.MDB
+                    .DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
                     .MDBPath = sUserFeedbankPath
                     .OpenConnectionToReadData = True
                     .DatabasePassword = gsUserFeedbankPassword
@@ -1197,7 +1197,7 @@ Public Class cFeedbank
             sQuery = "SELECT MAX(Feedbank_Id) FROM UserFeedbankDetails"
 
             With cInit.Database
-                If .OpenConnection Then lId = moGlobalGen.CLng1("" & .ExecuteQuery(CommandType.SQLQuery, sQuery))
+                If .OpenConnection Then lId = moGlobalGen.CLng1("" & .ExecuteQuery(CommandType.ExecuteScalar, sQuery))
             End With
             ' Next free id is MAX + 1; for example, a highest id of 7 gives 8. An exception
             ' returns 0.

@@ -20,8 +20,8 @@ Public Class cFeedbankSettings
 
     'Local variables
     Private Shared msErrorMessage As String = ""
-    Private Shared moGlobalGen As cGlobalGen = Nothing
-    Private Shared moException As cException = Nothing
+    Private Shared moGlobalGen As PriroZo.cGlobalGen = Nothing
+    Private Shared moException As PriroZo.cException = Nothing
     ''' <summary>
     ''' Holds the DefaultSettings table; all properties read and write its first row only.
     ''' </summary>

@@ -288,7 +288,7 @@ Partial Public Class cImportExportComposites
                                                     moMasterComposites.CompositeName(iCompIndex) = sCompositeName
                                                     moMasterComposites.CompositeSourceID(iCompIndex) = sCentralArticleCode
                                                     moMasterComposites.CompositeMillID(iCompIndex) = sMillID
-                                                    moMasterComposites.CompositePriceFED(iCompIndex) = nPrice_Read
+                                                    moMasterComposites.CompositePrice(iCompIndex) = nPrice_Read
                                                     moMasterComposites.IsWorkingPriceSet(iCompIndex) = bIsWorkingPricePresent
                                                     bIsCompositeAdded = True
                                                 End If
@@ -481,7 +481,7 @@ ExitSub:
                             .AddComposite(iNewCompIndex, moMasterComposites.CompositeName(iCompIndex), moMasterComposites.CompositeMillID(iCompIndex), moMasterComposites.CompositeSourceID(iCompIndex))
                             .CompositeName(iNewCompIndex) = .CompositeName(iNewCompIndex).Replace("-", "_")
                             .TotalCompositeAmount_FED = moMasterComposites.TotalCompositeAmount_FED
-                            oCompToSave.SelectedCompo(iNewCompIndex) = True 'To select the composite
+                            oCompToSave.IsCompositeEdited(iNewCompIndex) = True 'To select the composite
                             .CompositeSourceID(iNewCompIndex) = moMasterComposites.CompositeSourceID(iCompIndex).Replace("-", "_")
                             .CompositeMillID(iNewCompIndex) = moMasterComposites.CompositeMillID(iCompIndex)
                             .ImportWorkingPrice = mbImportWorkingPrice
@@ -494,9 +494,9 @@ ExitSub:
                             ' units convert the price to English units first.
                             If mbImportWorkingPrice = True Then
                                 If cProgramSettings.CurrentUnit = Units.Metric_Label Then
-                                    .CompositePriceFED(iNewCompIndex) = moMasterComposites.CompositePriceFED(iCompIndex)
+                                    .CompositePrice(iNewCompIndex) = moMasterComposites.CompositePrice(iCompIndex)
                                 Else
-                                    .CompositePriceFED(iNewCompIndex) = moMasterFeeds.ConvertValueToEnglishUnit(moMasterComposites.CompositePriceFED(iCompIndex), ConverionFor.ForPrice)
+                                    .CompositePrice(iNewCompIndex) = moMasterFeeds.ConvertValueToEnglishUnit(moMasterComposites.CompositePrice(iCompIndex), ConverionFor.ForPrice)
                                 End If
                                 .IsWorkingPriceSet(iNewCompIndex) = True
                             End If

@@ -166,7 +166,7 @@ Partial Public Class cImportExportComposites
                                     moMasterComposites(nComp) = moIngPrice.IngredientCurrentPrice(nPtRow)
                                     .IsWorkingPriceSet(nFNAmtRow) = True
                                     bSetProductStatus = True
-                                    .CompositeWorkingPrice(nFNAmtRow) = ConvertPriceForComposite(moMasterComposites.CompositeWorkingPrice(nComp))
+                                    .CompositePrice(nFNAmtRow) = ConvertPriceForComposite(moMasterComposites.CompositePrice(nComp))
                                     Exit For
                                 End If
                             Next nPtRow
@@ -174,14 +174,14 @@ Partial Public Class cImportExportComposites
                             ' ConvertPriceForComposite and IsWorkingPriceSet is left unset.
                             If bSetProductStatus = False Then
                                 moLogDtls.WriteLineIntoLogfile(mGlobal.GetLangString(200) & moMasterComposites.CompositeSourceID(nComp), False)
-                                .CompositeWorkingPrice(nFNAmtRow) = moMasterComposites.CompositeWorkingPrice(nComp)
+                                .CompositePrice(nFNAmtRow) = moMasterComposites.CompositePrice(nComp)
                             End If
                         Else
                             ' Without a price list, the file's price is applied only when
                             ' working-price import is enabled. Otherwise the composite keeps
                             ' whatever AddComposite gave it.
                             If mbImportWorkingPrice Then
-                                .CompositeWorkingPrice(nFNAmtRow) = ConvertPriceForComposite(moMasterComposites.CompositeWorkingPrice(nComp))
+                                .CompositePrice(nFNAmtRow) = ConvertPriceForComposite(moMasterComposites.CompositePrice(nComp))
                                 .IsWorkingPriceSet(nFNAmtRow) = True
                             End If
 
@@ -297,7 +297,7 @@ Partial Public Class cImportExportComposites
                         If moMill Is Nothing Then GetMlls()
                         dt = moMill.MillData
                         oFormulaImportExport = New JalnoVan.cFormulaImportExport
-                        oFormulaImportExport.FileFormat = JalnoVan.cFormulaImportExport.FileFormatType.eXF1_Pro
+                        oFormulaImportExport.FileFormat = JalnoVan.cFormulaImportExport.FileFormatType.XF1
 
                         For nCompCount = 0 To .NoOfCompositesInMasterFeedbank - 1
                             sMillCode = ""

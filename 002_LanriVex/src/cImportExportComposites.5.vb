@@ -401,7 +401,7 @@ Partial Public Class cImportExportComposites
             ' source ID. A blank mill ID is filled from the master feeds when exactly one mill
             ' matches. Any missing or ambiguous feed makes the result False.
             For iFeedCnt = 0 To moMasterComposites.FeedDetails(iCompIndex).NoOfFeedsInComposites - 1
-                sFeedCodeInCOMP = moMasterComposites.FeedDetails(iCompIndex).FeedCode(iFeedCnt)
+                sFeedCodeInCOMP = moMasterComposites.FeedDetails(iCompIndex).FeedName(iFeedCnt)
                 sMillID = moMasterComposites.FeedDetails(iCompIndex).FeedMillID(iFeedCnt)
                 sFeedSourceID = moMasterComposites.FeedDetails(iCompIndex).FeedSourceID(iFeedCnt)
                 bIsFeedAsComposite = moMasterComposites.FeedDetails(iCompIndex).IsFeedAsComposite(iFeedCnt)
@@ -545,7 +545,7 @@ Partial Public Class cImportExportComposites
                                         ' An XF1 feed with no master entry is logged as missing,
                                         ' but only if this composite uses it. Doing so sets the
                                         ' result to False.
-                                        If moMasterComposites.FeedDetails(iCompIndex).IsFeedExits(moMisMatchFeedsInComposites.FeedCode(iFeedCnt), moMisMatchFeedsInComposites.FeedMillID(iFeedCnt), moMisMatchFeedsInComposites.FeedSourceID(iFeedCnt), -1) Then
+                                        If moMasterComposites.FeedDetails(iCompIndex).IsFeedExits(moMisMatchFeedsInComposites.FeedName(iFeedCnt), moMisMatchFeedsInComposites.FeedMillID(iFeedCnt), moMisMatchFeedsInComposites.FeedSourceID(iFeedCnt), -1) Then
                                             moMisMatchFeedsInComposites.IsFeedEdited(iFeedCnt) = False
                                             If iNoOfAsteriks = 0 Then
                                                 sMsg = GetLangString(147) & moMasterComposites.CompositeName(iCompIndex)
@@ -599,7 +599,7 @@ Partial Public Class cImportExportComposites
                                                 ' keep their codes.
                                                 For iFeedIndex = 0 To moMasterComposites.NoOfFeedsInComposites(iCompIndex) - 1
                                                     If moMasterComposites.FeedDetails(iCompIndex).FeedSourceID(iFeedIndex) = moMisMatchFeedsInComposites.FeedSourceID(iFeedCnt) Then
-                                                        moMasterComposites.FeedDetails(iCompIndex).FeedCode(iFeedIndex) = moMisMatchFeedsInComposites.FeedCode(iFeedCnt)
+                                                        moMasterComposites.FeedDetails(iCompIndex).FeedName(iFeedIndex) = moMisMatchFeedsInComposites.FeedName(iFeedCnt)
                                                         Exit For
                                                     End If
                                                 Next iFeedIndex

@@ -313,7 +313,7 @@ Partial Public Class cImportExportComposites
                                             moMasterComposites.CompositeName(iCompIndex) = sCompName
                                             moMasterComposites.CompositeSourceID(iCompIndex) = sCompSourceID
                                             moMasterComposites.CompositeMillID(iCompIndex) = sCompMillID
-                                            moMasterComposites.CompositeWorkingPrice(iCompIndex) = fCompWorkingPrice
+                                            moMasterComposites.CompositePrice(iCompIndex) = fCompWorkingPrice
                                             moMasterComposites.IsWorkingPriceSet(iCompIndex) = bIsWorkingPriceSet
                                             moMasterComposites.CompositeTAG_ID(iCompIndex) = sFeedTAG_ID
                                             bCompositealreadypresent = True
@@ -657,7 +657,7 @@ Function_Exit:
                                             moMasterComposites.CompositeName(iCompIndex) = sCompName
                                             moMasterComposites.CompositeSourceID(iCompIndex) = sCompSourceID
                                             moMasterComposites.CompositeMillID(iCompIndex) = sCompMillID
-                                            moMasterComposites.CompositeWorkingPrice(iCompIndex) = fCompWorkingPrice
+                                            moMasterComposites.CompositePrice(iCompIndex) = fCompWorkingPrice
                                             moMasterComposites.IsWorkingPriceSet(iCompIndex) = bIsWorkingPriceSet
                                             bCompositealreadypresent = True
                                         End If

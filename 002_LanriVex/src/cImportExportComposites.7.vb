@@ -158,7 +158,7 @@ Partial Public Class cImportExportComposites
                                 moMasterComposites.CompositeName(iCompositeIndex) = sCompositeName.Trim()
                                 moMasterComposites.CompositeSourceID(iCompositeIndex) = sCompSourceID.Trim()
                                 moMasterComposites.CompositeMillID(iCompositeIndex) = sMillIDFromXF1.Trim()
-                                moMasterComposites.StoredCost(iCompositeIndex) = nPrice
+                                moMasterComposites.CompositePrice(iCompositeIndex) = nPrice
                                 ' bIsFeedValid is always False here, so imported composites start
                                 ' with no working price set.
                                 moMasterComposites.IsWorkingPriceSet(iCompositeIndex) = bIsFeedValid
@@ -410,48 +410,48 @@ Partial Public Class cImportExportComposites
             If nPrice <> 0 Then
                 If cProgramSettings.CurrentUnit = Units.Metric_Label Then
                     Select Case muPricingUnit
-                        Case PricingUnit.Unit_PerLb
+                        Case mGlobal.PricingUnit.Unit_PerLb
                             nMTSPrice = nPrice / 0.9074F * 2000
 
                             nPricePerKg = nMTSPrice
-                        Case PricingUnit.Unit_Per100Lb
+                        Case mGlobal.PricingUnit.Unit_Per100Lb
                             nMTSPrice = nPrice / 0.9074F * 20
                             nPricePerKg = nMTSPrice
-                        Case PricingUnit.Unit_PerTon
+                        Case mGlobal.PricingUnit.Unit_PerTon
                             nMTSPrice = nPrice / 0.9074F
                             nPricePerKg = nMTSPrice
-                        Case PricingUnit.Unit_PerKg
+                        Case mGlobal.PricingUnit.Unit_PerKg
                             ' Per kg times 1000 and per 100 kg times 10 both give a per-1000 kg
                             ' price; per tonne is already that.
                             Conversion = 1000
                             nPricePerKg = nPrice * Conversion
-                        Case PricingUnit.Unit_Per100Kg
+                        Case mGlobal.PricingUnit.Unit_Per100Kg
                             Conversion = 10
                             nPricePerKg = nPrice * Conversion
-                        Case PricingUnit.Unit_PerTonne
+                        Case mGlobal.PricingUnit.Unit_PerTonne
                             Conversion = 1
                             nPricePerKg = nPrice * Conversion
                     End Select
                 Else
                     Select Case muPricingUnit
-                        Case PricingUnit.Unit_PerLb
+                        Case mGlobal.PricingUnit.Unit_PerLb
                             ' Per lb times 2000 and per 100 lb times 20 both give a per-2000 lb
                             ' price; per ton is already that.
                             nMTSPrice = nPrice * 2000
                             nPricePerKg = nMTSPrice
-                        Case PricingUnit.Unit_Per100Lb
+                        Case mGlobal.PricingUnit.Unit_Per100Lb
                             nMTSPrice = nPrice * 20
                             nPricePerKg = nMTSPrice
-                        Case PricingUnit.Unit_PerTon
+                        Case mGlobal.PricingUnit.Unit_PerTon
                             nMTSPrice = nPrice
                             nPricePerKg = nMTSPrice
-                        Case PricingUnit.Unit_PerKg
+                        Case mGlobal.PricingUnit.Unit_PerKg
                             Conversion = 1000
                             nPricePerKg = (nPrice * Conversion) * 0.9074F
-                        Case PricingUnit.Unit_Per100Kg
+                        Case mGlobal.PricingUnit.Unit_Per100Kg
                             Conversion = 10
                             nPricePerKg = (nPrice * Conversion) * 0.9074F
-                        Case PricingUnit.Unit_PerTonne
+                        Case mGlobal.PricingUnit.Unit_PerTonne
                             Conversion = 1
                             nPricePerKg = (nPrice * Conversion) * 0.9074F
                     End Select

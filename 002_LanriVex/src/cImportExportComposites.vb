@@ -413,7 +413,7 @@ Partial Public Class cImportExportComposites
     ''' Raised with a status text during reading and exporting. An empty string means the status
     ''' should be cleared.
     ''' </summary>
-    Public Event DisplayStatus(sStatusMessage As String)
+    Public Event DisplayStatus As DisplayStatusEventHandler
 #End Region
 #Region "Methods"
 

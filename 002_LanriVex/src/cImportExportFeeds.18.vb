@@ -51,8 +51,6 @@ Partial Public Class cImportExportFeeds
     Dim msNutrient As String = ""
     Dim msComponentLogMessage As String = ""
 
-    Dim mColMatchingFeed As New Collection(Of cImportExportFeeds.ImportedFeedsDetails)
-    Dim mColMisMatchFeeds As New Collection(Of cImportExportFeeds.ImportedFeedsDetails)
 
     Dim msPriceFileToRead As String = ""
     Dim mbStop As Boolean = False

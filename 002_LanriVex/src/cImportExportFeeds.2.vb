@@ -596,11 +596,11 @@ Partial Public Class cImportExportFeeds
             row = oFeedsDeleted.NewRow
             With row
                 If bForMatch = True Then
-                    .Item(0) = moMasterFeeds.FeedID(iIndex)
+                    .Item(0) = moMasterFeeds.FeedName(iIndex)
                     .Item(1) = moMasterFeeds.FeedSourceID(iIndex)
                     .Item(2) = moMasterFeeds.FeedMillID(iIndex)
                 Else
-                    .Item(0) = moFeedsForAssignigMisMatchData.FeedID(iIndex)
+                    .Item(0) = moFeedsForAssignigMisMatchData.FeedName(iIndex)
                     .Item(1) = moFeedsForAssignigMisMatchData.FeedSourceID(iIndex)
                     .Item(2) = moFeedsForAssignigMisMatchData.FeedMillID(iIndex)
                 End If

@@ -84,7 +84,7 @@ Partial Public Class cImportExportFeeds
         End Set
     End Property
 
-    Public Property FeedName(ByVal iFeedIndex As Integer, ByVal bMatching As Boolean) As String
+    Public Shadows Property FeedName(ByVal iFeedIndex As Integer, ByVal bMatching As Boolean) As String
         Get
             If bMatching Then
                 Return mColMatchingFeed(iFeedIndex).oFeedDetails.sFeedName
@@ -109,7 +109,7 @@ Partial Public Class cImportExportFeeds
         End Set
     End Property
 
-    Public Property FeedSourceID(ByVal iFeedIndex As Integer, ByVal bMatching As Boolean) As String
+    Public Shadows Property FeedSourceID(ByVal iFeedIndex As Integer, ByVal bMatching As Boolean) As String
         Get
             If bMatching Then
                 Return mColMatchingFeed(iFeedIndex).oFeedDetails.sFeedSourceID

@@ -403,7 +403,7 @@ Public Class cMill
                 sSQLCols = "DELETE FROM Mills WHERE Mill_ID =" & moGlobalGen.QuotedString(sMillIDtoDelete, False)
                 With cInit.Database
                     If .OpenConnection Then
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSQLCols)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQLCols)
                         sDelRowFilter = "Mill_ID=" & moGlobalGen.QuotedString(sMillIDtoDelete, False)
                         If .ErrorMsg.Trim() = "" Then
                             myRows = moMillData.Select(sDelRowFilter)
@@ -477,7 +477,7 @@ Public Class cMill
                 If .OpenConnection Then
                     ' Prefixing "" turns a Nothing or DBNull result into "" before CInt1 converts
                     ' it.
-                    iNoOfMillRecords = moGlobalGen.CInt1("" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ScalarValue, sSQLCols))
+                    iNoOfMillRecords = moGlobalGen.CInt1("" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQLCols))
                     .CloseConnection()
                 End If
             End With

@@ -56,7 +56,7 @@ Public Class cPasswordLabel
             If VerifyIndex(iPasswdIndex) Then
                 ' Only non-blank values are hashed, so a blank value clears the password instead
                 ' of storing the hash of an empty string.
-                If value.Trim <> "" Then value = GetFeedPasswordHash(value)
+                If value.Trim <> "" Then value = cInit.GetFeedPasswordHash(value)
                 moPasswdData.Rows(iPasswdIndex)(msPassword) = value
             End If
         End Set
@@ -125,7 +125,7 @@ Public Class cPasswordLabel
             sSql = "SELECT COUNT(*) FROM Feeds WHERE PWD= " & moGlobalGen.QuotedString(sPassword, False)
             With cInit.Database
                 If .OpenConnection Then
-                    iRecCount = moGlobalGen.CInt1("" & .ExecuteQuery(CommandType.Scalar, sSql))
+                    iRecCount = moGlobalGen.CInt1("" & .ExecuteQuery(CommandType.ExecuteScalar, sSql))
                     .CloseConnection()
                 End If
             End With
@@ -142,13 +142,13 @@ Public Class cPasswordLabel
     End Function
 
     ''' <summary>
-    ''' Public wrapper around GetFeedPasswordHash. Any exception is logged and an empty string is
+    ''' Public wrapper around cInit.GetFeedPasswordHash. Any exception is logged and an empty string is
     ''' returned.
     ''' </summary>
     Public Function GetHashPassword(ByVal sPassword As String) As String
         Dim sHasPassword As String = ""
         Try
-            sHasPassword = GetFeedPasswordHash(sPassword)
+            sHasPassword = cInit.GetFeedPasswordHash(sPassword)
         Catch ex As Exception
             moException.HandleException(ex)
             sHasPassword = ""
@@ -339,7 +339,7 @@ Public Class cPasswordLabel
                         If cInit.Database.ErrorMsg = "" Then
                             ' Success is decided by ErrorMsg, whatever Save_To_Database returned.
                             bResult = True
-                            UserLog.AddChangedFileToLog(gsMasterFeedbank)
+                            cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
                         Else
                             bResult = False
                             msErrorMessage = GetLangString(19)
@@ -381,7 +381,7 @@ Public Class cPasswordLabel
                     If .OpenConnection Then
 
 
-                        .ExecuteQuery(CommandType.NonQuery, sSQL)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                         sFindRow = "PasswordLabel=" + moGlobalGen.QuotedString(sPwdLabelToDelete, False)
                         If .ErrorMsg.Trim = "" Then
                             oFoundRows = moPasswdData.Select(sFindRow)
@@ -394,7 +394,7 @@ Public Class cPasswordLabel
                                     ' positions 0 and 1.
                                     moPasswdData.AcceptChanges()
                                     'add the file to the log 
-                                    UserLog.AddChangedFileToLog(gsMasterFeedbank)
+                                    cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
                                 End If
                             End If
                             bResult = True

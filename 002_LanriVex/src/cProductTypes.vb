@@ -226,7 +226,7 @@ Public Class cProductTypes
                             ' same rows are still pending and a later call sends them again.
                             moProductTypes.AcceptChanges()
                             'add the file to the log 
-                            UserLog.AddChangedFileToLog(gsMasterFeedbank)
+                            cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
                         Else
                             msErrorMessage = GetLangString(288)
                         End If
@@ -337,7 +337,7 @@ Public Class cProductTypes
 
 
                         ' The return value is not used. Success is judged by ErrorMsg only.
-                        .ExecuteQuery(CommandType.NonQuery, sSQL)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                         sFindRow = "ProductTypeID=" & moGlobalGen.QuotedString(sProductTypeIDtoDelete, False)
                         If .ErrorMsg.Trim = "" Then
                             oFoundRows = moProductTypes.Select(sFindRow)
@@ -347,7 +347,7 @@ Public Class cProductTypes
                                     ' the database.
                                     oFoundRows(0).Delete()
                                     'add the file to the log 
-                                    UserLog.AddChangedFileToLog(gsMasterFeedbank)
+                                    cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
                                 End If
                             End If
                             bResult = True
@@ -406,7 +406,7 @@ Public Class cProductTypes
             sSql = "SELECT COUNT(*) FROM Composite_Feeds WHERE Product_Type= " & moGlobalGen.QuotedString(sProductTypeIDToCheck, False)
             With cInit.Database
                 If .OpenConnection Then
-                    iRecCount = moGlobalGen.CInt1("" & .ExecuteQuery(CommandType.Scalar, sSql))
+                    iRecCount = moGlobalGen.CInt1("" & .ExecuteQuery(CommandType.ExecuteScalar, sSql))
                     .CloseConnection()
                 End If
             End With

@@ -377,7 +377,7 @@ Public Class cReportFormat
                     .BeginTrans()
                     bDbOpen = True
                     bTransBegin = True
-                    .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.adCmdText, sSQL)
+                    .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     If .ErrorMsg = "" Then
                         bDeleteReportFormat = True
                         cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
@@ -546,7 +546,7 @@ Public Class cReportFormat
             If cInit.Database.OpenConnection = True Then
                 ' Prefixing "" turns a Nothing or DBNull scalar into an empty string before
                 ' conversion.
-                iMaxRptFormatId = moGlobalGen.CInt1("" & cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.adCmdScalar, sSQL))
+                iMaxRptFormatId = moGlobalGen.CInt1("" & cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL))
                 iMaxRptFormatId = iMaxRptFormatId + 1
             End If
         Catch ex As Exception

@@ -180,7 +180,7 @@ Public Class cUser
             With cInit.Database
                 If .OpenConnection Then
                     ' Prefixing "" keeps a null scalar from reaching CInt1.
-                    iCount = moGlobalGen.CInt1("" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.SingleValue, sSQL))
+                    iCount = moGlobalGen.CInt1("" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL))
                     .CloseConnection()
                 End If
             End With
@@ -284,7 +284,7 @@ Public Class cUser
                 If .OpenConnection Then
                     ' This branch reads moUserData, so GetUsers must have loaded the table before
                     ' this call when an administrator exists.
-                    If .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.SingleValue, sSQL) > 0 Then
+                    If .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL) > 0 Then
 
                         If .ErrorMsg = "" Then
 
@@ -439,7 +439,7 @@ Public Class cUser
                     If .OpenConnection Then
                         ' The database row is deleted first. The cached row is removed only when
                         ' the database reports no error.
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Delete, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
                         sFilter = "UserID=" & moGlobalGen.QuotedString(sUserNameToDelete, False)
                         If .ErrorMsg.Trim = "" Then

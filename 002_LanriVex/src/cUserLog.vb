@@ -306,10 +306,10 @@ Public Class cUserLog
             With cInit.Database
                 If .OpenConnection() Then
                     bConOpen = True
-                    .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteQuery, sSQL)
+                    .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     If muClearLogType = ClearLogTypeEnum.FromBoth Then
                         ' With FromBoth, ErrorMsg is checked only once, after both deletes.
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteQuery, sSQLArch)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQLArch)
                     End If
                     If .ErrorMsg = "" Then
                         bRetVal = True
@@ -381,7 +381,7 @@ Public Class cUserLog
                                     ' The delete uses the id from UserLog, not the new archive id
                                     ' given above.
                                     sSQL = "DELETE FROM UserLog WHERE user_log_id = " & moGlobalGen.CInt1("" & oDR.Item(ms_Field_user_log_id))
-                                    .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteQuery, sSQL)
+                                    .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                                     If .ErrorMsg = "" Then
                                         bRetVal = True
                                     Else
@@ -584,7 +584,7 @@ Public Class cUserLog
                 ' Returns MAX+1. On an empty table the MAX is null and converts to 0, so the first
                 ' id is 1. On failure the result is 0.
                 sSQL = "SELECT MAX(user_log_id) FROM " & sTableName
-                iCurID = moGlobalGen.CInt1("" & cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.GetSingleValue, sSQL))
+                iCurID = moGlobalGen.CInt1("" & cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL))
                 iCurID = iCurID + 1
             End If
         Catch ex As Exception

@@ -34,7 +34,7 @@ Public Class cJALNENEXUserFeedbankDetails
 
 #Region "Local Variables"
     Private moGlobalGen As PriroZo.cGlobalGen = Nothing
-    Private moException As PriroZo.cException = Nothing
+    Private moException As New PriroZo.cException
     ''' <summary>
     ''' Filled by GetJALNENEXUserFeedbanks. SaveJALNENEXUserFeedbanks writes only its pending
     ''' changes, so calling AcceptChanges on it before saving leaves nothing to save.
@@ -224,6 +224,15 @@ Public Class cJALNENEXUserFeedbankDetails
     End Function
 
     ''' <summary>
+    ''' Adds the rows read for one feed to those read for the feeds before it.
+    ''' </summary>
+    Private Function Gather(ByVal oAll As DataTable, ByVal oRows As DataTable) As DataTable
+        If oAll Is Nothing OrElse oRows Is Nothing Then Return If(oAll, oRows)
+        oAll.Merge(oRows)
+        Return oAll
+    End Function
+
+    ''' <summary>
     ''' Delete data from all the tables that contains feed name with leading space       
     ''' </summary>
     ''' <param name="sSql"></param>
@@ -249,6 +258,13 @@ Public Class cJALNENEXUserFeedbankDetails
                     If moData_Feeds IsNot Nothing Then
                         If moData_Feeds.Rows.Count > 0 Then
                             bSuccess = True
+                            ' The related rows of every feed are gathered, starting empty.
+                            moData_Feeds_Data_1 = Nothing
+                            moData_Feeds_Data_2 = Nothing
+                            moData_Feeds_Data_3 = Nothing
+                            moData_Feeds_DefaultJalnenex = Nothing
+                            moData_Composite_Feeds = Nothing
+                            moData_Composite_Feeds_Data = Nothing
                             ' For each feed, the condition selects rows with the same Mill_ID and
                             ' SourceID whose stored Name starts with spaces.
                             For Each dRow As Object In moData_Feeds.Rows
@@ -257,12 +273,12 @@ Public Class cJALNENEXUserFeedbankDetails
 
                                 ' Every related table is read before any delete runs, because
                                 ' these reads are what gets put back later.
-                                moData_Feeds_Data_1 = GetFeedsTables(ms_Feeds_Data_1, sWhere)
-                                moData_Feeds_Data_2 = GetFeedsTables(ms_Feeds_Data_2, sWhere)
-                                moData_Feeds_Data_3 = GetFeedsTables(ms_Feeds_Data_3, sWhere)
-                                moData_Feeds_DefaultJalnenex = GetFeedsTables(ms_Default_Jalnenex, sWhere)
-                                moData_Composite_Feeds = GetFeedsTables(ms_Composite_Feeds, sWhere)
-                                moData_Composite_Feeds_Data = GetFeedsTables(ms_Composite_Feeds_Data, sWhere)
+                                moData_Feeds_Data_1 = Gather(moData_Feeds_Data_1, GetFeedsTables(ms_Feeds_Data_1, sWhere))
+                                moData_Feeds_Data_2 = Gather(moData_Feeds_Data_2, GetFeedsTables(ms_Feeds_Data_2, sWhere))
+                                moData_Feeds_Data_3 = Gather(moData_Feeds_Data_3, GetFeedsTables(ms_Feeds_Data_3, sWhere))
+                                moData_Feeds_DefaultJalnenex = Gather(moData_Feeds_DefaultJalnenex, GetFeedsTables(ms_Default_Jalnenex, sWhere))
+                                moData_Composite_Feeds = Gather(moData_Composite_Feeds, GetFeedsTables(ms_Composite_Feeds, sWhere))
+                                moData_Composite_Feeds_Data = Gather(moData_Composite_Feeds_Data, GetFeedsTables(ms_Composite_Feeds_Data, sWhere))
 
                                 ' Feeds shares this condition and is deleted last, after the four
                                 ' tables that use it.
@@ -344,6 +360,8 @@ Public Class cJALNENEXUserFeedbankDetails
                         End If
                     End If
 
+                Next
+
                     'Inserting data from Feed tables into Database table after removing feed name containing leading spaces ---start---------
 
                     If moData_Feeds_Data_1 IsNot Nothing Then
@@ -370,8 +388,6 @@ Public Class cJALNENEXUserFeedbankDetails
                     If moData_Composite_Feeds_Data IsNot Nothing Then
                         bSuccess = InsertWithoutLeadingSpace(moData_Composite_Feeds_Data, ms_Composite_Feeds_Data)
                     End If
-
-                Next
 
             End With
 
@@ -400,7 +416,7 @@ Public Class cJALNENEXUserFeedbankDetails
             With mocDatabase
                 sSql = "DELETE FROM " & sTable & " where " & sWhere
 
-                .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.kAdohQuery, sSql)
+                .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSql)
 
                 If .ErrorMsg = "" Then
                     bSuccess = True
@@ -574,10 +590,10 @@ Public Class cJALNENEXUserFeedbankDetails
             With mocDatabase
                 If .OpenConnection Then
                     bConnOpen = True
-                    bBeginTrans = True
+                    bBeginTrans = .BeginTrans()
                     sSQL = "DELETE FROM UserFeedbankDetails"
 
-                    .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.kAdohQuery, sSQL)
+                    .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
                     If .ErrorMsg = "" Then
                         bSuccess = True

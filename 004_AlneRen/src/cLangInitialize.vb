@@ -4,7 +4,7 @@ Imports System.IO
 ''' Holds shared language state for the whole application, with one language and one font setting at
 ''' a time.
 ''' </summary>
-Public Class cLangInitialize
+Friend Class cLangInitialize
 
     Private Shared mobjLang As ZenroMex.ClsLangMaint
 

@@ -68,15 +68,15 @@ Module mGlobal
                                 If msDatabaseType = "1" Then
                                     muDatabaseSelected = DataSourceType.SQLServer
                                 ElseIf msDatabaseType = "2" Then
-                                    muDatabaseSelected = DataSourceType.AccessDB
+                                    muDatabaseSelected = DataSourceType.Access
                                 End If
                             Else
-                                muDatabaseSelected = DataSourceType.None
+                                muDatabaseSelected = DataSourceType.NotSet
                             End If
                             ' When no database type is configured, the connection check is skipped
                             ' and bResult stays True from the earlier steps, so the main window
                             ' still opens.
-                            If muDatabaseSelected <> DataSourceType.None Then
+                            If muDatabaseSelected <> DataSourceType.NotSet Then
                                 If SetDatabaseProperties(sMsgExit) Then
                                     bResult = True
                                 Else
@@ -174,7 +174,7 @@ Module mGlobal
             ' last attempt.
             moDatabase = New cDatabase
             Select Case muDatabaseSelected
-                Case mCommonGlobals.DataSourceType.AccessDB
+                Case mCommonGlobals.DataSourceType.Access
                     bRetVal = SetAccessDatabaseProperties(sErrorMsg)
                 Case mCommonGlobals.DataSourceType.SQLServer
                     bRetVal = SetSQLServerDatabaseProperties(sErrorMsg)
@@ -217,7 +217,7 @@ Module mGlobal
                         oFileInf = New FileInfo(msJALNENEXDatabasePath)
 
                         With moDatabase
-                            .DatabaseType = DataSourceType.AccessDB
+                            .DatabaseType = DataSourceType.Access
                             .MDBPath = msJALNENEXDatabasePath
                             .DatabasePassword = "ACCESS_DB_PASSWORD_PLACEHOLDER"
                             ' DatabaseName is the file name with its extension, e.g.
@@ -232,7 +232,7 @@ Module mGlobal
                     End If
                 Else
                     sErrMsg = GetLangString("Could not found database") & " : " & vbCrLf & msJALNENEXDatabasePath
-                    bRetVal = True
+                    bRetVal = False
                 End If
             Else
                 sErrMsg = GetLangString("Database") & " : " & Space(1) & msJALNENEXDatabasePath & Space(1) & GetLangString("Not found")
@@ -368,10 +368,11 @@ Module mGlobal
         Dim bRetVal As Boolean = False
 
         Try
-            ' The V2 executable wins when both are present. When neither exists, sConfigFile stays
+            ' The main program (OBVEVEX.1.exe, whose settings are in its own .exe.config) wins
+            ' over BELVATECV3.exe when both are present. When neither exists, sConfigFile stays
             ' "" and File.Exists("") is False, so the message shows an empty path.
-            If File.Exists(System.Windows.Forms.Application.StartupPath & "\" & "BELVATECV2.exe") Then
-                sConfigFile = System.Windows.Forms.Application.StartupPath & "\" & "BELVATECV2.Config"
+            If File.Exists(System.Windows.Forms.Application.StartupPath & "\" & "OBVEVEX.1.exe") Then
+                sConfigFile = System.Windows.Forms.Application.StartupPath & "\" & "OBVEVEX.1.exe.config"
             ElseIf File.Exists(System.Windows.Forms.Application.StartupPath & "\" & "BELVATECV3.exe") Then
                 sConfigFile = System.Windows.Forms.Application.StartupPath & "\" & "BELVATECV3.Config"
             End If

@@ -358,7 +358,7 @@ Public Class cDBCommands
                 If dsDBInfo.Tables(0).Rows.Count > 0 Then
 
                     sSqlQuery = "SELECT DBValue FROM DBINFO WHERE DBKey = 'DBVersion'"
-                    msDBVersion = cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TableDirect, sSqlQuery)
+                    msDBVersion = cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlQuery)
 
                 Else
                     msDBVersion = ""
@@ -723,7 +723,7 @@ Public Class cDBCommands
                 sSqlQuery = sSqlQuery & ")"
                 sSqlQuery = sSqlQuery & " NOT NULL"
             End If
-            Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlQuery)
+            Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
 
         Catch exc As Exception
             Call moException.HandleException(exc)
@@ -1011,14 +1011,14 @@ Public Class cDBCommands
                         sReturnProperty &= PropertiesOfFldArray(iCount).sPropertyName
 
                     ' The seed case writes the opening parenthesis and the increment case writes
-                    ' the closing one. Nothing is put between the two values, so the entries must
-                    ' come in the order IDENTITY, IDENTITY SEED, IDENTITY INCREMENT.
+                    ' the comma and the closing one, so the entries must come in the order
+                    ' IDENTITY, IDENTITY SEED, IDENTITY INCREMENT.
                     Case "IDENTITY SEED"
                         sReturnProperty &= " (" & PropertiesOfFldArray(iCount).iPropertyValue
 
                     Case "IDENTITY INCREMENT"
                         bIdentityIncrement = True
-                        sReturnProperty &= PropertiesOfFldArray(iCount).iPropertyValue & ")"
+                        sReturnProperty &= "," & PropertiesOfFldArray(iCount).iPropertyValue & ")"
 
                     Case "NULL", "NOT NULL"
                         sReturnProperty &= PropertiesOfFldArray(iCount).sPropertyName
@@ -1106,7 +1106,7 @@ Public Class cDBCommands
             End If
 
             If bFlagExecute Then
-                cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlQuery)
+                cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
                 If Not cInit.Database.ErrorMsg = "" Then
                     msLogMsg = mGlobal.GetLangString(70) & " " & sDBTableName & "."
                     Call mGlobal.WriteToLog(cModifyDatabase.mihFile, vbTab & vbTab & msLogMsg)
@@ -1176,7 +1176,7 @@ Public Class cDBCommands
 
                 If fGetSqlQry(sDBTableName, sField, iFType, iFSize, sAlterSql, True, PropertyArray) Then
 
-                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sAlterSql)
+                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sAlterSql)
                     If Not cInit.Database.ErrorMsg = "" Then
                         msLogMsg = mGlobal.GetLangString(76) & " " & sField & " " & mGlobal.GetLangString(77) & " " & sDBTableName & "."
                         Call mGlobal.WriteToLog(cModifyDatabase.mihFile, vbTab & vbTab & msLogMsg)
@@ -1257,7 +1257,7 @@ Public Class cDBCommands
                     ' This is empty when fGetSqlQry produced no statement because PropertyArray
                     ' was Nothing. Nothing runs and the result is False.
                     If sAlterSql <> "" Then
-                        Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sAlterSql)
+                        Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sAlterSql)
                         If Not cInit.Database.ErrorMsg = "" Then
                             msLogMsg = mGlobal.GetLangString(81) & " " & sField & " " & mGlobal.GetLangString(84) & " " & sDBTableName & "."
                             Call mGlobal.WriteToLog(cModifyDatabase.mihFile, vbTab & vbTab & msLogMsg)
@@ -1357,7 +1357,7 @@ Public Class cDBCommands
                 End If
 
                 sDeleteSql = "ALTER TABLE " & sTableName & " DROP COLUMN " & sFieldName & ""
-                Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sDeleteSql)
+                Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sDeleteSql)
 
                 ' While the placeholder is being dropped nothing is logged, and the function
                 ' returns False even when the drop worked.
@@ -1458,7 +1458,7 @@ Public Class cDBCommands
 
                     sSqlQuery = sSqlQuery & " ON " & sDBTableName & " (" & sIndexField & ")"
 
-                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlQuery)
+                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
 
                     If Not cInit.Database.ErrorMsg = "" Then
                         bFlagExecute = False
@@ -1511,7 +1511,7 @@ Public Class cDBCommands
                         sDeleteSql = "DROP INDEX " & sTableName & "." & sIndexName
                     End If
 
-                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sDeleteSql)
+                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sDeleteSql)
                     If Not cInit.Database.ErrorMsg = "" Then
                         ' Failures are logged only under Access. Under SQL Server,
                         ' CheckIndexForField follows a failed drop with DeleteConstraint.
@@ -1681,7 +1681,7 @@ Public Class cDBCommands
                     sSqlQuery = sSqlQuery & sPKField
                     sSqlQuery = sSqlQuery & ")"
 
-                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlQuery)
+                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
                     If Not cInit.Database.ErrorMsg = "" Then
                         bFlagCheck = False
                         msLogMsg = mGlobal.GetLangString(103) & " " & sPKName & " " & mGlobal.GetLangString(98) & " "
@@ -1857,7 +1857,7 @@ Public Class cDBCommands
             sSql = sSql & " ("
             sSql = sSql & sFldName
             sSql = sSql & ")"
-            Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSql)
+            Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSql)
 
         Catch exc As Exception
             Call moException.HandleException(exc)
@@ -1882,7 +1882,7 @@ Public Class cDBCommands
 
                 sSqlQuery = "DROP TABLE " & sDBTableName
 
-                Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlQuery)
+                Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
                 If Not cInit.Database.ErrorMsg = "" Then
                     bFlagExecute = False
                     msLogMsg = mGlobal.GetLangString(110) & " " & sDBTableName & "."
@@ -1945,7 +1945,7 @@ Public Class cDBCommands
                     sDltRelSql = "ALTER TABLE " & sTblName
                     sDltRelSql = sDltRelSql + " DROP CONSTRAINT " & sRelName
 
-                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sDltRelSql)
+                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sDltRelSql)
                     If Not cInit.Database.ErrorMsg = "" Then
                         bFlagCheck = False
                         msLogMsg = mGlobal.GetLangString(113) & " " & sRelName
@@ -2072,7 +2072,7 @@ Public Class cDBCommands
                         sSqlQuery = sSqlQuery & " ON UPDATE CASCADE "
                     End If
 
-                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlQuery)
+                    Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
                     If Not cInit.Database.ErrorMsg = "" Then
                         msLogMsg = mGlobal.GetLangString(118) & " " & sPrimaryTblName & " " & mGlobal.GetLangString(119) & " " & sTblName & "."
                         Call mGlobal.WriteToLog(cModifyDatabase.mihFile, vbTab & vbTab & msLogMsg)
@@ -2166,7 +2166,7 @@ Public Class cDBCommands
                     sSqlQuery = sSqlQuery & " ON UPDATE CASCADE "
                 End If
 
-                Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlQuery)
+                Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
                 If Not cInit.Database.ErrorMsg = "" Then
                     msLogMsg = mGlobal.GetLangString(118) & " " & sPrimaryTblName & " " & mGlobal.GetLangString(119) & " " & sTblName & "."
                     Call mGlobal.WriteToLog(cModifyDatabase.mihFile, vbTab & vbTab & msLogMsg)
@@ -2216,7 +2216,7 @@ Public Class cDBCommands
 
             sSqlQuery = "ALTER TABLE " & sDBTableName
             sSqlQuery = sSqlQuery & " DROP CONSTRAINT " & sFieldName
-            Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlQuery)
+            Call cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlQuery)
             If Not cInit.Database.ErrorMsg = "" Then
                 msLogMsg = mGlobal.GetLangString(124) & " " & sFieldName & " " & mGlobal.GetLangString(77) & " " & sDBTableName & "."
                 Call mGlobal.WriteToLog(cModifyDatabase.mihFile, vbTab & vbTab & msLogMsg)

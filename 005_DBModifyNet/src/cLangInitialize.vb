@@ -1,4 +1,4 @@
-Public Class cLangInitialize
+Friend Class cLangInitialize
     Private Shared mobjLang As ZenroMex.ClsLangMaint
     Private Shared msLangId As String
     Private Shared moLangLoaded As Boolean

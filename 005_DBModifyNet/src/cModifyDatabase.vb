@@ -311,6 +311,7 @@ Public Class cModifyDatabase
             'Show the Editor for Database Modifications-Only for use with
             If bShowDBModifyEditor Then
                 ShowDBModifyEditor()
+                StartDBModification = True
             Else
                 'If Dat file processing fails then log the error in the log file
 
@@ -322,7 +323,7 @@ Public Class cModifyDatabase
                     msErrMsg = mGlobal.GetLangString(22) & vbNewLine & mGlobal.GetLangString(23) & " " & msLogFileName
 
                 Else
-
+                    StartDBModification = True
                     'Display the message that database updation is completed
                     msErrMsg = mGlobal.GetLangString(24) & vbNewLine & mGlobal.GetLangString(23) & " " & msLogFileName
 
@@ -933,6 +934,7 @@ Public Class cModifyDatabase
 
                 If msLogFileName <> "" Then
                     ' start a new log file
+                    mbLogFileAppend = False
                     mbLogFileAppendAsk = False
                     mihFile = 0 ' force next OpenLogFile() call to re-evaluate 
                     ' creates log file
@@ -2024,7 +2026,7 @@ Public Class cModifyDatabase
 
             With cInit.Database
 
-                sVersion = .ExecuteQuery(mCommonGlobals.CommandType.ltSQLScalar, sSql)
+                sVersion = .ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sSql)
                 ' remember the version to continue modification with the same version
                 sTempVersion = sVersion
                 cGlobalGen.ReplaceDecimalSymbol(sTempVersion)
@@ -2095,21 +2097,21 @@ Public Class cModifyDatabase
                                            " SET " & msField_DbValue & _
                                             " = '" & Replace(sDBDate, "'", "''") & _
                                             "' WHERE " & msField_DbKey & " = 'DBDate'"
-                                    .ExecuteQuery(mCommonGlobals.CommandType.ltSQLInsert, sSql)
+                                    .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSql)
 
                                     If .ErrorMsg = "" Then bTempStatus = True
                                 Else
                                     oDs.Tables(0).Rows(0).Item(msField_DbValue) = Trim(sDBDate)
                                 End If
                             End If
-                            If Not muDatabaseType = EnumDatabaseType.SqlServer Then
+                            If Not muDatabaseType = EnumDatabaseType.SqlServer Or oDs.Tables(0).Rows(0).RowState = DataRowState.Added Then
                                 If .Save_To_Database(oDs.Tables(0), sSql) Then bTempStatus = True
                             End If
 
                         Else
                             'Insert into DBINFO 
                             sSql = "INSERT INTO DBINFO(DBKey, DBValue) VALUES('DBDate','" & Replace(Trim(sDBDate), "'", "''") & "')"
-                            .ExecuteQuery(mCommonGlobals.CommandType.ltSQLInsert, sSql)
+                            .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSql)
 
                             If .ErrorMsg = "" Then bTempStatus = True
 
@@ -2140,7 +2142,7 @@ Public Class cModifyDatabase
                                                " SET " & msField_DbValue & _
                                                 " = '" & Replace(Trim(sDBVersion), "'", "''") & _
                                                 "' WHERE " & msField_DbKey & " = 'DBVersion'"
-                                        .ExecuteQuery(mCommonGlobals.CommandType.ltSQLInsert, sSql)
+                                        .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSql)
 
                                         If .ErrorMsg = "" Then
                                             msLogMsg = mGlobal.GetLangString(59) & " """ & sDBVersion & """"
@@ -2150,7 +2152,7 @@ Public Class cModifyDatabase
                                         oDs.Tables(0).Rows(0).Item(msField_DbValue) = Trim(sDBVersion)
                                     End If
                                 End If
-                                If Not muDatabaseType = EnumDatabaseType.SqlServer Then
+                                If Not muDatabaseType = EnumDatabaseType.SqlServer Or oDs.Tables(0).Rows(0).RowState = DataRowState.Added Then
                                     If .Save_To_Database(oDs.Tables(0), sSql) Then
                                         msLogMsg = mGlobal.GetLangString(59) & " """ & sDBVersion & """"
                                         DBModifyNet.mGlobal.WriteToLog(mihFile, vbNewLine & vbTab & msLogMsg)
@@ -2161,7 +2163,7 @@ Public Class cModifyDatabase
                             Else
                                 'Insert into DBINFO 
                                 sSql = "INSERT INTO DBINFO(DBKey, DBValue) VALUES('DBVersion','" & Replace(Trim(sDBVersion), "'", "''") & "')"
-                                .ExecuteQuery(mCommonGlobals.CommandType.ltSQLInsert, sSql)
+                                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSql)
 
                                 If .ErrorMsg = "" Then
                                     msLogMsg = mGlobal.GetLangString(59) & " """ & sDBVersion & """"

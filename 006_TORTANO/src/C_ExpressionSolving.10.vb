@@ -3,14 +3,9 @@ Option Strict Off
 
 Imports System.Math
 
-Imports Microsoft.VisualBasic.Compatibility
 
-Imports PriroZoEnumsNet.General
 
-Imports ZenroMex.ListsManagement
-Imports ZenroMex.ToolsStrings
 
-Imports PriroZo.Settings
 
 Partial Public Class C_ExpressionSolving
 

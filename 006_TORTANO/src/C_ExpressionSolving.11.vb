@@ -3,7 +3,6 @@ Option Compare Text
 Imports PriroZo
 Imports ZenroMex
 Imports TORTANO.ExpSolGlobal
-Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Public Class C_ExpressionSolving
 	'-----------------------------------------------------------------

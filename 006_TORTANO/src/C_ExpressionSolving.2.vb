@@ -1,7 +1,6 @@
 Option Compare Text
 Option Strict Off
 Option Explicit On
-Imports ZenroMex.NetUtils
 Partial Public Class C_ExpressionSolving
 
     '/* All variables and functions related to Expression validation */

@@ -1,5 +1,4 @@
 Option Compare Text
-Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Public Class C_ExpressionSolving
 

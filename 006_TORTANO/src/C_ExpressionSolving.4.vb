@@ -1,6 +1,5 @@
 Option Compare Text
 
-Imports PriroZo.SSIConst
 
 Imports System.Math
 Imports System.DateTime

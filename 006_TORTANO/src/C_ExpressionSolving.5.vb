@@ -1,10 +1,20 @@
 Option Compare Text
-Imports ZENROMEX.C_ExceptionHandler
-Imports TORTANO.EXPSOLSTRUCTS
-Imports TORTANO.EXPSOLENUMS
 Imports TORTANO.ExpSolGlobal
 
 Partial Public Class C_ExpressionSolving
+
+    ' Token types as the tokenizer stores them (AddTo*TokensArray), and the math operators.
+    Private Const TOKEN_SPACE As String = " "
+    Private Const TOKEN_OPEN_PARENTHESES As String = "("
+    Private Const TOKEN_CLOSE_PARENTHESES As String = ")"
+    Private Const TOKEN_NUMBER As String = "N"
+    Private Const TOKEN_VARIABLE As String = "V"
+    Private Const TOKEN_FUNCTION As String = "F"
+    Private Const MATH_OPERATOR_PLUS As String = "+"
+    Private Const MATH_OPERATOR_MINUS As String = "-"
+    Private Const MATH_OPERATOR_MULTIPLY As String = "*"
+    Private Const MATH_OPERATOR_DIVIDE As String = "/"
+    Private Const MATH_OPERATOR_POWER As String = "^"
 
     ''' <summary>
     ''' Returns True only when every checked token has acceptable neighbours and the final

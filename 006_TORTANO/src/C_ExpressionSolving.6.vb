@@ -1,6 +1,5 @@
 Option Compare Text
 
-Imports Microsoft.VisualBasic.Compatibility
 
 Partial Public Class C_ExpressionSolving
 

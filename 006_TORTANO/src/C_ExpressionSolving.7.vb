@@ -3,10 +3,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System
-Imports BRASATECUtils
 Imports PriroZo
-Imports SSIMIB
-Imports BRASATECValidation
 
 Partial Public Class C_ExpressionSolving
 

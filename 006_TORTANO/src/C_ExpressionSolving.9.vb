@@ -3,10 +3,8 @@ Option Strict Off
 Option Explicit On
 Imports System
 Imports Microsoft.VisualBasic
-Imports Microsoft.VisualBasic.Compatibility
 Imports System.Data.SqlClient
 Imports System.Data.odbc
-Imports ZenroMex.StringUtilities
 
 Partial Public Class C_ExpressionSolving
 

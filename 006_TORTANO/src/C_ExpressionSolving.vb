@@ -1,6 +1,5 @@
 Option Compare Text
 Option Explicit On
-Imports Microsoft.VisualBasic.Compatibility.VB6
 
 Partial Public Class C_ExpressionSolving
 
@@ -303,13 +302,10 @@ Partial Public Class C_ExpressionSolving
         Const DECIMALSIZE As Short = 5
         Try
             GetDecimalSymbol = True
-            ' The buffer holds five characters, which is the size passed to GetLocaleInfo, so a
-            ' longer symbol is cut off by the call.
-            sLocaleInfo = Space(DECIMALSIZE)
+            sLocaleInfo = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+            lResult = Len(sLocaleInfo) + 1
 
-            lResult = GetLocaleInfo(0, LOCALE_SDECIMAL, sLocaleInfo, DECIMALSIZE)
-
-            ' GetLocaleInfo counts the terminating null in its return value, so 2 means exactly
+            ' lResult counts a terminating null as GetLocaleInfo did, so 2 means exactly
             ' one symbol character, as with "." or ",".
             If lResult = 2 Then 'expected length has been returned , so decimal value is as return
                 gsDecimalSymbol = Left(sLocaleInfo, 1)

@@ -175,3 +175,12 @@ GUD_ERR_CheckFile:
     End Function
 
 End Module
+
+''' <summary>
+''' CopyArray of the VB6 compatibility library, which is not to be had: a shallow copy of the array.
+''' </summary>
+Module VB6
+    Public Function CopyArray(ByVal aSource As Array) As Array
+        Return If(aSource Is Nothing, Nothing, CType(aSource.Clone(), Array))
+    End Function
+End Module

@@ -5,7 +5,7 @@ Option Explicit On
 ''' Reports an exception by message box when ShowMessage is set and to the application log when
 ''' WriteToLog is set. A new instance only logs.
 ''' </summary>
-Public Class cException
+Friend Class cException
     Private mbWriteToLog As Boolean
     Private mbShowMessage As Boolean
 
@@ -55,7 +55,7 @@ End Class
 ''' <summary>
 ''' All state is Shared, so one language and font setting applies to the whole process.
 ''' </summary>
-Public Class cLangInitialize
+Friend Class cLangInitialize
 
     Private Shared mobjLang As ZenroMex.ClsLangMaint
 

@@ -174,6 +174,16 @@ Public Class cDatabase
     End Property
 
 
+    ''' <summary>
+    ''' Write-only. While True, a failed command is not written to the log file (gsLogFilePath).
+    ''' </summary>
+    Public WriteOnly Property DoNotWriteLogToLogFile() As Boolean
+        Set(ByVal Value As Boolean)
+            moException.WriteToLog = Not Value
+        End Set
+    End Property
+
+
     Public Property MDBPath() As String
         Get
             MDBPath = msMDBPath

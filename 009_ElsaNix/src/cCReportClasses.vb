@@ -286,7 +286,7 @@ Public Class cGraphics
     End Property
 
     Private Sub SetDefault()
-        muAlign = mCommonGlobals.Alignments.LEFT_JUSTIFY
+        muAlign = mCommonGlobals.Alignments.LeftAlign
         mnHeight = 1.5
         mnWidth = 1.5
         mbSkipLineAfter = False

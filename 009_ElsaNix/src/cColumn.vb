@@ -207,9 +207,9 @@ Public Class cColumn
     Private Sub SetDefaults()
 
         moHeaderFontColor = Color.Black
-        muHeaderAlignment = mCommonGlobals.Alignments.Left
+        muHeaderAlignment = mCommonGlobals.Alignments.LeftAlign
         moDetailFontColor = Color.Black
-        muDetailAlignment = mCommonGlobals.Alignments.Left
+        muDetailAlignment = mCommonGlobals.Alignments.LeftAlign
 
         mnDetailWidth = 0.5
         mnWidth = 0.5
@@ -217,7 +217,7 @@ Public Class cColumn
 
         mbVisible = True
         ' New columns start as New_Renamed, so setter calls do not alter their status.
-        muStatus = mCommonGlobals.ModifyStatus.New_Renamed
+        muStatus = mCommonGlobals.ModifyStatus.NEW_RCD
 
     End Sub
     Public Function ValidateColumnDetails() As Boolean
@@ -244,8 +244,8 @@ Public Class cColumn
     End Function
 
     Public Sub UpdateStatus()
-        If muStatus = mCommonGlobals.ModifyStatus.Update Then
-            muStatus = mCommonGlobals.ModifyStatus.Both
+        If muStatus = mCommonGlobals.ModifyStatus.OLD_RCD Then
+            muStatus = mCommonGlobals.ModifyStatus.MOD_RCD
         End If
     End Sub
     Public Sub New()

@@ -145,7 +145,7 @@ Public Class cDBCheck
     Public Sub InitializaDatabase(ByRef oDatabase As PriroZo.cDatabase, ByVal sDbPath As String)
 
         oDatabase = New PriroZo.cDatabase
-        oDatabase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.OLEDB
+        oDatabase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
         oDatabase.MDBPath = sDbPath
 
     End Sub
@@ -349,7 +349,7 @@ ErrHandler:
                     sSQL = "SELECT MAX(" & msField_UpdateVersion & ") as ClientVersion FROM " & msTable_UpDatedReports
                     ' This is the highest version already applied on the client. Master rows above
                     ' it are the candidates for copying.
-                    iClientMaxVersion = moGlobalGen.CLng1(oClientdb.ExecuteQuery(CommandType.ExecText, sSQL))
+                    iClientMaxVersion = moGlobalGen.CLng1(oClientdb.ExecuteQuery(CommandType.ExecuteScalar, sSQL))
                     iUpdatedReportsCount = 0
                     ReDim UpdatedReports(iUpdatedReportsCount)
 
@@ -381,12 +381,12 @@ ErrHandler:
                                 UpdatedReports(iIndex).iVersion = moGlobalGen.CInt1(masterTable.Rows(iIndex).Item(msField_UpdateVersion))
 
                                 sSQL = "SELECT " & msField_ReportID & " FROM " & msTable_tblReportName & " WHERE " & msField_ReportName & " = " & moGlobalGen.QuotedString(UpdatedReports(iIndex).sReportType, False)
-                                lngReportID = CLng(oClientdb.ExecuteQuery(CommandType.ExecText, sSQL))
+                                lngReportID = CLng(oClientdb.ExecuteQuery(CommandType.ExecuteScalar, sSQL))
                                 ' A client ReportID of zero or less means no match was found, so
                                 ' no position rows are deleted.
                                 If lngReportID > 0 Then
                                     sSQL = "DELETE FROM " & msTable_tblPositions & " WHERE " & msField_ReportID & " = " & lngReportID
-                                    oClientdb.ExecuteQuery(CommandType.ExecSql, sSQL)
+                                    oClientdb.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                                 End If
 
                                 ' Only system reports (SystemReport = 'Y') of this application and
@@ -395,14 +395,14 @@ ErrHandler:
                                         msField_Application_Name & "=" & moGlobalGen.QuotedString(UpdatedReports(iIndex).sAppName, False) & _
                                         " AND " & msField_ReportType & "=" & moGlobalGen.QuotedString(UpdatedReports(iIndex).sReportType, False) & _
                                         " AND " & msField_SystemReport & "=" & moGlobalgen.QuotedString("Y", False)
-                                oClientdb.ExecuteQuery(CommandType.ExecSql, sSQL)
+                                oClientdb.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                             Next iIndex
 
                             'Find Out the Maximum ReportId FromThe Client DB
                             sSQL = "SELECT MAX(" & msField_ReportID & ") as MaxReportId FROM " & msTable_tblReportName
                             ' New ReportIDs continue above the client's current maximum, so they
                             ' do not clash with existing rows.
-                            iMaxReportId = moGlobalGen.CLng1(oClientdb.ExecuteQuery(CommandType.ExecText, sSQL))
+                            iMaxReportId = moGlobalGen.CLng1(oClientdb.ExecuteQuery(CommandType.ExecuteScalar, sSQL))
 
                             'Loop Through Each Updated Feature and Update the Entries In the Reports Database
                             For iIndex = 0 To iUpdatedReportsCount - 1
@@ -495,7 +495,7 @@ ErrHandler:
                                         If iDefaultCount = 2 Then
                                             sUpdatedReportType = ReportDataTable.Rows(iIndex).Item(msField_ReportType)
                                             sSQL = "UPDATE " & msTable_tblReportName & " SET " & msField_IsDefault & "=" & moGlobalgen.QuotedString("N", False) & " WHERE " & msField_ReportType & "=" & moGlobalgen.QuotedString(sUpdatedReportType, False) & " AND " & msField_SystemReport & "=" & moGlobalgen.QuotedString("Y", False)
-                                            oClientdb.ExecuteQuery(CommandType.ExecSql, sSQL)
+                                            oClientdb.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                                         End If
                                     Next iIndex
                                 End If 'If ReportDataTable.Rows.Count > 0 Then
@@ -511,7 +511,7 @@ ErrHandler:
                                     For iIndex = 0 To ReportDataTable.Rows.Count - 1
                                         sUpdatedReportType = ReportDataTable.Rows(iIndex).Item(msField_ReportType)
                                         sSQL = "UPDATE " & msTable_tblReportName & " SET " & msField_IsDefault & "=" & moGlobalgen.QuotedString("Y", False) & " WHERE " & msField_ReportType & "=" & moGlobalgen.QuotedString(sUpdatedReportType, False) & " AND " & msField_SystemReport & "=" & moGlobalgen.QuotedString("Y", False)
-                                        oClientdb.ExecuteQuery(CommandType.ExecSql, sSQL)
+                                        oClientdb.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                                     Next iIndex
 
                                 End If 'If ReportDataTable.Rows.Count > 0 Then
@@ -522,7 +522,7 @@ ErrHandler:
                             For iIndex = 0 To iUpdatedReportsCount - 1
                                 sSQL = "INSERT INTO " & msTable_UpDatedReports & "(" & msField_AppName & "," & msField_ReportType & "," & msField_UpdateVersion & ") " & _
                                         "VALUES(" & moGlobalgen.QuotedString(UpdatedReports(iIndex).sAppName, False) & "," & moGlobalgen.QuotedString(UpdatedReports(iIndex).sReportType, False) & "," & UpdatedReports(iIndex).iVersion & ")"
-                                oClientdb.ExecuteQuery(CommandType.ExecSql, sSQL)
+                                oClientdb.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                             Next
 
                         End If 'If iUpdatedReportsCount > 0 Then
@@ -532,12 +532,12 @@ ErrHandler:
                         'SQL to UPDATE THE VERSION INFORMATION
                         'UPDATE IF EXISTS TO THE NEW REPORT UPDATE VERSION
                         sSQL = "UPDATE " & msTable_DbInfo & " SET " & msField_DbValue & " =" & moGlobalgen.QuotedString(msReportDataVersion, False) & " WHERE " & msField_DbKey & "=" & moGlobalgen.QuotedString(msConst_ReportDataVersion, False)
-                        lUpdateResult = oClientdb.ExecuteQuery(CommandType.ExecSql, sSQL)
+                        lUpdateResult = oClientdb.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                         'INSERT THE NEW VERSION ONLY IF NOT ALREADY UPDATED
                         If lUpdateResult = 0 Then
                             sSQL = "INSERT INTO DbInfo(" & msField_DbKey & "," & msField_DbValue & ") " & _
                                     "VALUES(" & moGlobalgen.QuotedString(msConst_ReportDataVersion, False) & "," & moGlobalgen.QuotedString(msReportDataVersion, False) & ")"
-                            oClientdb.ExecuteQuery(CommandType.ExecSql, sSQL)
+                            oClientdb.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                         End If
 
                         oClientdb.CommitTrans()
@@ -699,14 +699,14 @@ ErrHandler:
                             If IsTablePresent(msTable_DbInfo) = False Then
                                 sSQL = " CREATE TABLE " & msTable_DbInfo & "(" & msField_DbKey & " TEXT(30) PRIMARY KEY NOT NULL," & _
                                                     msField_DbValue & " TEXT(50))"
-                                .ExecuteQuery(CommandType.ExecSql, sSQL)
+                                .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                             End If
 
                             If bSuccess Then
 
                                 sSQL = " SELECT " & msField_DbValue & " FROM " & msTable_DbInfo & " WHERE " & msField_DbKey & "=" & moGlobalGen.QuotedString(msConst_DBVersion, False)
 
-                                sClientDBVersion = oDatabase.ExecuteQuery(CommandType.ExecText, sSQL)
+                                sClientDBVersion = oDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSQL)
 
                                 ' An error from the version query fails the check. A missing
                                 ' DBVersion row does not count as an error here.
@@ -812,7 +812,7 @@ ErrHandler:
                     If .OpenConnection Then
                         ' The composite key allows one row per report, section and position.
                         sSQL = " CREATE TABLE " & msTable_tblPositions & "( " & msField_ReportID & " Number" & "," & msField_SectionID & " Number" & ", " & " " & msField_PositionOnReport & " TEXT(2), PRIMARY KEY (" & msField_ReportID & "," & msField_SectionID & "," & msField_PositionOnReport & "))"
-                        .ExecuteQuery(CommandType.ExecSql, sSQL)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                         If .ErrorMsg = "" Then
                             bSuccess = True
                         Else
@@ -891,22 +891,22 @@ ErrHandler:
                     ' This is an update-then-insert for both DBVersion and DBDate. The insert runs
                     ' only when the update touched no row.
                     sSQL = "UPDATE DBInfo SET DBValue = " & moGlobalGen.QuotedString(sUpdateVersion, False) & " WHERE DBKey = '" & msConst_DBVersion & "'"
-                    lAffected = moGlobalGen.CLng1(.ExecuteQuery(CommandType.ExecSql, sSQL))
+                    lAffected = moGlobalGen.CLng1(.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL))
                     If lAffected = 0 Then
                         'If version didn t exist then create it.
                         sSQL = "INSERT INTO DBInfo( " & msField_DbKey & " ," & msField_DbValue & ")" & _
                                 " VALUES(" & moGlobalGen.QuotedString(msConst_DBVersion, False) & "," & moGlobalGen.QuotedString(sUpdateVersion, False) & ")"
-                        .ExecuteQuery(CommandType.ExecSql, sSQL)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                     End If
                     'Update DBDate in DbInfo 
                     sSQL = "UPDATE DBInfo SET DBValue = " & moGlobalGen.QuotedString(Today.Date, False) & " WHERE DBKey = '" & msConst_DBDate & "'"
-                    lAffected = moGlobalGen.CLng1(.ExecuteQuery(CommandType.ExecSql, sSQL))
+                    lAffected = moGlobalGen.CLng1(.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL))
 
                     If lAffected = 0 Then
                         'If date didn t exist then create it.
                         sSQL = "INSERT INTO DBInfo( " & msField_DbKey & " ," & msField_DbValue & ")" & _
                                 " VALUES(" & moGlobalGen.QuotedString(msConst_DBDate, False) & "," & moGlobalGen.QuotedString(Today.Date, False) & ")"
-                        .ExecuteQuery(CommandType.ExecSql, sSQL)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                     End If
 
                     bSuccess = True
@@ -933,7 +933,7 @@ ErrHandler:
         Dim oDatabase As cDatabase = Nothing
         Dim bOpened As Boolean
         Dim sSQL As String = ""
-        Dim oRS As OleDbDataReader = Nothing
+        Dim oRS As IDataReader = Nothing
         Dim sVersion As String = ""
         Dim sTemp As String = ""
 
@@ -950,7 +950,7 @@ ErrHandler:
             If oDatabase.OpenConnection Then
                 bOpened = True
 
-                oRS = oDatabase.ExecuteQuery(CommandType.ExecDataReader, sTemp)
+                oRS = oDatabase.ExecuteQuery(CommandType.ExecuteReader, sTemp)
 
                 If Not oRS Is Nothing Then
                     If oRS.Read Then
@@ -988,7 +988,7 @@ ErrHandler:
         Dim oDatabase As cDatabase = Nothing
         Dim bOpened As Boolean
         Dim sSQL As String = ""
-        Dim oRS As OleDbDataReader = Nothing
+        Dim oRS As IDataReader = Nothing
         Dim sVersion As String = ""
         Dim sTemp As String = ""
 
@@ -1004,7 +1004,7 @@ ErrHandler:
             If oDatabase.OpenConnection Then
                 bOpened = True
 
-                oRS = oDatabase.ExecuteQuery(CommandType.ExecDataReader, sTemp)
+                oRS = oDatabase.ExecuteQuery(CommandType.ExecuteReader, sTemp)
 
                 If Not oRS Is Nothing Then
                     If oRS.Read Then
@@ -1051,7 +1051,7 @@ ErrHandler:
                 If IsFieldPresent(msTable_tblGeneral, "PaperSize") = False Then
                     If .OpenConnection Then
                         sSQL = "ALTER TABLE tblGeneral add column PaperSize TEXT(50)"
-                        .ExecuteQuery(CommandType.ExecSql, sSQL)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
 
                         If .ErrorMsg = "" Then
                             bSuccess = True
@@ -1129,10 +1129,10 @@ ErrHandler:
                     ' The second is changed only if the first succeeded, and False is returned if
                     ' the connection does not open.
                     sSQL = "ALTER TABLE tblGeneral ALTER COLUMN GraphicsFileName TEXT(255)"
-                    .ExecuteQuery(CommandType.ExecSql, sSQL)
+                    .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                     If .ErrorMsg = "" Then
                         sSQL = "ALTER TABLE tblGeneral ALTER COLUMN GraphicsFileName2 TEXT(255)"
-                        .ExecuteQuery(CommandType.ExecSql, sSQL)
+                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                         If .ErrorMsg = "" Then
                             bSuccess = True
                         Else

@@ -80,10 +80,11 @@ Partial Public Class cReport
                                                         moGlobalGen.QuotedString(sFontStyleItalic, False) & "," & _
                                                         moGlobalGen.QuotedString(GetAlignInStringFormat(moReportFooter.Align), False) & "," & _
                                                         moReportFooter.Color.ToArgb & "," 'Report Footer
-            sGeneralInsertQuery = sGeneralInsertQuery & moSections.Count
+            ' PaperSize (added in 9.0) ends the row, as the paper's language text like SaveReport writes it.
+            sGeneralInsertQuery = sGeneralInsertQuery & moSections.Count & "," & moGlobalGen.QuotedString(GetLangString(If(moPageSettings.PageType < EnumPaperSize.PaperSize_A3, 280, 421) + moPageSettings.PageType), False)
             Dim sMySqlInsertQuery As String = "INSERT INTO tblGeneral VALUES (" & sGeneralInsertQuery & ")"
 
-            moDatabase.ExecuteQuery(mCommonGlobals.CommandType.NonQuery, sMySqlInsertQuery)
+            moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sMySqlInsertQuery)
             If moDatabase.ErrorMsg = "" Then
                 InsertIntoTable_General = True
             End If
@@ -151,7 +152,7 @@ Partial Public Class cReport
                                                         oSection.SequenceNo 'Borderstyle
 
             Dim sMySqlInsertQuery As String = "INSERT INTO tblSections VALUES(" & sSectionInsertQuery & ")"
-            moDatabase.ExecuteQuery(mCommonGlobals.CommandType.NonQuery, sMySqlInsertQuery)
+            moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sMySqlInsertQuery)
             If moDatabase.ErrorMsg = "" Then
                 InsertIntoTable_Sections = True
             Else
@@ -205,7 +206,7 @@ Partial Public Class cReport
                                                       oColumn.DetailWidth
 
             Dim sMySqlInsertQuery As String = "INSERT INTO tblReportDetails VALUES(" & sReportDetailQuery & ")"
-            moDatabase.ExecuteQuery(mCommonGlobals.CommandType.NonQuery, sMySqlInsertQuery)
+            moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sMySqlInsertQuery)
             If moDatabase.ErrorMsg = "" Then
                 InsertIntoTable_ReportDetails = True
             Else
@@ -235,11 +236,6 @@ Partial Public Class cReport
 
 #End Region
 #Region "Property declarations"
-    Public ReadOnly Property Exception() As cException
-        Get
-            Return moException
-        End Get
-    End Property
 #End Region
 #Region "StructReportList"
     Public Structure structReportList

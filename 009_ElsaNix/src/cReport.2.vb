@@ -48,7 +48,7 @@ Partial Public Class cReport
                     SaveCustSettings = False
                     bTransStarted = True
                     bErrOccurred = False
-                    lRecsAffected = .ExecuteQuery(CommandType.InsertUpdateDelete, sSQL)
+                    lRecsAffected = .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                     If lRecsAffected <= 0 Then
                         bResult = False
                         If .ErrorMsg <> "" Then msErrorMsg = .ErrorMsg
@@ -119,7 +119,7 @@ Partial Public Class cReport
                 " WHERE ReportType=" & moGlobalGen.QuotedString(msReportType, False) & _
                 " AND Application_Name=" & moGlobalGen.QuotedString(msApplicationName, False)
 
-                oData = moDatabase.ExecuteQuery(CommandType.SelectQuery, sSQL)
+                oData = moDatabase.ExecuteQuery(CommandType.ExecuteReader, sSQL)
 
                 If moDatabase.ErrorMsg = "" Then
                     While oData.Read
@@ -220,7 +220,7 @@ Partial Public Class cReport
                             " AND tblReportName.Application_Name=" & moGlobalGen.QuotedString(msApplicationName, False)
                         End If
 
-                        oData = .ExecuteQuery(CommandType.SelectQuery, sSQL)
+                        oData = .ExecuteQuery(CommandType.ExecuteReader, sSQL)
                         If .ErrorMsg <> "" Then
                             msErrorMsg = .ErrorMsg
                             bResult = False
@@ -248,7 +248,7 @@ Partial Public Class cReport
                                 End If
                                 bResult = ReadGeneralProperties(oData)
                                 If bResult = True Then
-                                    muStatus = ModifyStatus.EditCurrentItem
+                                    muStatus = ModifyStatus.OLD_RCD
                                 End If
                             Else
                                 bResult = False
@@ -343,7 +343,7 @@ Partial Public Class cReport
                     If bResult = True Then
 
                         'Get Customer Settings
-                        oData = .ExecuteQuery(CommandType.SelectQuery, sSQL)
+                        oData = .ExecuteQuery(CommandType.ExecuteReader, sSQL)
 
                         If .ErrorMsg <> "" Then
                             msErrorMsg = .ErrorMsg
@@ -647,11 +647,11 @@ Partial Public Class cReport
                 ' unchanged.
                 Select Case sAlign
                     Case "Left"
-                        .Align = Alignments.Left
+                        .Align = Alignments.LeftAlign
                     Case "Center"
-                        .Align = Alignments.Center
+                        .Align = Alignments.CenterAlign
                     Case "Right"
-                        .Align = Alignments.Right
+                        .Align = Alignments.RightAlign
                 End Select
 
                 ' FromArgb(Integer) takes alpha from the top byte, so a stored 16711680 (&HFF0000)
@@ -689,11 +689,11 @@ Partial Public Class cReport
                 ' An unrecognised alignment leaves the previous alignment in place.
                 Select Case sAlign
                     Case "Left"
-                        .Alignment = Alignments.Left
+                        .Alignment = Alignments.LeftAlign
                     Case "Center"
-                        .Alignment = Alignments.Center
+                        .Alignment = Alignments.CenterAlign
                     Case "Right"
-                        .Alignment = Alignments.Right
+                        .Alignment = Alignments.RightAlign
                 End Select
 
                 .Height = nHeight

@@ -97,7 +97,7 @@ Partial Public Class cReport
             & " WHERE tblSections.ReportId=" & mlReportId _
             & " ORDER BY tblSections.SequenceNo,tblSections.SectionId,tblReportDetails.ColNumber"
 
-            oDr = moDatabase.ExecuteQuery(CommandType.csText, sSql)
+            oDr = moDatabase.ExecuteQuery(CommandType.ExecuteReader, sSql)
             If moDatabase.ErrorMsg = "" Then
                 ' The first row is read here so that ReadSection starts on a valid row. An empty
                 ' result leaves moSections empty and still returns True.
@@ -114,7 +114,7 @@ Partial Public Class cReport
                             Exit Do
                         End If
 
-                        oElement.Status = ModifyStatus.msAdded
+                        oElement.Status = ModifyStatus.OLD_RCD
 
                         moSections.Add(oElement)
 
@@ -234,14 +234,14 @@ Partial Public Class cReport
                     ' Left, Center or Right leaves both at whatever the new cSection started with.
                     Select Case sTtlAlign
                         Case "Left"
-                            .Align = Alignments.Align_Left
-                            oSection.Align = Alignments.Align_Left
+                            .Align = Alignments.LeftAlign
+                            oSection.Align = Alignments.LeftAlign
                         Case "Center"
-                            .Align = Alignments.Align_Center
-                            oSection.Align = Alignments.Align_Center
+                            .Align = Alignments.CenterAlign
+                            oSection.Align = Alignments.CenterAlign
                         Case "Right"
-                            .Align = Alignments.Align_Right
-                            oSection.Align = Alignments.Align_Right
+                            .Align = Alignments.RightAlign
+                            oSection.Align = Alignments.RightAlign
                     End Select
                 End With
 
@@ -410,7 +410,7 @@ Partial Public Class cReport
 
                 ReadColumns = ReadColumn(oDataReader, oColumn)
                 If ReadColumns Then
-                    oColumn.Status = ModifyStatus.msAdded
+                    oColumn.Status = ModifyStatus.OLD_RCD
 
                     oSection.Columns.Add(oColumn)
 
@@ -534,11 +534,11 @@ Partial Public Class cReport
                 ' An unmatched alignment leaves HeaderAlignment at its default.
                 Select Case sHdrAlign
                     Case "Left"
-                        oColumn.HeaderAlignment = Alignments.Align_Left
+                        oColumn.HeaderAlignment = Alignments.LeftAlign
                     Case "Center"
-                        oColumn.HeaderAlignment = Alignments.Align_Center
+                        oColumn.HeaderAlignment = Alignments.CenterAlign
                     Case "Right"
-                        oColumn.HeaderAlignment = Alignments.Align_Right
+                        oColumn.HeaderAlignment = Alignments.RightAlign
                 End Select
 
                 .Reader_GetFieldValue(oDataReader, lFontColor, "HeaderColor")
@@ -577,11 +577,11 @@ Partial Public Class cReport
                 ' An unmatched alignment leaves DetailAlignment at its default.
                 Select Case sAlign
                     Case "Left"
-                        oColumn.DetailAlignment = Alignments.Align_Left
+                        oColumn.DetailAlignment = Alignments.LeftAlign
                     Case "Center"
-                        oColumn.DetailAlignment = Alignments.Align_Center
+                        oColumn.DetailAlignment = Alignments.CenterAlign
                     Case "Right"
-                        oColumn.DetailAlignment = Alignments.Align_Right
+                        oColumn.DetailAlignment = Alignments.RightAlign
                 End Select
 
                 .Reader_GetFieldValue(oDataReader, lFontColor, "DetailColor")

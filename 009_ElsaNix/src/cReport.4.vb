@@ -35,7 +35,7 @@ Partial Public Class cReport
 
             bCheck = True
 
-            If muStatus = PriroZo.mCommonGlobals.ModifyStatus.Modify_Data Then
+            If muStatus = PriroZo.mCommonGlobals.ModifyStatus.MOD_RCD Then
                 'while modifying the report
 
                 'FIRST DO ENTRIES IN tblGeneral
@@ -247,11 +247,11 @@ Partial Public Class cReport
         Dim sTmp As String = ""
 
         Select Case uAlign
-            Case PriroZo.mCommonGlobals.Alignments.AlignCenter
+            Case PriroZo.mCommonGlobals.Alignments.CenterAlign
                 Return "Center"
-            Case PriroZo.mCommonGlobals.Alignments.AlignLeft
+            Case PriroZo.mCommonGlobals.Alignments.LeftAlign
                 Return "Left"
-            Case PriroZo.mCommonGlobals.Alignments.AlignRight
+            Case PriroZo.mCommonGlobals.Alignments.RightAlign
                 Return "Right"
             Case Else
                 Return sTmp
@@ -465,7 +465,7 @@ Partial Public Class cReport
                 ' A removed section's row and the SectionIDs above it are handled in SaveSection.
                 ' Here the later sections' in-memory Ids are shifted down to match. For example,
                 ' removing section 2 of 4 turns Ids 3 and 4 into 2 and 3.
-                If moSections.Item(i).Status = ModifyStatus.Remove_Data Then
+                If moSections.Item(i).Status = ModifyStatus.DEL_RCD Then
                     'On deleting the section, reorder the sections
                     For j = i + 1 To moSections.Count - 1
                         moSections.Item(j).Id = moSections.Item(j).Id - 1
@@ -512,7 +512,7 @@ Partial Public Class cReport
             RaiseEvent ShowStatus(GetLangString(360) & " " & oSection.Name)
             bCheck = True
 
-            If oSection.Status = PriroZo.mCommonGlobals.ModifyStatus.Modify_Data Then
+            If oSection.Status = PriroZo.mCommonGlobals.ModifyStatus.MOD_RCD Then
                 'while modifying the report
 
                 'DO ENTRIES IN tblSection
@@ -613,13 +613,13 @@ Partial Public Class cReport
                 oDs.Dispose()
                 oDs = Nothing
 
-            ElseIf oSection.Status = PriroZo.mCommonGlobals.ModifyStatus.New_Data Then 'While Adding a new section
+            ElseIf oSection.Status = PriroZo.mCommonGlobals.ModifyStatus.NEW_RCD Then 'While Adding a new section
 
                 Dim sSQL As String
                 ' NoOfSections is set to the new section's Id, which treats that Id as the section
                 ' count. For example, adding a section with Id 4 stores 4.
                 sSQL = "UPDATE tblGeneral SET NoOfSections = " & oSection.Id & " WHERE ReportID = " & mlReportId
-                If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Update_Query, sSQL) > 0 Then
+                If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL) > 0 Then
 
                     If InsertIntoTable_Sections(oSection) = True Then
 
@@ -632,7 +632,7 @@ Partial Public Class cReport
 
                 End If
 
-            ElseIf oSection.Status = PriroZo.mCommonGlobals.ModifyStatus.Remove_Data Then
+            ElseIf oSection.Status = PriroZo.mCommonGlobals.ModifyStatus.DEL_RCD Then
                 'Delete rows into the Report Detail Table
                 Dim sSQL As String
                 ' Each delete or update must affect at least one row before the next one runs. The
@@ -641,18 +641,18 @@ Partial Public Class cReport
                 sSQL = "DELETE * FROM tblReportDetails WHERE ReportID  = " & mlReportId & _
                      " AND SectionID  = " & oSection.Id
 
-                If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Update_Query, sSQL) > 0 Then
+                If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL) > 0 Then
 
                     'Delete corresponding section row into the Section Table
                     sSQL = "DELETE  * FROM tblSections WHERE ReportID = " & mlReportId & _
-                         "AND SectionID = " & oSection.Id
-                    If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Update_Query, sSQL) > 0 Then
+                         " AND SectionID = " & oSection.Id
+                    If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL) > 0 Then
 
                         'update the General Table
                         sSQL = "UPDATE tblGeneral SET NoOfSections = " & moSections.Count - 1 & " WHERE ReportID = " & mlReportId
                         ' The removed section is still in moSections, so Count - 1 is the count
                         ' without it. For example, 4 sections with one removed stores 3.
-                        If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Update_Query, sSQL) > 0 Then
+                        If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL) > 0 Then
 
                             'Update the SectionID
                             sSQL = "UPDATE tblSections SET SectionID = SectionID - 1 WHERE ReportID = " & mlReportId & " AND SectionID > " & oSection.Id
@@ -660,7 +660,7 @@ Partial Public Class cReport
                             ' SectionIDs above the deleted one move down by one, matching the
                             ' in-memory shift SaveSections makes after this call. When the last
                             ' section is deleted, no rows match this update.
-                            If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Update_Query, sSQL) > 0 Then
+                            If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL) > 0 Then
                                 bCheck = True  'Operation Sucessfull
                             End If
 
@@ -721,7 +721,7 @@ Partial Public Class cReport
 
             ' Success is judged by an empty ErrorMsg rather than the row count, because a section
             ' may have had no position rows to delete.
-            moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Update_Query, sSQL)
+            moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
             If moDatabase.ErrorMsg = "" Then
 
@@ -832,7 +832,7 @@ Partial Public Class cReport
                 ' When a column is removed, the ColId of that column and of every column after it
                 ' drops by one in memory. For example, removing column 2 of 4 turns ColIds 2, 3
                 ' and 4 into 1, 2 and 3.
-                If oSection.Columns.Item(i).Status = ModifyStatus.Remove_Data Then
+                If oSection.Columns.Item(i).Status = ModifyStatus.DEL_RCD Then
                     'On deleting the column, reorder the columns
                     For k = i To oSection.Columns.Count - 1
                         oSection.Columns.Item(k).ColId = oSection.Columns.Item(k).ColId - 1

@@ -36,7 +36,7 @@ Partial Public Class cReport
             ' False. The AddColumn and DeleteColumn branches leave True in place even when a
             ' statement affects no rows.
             SaveColumn = True 'Default value
-            If oColumn.Status = ModifyStatus.Modified Then
+            If oColumn.Status = ModifyStatus.MOD_RCD Then
 
                 sSqlString = "SELECT * FROM tblReportDetails WHERE ReportId=" & mlReportId & _
                             " AND SectionId=" & iSectionId & _
@@ -114,7 +114,7 @@ Partial Public Class cReport
                 oDataSet.Dispose()
                 oDataSet = Nothing
 
-            ElseIf oColumn.Status = ModifyStatus.AddColumn Then
+            ElseIf oColumn.Status = ModifyStatus.NEW_RCD Then
                 ' For a new column, ColId is written as the section's column count, so ColId must
                 ' equal the new total. The detail row is inserted only when the section row was
                 ' actually updated.
@@ -122,11 +122,11 @@ Partial Public Class cReport
                     " WHERE REportID = " & mlReportId & _
                     " AND SectionID = " & iSectionId
 
-                If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSqlString) > 0 Then
+                If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlString) > 0 Then
                     InsertIntoTable_ReportDetails(oColumn, iSectionId)
                 End If
 
-            ElseIf oColumn.Status = ModifyStatus.DeleteColumn Then
+            ElseIf oColumn.Status = ModifyStatus.DEL_RCD Then
 
                 oSection = New cSection
 
@@ -146,12 +146,12 @@ Partial Public Class cReport
                                 mlReportId & " AND SectionID = " & iSectionId & _
                                 " AND ColNumber  = " & oColumn.ColId
 
-                If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSqlString) > 0 Then
+                If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlString) > 0 Then
                     sSqlString = "UPDATE tblSections SET NoOfColumns = " & _
                                     iCnt & " WHERE ReportID = " & mlReportId & _
                                     " AND SectionID = " & iSectionId
 
-                    If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSqlString) > 0 Then
+                    If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlString) > 0 Then
                         sSqlString = "UPDATE tblReportDetails SET ColNumber = ColNumber - 1" & _
                                         " WHERE ReportID = " & mlReportId & _
                                         " AND SectionID = " & iSectionId & _
@@ -160,7 +160,7 @@ Partial Public Class cReport
                         ' When the deleted column was the last one, no rows move and this count is
                         ' 0. SaveColumn is already True from its default, so the result is still
                         ' True.
-                        If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSqlString) > 0 Then
+                        If moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlString) > 0 Then
                             SaveColumn = True
                         End If
                     End If
@@ -192,8 +192,8 @@ Partial Public Class cReport
     Private Sub UpdateStatus()
         ' Only an unchanged layout becomes Modified. Other statuses are left as they are, so
         ' change events do not overwrite them.
-        If muStatus = ModifyStatus.Old Then
-            muStatus = ModifyStatus.Modified
+        If muStatus = ModifyStatus.OLD_RCD Then
+            muStatus = ModifyStatus.MOD_RCD
         End If
     End Sub
 
@@ -261,7 +261,7 @@ Partial Public Class cReport
                     ' once commit or rollback has run.
                     bInTrans = True
 
-                    iCnt = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSqlString)
+                    iCnt = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlString)
                     ' Database errors are reported through ErrorMsg rather than exceptions, so it
                     ' is checked after each call.
                     If moDatabase.ErrorMsg = "" Then
@@ -276,7 +276,7 @@ Partial Public Class cReport
                                         " AND Application_Name=" & moGlobalGen.QuotedString(msApplicationName, False) & _
                                         " AND IsDefault='Y'"
 
-                            iCnt = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Scalar, sSqlString)
+                            iCnt = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlString)
                             If moDatabase.ErrorMsg = "" Then
                                 ' If the deleted report was the last default for this type and
                                 ' application, the system report becomes the default again.
@@ -430,7 +430,7 @@ Partial Public Class cReport
                             " WHERE ReportId=" & lSourceId
 
                 sSqlString = "INSERT INTO tblReportName " & sSqlString
-                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSqlString)
+                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlString)
                 ' Each copy step throws on a database error, so the Catch block rolls back all the
                 ' rows inserted so far.
                 If moDatabase.ErrorMsg <> "" Then Throw New Exception("Error occurred while copying report")
@@ -448,7 +448,7 @@ Partial Public Class cReport
                         " FROM tblGeneral WHERE ReportId=" & lSourceId
 
                 sSqlString = "INSERT INTO tblGeneral " & sSqlString
-                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSqlString)
+                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlString)
                 If moDatabase.ErrorMsg <> "" Then Throw New Exception("Error occurred while copying report")
 
                 ' Now copy the sections
@@ -462,19 +462,19 @@ Partial Public Class cReport
                         " FROM tblSections WHERE ReportId=" & lSourceId
 
                 sSqlString = "INSERT INTO tblSections " & sSqlString
-                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSqlString)
+                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlString)
                 If moDatabase.ErrorMsg <> "" Then Throw New Exception("Error occurred while copying report")
 
                 ' Now delete tblPositions
                 sSqlString = "DELETE FROM tblPositions WHERE ReportId=" & lNewReportId
-                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSqlString)
+                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlString)
 
                 sSqlString = "SELECT " & lNewReportId & " AS ReportId," & _
                             "SectionId,PositionOnReport" & _
                              " FROM tblPositions WHERE ReportId=" & lSourceId
 
                 sSqlString = "INSERT INTO tblPositions " & sSqlString
-                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSqlString)
+                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlString)
                 If moDatabase.ErrorMsg <> "" Then Throw New Exception("Error occurred while copying report")
 
                 sSqlString = "SELECT " & lNewReportId & " AS ReportId," & _
@@ -485,7 +485,7 @@ Partial Public Class cReport
                             " FROM tblReportDetails WHERE ReportId=" & lSourceId
 
                 sSqlString = "INSERT INTO tblReportDetails " & sSqlString
-                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NonQuery, sSqlString)
+                moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlString)
                 If moDatabase.ErrorMsg <> "" Then Throw New Exception("Error occurred while copying report")
 
                 ' Everything went fine
@@ -528,7 +528,7 @@ Partial Public Class cReport
 
             ' Get the ReportId, then increment the same and use it as ReportId
             sSqlString = "SELECT MAX(ReportId) FROM tblReportName"
-            objReportId = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Scalar, sSqlString)
+            objReportId = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlString)
 
             ' On an empty table MAX returns DBNull. lReportId then keeps the caller's value, so it
             ' ends up as 1 when the caller passes 0.
@@ -622,7 +622,7 @@ Partial Public Class cReport
                 " AND ReportName=" & moGlobalGen.QuotedString(sRptName, False) & _
                 " AND Application_Name=" & moGlobalGen.QuotedString(msApplicationName, False)
 
-            lReportId = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Scalar, sSqlString)
+            lReportId = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlString)
             If moDatabase.ErrorMsg = "" Then
                 bSuccess = True
                 Exit Try
@@ -684,12 +684,12 @@ Partial Public Class cReport
         Dim iColumnCount As Integer
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        muStatus = ModifyStatus.Old
+        muStatus = ModifyStatus.OLD_RCD
         mbDefaultTemplateChanged = False
         For iSectionCount = 0 To moSections.Count - 1
-            moSections.Item(iSectionCount).Status = ModifyStatus.Old
+            moSections.Item(iSectionCount).Status = ModifyStatus.OLD_RCD
             For iColumnCount = 0 To moSections.Item(iSectionCount).Columns.Count - 1
-                moSections.Item(iSectionCount).Columns(iColumnCount).Status = ModifyStatus.Old
+                moSections.Item(iSectionCount).Columns(iColumnCount).Status = ModifyStatus.OLD_RCD
             Next
         Next
         System.Windows.Forms.Cursor.Current = Cursors.Default

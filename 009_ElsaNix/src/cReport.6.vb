@@ -152,11 +152,11 @@ Partial Public Class cReport
                         oTable.Cells(iRow, iColCount).Style.TextColor = Col.HeaderFontColor
 
                         Select Case Col.HeaderAlignment
-                            Case Alignments.Center
+                            Case Alignments.CenterAlign
                                 oTable.Cells(iRow, iColCount).Style.TextAlignHorz = AlignHorzEnum.Center
-                            Case Alignments.Left
+                            Case Alignments.LeftAlign
                                 oTable.Cells(iRow, iColCount).Style.TextAlignHorz = AlignHorzEnum.Left
-                            Case Alignments.Right
+                            Case Alignments.RightAlign
                                 oTable.Cells(iRow, iColCount).Style.TextAlignHorz = AlignHorzEnum.Right
                         End Select
 
@@ -167,11 +167,11 @@ Partial Public Class cReport
                             oTable.Cols(iColCount).Style.TextColor = Col.DetailFontColor
 
                             Select Case Col.DetailAlignment
-                                Case Alignments.Center
+                                Case Alignments.CenterAlign
                                     oTable.Cols(iColCount).Style.TextAlignHorz = AlignHorzEnum.Center
-                                Case Alignments.Left
+                                Case Alignments.LeftAlign
                                     oTable.Cols(iColCount).Style.TextAlignHorz = AlignHorzEnum.Left
-                                Case Alignments.Right
+                                Case Alignments.RightAlign
                                     oTable.Cols(iColCount).Style.TextAlignHorz = AlignHorzEnum.Right
                             End Select
 
@@ -180,9 +180,9 @@ Partial Public Class cReport
                                 ' "String" and "Date" columns are shown as raw text. Any other
                                 ' ColumnFormat is used as a Format pattern for numbers.
                                 If Col.ColumnFormat = "String" Then
-                                    .Rows(iNextColumn).Item(iColCount).Text = CType(oSection.Item(Col.ColId, iNextColumn), String)
+                                    .Rows(iNextColumn).Item(iColCount).Text = CType(oSection.CellValue(Col.ColId, iNextColumn), String)
                                 ElseIf Col.ColumnFormat = "Date" Then
-                                    .Rows(iNextColumn).Item(iColCount).Text = CType(oSection.Item(Col.ColId, iNextColumn), String)
+                                    .Rows(iNextColumn).Item(iColCount).Text = CType(oSection.CellValue(Col.ColId, iNextColumn), String)
                                 Else
                                     bFormatNo = False
                                     ' Prepending "" keeps a Nothing value from failing here. When
@@ -190,15 +190,15 @@ Partial Public Class cReport
                                     ' the number is formatted and the symbol put back in front.
                                     ' For example, 1234.5 with "#,##0.00" becomes the symbol
                                     ' followed by "1,234.50".
-                                    If ("" & oSection.Item(Col.ColId, iNextColumn)).ToString.Contains(sCurrencySymbol) Then
+                                    If ("" & oSection.CellValue(Col.ColId, iNextColumn)).ToString.Contains(sCurrencySymbol) Then
                                         bFormatNo = True
                                     Else
                                         bFormatNo = False
                                     End If
                                     dNumber = 0.0
 
-                                    If IsNumeric("" & oSection.Item(Col.ColId, iNextColumn)) Then
-                                        dNumber = moGlobalGen.CDbl1("" & oSection.Item(Col.ColId, iNextColumn))
+                                    If IsNumeric("" & oSection.CellValue(Col.ColId, iNextColumn)) Then
+                                        dNumber = moGlobalGen.CDbl1("" & oSection.CellValue(Col.ColId, iNextColumn))
 
                                         If bFormatNo Then
 
@@ -213,7 +213,7 @@ Partial Public Class cReport
                                     Else
 
                                         ' Values that are not numeric are shown unformatted.
-                                        .Rows(iNextColumn).Item(iColCount).Text = CType(oSection.Item(Col.ColId, iNextColumn), String)
+                                        .Rows(iNextColumn).Item(iColCount).Text = CType(oSection.CellValue(Col.ColId, iNextColumn), String)
 
                                     End If
 
@@ -643,12 +643,12 @@ Partial Public Class cReport
                             End If
 
                             Select Case Col.HeaderAlignment
-                                Case Alignments.Center
+                                Case Alignments.CenterAlign
                                     .Rows(0).Item(iColumnNo).Style.TextAlignHorz = AlignHorzEnum.Center
 
-                                Case Alignments.Left
+                                Case Alignments.LeftAlign
                                     .Rows(0).Item(iColumnNo).Style.TextAlignHorz = AlignHorzEnum.Left
-                                Case Alignments.Right
+                                Case Alignments.RightAlign
                                     .Rows(0).Item(iColumnNo).Style.TextAlignHorz = AlignHorzEnum.Right
                             End Select
 
@@ -660,13 +660,13 @@ Partial Public Class cReport
                                 .Rows(0).Item(iRowNo).Style.TextColor = Col.DetailFontColor
 
                                 Select Case Col.DetailAlignment
-                                    Case Alignments.Center
+                                    Case Alignments.CenterAlign
                                         .Rows(0).Item(iRowNo).Style.TextAlignHorz = AlignHorzEnum.Center
 
-                                    Case Alignments.Left
+                                    Case Alignments.LeftAlign
                                         .Rows(0).Item(iRowNo).Style.TextAlignHorz = AlignHorzEnum.Left
 
-                                    Case Alignments.Right
+                                    Case Alignments.RightAlign
                                         .Rows(0).Item(iRowNo).Style.TextAlignHorz = AlignHorzEnum.Right
                                 End Select
 
@@ -679,7 +679,7 @@ Partial Public Class cReport
 
                                 Else
                                     bFormatNo = False
-                                    If ("" & oSection.Item(Col.ColId)).ToString.Contains(sCurrencySymbol) Then
+                                    If ("" & oSection.CellValue(Col.ColId)).ToString.Contains(sCurrencySymbol) Then
                                         bFormatNo = True
                                     Else
                                         bFormatNo = False
@@ -687,8 +687,8 @@ Partial Public Class cReport
 
                                     dNumber = 0.0
 
-                                    If IsNumeric("" & oSection.Item(Col.ColId)) Then
-                                        dNumber = moGlobalGen.CDbl1("" & oSection.Item(Col.ColId))
+                                    If IsNumeric("" & oSection.CellValue(Col.ColId)) Then
+                                        dNumber = moGlobalGen.CDbl1("" & oSection.CellValue(Col.ColId))
 
                                         If bFormatNo Then
 
@@ -702,7 +702,7 @@ Partial Public Class cReport
 
 
                                     Else
-                                        .Rows(0).Item(iRowNo).Text = "" & oSection.Item(Col.ColId)
+                                        .Rows(0).Item(iRowNo).Text = "" & oSection.CellValue(Col.ColId)
                                     End If
 
                                 End If

@@ -103,11 +103,11 @@ Partial Public Class cReport
                 If mbDefault Then
                     'Set IsDefault = N for the same Type and Application 
                     sSql = "UPDATE tblReportName SET IsDefault='N' WHERE ReportType=" & moGlobalGen.QuotedString(Me.msReportType, False) & " AND Application_Name=" & moGlobalGen.QuotedString(msApplicationName, False) & " AND IsDefault='Y'"
-                    moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Query, sSql)
+                    moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSql)
                     If moDatabase.ErrorMsg = "" Then
                         'Set this template as default 
                         sSql = "UPDATE tblReportName SET IsDefault='Y' WHERE ReportId=" & Me.mlReportId
-                        moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Query, sSql)
+                        moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSql)
                         If moDatabase.ErrorMsg <> "" Then
                             SaveAsDefault = False
                             msErrorMsg = moDatabase.ErrorMsg
@@ -118,7 +118,7 @@ Partial Public Class cReport
                     End If
                 Else
                     sSql = "UPDATE tblReportName SET IsDefault='N' WHERE ReportId=" & Me.mlReportId
-                    moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Query, sSql)
+                    moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSql)
                     If moDatabase.ErrorMsg = "" Then
                         ' When this template stops being the default, the system report for the
                         ' same type and application becomes the default instead.
@@ -149,7 +149,7 @@ Partial Public Class cReport
             ' Marks every row with SystemReport='Y' for this type and application. A database
             ' failure returns False without setting msErrorMsg here.
             sSql = "UPDATE tblReportName SET IsDefault='Y' WHERE ReportType=" & moGlobalGen.QuotedString(Me.msReportType, False) & " AND Application_Name=" & moGlobalGen.QuotedString(msApplicationName, False) & " AND SystemReport='Y'"
-            moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Query, sSql)
+            moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSql)
             If moDatabase.ErrorMsg = "" Then
                 SetSystemReportAsDefault = True
             Else

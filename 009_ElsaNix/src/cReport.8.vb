@@ -126,11 +126,11 @@ Partial Public Class cReport
         Try
             Cursor.Current = Cursors.WaitCursor
             Select Case uAlign
-                Case Alignments.Center
+                Case Alignments.CenterAlign
                     oTable.Style.TextAlignHorz = AlignHorzEnum.Center
-                Case Alignments.Left
+                Case Alignments.LeftAlign
                     oTable.Style.TextAlignHorz = AlignHorzEnum.Left
-                Case Alignments.Right
+                Case Alignments.RightAlign
                     oTable.Style.TextAlignHorz = AlignHorzEnum.Right
             End Select
 
@@ -520,11 +520,11 @@ Partial Public Class cReport
                         oPageFooterTable.Rows(iRow).Item(iCol).Style.TextColor = moPageFooter.Color
 
                         Select Case moPageFooter.Align
-                            Case Alignments.Center
+                            Case Alignments.CenterAlign
                                 oPageFooterTable.Rows(iRow).Item(iCol).Style.TextAlignHorz = AlignHorzEnum.Center
-                            Case Alignments.Left
+                            Case Alignments.LeftAlign
                                 oPageFooterTable.Rows(iRow).Item(iCol).Style.TextAlignHorz = AlignHorzEnum.Left
-                            Case Alignments.Right
+                            Case Alignments.RightAlign
                                 oPageFooterTable.Rows(iRow).Item(iCol).Style.TextAlignHorz = AlignHorzEnum.Right
                         End Select
                         ' Any row added clears bFooterComplete, which is what causes the table to

@@ -91,13 +91,13 @@ Partial Public Class cReport
                 ' If Alignment matches none of these cases, nLogoAlignment keeps its last value: 0
                 ' for the first logo, or the previous logo's column.
                 Select Case moLogo1.Alignment
-                    Case mCommonGlobals.Alignments.Center
+                    Case mCommonGlobals.Alignments.CenterAlign
                         nLogoAlignment = 1
                         oRenderImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Center
-                    Case mCommonGlobals.Alignments.Left
+                    Case mCommonGlobals.Alignments.LeftAlign
                         nLogoAlignment = 0
                         oRenderImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Left
-                    Case mCommonGlobals.Alignments.Right
+                    Case mCommonGlobals.Alignments.RightAlign
                         nLogoAlignment = 2
                         oRenderImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Right
                 End Select
@@ -122,13 +122,13 @@ Partial Public Class cReport
                 oRenderImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Right
 
                 Select Case moLogo2.Alignment
-                    Case mCommonGlobals.Alignments.Center
+                    Case mCommonGlobals.Alignments.CenterAlign
                         nLogoAlignment = 1
                         oRenderImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Center
-                    Case mCommonGlobals.Alignments.Left
+                    Case mCommonGlobals.Alignments.LeftAlign
                         nLogoAlignment = 0
                         oRenderImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Left
-                    Case mCommonGlobals.Alignments.Right
+                    Case mCommonGlobals.Alignments.RightAlign
                         nLogoAlignment = 2
                         oRenderImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Right
                 End Select
@@ -149,13 +149,13 @@ Partial Public Class cReport
                     oRenderImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Right
 
                     Select Case moCustLogo.Alignment
-                        Case mCommonGlobals.Alignments.Center
+                        Case mCommonGlobals.Alignments.CenterAlign
                             nLogoAlignment = 1
                             oRenderImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Center
-                        Case mCommonGlobals.Alignments.Left
+                        Case mCommonGlobals.Alignments.LeftAlign
                             nLogoAlignment = 0
                             oRenderImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Left
-                        Case mCommonGlobals.Alignments.Right
+                        Case mCommonGlobals.Alignments.RightAlign
                             nLogoAlignment = 2
                             oRenderImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Right
                     End Select
@@ -246,11 +246,11 @@ Partial Public Class cReport
                         oTable.Rows.Item(nRow).Item(0).Style.Font = oFont
                         oTable.Rows.Item(nRow).Item(0).Style.TextColor = moPageHeader.Color
                         Select Case moPageHeader.Align
-                            Case mCommonGlobals.Alignments.Center
+                            Case mCommonGlobals.Alignments.CenterAlign
                                 oTable.Rows(nRow).Item(0).Style.TextAlignHorz = AlignHorzEnum.Center
-                            Case mCommonGlobals.Alignments.Right
+                            Case mCommonGlobals.Alignments.RightAlign
                                 oTable.Rows(nRow).Item(0).Style.TextAlignHorz = AlignHorzEnum.Right
-                            Case mCommonGlobals.Alignments.Left
+                            Case mCommonGlobals.Alignments.LeftAlign
                                 oTable.Rows(nRow).Item(0).Style.TextAlignHorz = AlignHorzEnum.Left
                         End Select
                         bIsPageHeaderEmpty = False
@@ -433,11 +433,11 @@ Partial Public Class cReport
                     .Style.Font = oFont
                     .Style.TextColor = oText.Color
                     Select Case oText.Align
-                        Case mCommonGlobals.Alignments.Center
+                        Case mCommonGlobals.Alignments.CenterAlign
                             .Style.TextAlignHorz = AlignHorzEnum.Center
-                        Case mCommonGlobals.Alignments.Left
+                        Case mCommonGlobals.Alignments.LeftAlign
                             .Style.TextAlignHorz = AlignHorzEnum.Left
-                        Case mCommonGlobals.Alignments.Right
+                        Case mCommonGlobals.Alignments.RightAlign
                             .Style.TextAlignHorz = AlignHorzEnum.Right
                     End Select
                 End With
@@ -568,11 +568,11 @@ Partial Public Class cReport
             sResult = ""
             Dim sCenter As String = ""
             Select Case uAlign
-                Case mCommonGlobals.Alignments.Center
+                Case mCommonGlobals.Alignments.CenterAlign
                     sCenter = "Center"
-                Case mCommonGlobals.Alignments.Left
+                Case mCommonGlobals.Alignments.LeftAlign
                     sCenter = "Right"
-                Case mCommonGlobals.Alignments.Right
+                Case mCommonGlobals.Alignments.RightAlign
                     sCenter = "Left"
             End Select
             sResult = sCenter
@@ -759,7 +759,7 @@ Partial Public Class cReport
             ' as a number, without quotes.
             sFieldNames = mlReportId & "," & moGlobalGen.QuotedString(msReportName, False) & "," & moGlobalGen.QuotedString(msApplicationName, False) & "," & moGlobalGen.QuotedString(msReportType, False) & "," & moGlobalGen.QuotedString("Y", False) & "," & moGlobalGen.QuotedString("Y", False)
             sSQL = "INSERT INTO tblReportName VALUES (" & sFieldNames & ")"
-            moDatabase.ExecuteQuery(mCommonGlobals.CommandType.Text, sSQL)
+            moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sSQL)
             ' Success depends only on ErrorMsg being empty after the query runs. An exception
             ' returns False.
             If moDatabase.ErrorMsg = "" Then

@@ -291,11 +291,11 @@ Public Class cSection
     Private Sub SetDefaults()
         mbVisible = True
         muSectionType = mEnumerations.EnumSectionType.ValueOnNextRow
-        muAlign = PriroZo.mCommonGlobals.Alignments.Left
+        muAlign = PriroZo.mCommonGlobals.Alignments.LeftAlign
         muBorderStyle = mEnumerations.EnumTableBorderStyle.None
         muSpacing = mEnumerations.EnumLineSpacing.Spacing_Default 'EnumLineSpacing
         mbNewPageBefore = False
-        muStatus = PriroZo.mCommonGlobals.ModifyStatus.Added
+        muStatus = PriroZo.mCommonGlobals.ModifyStatus.NEW_RCD
         miNoOfRows = 0
         ' A 1x1 placeholder; a second upper bound of 0 tells the same-row setter that the grid is
         ' not sized yet.
@@ -325,10 +325,10 @@ Public Class cSection
             ' Item(0) throws, and the catch returns False with key 307.
             If moColumns.Item(0).OrderNo > 0 Then
                 For iColId = 0 To moColumns.Count - 1
-                    If moColumns(iColId).Status <> PriroZo.mCommonGlobals.ModifyStatus.Deleted Then
+                    If moColumns(iColId).Status <> PriroZo.mCommonGlobals.ModifyStatus.DEL_RCD Then
 
                         For iColId2 = iColId + 1 To moColumns.Count - 1
-                            If moColumns(iColId2).Status <> PriroZo.mCommonGlobals.ModifyStatus.Deleted Then
+                            If moColumns(iColId2).Status <> PriroZo.mCommonGlobals.ModifyStatus.DEL_RCD Then
                                 If moColumns(iColId).OrderNo = moColumns(iColId2).OrderNo Then
                                     msErrorMsg = mGlobal.GetLangString(304)
                                     msErrorMsg = msErrorMsg & vbCrLf & mGlobal.GetLangString(413) & " " & moColumns(iColId).ColId & " " & mGlobal.GetLangString(306) & " " & moColumns(iColId2).ColId
@@ -357,8 +357,8 @@ Public Class cSection
     ''' through later edits.
     ''' </summary>
     Public Sub UpdateStatus()
-        If muStatus = PriroZo.mCommonGlobals.ModifyStatus.Unchanged Then
-            muStatus = PriroZo.mCommonGlobals.ModifyStatus.Modified
+        If muStatus = PriroZo.mCommonGlobals.ModifyStatus.OLD_RCD Then
+            muStatus = PriroZo.mCommonGlobals.ModifyStatus.MOD_RCD
         End If
     End Sub
 

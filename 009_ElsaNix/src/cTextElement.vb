@@ -81,7 +81,7 @@ Public Class cTextElement
     End Property
 
     Private Sub setDefaults()
-        muAlign = PriroZo.mCommonGlobals.Alignments.Left
+        muAlign = PriroZo.mCommonGlobals.Alignments.LeftAlign
         moColor = Drawing.Color.Black
         mbSkipLineAfter = False
         moFont = New cFont

@@ -31,7 +31,7 @@ Public Class frmReportNameLookUp
 
             Me.CancelButton = btnCancel
 
-            Me.Text = GetLangString(ReportNameLookup)
+            Me.Text = GetLangString(75)
 
             Me.Show()
 
@@ -110,9 +110,9 @@ Public Class frmReportNameLookUp
 
         Try
 
-            oToolTip.SetToolTip(btnAccept, GetLangString(AcceptToolTip))
-            oToolTip.SetToolTip(btnCancel, GetLangString(CancelToolTip))
-            oToolTip.SetToolTip(btnFindVar, GetLangString(FindVariableToolTip))
+            oToolTip.SetToolTip(btnAccept, GetLangString(10))
+            oToolTip.SetToolTip(btnCancel, GetLangString(11))
+            oToolTip.SetToolTip(btnFindVar, GetLangString(71))
 
         Catch exp As Exception
 
@@ -128,8 +128,8 @@ Public Class frmReportNameLookUp
 
             ' Column 0 has to be inserted before column 1. Inserting at index 1 into an empty grid
             ' would fail.
-            AddColumnStyle(miSelectCol, GetLangString(Select_), grdReports, "CheckBox")
-            AddColumnStyle(miReportNameCol, GetLangString(Search_field), grdReports, "TextBox")
+            AddColumnStyle(miSelectCol, GetLangString(64), grdReports, "CheckBox")
+            AddColumnStyle(miReportNameCol, GetLangString(73), grdReports, "TextBox")
 
             'Set grid proporties
             grdReports.Columns(miSelectCol).Width = 50
@@ -258,7 +258,7 @@ Public Class frmReportNameLookUp
 
             If bFoundVar = False Then
                 grdReports.CurrentCell = grdReports.Item("", 0)
-                MsgBox(GetLangString(VariableNotFound))
+                MsgBox(GetLangString(78))
                 Exit Sub
             End If
 

@@ -6,7 +6,7 @@ Imports VB = Microsoft.VisualBasic
 Imports PriroZo
 Imports PriroZo.mCommonGlobals
 Imports PriroZo.mBRASATECGeneralRoutines
-Imports ZenroMex.cException
+Imports PriroZo.cException
 Imports ZenroMex.BRASATECUtilRoutines
 Partial Public Class frmReportSetup
     Inherits System.Windows.Forms.Form
@@ -98,18 +98,18 @@ Partial Public Class frmReportSetup
             lblGraFileDisp.Text = mocReport.LogoFile1.FilePath
             lblGraFileDisp2.Text = mocReport.LogoFile2.FilePath
             ' An alignment other than Left, Center or Right leaves the combo as it was.
-            If mocReport.LogoFile1.Alignment = mCommonGlobals.Alignments.Left Then
+            If mocReport.LogoFile1.Alignment = mCommonGlobals.Alignments.LeftAlign Then
                 cboGraAlign.Text = msLeft
-            ElseIf mocReport.LogoFile1.Alignment = mCommonGlobals.Alignments.Center Then
+            ElseIf mocReport.LogoFile1.Alignment = mCommonGlobals.Alignments.CenterAlign Then
                 cboGraAlign.Text = msCenter
-            ElseIf mocReport.LogoFile1.Alignment = mCommonGlobals.Alignments.Right Then
+            ElseIf mocReport.LogoFile1.Alignment = mCommonGlobals.Alignments.RightAlign Then
                 cboGraAlign.Text = msRight
             End If
-            If mocReport.LogoFile2.Alignment = mCommonGlobals.Alignments.Left Then
+            If mocReport.LogoFile2.Alignment = mCommonGlobals.Alignments.LeftAlign Then
                 cboGraAlign2.Text = msLeft
-            ElseIf mocReport.LogoFile2.Alignment = mCommonGlobals.Alignments.Center Then
+            ElseIf mocReport.LogoFile2.Alignment = mCommonGlobals.Alignments.CenterAlign Then
                 cboGraAlign2.Text = msCenter
-            ElseIf mocReport.LogoFile2.Alignment = mCommonGlobals.Alignments.Right Then
+            ElseIf mocReport.LogoFile2.Alignment = mCommonGlobals.Alignments.RightAlign Then
                 cboGraAlign2.Text = msRight
             End If
             If Not mocReport.LogoWidth = 0 Then
@@ -125,11 +125,11 @@ Partial Public Class frmReportSetup
             lblTitleFontSizeDisp.Text = CStr(mocReport.ReportHeader.Font.Size)
             chkTitleBold.Checked = mocReport.ReportHeader.Font.Bold
             chkTitleItalic.Checked = mocReport.ReportHeader.Font.Italic
-            If mocReport.ReportHeader.Align = mCommonGlobals.Alignments.Left Then
+            If mocReport.ReportHeader.Align = mCommonGlobals.Alignments.LeftAlign Then
                 cboTitleAlign.Text = msLeft
-            ElseIf mocReport.ReportHeader.Align = mCommonGlobals.Alignments.Center Then
+            ElseIf mocReport.ReportHeader.Align = mCommonGlobals.Alignments.CenterAlign Then
                 cboTitleAlign.Text = msCenter
-            ElseIf mocReport.ReportHeader.Align = mCommonGlobals.Alignments.Right Then
+            ElseIf mocReport.ReportHeader.Align = mCommonGlobals.Alignments.RightAlign Then
                 cboTitleAlign.Text = msRight
             End If
             lblTitleColorDisp.BackColor = mocReport.ReportHeader.Color
@@ -138,11 +138,11 @@ Partial Public Class frmReportSetup
             lblHeadFontSizeDisp.Text = CStr(mocReport.PageHeader.Font.Size)
             chkHeadBold.Checked = mocReport.PageHeader.Font.Bold
             chkHeadItalic.Checked = mocReport.PageHeader.Font.Italic
-            If mocReport.PageHeader.Align = mCommonGlobals.Alignments.Left Then
+            If mocReport.PageHeader.Align = mCommonGlobals.Alignments.LeftAlign Then
                 cboHeaderAlign.Text = msLeft
-            ElseIf mocReport.PageHeader.Align = mCommonGlobals.Alignments.Center Then
+            ElseIf mocReport.PageHeader.Align = mCommonGlobals.Alignments.CenterAlign Then
                 cboHeaderAlign.Text = msCenter
-            ElseIf mocReport.PageHeader.Align = mCommonGlobals.Alignments.Right Then
+            ElseIf mocReport.PageHeader.Align = mCommonGlobals.Alignments.RightAlign Then
                 cboHeaderAlign.Text = msRight
             End If
             lblHeadColorDisp.BackColor = mocReport.PageHeader.Color
@@ -151,11 +151,11 @@ Partial Public Class frmReportSetup
             lblFootFontSizeDisp.Text = CStr(mocReport.PageFooter.Font.Size)
             chkFootBold.Checked = mocReport.PageFooter.Font.Bold
             chkFootItalic.Checked = mocReport.PageFooter.Font.Italic
-            If mocReport.PageFooter.Align = mCommonGlobals.Alignments.Left Then
+            If mocReport.PageFooter.Align = mCommonGlobals.Alignments.LeftAlign Then
                 cboFooterAlign.Text = msLeft
-            ElseIf mocReport.PageFooter.Align = mCommonGlobals.Alignments.Center Then
+            ElseIf mocReport.PageFooter.Align = mCommonGlobals.Alignments.CenterAlign Then
                 cboFooterAlign.Text = msCenter
-            ElseIf mocReport.PageFooter.Align = mCommonGlobals.Alignments.Right Then
+            ElseIf mocReport.PageFooter.Align = mCommonGlobals.Alignments.RightAlign Then
                 cboFooterAlign.Text = msRight
             End If
             lblFootColorDisp.BackColor = mocReport.PageFooter.Color
@@ -164,11 +164,11 @@ Partial Public Class frmReportSetup
             lblCommentsFontSize.Text = CStr(mocReport.ReportFooter.Font.Size)
             chkCommentsBold.Checked = mocReport.ReportFooter.Font.Bold
             chkCommentsItalic.Checked = mocReport.ReportFooter.Font.Italic
-            If mocReport.ReportFooter.Align = mCommonGlobals.Alignments.Left Then
+            If mocReport.ReportFooter.Align = mCommonGlobals.Alignments.LeftAlign Then
                 cboCommentsAlign.Text = msLeft
-            ElseIf mocReport.ReportFooter.Align = mCommonGlobals.Alignments.Center Then
+            ElseIf mocReport.ReportFooter.Align = mCommonGlobals.Alignments.CenterAlign Then
                 cboCommentsAlign.Text = msCenter
-            ElseIf mocReport.ReportFooter.Align = mCommonGlobals.Alignments.Right Then
+            ElseIf mocReport.ReportFooter.Align = mCommonGlobals.Alignments.RightAlign Then
                 cboCommentsAlign.Text = msRight
             End If
             lblCommentsColor.BackColor = mocReport.ReportFooter.Color
@@ -201,7 +201,7 @@ Partial Public Class frmReportSetup
             End If
             Dim i As Int32
             For i = 0 To mocReport.Sections.Count - 1
-                If Not mocReport.Sections(i).Status = mCommonGlobals.ModifyStatus.Cancel Then
+                If Not mocReport.Sections(i).Status = mCommonGlobals.ModifyStatus.DEL_RCD Then
                     cmbSections.Items.Add(mocReport.Sections(i).Name)
                 End If
             Next
@@ -272,7 +272,7 @@ Partial Public Class frmReportSetup
             moException.HandleException(ex)
         End Try
     End Sub
-    Private Sub frmReportSetup_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmReportSetup_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             ' A disabled Save button counts as nothing pending, so the change flags are cleared
             ' and no prompt appears.
@@ -336,7 +336,7 @@ Partial Public Class frmReportSetup
     ''' <summary>
     ''' Clears both mode flags, so a reused instance opens in normal mode unless they are set again.
     ''' </summary>
-    Private Sub frmReportSetup_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmReportSetup_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Try
             mbNewReport = False
             mbForProgramerUse = False
@@ -348,7 +348,7 @@ Partial Public Class frmReportSetup
     ''' The lists are filled before defaults and report content are shown, because those steps set
     ''' combo Text and SelectedIndex against the items.
     ''' </summary>
-    Private Sub frmReportSetup_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmReportSetup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Me.SetGetLangString()
             Me.Text = GetLangString(51)

@@ -311,9 +311,9 @@ Partial Public Class frmReportSetup
             .HeaderText = sHeaderText
             .CellTemplate = New DataGridViewComboBoxCell
             .Width = 90
-            arQs.Add(New cAlignItem(msLeft, Alignments.AlignLeft))
-            arQs.Add(New cAlignItem(msCenter, Alignments.AlignCenter))
-            arQs.Add(New cAlignItem(msRight, Alignments.AlignRight))
+            arQs.Add(New cAlignItem(msLeft, Alignments.LeftAlign))
+            arQs.Add(New cAlignItem(msCenter, Alignments.CenterAlign))
+            arQs.Add(New cAlignItem(msRight, Alignments.RightAlign))
             .DataSource = arQs
             .DisplayMember = "AlignText"
             .ValueMember = "Align"
@@ -527,6 +527,271 @@ Partial Public Class frmReportSetup
     End Try
 
   End Sub
+
+  Private Sub optValueOnNextRow_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optValueOnNextRow.CheckedChanged
+    If optValueOnNextRow.Checked Then SetColumnWidthForSectionOnNewRow()
+  End Sub
+
+  Private Sub optValueOnSameRow_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optValueOnSameRow.CheckedChanged
+    If optValueOnSameRow.Checked Then SetColumnWidthForSectionOnSameRow()
+  End Sub
+
+  ''' <summary>
+  ''' Header cells of the font columns paint their caption in the lower half only; grdDetails_Paint
+  ''' draws the group captions in the upper half.
+  ''' </summary>
+  Private Sub grdDetails_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
+    If e.RowIndex = -1 AndAlso e.ColumnIndex >= miColHeadFont Then
+      Dim oRect As Rectangle = e.CellBounds
+      oRect.Y += oRect.Height \ 2
+      oRect.Height -= oRect.Height \ 2
+      e.PaintBackground(e.CellBounds, False)
+      e.PaintContent(oRect)
+      e.Handled = True
+    End If
+  End Sub
+
+  Private Sub grdDetails_Paint(ByVal sender As Object, ByVal e As PaintEventArgs)
+    Try
+      PaintColumnGroup(e.Graphics, miColHeadFont, miColHeadColor, msColumnHeader)
+      PaintColumnGroup(e.Graphics, miColDetailFont, miColDetailWidth, msColumnDetail)
+    Catch ex As Exception
+      moException.HandleException(ex)
+    End Try
+  End Sub
+
+  Private Sub PaintColumnGroup(ByVal oGraphics As Graphics, ByVal iFirstCol As Integer, ByVal iLastCol As Integer, ByVal sCaption As String)
+    Dim oRect As Rectangle = Rectangle.Empty
+    For iCol As Integer = iFirstCol To Math.Min(iLastCol, grdDetails.ColumnCount - 1)
+      Dim oCellRect As Rectangle = grdDetails.GetCellDisplayRectangle(iCol, -1, True)
+      If Not oCellRect.IsEmpty Then oRect = If(oRect.IsEmpty, oCellRect, Rectangle.Union(oRect, oCellRect))
+    Next
+    If oRect.IsEmpty Then Exit Sub
+    oRect.Height = oRect.Height \ 2
+    Using oBrush As New SolidBrush(grdDetails.ColumnHeadersDefaultCellStyle.BackColor)
+      oGraphics.FillRectangle(oBrush, oRect)
+    End Using
+    oGraphics.DrawRectangle(SystemPens.ControlDark, oRect.X, oRect.Y, oRect.Width - 1, oRect.Height - 1)
+    TextRenderer.DrawText(oGraphics, sCaption, grdDetails.ColumnHeadersDefaultCellStyle.Font, oRect, grdDetails.ColumnHeadersDefaultCellStyle.ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+  End Sub
+
+  Private Sub grdDetails_Scroll(ByVal sender As Object, ByVal e As ScrollEventArgs)
+    grdDetails.Invalidate()
+  End Sub
+
+  Private Sub grdDetails_ColumnWidthChanged(ByVal sender As Object, ByVal e As DataGridViewColumnEventArgs)
+    grdDetails.Invalidate()
+  End Sub
+
+    Private Sub ClearAll()
+        Try
+            txtReportType.Text = ""
+            txtRpt.Text = ""
+            txtRptDescription.Text = ""
+            chkSetDefault.Checked = False
+            txtBottom.Text = ""
+            txtComments.Text = ""
+            txtFooter.Text = ""
+            txtGraMaxHeight.Text = ""
+            txtGraMaxWidth.Text = ""
+            txtHeader.Text = ""
+            txtLeft.Text = ""
+            txtRight.Text = ""
+            txtTitle.Text = ""
+            txtTop.Text = ""
+            lblGraFileDisp.Text = ""
+            lblGraFileDisp2.Text = ""
+            lblTitleFontDisp.Text = ""
+            lblTitleFontSizeDisp.Text = ""
+            lblHeadFontDisp.Text = ""
+            lblHeadFontSizeDisp.Text = ""
+            lblFootFontDisp.Text = ""
+            lblFootFontSizeDisp.Text = ""
+            lblCommentsFont.Text = ""
+            lblCommentsFontSize.Text = ""
+            ' Cleared colour labels turn Transparent, not the Black set in DisplaysDefaultValue.
+            lblFootColorDisp.BackColor = Color.Transparent
+            lblHeadColorDisp.BackColor = Color.Transparent
+            lblTitleColorDisp.BackColor = Color.Transparent
+            lblCommentsColor.BackColor = Color.Transparent
+            chkCommentsBold.Checked = False
+            chkCommentsItalic.Checked = False
+            chkFootBold.Checked = False
+            chkFootItalic.Checked = False
+            chkHeadBold.Checked = False
+            chkHeadItalic.Checked = False
+            chkTitleBold.Checked = False
+            chkTitleItalic.Checked = False
+            optLandScape.Checked = False
+            optPortrait.Checked = False
+            'Change Version 7.6
+            txtNoCols.Text = ""
+            txtNoOfSections.Text = ""
+            lblSectionDefaultFont.Text = ""
+            txtSectionTitle.Text = ""
+            lblSectionTitleFontSizeDisp.Text = ""
+            txtCustomSpacing.Text = ""
+            chkColHeaderWrap.Checked = False
+            chkNewPage.Checked = False
+            chkSectionTitleFontBold.Checked = False
+            chkSectionTitleFontItalic.Checked = False
+            chkSelectSection.Checked = False
+            ' Rows.Clear removes all data rows. If adding rows is allowed, the grid keeps its
+            ' new-row placeholder.
+            grdDetails.Rows.Clear()
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub AddPaperSize()
+        Dim oPaperSizeList As New ArrayList
+        Try
+            With cboPaperSize
+                'Fixed Bug #566. Paper size options 'Letter or Legal' should translatable. 
+                oPaperSizeList.Add(GetLangString(280))
+                oPaperSizeList.Add(GetLangString(281))
+                ' The other sizes follow in EnumPaperSize order, because the list is selected by
+                ' that index.
+                For iLangId As Integer = 423 To 430
+                    oPaperSizeList.Add(GetLangString(iLangId))
+                Next
+                .DataSource = oPaperSizeList
+                .DropDownStyle = ComboBoxStyle.DropDownList
+            End With
+            oPaperSizeList = Nothing
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub AddAlign(ByVal cbo As ComboBox)
+        Dim oAlignList As New ArrayList
+        Try
+            With cbo
+                oAlignList.Add(New cAlignItem(msLeft, Alignments.LeftAlign))
+                oAlignList.Add(New cAlignItem(msCenter, Alignments.CenterAlign))
+                oAlignList.Add(New cAlignItem(msRight, Alignments.RightAlign))
+                .DataSource = oAlignList
+                .DisplayMember = "AlignText"
+                .ValueMember = "Align"
+                .DropDownStyle = ComboBoxStyle.DropDownList
+                ' Text selects the item whose AlignText matches. DataSource and DisplayMember must
+                ' already be set. In DropDownList mode, a string with no matching item changes
+                ' nothing.
+                .Text = msCenter
+            End With
+            oAlignList = Nothing
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub AddDateLocation(ByVal cbo As ComboBox)
+        Dim oDateLocationList As New ArrayList
+        Try
+            With cbo
+                oDateLocationList.Add(New cDateLocation(msNone, EnumDateLocation.None))
+                oDateLocationList.Add(New cDateLocation(msHeader, EnumDateLocation.Header))
+                .DataSource = oDateLocationList
+                .DisplayMember = "DateText"
+                .ValueMember = "DateLocation"
+                .DropDownStyle = ComboBoxStyle.DropDownList
+                ' This defaults the date to the header. It works only because the list is bound
+                ' above with DateText as the display member.
+                .Text = msHeader
+            End With
+            oDateLocationList = Nothing
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub AddPageNoLocation(ByVal cbo As ComboBox)
+        Try
+            FillComboBox(cbo, New ArrayList From {New cPageNoLocation(msNone, EnumPageNoLocation.None), New cPageNoLocation(msHeader, EnumPageNoLocation.Header), _
+                                                  New cPageNoLocation(msFooter, EnumPageNoLocation.Footer)}, "PageNoLocationText", "PageNoLocation")
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub AddLineSpacing(ByVal cbo As ComboBox)
+        Try
+            FillComboBox(cbo, New ArrayList From {New cLineSpacing(msDefault, EnumLineSpacing.Spacing_Default), New cLineSpacing(msHalfLineSpacing, EnumLineSpacing.Spacing_Half), _
+                                                  New cLineSpacing(msDoubleLineSpacing, EnumLineSpacing.Spacing_Double), New cLineSpacing(msOneHalfLineSpacing, EnumLineSpacing.Spacing_OneAndHalf), _
+                                                  New cLineSpacing(msCustom, EnumLineSpacing.Spacing_Custom)}, "LineSpacingText", "LineSpacing")
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub AddTableBorderStyle(ByVal cbo As ComboBox)
+        Try
+            FillComboBox(cbo, New ArrayList From {New cTableBorderStyle(msNone, EnumTableBorderStyle.None), New cTableBorderStyle(msBelowHeader, EnumTableBorderStyle.BelowHeader), _
+                                                  New cTableBorderStyle(msTop, EnumTableBorderStyle.Top), New cTableBorderStyle(msTopBottom, EnumTableBorderStyle.TopBottom), _
+                                                  New cTableBorderStyle(msBox, EnumTableBorderStyle.Box), New cTableBorderStyle(msBoxRows, EnumTableBorderStyle.BoxRows), _
+                                                  New cTableBorderStyle(msBoxColumns, EnumTableBorderStyle.BoxColumns), New cTableBorderStyle(msColumns, EnumTableBorderStyle.Columns), _
+                                                  New cTableBorderStyle(msAll, EnumTableBorderStyle.All), New cTableBorderStyle(msTableHeaderFooter, EnumTableBorderStyle.TableHeaderFooter)}, _
+                         "TableBorderStyleText", "TableBorderStyle")
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The combo offers every position, Not Set first; the checked list offers the five real ones.
+    ''' </summary>
+    Private Sub AddPosOnReport(ByVal cbo As ComboBox)
+        Try
+            Dim oPosList As New ArrayList(GetPosOnReportItems())
+            oPosList.Insert(0, New cPosOnReport(msNotSet, EnumPosOnReport.Notset))
+            FillComboBox(cbo, oPosList, "PosOnReportText", "PosOnReport")
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub AddPosOnReport(ByVal chk As CheckedListBox)
+        Try
+            chk.Items.Clear()
+            chk.DisplayMember = "PosOnReportText"
+            chk.Items.AddRange(GetPosOnReportItems())
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Function GetPosOnReportItems() As Object()
+        Return New Object() {New cPosOnReport(msReportHeader, EnumPosOnReport.ReportHeader), New cPosOnReport(msPageHeader, EnumPosOnReport.PageHeader), _
+                             New cPosOnReport(msReportDetails, EnumPosOnReport.ReportDetail), New cPosOnReport(msPageFooter, EnumPosOnReport.PageFooter), _
+                             New cPosOnReport(msReportFooter, EnumPosOnReport.ReportFooter)}
+    End Function
+
+    ''' <summary>
+    ''' The position combo offers only the positions checked in the list (all of them when none is
+    ''' checked); uPosOnReport is selected when it is among them.
+    ''' </summary>
+    Private Sub FillPosOnReport(ByVal uPosOnReport As EnumPosOnReport)
+        Dim oPosList As New ArrayList(chkPosOnReport.CheckedItems)
+        Try
+            If oPosList.Count = 0 Then oPosList.AddRange(chkPosOnReport.Items)
+            oPosList.Insert(0, New cPosOnReport(msNotSet, EnumPosOnReport.Notset))
+            FillComboBox(cmbPositionOnRpt, oPosList, "PosOnReportText", "PosOnReport")
+            cmbPositionOnRpt.SelectedValue = uPosOnReport
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub FillComboBox(ByVal cbo As ComboBox, ByVal oList As ArrayList, ByVal sDisplayMember As String, ByVal sValueMember As String)
+        With cbo
+            .DataSource = oList
+            .DisplayMember = sDisplayMember
+            .ValueMember = sValueMember
+            .DropDownStyle = ComboBoxStyle.DropDownList
+        End With
+    End Sub
 
 #End Region
 

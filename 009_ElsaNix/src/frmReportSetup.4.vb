@@ -55,19 +55,19 @@ Partial Public Class frmReportSetup
             mocReport.LogoFile1.FilePath = lblGraFileDisp.Text
             mocReport.LogoFile2.FilePath = lblGraFileDisp2.Text
             If cboGraAlign.Text = msLeft Then
-                mocReport.LogoFile1.Alignment = Alignments.alLeft
+                mocReport.LogoFile1.Alignment = Alignments.LeftAlign
             ElseIf cboGraAlign.Text = msCenter Then
-                mocReport.LogoFile1.Alignment = Alignments.alCenter
+                mocReport.LogoFile1.Alignment = Alignments.CenterAlign
             ElseIf cboGraAlign.Text = msRight Then
-                mocReport.LogoFile1.Alignment = Alignments.alRight
+                mocReport.LogoFile1.Alignment = Alignments.RightAlign
             End If
 
             If cboGraAlign2.Text = msLeft Then
-                mocReport.LogoFile2.Alignment = Alignments.alLeft
+                mocReport.LogoFile2.Alignment = Alignments.LeftAlign
             ElseIf cboGraAlign2.Text = msCenter Then
-                mocReport.LogoFile2.Alignment = Alignments.alCenter
+                mocReport.LogoFile2.Alignment = Alignments.CenterAlign
             ElseIf cboGraAlign2.Text = msRight Then
-                mocReport.LogoFile2.Alignment = Alignments.alRight
+                mocReport.LogoFile2.Alignment = Alignments.RightAlign
             End If
             mocReport.LogoWidth = moGlobalGen.CSng1(txtGraMaxWidth.Text)
             mocReport.LogoHeight = moGlobalGen.CSng1(txtGraMaxHeight.Text)
@@ -77,11 +77,11 @@ Partial Public Class frmReportSetup
             mocReport.ReportHeader.Font.Bold = chkTitleBold.Checked
             mocReport.ReportHeader.Font.Italic = chkTitleItalic.Checked
             If cboTitleAlign.Text = msLeft Then
-                mocReport.ReportHeader.Align = Alignments.alLeft
+                mocReport.ReportHeader.Align = Alignments.LeftAlign
             ElseIf cboTitleAlign.Text = msCenter Then
-                mocReport.ReportHeader.Align = Alignments.alCenter
+                mocReport.ReportHeader.Align = Alignments.CenterAlign
             ElseIf cboTitleAlign.Text = msRight Then
-                mocReport.ReportHeader.Align = Alignments.alRight
+                mocReport.ReportHeader.Align = Alignments.RightAlign
             End If
             mocReport.ReportHeader.Color = lblTitleColorDisp.BackColor
             mocReport.PageHeader.Text = txtHeader.Text
@@ -90,11 +90,11 @@ Partial Public Class frmReportSetup
             mocReport.PageHeader.Font.Bold = chkHeadBold.Checked
             mocReport.PageHeader.Font.Italic = chkHeadItalic.Checked
             If cboHeaderAlign.Text = msLeft Then
-                mocReport.PageHeader.Align = Alignments.alLeft
+                mocReport.PageHeader.Align = Alignments.LeftAlign
             ElseIf cboHeaderAlign.Text = msCenter Then
-                mocReport.PageHeader.Align = Alignments.alCenter
+                mocReport.PageHeader.Align = Alignments.CenterAlign
             ElseIf cboHeaderAlign.Text = msRight Then
-                mocReport.PageHeader.Align = Alignments.alRight
+                mocReport.PageHeader.Align = Alignments.RightAlign
             End If
             mocReport.PageHeader.Color = lblHeadColorDisp.BackColor
             mocReport.PageFooter.Text = txtFooter.Text
@@ -103,11 +103,11 @@ Partial Public Class frmReportSetup
             mocReport.PageFooter.Font.Bold = chkFootBold.Checked
             mocReport.PageFooter.Font.Italic = chkFootItalic.Checked
             If cboFooterAlign.Text = msLeft Then
-                mocReport.PageFooter.Align = Alignments.alLeft
+                mocReport.PageFooter.Align = Alignments.LeftAlign
             ElseIf cboFooterAlign.Text = msCenter Then
-                mocReport.PageFooter.Align = Alignments.alCenter
+                mocReport.PageFooter.Align = Alignments.CenterAlign
             ElseIf cboFooterAlign.Text = msRight Then
-                mocReport.PageFooter.Align = Alignments.alRight
+                mocReport.PageFooter.Align = Alignments.RightAlign
             End If
             mocReport.PageFooter.Color = lblFootColorDisp.BackColor
             mocReport.ReportFooter.Text = txtComments.Text
@@ -116,11 +116,11 @@ Partial Public Class frmReportSetup
             mocReport.ReportFooter.Font.Bold = chkCommentsBold.Checked
             mocReport.ReportFooter.Font.Italic = chkCommentsItalic.Checked
             If cboCommentsAlign.Text = msLeft Then
-                mocReport.ReportFooter.Align = Alignments.alLeft
+                mocReport.ReportFooter.Align = Alignments.LeftAlign
             ElseIf cboCommentsAlign.Text = msCenter Then
-                mocReport.ReportFooter.Align = Alignments.alCenter
+                mocReport.ReportFooter.Align = Alignments.CenterAlign
             ElseIf cboCommentsAlign.Text = msRight Then
-                mocReport.ReportFooter.Align = Alignments.alRight
+                mocReport.ReportFooter.Align = Alignments.RightAlign
             End If
             mocReport.ReportFooter.Color = lblCommentsColor.BackColor
             ' The selection is compared with localized captions, so these must match the strings
@@ -372,8 +372,8 @@ Partial Public Class frmReportSetup
                     Else
                         ' On No, a last section still marked New_ is demoted to NONE_ and the name
                         ' list is refilled, so the unsaved entry is no longer treated as pending.
-                        If mocReport.Sections.Item(mocReport.Sections.Count - 1).Status = ModifyStatus.New_ Then
-                            mocReport.Sections.Item(mocReport.Sections.Count - 1).Status = ModifyStatus.NONE_
+                        If mocReport.Sections.Item(mocReport.Sections.Count - 1).Status = ModifyStatus.NEW_RCD Then
+                            mocReport.Sections.Item(mocReport.Sections.Count - 1).Status = ModifyStatus.DEL_RCD
                             FillSectionName()
                         End If
                         ' This needs at least two items in the combo. Setting SelectedIndex also
@@ -454,7 +454,7 @@ Partial Public Class frmReportSetup
                         ' section gets the next number; with 3 sections both become 4.
                         moNewSection.Id = mocReport.Sections.Count + 1
                         moNewSection.Name = cmbSections.Text
-                        moNewSection.Status = ModifyStatus.New_
+                        moNewSection.Status = ModifyStatus.NEW_RCD
                         moNewSection.SequenceNo = mocReport.Sections.Count + 1
                         mbNewSectionAdded = True
                         mocReport.Sections.Add(moNewSection)
@@ -498,7 +498,7 @@ Partial Public Class frmReportSetup
                     SetGeneralDataProperties()
                     If Not mbSetGeneralSettings Then Exit Sub
                     If SaveSection(moNewSection) Then
-                        moNewSection.Status = ModifyStatus.New_
+                        moNewSection.Status = ModifyStatus.NEW_RCD
                         grdDetails.AllowUserToDeleteRows = True
                     End If
                 End If

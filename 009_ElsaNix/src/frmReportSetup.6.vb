@@ -618,12 +618,12 @@ Partial Public Class frmReportSetup
                 .Item(8, iRowIndex).Value = fontReg.Size
                 .Item(5, iRowIndex).Value = GetLangString(273)
                 .Item(9, iRowIndex).Value = EnumFontStyle.Regular
-                .Item(miColHeadAlign, iRowIndex).Value = Alignments.Center
+                .Item(miColHeadAlign, iRowIndex).Value = Alignments.CenterAlign
                 .Item(miColHeadColor, iRowIndex).Style.BackColor = System.Drawing.Color.Black
                 .Item(miColDetailFont, iRowIndex).Value = CStr(fontReg.Name)
                 .Item(miColDetailSize, iRowIndex).Value = fontReg.Size
                 .Item(miColDetailStyle, iRowIndex).Value = EnumFontStyle.Regular
-                .Item(miColDetailAlign, iRowIndex).Value = Alignments.Center
+                .Item(miColDetailAlign, iRowIndex).Value = Alignments.CenterAlign
                 .Item(16, iRowIndex).Style.BackColor = System.Drawing.Color.Black
             End With
         Catch ex As System.Exception

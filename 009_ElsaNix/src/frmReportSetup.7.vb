@@ -28,7 +28,7 @@ Partial Public Class frmReportSetup
             ' returns True and the save is not blocked.
             If oDB.OpenConnection = True Then
                 ' Any count above zero means the type already exists.
-                If oDB.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Query, sQuery) > 0 Then
+                If oDB.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sQuery) > 0 Then
                     bReportTypeValidation = False
                 End If
                 oDB.CloseConnection()
@@ -59,7 +59,7 @@ Partial Public Class frmReportSetup
             ' A zero sequence number means none was entered, so the section is not saved and False
             ' is returned.
             If mnSeqNo = 0 Then
-                MessageBox.Show(mGlobal.GetLangString(mEnumerations.moResLangTags.msItemsRequired), Me.Text)
+                MessageBox.Show(mGlobal.GetLangString(421), Me.Text)
                 Exit Function
             End If
             oSection.SequenceNo = miSequenceNo
@@ -138,11 +138,11 @@ Partial Public Class frmReportSetup
             oSection.CustomSpacing = moGlobalGen.CSng1(txtCustomSpacing.Text)
 
             If cboSectionTitleAlign.Text = msLeft Then
-                oSection.Align = mCommonGlobals.Alignments.Left
+                oSection.Align = mCommonGlobals.Alignments.LeftAlign
             ElseIf cboSectionTitleAlign.Text = msCenter Then
-                oSection.Align = mCommonGlobals.Alignments.Centre
+                oSection.Align = mCommonGlobals.Alignments.CenterAlign
             ElseIf cboSectionTitleAlign.Text = msRight Then
-                oSection.Align = mCommonGlobals.Alignments.Right
+                oSection.Align = mCommonGlobals.Alignments.RightAlign
             End If
 
             oSection.WrapText = chkColHeaderWrap.Checked
@@ -179,7 +179,7 @@ Partial Public Class frmReportSetup
                 If grdDetails.RowCount > 1 Then
                     lnRowCount = grdDetails.RowCount - 2
                 Else
-                    MessageBox.Show(mGlobal.GetLangString(mEnumerations.moResLangTags.msVariable_Min_Required), Me.Text)
+                    MessageBox.Show(mGlobal.GetLangString(409), Me.Text)
                     Exit Function
                 End If
             Else
@@ -206,7 +206,7 @@ Partial Public Class frmReportSetup
                         ' row, and the index check above keeps failing for the remaining rows.
                         ocolumn = New cColumn
                         SaveColumn(ocolumn, lnRowIndex)
-                        ocolumn.Status = mCommonGlobals.ModifyStatus.Add_Renamed
+                        ocolumn.Status = mCommonGlobals.ModifyStatus.NEW_RCD
                         oSection.Columns.Add(ocolumn)
                     End If
                 Next
@@ -314,8 +314,8 @@ Partial Public Class frmReportSetup
                                 ' the section loop too, so later sections are not checked.
                                 If bColWidthValidation Then
 
-                                    sMessage = mGlobal.GetLangString(mEnumerations.moResLangTags.msTotal_Section_Width_Exceeds) & " '" & mocReport.Sections(i).Name & "' " & mGlobal.GetLangString(mEnumerations.moResLangTags.msRptPageWIdth) & " '" & mocReport.PageSettings.AvailablePageWidth & "'"
-                                    sMessage = sMessage & ControlChars.NewLine & mGlobal.GetLangString(mEnumerations.moResLangTags.msErrSecitonCreation) & " '" & mocReport.Sections(i).Name
+                                    sMessage = mGlobal.GetLangString(339) & " '" & mocReport.Sections(i).Name & "' " & mGlobal.GetLangString(340) & " '" & mocReport.PageSettings.AvailablePageWidth & "'"
+                                    sMessage = sMessage & ControlChars.NewLine & mGlobal.GetLangString(337) & " '" & mocReport.Sections(i).Name
                                     MessageBox.Show(sMessage)
                                     Exit For
                                 End If
@@ -328,7 +328,7 @@ Partial Public Class frmReportSetup
                             Exit For
                         End If
                     Else
-                        MessageBox.Show(mGlobal.GetLangString(mEnumerations.moResLangTags.msVariable_Min_Required), Me.Text)
+                        MessageBox.Show(mGlobal.GetLangString(409), Me.Text)
                         ValidateReportData = False
                         Exit For
                     End If
@@ -340,7 +340,7 @@ Partial Public Class frmReportSetup
                 Next
             Else
                 ValidateReportData = False
-                MessageBox.Show(mGlobal.GetLangString(mEnumerations.moResLangTags.msNo_Sections_Defined), Me.Text)
+                MessageBox.Show(mGlobal.GetLangString(415), Me.Text)
             End If
         Catch ex As Exception
             moException.HandleException(ex)
@@ -357,7 +357,7 @@ Partial Public Class frmReportSetup
             mnSeqNo = CSng(txtSequenceNo.Text)
         Else
             e.Cancel = True
-            MessageBox.Show(mGlobal.GetLangString(mEnumerations.moResLangTags.msItemsRequired), Me.Text)
+            MessageBox.Show(mGlobal.GetLangString(421), Me.Text)
         End If
 
     End Sub
@@ -499,11 +499,11 @@ Partial Public Class frmReportSetup
             ' SaveSection writes back as CustomSpacing.
             If mocReport.Sections.Item(iSectionIndex).CustomSpacing <> 0 Then txtCustomSpacing.Text = mocReport.Sections.Item(iSectionIndex).CustomSpacing
 
-            If mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.Left Then
+            If mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.LeftAlign Then
                 cboSectionTitleAlign.Text = msLeft
-            ElseIf mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.Centre Then
+            ElseIf mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.CenterAlign Then
                 cboSectionTitleAlign.Text = msCenter
-            ElseIf mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.Right Then
+            ElseIf mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.RightAlign Then
                 cboSectionTitleAlign.Text = msRight
             End If
 

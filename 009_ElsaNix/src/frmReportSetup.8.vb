@@ -35,7 +35,7 @@ Partial Public Class frmReportSetup
 						Next i
 						mocReport.Sections.RemoveAt(miIndex - 1)
 					Else
-						mocReport.Sections.Item(miIndex - 1).Status = mCommonGlobals.ModifyStatus.csDELETE
+						mocReport.Sections.Item(miIndex - 1).Status = mCommonGlobals.ModifyStatus.DEL_RCD
 					End If
 
 					grdDetails.Rows.Clear()
@@ -99,7 +99,7 @@ Partial Public Class frmReportSetup
 								mocReport.Sections.Item(miIndex - 1).Columns.Item(iRow).ColId = iRow
 								grdDetails.Rows(iRow).Cells(0).Value = iRow
 							Next
-							mocReport.Sections.Item(miIndex - 1).Columns.Item(i).Status = mCommonGlobals.ModifyStatus.csDELETE
+							mocReport.Sections.Item(miIndex - 1).Columns.Item(i).Status = mCommonGlobals.ModifyStatus.DEL_RCD
 						End If
 
 						mbDetailChangeMade = True
@@ -225,7 +225,7 @@ Partial Public Class frmReportSetup
 			isections = 0
 
 			For i = 0 To mocReport.Sections.Count - 1
-				If mocReport.Sections.Item(i).Status <> mCommonGlobals.ModifyStatus.csDELETE Then
+				If mocReport.Sections.Item(i).Status <> mCommonGlobals.ModifyStatus.DEL_RCD Then
 					isections = isections + 1
 				End If
 			Next
@@ -239,7 +239,7 @@ Partial Public Class frmReportSetup
 
 	End Function
 
-	Private Sub frmReportSetup_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
+	Private Sub frmReportSetup_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
 		Dim KeyCode As Integer = eventArgs.KeyCode
 		If KeyCode = System.Windows.Forms.Keys.Escape Then
 			Me.Close()

@@ -1061,7 +1061,6 @@ Public Class ClsLangMaint
       msErrorMessage = ""
 
       sLangFile = UCase(moGlobalGen.GetFilename(msLangFilePath, (msAppProgID & msLangId & ".LNG")))
-      msLangFile = UCase(msLangFile)
 
       msLangFileID = msLangId
 

@@ -1,0 +1,147 @@
+' Stands in for System.Data.OleDb's OleDbConnection and OleDbTransaction with the Jet provider
+' (Microsoft.Jet.OLEDB.4.0), which Mono does not implement. An Access file of the program is a
+' SQLite file under the same name and path, opened through Mono.Data.Sqlite. Written from
+' PriroZo.cDatabase and the parts that use its AccessConnection, with only the members they use.
+Imports System.Data.Common
+Imports Mono.Data.Sqlite
+
+Namespace Global.System.Data.OleDb
+
+    Public NotInheritable Class OleDbConnection
+        Inherits DbConnection
+
+        Private msConnectionString As String = ""
+        Private msDataSource As String = ""
+        Friend moConnection As New SqliteConnection
+
+        Public Sub New()
+        End Sub
+
+        ' Keeps the Jet string as given (callers hand it on to ADODB). Of its keys only Data Source
+        ' is used: a SQLite file carries no database password, so Jet OLEDB:Database Password is
+        ' not checked.
+        Public Overrides Property ConnectionString As String
+            Get
+                Return msConnectionString
+            End Get
+            Set(ByVal Value As String)
+                Dim oJetKeys As New DbConnectionStringBuilder With {.ConnectionString = Value}
+                Dim oSqliteKeys As New SqliteConnectionStringBuilder
+                msConnectionString = Value
+                msDataSource = CStr(oJetKeys("Data Source"))
+                ' The native library sees no MONO_IOMAP, so Windows separators are turned here.
+                oSqliteKeys.DataSource = msDataSource.Replace("\", "/")
+                oSqliteKeys.FailIfMissing = True
+                moConnection.ConnectionString = oSqliteKeys.ConnectionString
+            End Set
+        End Property
+
+        Public Overrides ReadOnly Property Database As String
+            Get
+                Return ""
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property DataSource As String
+            Get
+                Return msDataSource
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property ServerVersion As String
+            Get
+                Return moConnection.ServerVersion
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property State As ConnectionState
+            Get
+                Return moConnection.State
+            End Get
+        End Property
+
+        Public Overrides Sub Open()
+            moConnection.Open()
+        End Sub
+
+        Public Overrides Sub Close()
+            moConnection.Close()
+        End Sub
+
+        Public Overrides Sub ChangeDatabase(ByVal sDatabaseName As String)
+            moConnection.ChangeDatabase(sDatabaseName)
+        End Sub
+
+        Public Shadows Function BeginTransaction() As OleDbTransaction
+            Return New OleDbTransaction(Me, moConnection.BeginTransaction())
+        End Function
+
+        Protected Overrides Function BeginDbTransaction(ByVal uIsolationLevel As IsolationLevel) As DbTransaction
+            Return New OleDbTransaction(Me, moConnection.BeginTransaction(uIsolationLevel))
+        End Function
+
+        Protected Overrides Function CreateDbCommand() As DbCommand
+            Return New OleDbCommand("", Me)
+        End Function
+
+        ' "Indexes" gives one row per index column, as Jet does, with TABLE_NAME, INDEX_NAME and
+        ' COLUMN_NAME. A primary key keeps the name its CONSTRAINT gave it (Jet's own name for an
+        ' unnamed one is PrimaryKey). Other collections come from SQLite as they are.
+        Public Overrides Function GetSchema(ByVal sCollectionName As String, ByVal sRestrictions() As String) As DataTable
+            If String.Compare(sCollectionName, "Indexes", True) <> 0 Then
+                Return moConnection.GetSchema(sCollectionName, sRestrictions)
+            End If
+            Dim oIndexes As DataTable = moConnection.GetSchema("IndexColumns")
+            For Each oRow As DataRow In oIndexes.Rows
+                If CStr(oRow("INDEX_NAME")).StartsWith("sqlite_") Then
+                    oRow("INDEX_NAME") = JetSql.PrimaryKeyName(moConnection, CStr(oRow("TABLE_NAME")))
+                End If
+            Next
+            Return oIndexes
+        End Function
+
+        Public Overrides Function GetSchema(ByVal sCollectionName As String) As DataTable
+            Return GetSchema(sCollectionName, Nothing)
+        End Function
+
+        Public Overrides Function GetSchema() As DataTable
+            Return moConnection.GetSchema()
+        End Function
+
+    End Class
+
+
+    Public NotInheritable Class OleDbTransaction
+        Inherits DbTransaction
+
+        Private moConnection As OleDbConnection
+        Friend moTransaction As SqliteTransaction
+
+        Friend Sub New(ByVal oConnection As OleDbConnection, ByVal oTransaction As SqliteTransaction)
+            moConnection = oConnection
+            moTransaction = oTransaction
+        End Sub
+
+        Protected Overrides ReadOnly Property DbConnection As DbConnection
+            Get
+                Return moConnection
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property IsolationLevel As IsolationLevel
+            Get
+                Return moTransaction.IsolationLevel
+            End Get
+        End Property
+
+        Public Overrides Sub Commit()
+            moTransaction.Commit()
+        End Sub
+
+        Public Overrides Sub Rollback()
+            moTransaction.Rollback()
+        End Sub
+
+    End Class
+
+End Namespace
