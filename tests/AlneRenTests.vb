@@ -53,7 +53,14 @@ Public Class AlneRenTests
     Public Sub Start_WithoutMainProgramConfig_ReportsConfigNotFound()
         Dim oCheck = GetType(cJALNENEXUserFeedbankDetails).Assembly.GetType("AlneRen.mGlobal").GetMethod("CheckAMTSV2ConfigFilePresent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
         Dim aoArgs() As Object = {""}
-        Assert.False(CBool(oCheck.Invoke(Nothing, aoArgs)))
+        ' The tests reference the main program, so its exe stands beside them: set it aside.
+        Dim sExe As String = IO.Path.Combine(Application.StartupPath, "OBVEVEX.1.exe")
+        IO.File.Move(sExe, sExe & ".aside")
+        Try
+            Assert.False(CBool(oCheck.Invoke(Nothing, aoArgs)))
+        Finally
+            IO.File.Move(sExe & ".aside", sExe)
+        End Try
         Assert.Contains("Not Found", CStr(aoArgs(0)))
     End Sub
 End Class

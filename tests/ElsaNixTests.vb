@@ -101,7 +101,7 @@ Public Class ElsaNixTests
                      File.ReadAllLines(Path.Combine(msDir, "Tpl.PDF")).Select(Function(s) s.Replace(ControlChars.Tab, "|")))
     End Sub
 
-    <Fact(Skip:="Waits for the Jet stand-in: a transaction left open on one connection (UpdateBRASATECReportDB) must not lock out the others, as in Jet (WAL, deferred BEGIN).")>
+    <Fact>
     Public Sub DBCheck_UpgradesOldDatabaseAndCopiesNewSystemReports()
         Dim sClient As String = NewDb("client.mdb", True), sMaster As String = NewDb("master.mdb")
         Dim oDb As cDatabase = Open("client.mdb")
@@ -126,7 +126,7 @@ Public Class ElsaNixTests
         Assert.False(oCheck.ValidReportDataVersion("1.1"))
     End Sub
 
-    <Fact(Skip:="Waits for the Jet stand-in: INSERT INTO t SELECT ... fills t's columns by name, as in Jet (CopyReport).")>
+    <Fact>
     Public Sub TemplateIsAddedCopiedAndDeleted()
         Dim sDb As String = NewDb("tpl.mdb")
         Dim oReport As cReport = NewReport(sDb)

@@ -9,7 +9,7 @@ Public Class LanguageTests
     ''' <summary>iLastId is the highest id of the file; the id after it gives "".</summary>
     <Theory>
     <InlineData("GENUT", 23, "Color Settings", 194, "For Import")>
-    <InlineData("AMTSAPP", 100, "All", 888, "Select XML As Fed File to Import")>
+    <InlineData("AMTSAPP", 100, "All", 1080, "Country")>
     <InlineData("AMTSDLL", 28, "General", 339, "Please provide a valid file name and path.")>
     <InlineData("DBModify", 1, "Database Modify", 140, "No")>
     <InlineData("EXSOL", 103, "Division by zero.", 126, "does not start with a valid character.")>

@@ -4,17 +4,26 @@ Imports LanriVex
 
 ' LanriVex's own classes on cInit.Database, an Access file kept by the Jet OLE DB stand-in.
 Public Class LanriVexTests
+    Implements IDisposable
     Private ReadOnly msDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "lv" & Guid.NewGuid().ToString("N"))).FullName
 
+    Private Shared ReadOnly msDbDir As String = Path.Combine(Path.GetDirectoryName(GetType(LanriVexTests).Assembly.Location), "Database")
+
+    ' A copy of the shipped sample master, with one user and one default mill.
     Public Sub New()
+        cLangInitialize.ProgramID = "AMTSDLL"
+        cLangInitialize.LanguageFilePath = Path.Combine(Path.GetDirectoryName(msDbDir), "LanguageFile")
+        cInit.ApplicationPath = msDir
         cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
-        cInit.Database.MDBPath = Path.Combine(msDir, "master.mdb")
-        File.WriteAllBytes(cInit.Database.MDBPath, {})
-        Exec("CREATE TABLE ProgramSettings (SettingID INTEGER PRIMARY KEY, SettingKey TEXT(50), SettingValue TEXT(255))")
-        Exec("INSERT INTO ProgramSettings VALUES (1, 'Unit', '1')", "INSERT INTO ProgramSettings VALUES (2, 'Currency', '$')",
-             "INSERT INTO ProgramSettings VALUES (3, 'PathName', '')", "INSERT INTO ProgramSettings VALUES (4, 'LabWorkedWith', 'Other')")
-        Exec("CREATE TABLE Users (UserID TEXT(50) PRIMARY KEY, UserPassword TEXT(255), UserType TEXT(1), Permissions MEMO)",
-             "INSERT INTO Users VALUES ('ann', '', 'A', '')")
+        cInit.Database.MDBPath = Path.Combine(msDir, "master.jalnenex_mfb")
+        File.Copy(Path.Combine(msDbDir, "Master Feedbank_SampleData.jalnenex_mfb"), cInit.Database.MDBPath)
+        Exec("INSERT INTO Users VALUES ('ann', '', 'A', '')", "INSERT INTO Mills VALUES ('M1', 'Mill 1', 1, True, True)")
+        Assert.True(cProgramSettings.GetProgramSettings())
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        cInit.Database.CloseConnection()
+        Directory.Delete(msDir, True)
     End Sub
 
     Private Sub Exec(ParamArray asSql() As String)
@@ -25,6 +34,12 @@ Public Class LanriVexTests
         Next
         cInit.Database.CloseConnection()
     End Sub
+
+    Private Function Query(ByVal sSql As String) As Object
+        Assert.True(cInit.Database.OpenConnection(), cInit.Database.ErrorMsg)
+        Query = cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSql)
+        cInit.Database.CloseConnection()
+    End Function
 
     ' Imported prices go to per 1000 kg in metric, per 2000 lb in English units.
     <Fact>
@@ -62,5 +77,119 @@ Public Class LanriVexTests
         oTable.Rows.Add("Corn")
         oTable.Rows.Add("O'Hara")
         Assert.Equal("'Corn','O''Hara'", mGlobal.GetInQueryString(oTable, "Name"))
+    End Sub
+
+    ' Two master feeds through cFeed_Master: Corn (DM 40, CP 10) and Soy (DM 90, CP 20).
+    Private Shared Function SaveFeeds() As cFeed_Master
+        SaveFeeds = New cFeed_Master
+        For Each oFeed In {Tuple.Create("Corn", 40.0F, 10.0F), Tuple.Create("Soy", 90.0F, 20.0F)}
+            Dim iIndex As Integer
+            Assert.True(SaveFeeds.AddFeed(iIndex, oFeed.Item1, "S" & oFeed.Item1, "M1"), SaveFeeds.ErrorMessage)
+            SaveFeeds.FeedChemicalComponent(iIndex).General_DM = oFeed.Item2
+            SaveFeeds.FeedChemicalComponent(iIndex).Protine_CP = oFeed.Item3
+            SaveFeeds.FeedChemicalComponent(iIndex).General_Calibrate_Starch = 2
+            SaveFeeds.IsFeedEdited(iIndex) = True
+        Next
+        Assert.True(SaveFeeds.SaveFeedDetails(), SaveFeeds.ErrorMessage)
+    End Function
+
+    ' Saved feeds are in all their tables; edited, a feed keeps the values not edited; deleted, its Feeds
+    ' and Feeds_Data_3 rows go (Access relations are left to remove the others).
+    <Fact>
+    Public Sub MasterFeed_AddedEditedSavedAndDeleted()
+        SaveFeeds()
+        Assert.Equal(10.0, CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Corn' AND SourceID='SCorn' AND Mill_ID='M1'")))
+        Dim oFeeds As New cFeed_Master With {.SourceToGetFeeds = mGlobal.SourceForFeed.FromMasterFeedbank}
+        Assert.True(oFeeds.GetFeedDetails(), oFeeds.ErrorMessage)
+        Assert.Equal("Corn", oFeeds(0))
+        oFeeds.FeedChemicalComponent(0).Protine_CP = 11
+        oFeeds.IsFeedEdited(0) = True
+        Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+        Assert.Equal({11.0, 2.0, 20.0}, {CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Corn'")), CDbl(Query("SELECT Calibrate_Starch FROM Feeds_Data_2 WHERE Name='Corn'")), CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Soy'"))})
+        Assert.True(oFeeds.DeleteMasterFeeds("Corn", "SCorn", "M1"), oFeeds.ErrorMessage)
+        Assert.Equal({0, 0, 1}, {CInt(Query("SELECT COUNT(*) FROM Feeds WHERE Name='Corn'")), CInt(Query("SELECT COUNT(*) FROM Feeds_Data_3 WHERE Name='Corn'")), CInt(Query("SELECT COUNT(*) FROM Feeds"))})
+    End Sub
+
+    ' The composite form's steps: Mix is 60:40 on DM of Corn (DM 40) and Soy (DM 90), saved.
+    Private Shared Function SaveMix() As cComposite_Master
+        SaveFeeds()
+        SaveMix = New cComposite_Master
+        Dim iComp, iFeed As Integer
+        SaveMix.GetComposites(False)
+        Assert.True(SaveMix.AddComposite(iComp, "Mix", "M1", "SMix"), SaveMix.ErrorMessage)
+        For Each sFeed As String In {"Corn", "Soy"}
+            Assert.True(SaveMix.AddFeedInComposite(iComp, iFeed, sFeed, "M1", "S" & sFeed), SaveMix.ErrorMessage)
+            SaveMix.FeedAmount_DM(iComp, iFeed) = If(sFeed = "Corn", 60, 40)
+        Next
+        SaveMix.TotalCompositeAmount_FED = 100
+        SaveMix.CalculationMode = cComposite_Master.CalculationAsPer.AsDM
+        SaveMix.CalculatePercentValues(iComp)
+        SaveMix.DoConversion(cComposite_Master.CalculationAsPer.AsFed)
+        SaveMix.IsCompositeEdited(iComp) = True
+        Assert.True(SaveMix.SaveComposites(), SaveMix.ErrorMessage)
+    End Function
+
+    ' 60:40 on DM is 150:44.4 as fed, 77.1%:22.9%; the mix, saved as a feed too, has DM 51.43 and CP 14.
+    <Fact>
+    Public Sub Composite_DMAndAsFedCalculatedAndSaved()
+        Assert.Equal(77.14, SaveMix().FeedPercentageValue_AsFed(0, 0), 2)
+        Assert.Equal(60.0, CDbl(Query("SELECT Percentage FROM Composite_Feeds_Data WHERE Name='Mix' AND FeedName='Corn'")), 3)
+        Assert.Equal("Composite", Query("SELECT FeedType FROM Feeds WHERE Name='Mix'"))
+        Assert.Equal({51.43, 14.0}, {Math.Round(CDbl(Query("SELECT DM FROM Feeds_Data_1 WHERE Name='Mix'")), 2), Math.Round(CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Mix'")), 2)})
+    End Sub
+
+    ' The saved mix, read back as the export form does, is written as XML with its mill's plant code and DM shares.
+    <Fact>
+    Public Sub Composites_ExportedToXML()
+        SaveMix()
+        Dim oMixes As New cComposite_Master With {.TotalCompositeAmount_FED = 2000} ' the default batch weight
+        Assert.True(oMixes.GetComposites(False), oMixes.ErrorMessage)
+        Dim oExport As New cImportExportComposites With {.FileToExport = Path.Combine(msDir, "mix.xml"), .TypeOfExport = mGlobal.ImportExportData.XML, .MasterComposites = oMixes}
+        Assert.True(oExport.ExportComposites(), oExport.ErrorMessage)
+        Dim oMix As XElement = XDocument.Load(Path.Combine(msDir, "mix.xml")).Root.Element("Composite")
+        Assert.Equal({"Mix", "SMix", "1"}, {oMix.Element("Name").Value, oMix.Element("Source_ID").Value, oMix.Element("Mill_ID").Value})
+        Assert.Equal({"Corn 60", "Soy 40"}, oMix.Element("Feeds").Elements("Feed").Select(Function(o) o.Element("Name").Value & " " & Math.Round(CDbl(o.Element("DM_Per").Value), 2)))
+    End Sub
+
+    ' A user feedbank made from the template in the program's default folder; two master feeds transferred into it.
+    <Fact>
+    Public Sub UserFeedbank_CreatedAndTwoFeedsTransferred()
+        mGlobal.gnFeedbankVersion = 18 ' as the start-up sets it
+        Dim oMaster As cFeed_Master = SaveFeeds(), oBank As New cFeedbank, iBank As Integer
+        cInit.DefaultUserFeedbankPath = Path.Combine(msDbDir, "SAMPLE Feedbank.jalnenex_feedbank")
+        Exec("UPDATE ProgramSettings SET SettingValue='" & msDir & "' WHERE SettingID=3")
+        Assert.True(oBank.CreateFeedbank(iBank, "Farm"), oBank.ErrorMessage)
+        Dim sBank As String = Query("SELECT Feedbank_Path FROM UserFeedbankDetails WHERE Feedbank_Name='Farm'")
+        Assert.Equal(msDir & "\Farm.jalnenex_feedbank", sBank)
+        Dim oBanks As New DataTable
+        oBanks.Columns.Add("Feedbank")
+        oBanks.Rows.Add("Farm")
+        Dim oUser As New cFeed_UserFeedBank With {.FeedbanksToGetFeeds = oBanks}
+        For i As Integer = 0 To 1
+            Dim iFeed As Integer
+            Assert.True(oUser.AddFeed(iFeed, oMaster.FeedName(i), oMaster.FeedSourceID(i), "M1", cCompany.CompanyId))
+            oUser.FeedChemicalComponent(iFeed) = oMaster.FeedChemicalComponent(i)
+            oUser.IsFeedEdited(iFeed) = True
+        Next
+        Assert.True(oUser.SaveFeedDetails(), oUser.ErrorMessage)
+        cInit.Database.MDBPath = sBank
+        Assert.Equal("Corn Soy", Query("SELECT group_concat(FeedName, ' ') FROM (SELECT FeedName FROM Feeds ORDER BY FeedName)"))
+        Assert.Equal(20.0, CDbl(Query("SELECT CP FROM Feeds_Chemical WHERE FeedName='Soy'")))
+    End Sub
+
+    ' An XF1 ingredient matching master Corn by its code (source ID), mapped by nutrient number 1 to CP
+    ' through the formula "*2", is saved into Corn at mill M1.
+    <Fact>
+    Public Sub XF1Import_MappedIntoMasterFeed()
+        SaveFeeds()
+        File.WriteAllLines(Path.Combine(msDir, "ing.xf1"), {"BIM1      SCorn" & "Corn".PadRight(36) & "    0.5000      1.0000  1        20240115  3 ", "IN  1      6.0000", "EI"})
+        File.WriteAllText(Path.Combine(msDir, "map.fbm"), "CP|1|%|*2|" & mGlobal.GetLangString(29))
+        Dim oImport As New cImportExportFeeds With {.FilePathToImport = msDir, .FileNameToImport = "ing.xf1", .ImportDataSource = mGlobal.ImportExportData.XF1, .PriceFileToRead = ""}
+        Assert.True(oImport.ImportFeeds(), oImport.ErrorMessage)
+        Assert.Equal({1, 0}, {oImport.NoOfMatchingFeeds, oImport.NoOfMisMatchingFeeds})
+        Assert.True(oImport.AddMillToTransferFeed(0, "M1", False))
+        oImport.MappingFileName = Path.Combine(msDir, "map.fbm")
+        Assert.True(oImport.MapBrillComponentsToJALNENEXAndImport(), oImport.ErrorMessage)
+        Assert.Equal({12.0, 20.0}, {CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Corn'")), CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Soy'"))})
     End Sub
 End Class

@@ -73,6 +73,38 @@ Public Class OleDbTests
         Assert.Equal(3.0, Exec("SELECT Price FROM Feeds WHERE Name = 'Oats'", mCommonGlobals.CommandType.ExecuteScalar))
     End Sub
 
+    ' Jet fills INSERT INTO t SELECT ... by the names the SELECT gives, not by position.
+    <Fact>
+    Public Sub InsertSelectWithoutColumns_FillsByName()
+        Exec("CREATE TABLE Copies (Extra TEXT(10), Price Number, Name TEXT(50))")
+        Assert.Equal(1, Exec("INSERT INTO Copies SELECT Price * 2 AS Price, Feeds.Name FROM Feeds WHERE Name = 'Corn'"))
+        Dim oRow As DataRow = moDb.GetDataTableUsingDataReader("SELECT * FROM Copies", "Copies").Rows(0)
+        Assert.Equal({DBNull.Value, 3.0, "Corn"}, oRow.ItemArray)
+    End Sub
+
+    ' As in Jet, a transaction left open does not lock out another connection's writes, and a copy
+    ' of the file holds what closed connections wrote, while one is still open; once all are
+    ' closed, no WAL is left beside it.
+    <Fact>
+    Public Sub OpenTransaction_LetsOthersWrite_FileCopiesWhole()
+        Dim sCopy As String = Path.Combine(msDir, "copy.mdb")
+        Dim oOther As New cDatabase With {.DatabaseType = mCommonGlobals.DataSourceType.Access, .MDBPath = moDb.MDBPath}
+        Assert.True(moDb.BeginTrans())
+        Exec("SELECT COUNT(*) FROM Feeds", mCommonGlobals.CommandType.ExecuteScalar)
+        For Each sSql As String In {"DELETE * FROM Feeds WHERE Name = 'Oats'", "UPDATE Feeds SET Price = 4"}
+            Assert.True(oOther.OpenConnection())
+            Assert.Equal(1, oOther.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSql))
+            oOther.CloseConnection()
+            moDb.RollbackTrans()
+        Next
+        File.Copy(moDb.MDBPath, sCopy)
+        moDb.CloseConnection()
+        Assert.False(File.Exists(moDb.MDBPath & "-wal"))
+        moDb.MDBPath = sCopy
+        Assert.True(moDb.OpenConnection(), moDb.ErrorMsg)
+        Assert.Equal(4.0, Exec("SELECT SUM(Price) FROM Feeds", mCommonGlobals.CommandType.ExecuteScalar))
+    End Sub
+
     <Fact>
     Public Sub MissingFile_GivesNotFoundMessage()
         Dim oMissing As New cDatabase With {.DatabaseType = mCommonGlobals.DataSourceType.Access, .MDBPath = Path.Combine(msDir, "none.mdb")}

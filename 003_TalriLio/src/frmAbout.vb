@@ -48,4 +48,15 @@ Public Class frmAbout
 
     End Sub
 
+    ''' <summary>
+    ''' The licence is asked for again before it is shown, so the dialog shows the server's days.
+    ''' </summary>
+    Private Sub btnViewLicense_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim ofrmLicenseInfo As New frmLicenseInfo
+        mbAnotherFormOpen = True
+        ofrmLicenseInfo.Check_License_on_Server(True)
+        ofrmLicenseInfo.SetUp()
+        ofrmLicenseInfo.ShowDialog()
+    End Sub
+
 End Class

@@ -29,7 +29,7 @@ Partial Public Class frmAddFeedsToMFB
             ' file from the one written.
             moLog.LogFileName = cInit.ApplicationPath & "\AddFeedToMasterFeedBank.Log"
             moLog.ApplicationName = "JALNENEX"
-            moLog.AppProcessType = cLogDetails.ProcessType.WinApp
+            moLog.AppProcessType = cLogDetails.ProcessType.Other
 
             Dim logOpen As Boolean = moLog.OpenLogFile
             moLog.WriteLineIntoLogfile(mGlobal.GetLangString(762) & " " & mGlobal.GetLangString(599) & " " & _
@@ -57,7 +57,7 @@ Partial Public Class frmAddFeedsToMFB
             moLog.AppendToFile = True
             moLog.LogFileName = cInit.ApplicationPath & "\AddFeedToMasterFeedBank.Log"
             moLog.ApplicationName = "JALNENEX"
-            moLog.AppProcessType = cLogDetails.ProcessType.WinApp
+            moLog.AppProcessType = cLogDetails.ProcessType.Other
 
             Dim logOpen As Boolean = moLog.OpenLogFile
             moLog.WriteLineIntoLogfile(mGlobal.GetLangString(836) & " " & mGlobal.GetLangString(599) & " " & _
@@ -83,7 +83,7 @@ Partial Public Class frmAddFeedsToMFB
             moLog.AppendToFile = True
             moLog.LogFileName = cInit.ApplicationPath & "\AddFeedToMasterFeedBank.Log"
             moLog.ApplicationName = "JALNENEX"
-            moLog.AppProcessType = cLogDetails.ProcessType.WinApp
+            moLog.AppProcessType = cLogDetails.ProcessType.Other
 
             Dim logOpen As Boolean = moLog.OpenLogFile
             moLog.WriteLineIntoLogfile(mGlobal.GetLangString(761) & " " & mGlobal.GetLangString(599) & " " & _
@@ -111,7 +111,7 @@ Partial Public Class frmAddFeedsToMFB
             moLog.AppendToFile = True
             moLog.LogFileName = cInit.ApplicationPath & "\AddFeedToMasterFeedBank.Log"
             moLog.ApplicationName = "JALNENEX"
-            moLog.AppProcessType = cLogDetails.ProcessType.WinApp
+            moLog.AppProcessType = cLogDetails.ProcessType.Other
 
             Dim logOpen As Boolean = moLog.OpenLogFile
             moLog.WriteLineIntoLogfile(mGlobal.GetLangString(837) & " " & mGlobal.GetLangString(599) & " " & _
@@ -139,7 +139,7 @@ Partial Public Class frmAddFeedsToMFB
             moLog.AppendToFile = True
             moLog.LogFileName = cInit.ApplicationPath & "\AddFeedToMasterFeedBank.Log"
             moLog.ApplicationName = "JALNENEX"
-            moLog.AppProcessType = cLogDetails.ProcessType.WinApp
+            moLog.AppProcessType = cLogDetails.ProcessType.Other
 
             Dim logOpen As Boolean = moLog.OpenLogFile
             moLog.WriteLineIntoLogfile(mGlobal.GetLangString(760) & " " & mGlobal.GetLangString(599) & " " & _
@@ -238,7 +238,7 @@ Partial Public Class frmAddFeedsToMFB
                 oFeed_Master = New cFeed_Master
                 ' Loading the composite's own feed table into oFeed_Master means new feeds are
                 ' added alongside that composite's feeds, not to an empty list.
-                oFeed_Master.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.Composite
+                oFeed_Master.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromMasterFeedbank
                 oFeed_Master.FeedsDataToGetFeeds = oCompositeToAdd.FeedsDataTableInComposite(iCompIndex)
                 oFeed_Master.GetFeedDetails()
 
@@ -300,10 +300,10 @@ Partial Public Class frmAddFeedsToMFB
                                 ' Prices are stored in English units. Under any other unit setting
                                 ' the library price is converted first, so the stored value is the
                                 ' same whichever unit the user has chosen.
-                                If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English Then
+                                If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
                                     oFeed_Master.FeedPrice(iCurrentIndex) = oFeedsFromComposite.FeedPrice(iFeed)
                                 Else
-                                    oFeed_Master.FeedPrice(iCurrentIndex) = oFeedsFromComposite.ConvertValueToEnglishUnit(oFeedsFromComposite.FeedPrice(iFeed), LanriVex.mGlobal.ConverionFor.Price)
+                                    oFeed_Master.FeedPrice(iCurrentIndex) = oFeedsFromComposite.ConvertValueToEnglishUnit(oFeedsFromComposite.FeedPrice(iFeed), LanriVex.mGlobal.ConverionFor.ForPrice)
                                 End If
 
                                 oFeed_Master.FeedType(iCurrentIndex) = oFeedsFromComposite.FeedType(iFeed)
@@ -338,10 +338,10 @@ Partial Public Class frmAddFeedsToMFB
                             Else
                                 moFeedFromMaster.IsFeedEdited(iCurrentIndex) = True
                                 moFeedFromMaster.FeedChemicalComponent(iCurrentIndex) = oFeedsFromComposite.FeedChemicalComponent(iFeed)
-                                If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English Then
+                                If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
                                     moFeedFromMaster.FeedPrice(iCurrentIndex) = oFeedsFromComposite.FeedPrice(iFeed)
                                 Else
-                                    moFeedFromMaster.FeedPrice(iCurrentIndex) = oFeedsFromComposite.ConvertValueToEnglishUnit(oFeedsFromComposite.FeedPrice(iFeed), LanriVex.mGlobal.ConverionFor.Price)
+                                    moFeedFromMaster.FeedPrice(iCurrentIndex) = oFeedsFromComposite.ConvertValueToEnglishUnit(oFeedsFromComposite.FeedPrice(iFeed), LanriVex.mGlobal.ConverionFor.ForPrice)
                                 End If
 
                                 moFeedFromMaster.FeedType(iCurrentIndex) = oFeedsFromComposite.FeedType(iFeed)
@@ -413,7 +413,7 @@ Partial Public Class frmAddFeedsToMFB
             moLog.AppendToFile = False
             moLog.LogFileName = cInit.ApplicationPath & "\AddFeedToMasterFeedBank.Log"
             moLog.ApplicationName = "JALNENEX"
-            moLog.AppProcessType = cLogDetails.ProcessType.WinApp
+            moLog.AppProcessType = cLogDetails.ProcessType.Other
             moLog.ShowLogFile()
 
         Catch ex As Exception

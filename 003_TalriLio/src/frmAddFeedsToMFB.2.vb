@@ -481,4 +481,142 @@ Partial Public Class frmAddFeedsToMFB
    End Sub
 #End Region
 
+   Private Sub InitializeCommonObjects()
+      moException = New PriroZo.cException
+      moGlobalGen = New PriroZo.cGlobalGen
+   End Sub
+
+   Private Sub ApplyColorSettings(ByRef oGrid As DataGridView)
+      Dim oColorSetting As PriroZo.cColorSetting = New PriroZo.cColorSetting
+      Try
+         oColorSetting.ApplyColorSetting_ForGrid(oGrid)
+         oColorSetting.ApplyColorSettings_ForReadOnlyColumn(oGrid)
+      Catch ex As Exception
+         moException.HandleException(ex)
+      Finally
+         oColorSetting = Nothing
+      End Try
+   End Sub
+
+   ''' <summary>
+   ''' Library grid: the "+" button column (Select), then name, source ID, type and library source,
+   ''' all read-only, and the hidden index of the feed in moFeedsFromLibrary.
+   ''' </summary>
+   Private Sub AddColumnsToFeedFromLibraryGrid()
+      Dim TextCol As DataGridViewTextBoxColumn = Nothing
+      Dim ButtonCol As DataGridViewButtonColumn = Nothing
+      Dim sColNames() As String = {msCol_FeedName, msCol_SourceID, msCol_FeedType, msCol_FeedSource, msCol_FeedIndex}
+      Dim sHeaders() As String = {GetLangString(8), GetLangString(9), GetLangString(4), GetLangString(98), ""}
+      Dim iWeights() As Integer = {miWidth_Feedname, miWidth_SourceID, miWidth_FeedTypeMillID, miWidth_FeedTypeMillID, 20}
+      Dim iCol As Integer
+      Try
+         grdFeedLibrary.Columns.Clear()
+         ButtonCol = New DataGridViewButtonColumn
+         With ButtonCol
+            .Name = msCol_Select
+            .HeaderText = GetLangString(7)
+            .FlatStyle = FlatStyle.Popup
+            .FillWeight = miWidth_SelectRemove
+            .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+         End With
+         grdFeedLibrary.Columns.Add(ButtonCol)
+
+         For iCol = 0 To sColNames.Length - 1
+            TextCol = New DataGridViewTextBoxColumn
+            With TextCol
+               .Name = sColNames(iCol)
+               .HeaderText = sHeaders(iCol)
+               .FillWeight = iWeights(iCol)
+               .ReadOnly = True
+               .Visible = (sColNames(iCol) <> msCol_FeedIndex)
+               .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+            End With
+            grdFeedLibrary.Columns.Add(TextCol)
+         Next
+      Catch ex As Exception
+         moException.HandleException(ex)
+      Finally
+         TextCol = Nothing
+      End Try
+   End Sub
+
+   ''' <summary>
+   ''' Adds library feed iFeedIndex of moFeedsFromLibrary as a row of the library grid. The
+   ''' SourceID Tag keeps the library source ID for DeleteGridRow.
+   ''' </summary>
+   Private Sub AssignFeedToGrd(ByVal iFeedIndex As Integer)
+      Try
+         With grdFeedLibrary.Rows(grdFeedLibrary.Rows.Add())
+            .Cells(msCol_FeedName).Value = moFeedsFromLibrary.FeedName(iFeedIndex)
+            .Cells(msCol_SourceID).Value = moFeedsFromLibrary.FeedSourceID(iFeedIndex)
+            .Cells(msCol_SourceID).Tag = moFeedsFromLibrary.FeedSourceID(iFeedIndex)
+            .Cells(msCol_FeedType).Value = moFeedsFromLibrary.FeedType(iFeedIndex)
+            .Cells(msCol_FeedSource).Value = moFeedsFromLibrary.FeedSource(iFeedIndex)
+            .Cells(msCol_FeedIndex).Value = iFeedIndex
+         End With
+      Catch ex As Exception
+         moException.HandleException(ex)
+      End Try
+   End Sub
+
+   ''' <summary>
+   ''' Adds library feed iFeedIndex (library grid row iRowIndex) to the selected grid under the
+   ''' default mill. The Tags keep the library name, source ID and source, by which
+   ''' ValidateSelectedGrids finds the feed again; the same keys go into moFeedToGetFromFeedLibrary,
+   ''' which limits the library read (Name, SourceID, Source) and which DeleteGridRow searches
+   ''' (Name, Mill_ID, SourceID).
+   ''' </summary>
+   Private Sub AssignFeedToMasterGrd(ByVal iFeedIndex As Integer, ByVal iRowIndex As Integer)
+      Dim oRow As DataRow = Nothing
+      Try
+         If moFeedToGetFromFeedLibrary Is Nothing Then
+            moFeedToGetFromFeedLibrary = New DataTable
+            moFeedToGetFromFeedLibrary.Columns.Add("Name")
+            moFeedToGetFromFeedLibrary.Columns.Add("SourceID")
+            moFeedToGetFromFeedLibrary.Columns.Add("Mill_ID")
+            moFeedToGetFromFeedLibrary.Columns.Add("Source")
+         End If
+         oRow = moFeedToGetFromFeedLibrary.NewRow
+         oRow("Name") = moFeedsFromLibrary.FeedName(iFeedIndex)
+         oRow("SourceID") = moFeedsFromLibrary.FeedSourceID(iFeedIndex)
+         oRow("Mill_ID") = moFeedsFromLibrary.FeedSource(iFeedIndex)
+         oRow("Source") = moFeedsFromLibrary.FeedSource(iFeedIndex)
+         moFeedToGetFromFeedLibrary.Rows.Add(oRow)
+
+         With grdSelectedFeeds.Rows(grdSelectedFeeds.Rows.Add())
+            .Cells(msCol_FeedName).Value = moFeedsFromLibrary.FeedName(iFeedIndex)
+            .Cells(msCol_FeedName).Tag = moFeedsFromLibrary.FeedName(iFeedIndex)
+            .Cells(msCol_SourceID).Value = moFeedsFromLibrary.FeedSourceID(iFeedIndex)
+            .Cells(msCol_SourceID).Tag = moFeedsFromLibrary.FeedSourceID(iFeedIndex)
+            If msDefaultMill <> "" Then .Cells(msCol_MillID).Value = msDefaultMill
+            .Cells(msCol_MillID).Tag = moFeedsFromLibrary.FeedSource(iFeedIndex)
+            .Cells(msCol_FeedIndex).Value = iFeedIndex
+            .Cells("FeedLibraryIndex").Value = iRowIndex
+            .Cells(msCol_FeedSource).Value = moFeedsFromLibrary.FeedSource(iFeedIndex)
+         End With
+         SetButtonStatus()
+         SetCounterStatus()
+      Catch ex As Exception
+         moException.HandleException(ex)
+      End Try
+   End Sub
+
+   ''' <summary>
+   ''' Sets the captions of the screen from the language file.
+   ''' </summary>
+   Private Sub LoadFromLangFile()
+      Try
+         Me.Text = GetLangString(230)
+         grpFeedLibraryFeeds.Text = GetLangString(1000)
+         grpSelectedFeeds.Text = GetLangString(1001)
+         grpSelectCriteria.Text = GetLangString(951)
+         lblFeedType.Text = GetLangString(4)
+         lblSearchFor.Text = GetLangString(953)
+         lblFeedLibrary.Text = GetLangString(578)
+         lblStatus.Text = GetLangString(73)
+      Catch ex As Exception
+         moException.HandleException(ex)
+      End Try
+   End Sub
+
 End Class

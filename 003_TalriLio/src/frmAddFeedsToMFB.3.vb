@@ -57,7 +57,7 @@ Partial Public Class frmAddFeedsToMFB
             ' reuse it, including entries added by earlier imports.
             If moFeedFromMaster Is Nothing Then
                 moFeedFromMaster = New cFeed_Master()
-                moFeedFromMaster.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.gbFeedbankLibraryDatabase
+                moFeedFromMaster.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromMasterFeedbank
                 moFeedFromMaster.GetFeedDetails()
             End If
 
@@ -73,7 +73,7 @@ Partial Public Class frmAddFeedsToMFB
             oFeed = New cFeed_Master()
             oFeed.IsChemicalComponentRequired = True
             oFeed.JALNENEXLibraryPath = lblSelectFeeLibrary.Text
-            oFeed.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.gbFeedLibraryDatabase
+            oFeed.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromFeedLibrary
             ' moFeedToGetFromFeedLibrary limits which library feeds GetFeedDetails fetches.
             oFeed.FeedsDataToGetFeeds = moFeedToGetFromFeedLibrary
             oFeed.GetFeedDetails() 'Get Feed Details from Feed Library Table
@@ -330,7 +330,7 @@ Partial Public Class frmAddFeedsToMFB
 
                 ' Master prices are kept in English units, so prices are converted in any other
                 ' unit setting. Both branches stamp today's date on the price.
-                If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English Then
+                If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
                     moFeedFromMaster.FeedPrice(iMasterFeedIndex) = oFeedFromLibrary.FeedPrice(IOFeedCount)
                     moFeedFromMaster.PriceLastEditedOn(iMasterFeedIndex) = Now.Date
                 Else
@@ -338,7 +338,7 @@ Partial Public Class frmAddFeedsToMFB
                     moFeedFromMaster.FeedPrice(iMasterFeedIndex) =
                                  oFeedFromLibrary.ConvertValueToEnglishUnit(
                                                 oFeedFromLibrary.FeedPrice(IOFeedCount),
-                                                LanriVex.mGlobal.ConverionFor.Price)
+                                                LanriVex.mGlobal.ConverionFor.ForPrice)
                     moFeedFromMaster.PriceLastEditedOn(iMasterFeedIndex) = Now.Date
                 End If
                 moFeedFromMaster.LastEditedOn(iMasterFeedIndex) = Now.Date

@@ -111,7 +111,7 @@ Partial Public Class frmAddFeedsToMFB
                     .FeedSearchString = "" & txtSearchFor.Text
 
                     .JALNENEXLibraryPath = lblSelectFeeLibrary.Text
-                    .SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FEED_FROM_CUSTOM_FILE
+                    .SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromFeedLibrary
                     If .GetFeedDetails() Then
                         ' Only a negative value means no feeds, because 0 already stands for one
                         ' feed under the inclusive loop below. Either way the grid is cleared
@@ -184,7 +184,7 @@ Partial Public Class frmAddFeedsToMFB
             ' writes to the same file.
             moLog.LogFileName = LanriVex.cInit.ApplicationPath & "\AddFeedToMasterFeedBank.Log"
             moLog.ApplicationName = "JALNENEX"
-            moLog.AppProcessType = LanriVex.cLogDetails.ProcessType.General_Information
+            moLog.AppProcessType = LanriVex.cLogDetails.ProcessType.Other
             Call moLog.OpenLogFile()
             moLog.WriteLineIntoLogfile(sMessage, False)
             moLog.CloseLogFile()
@@ -291,7 +291,7 @@ Partial Public Class frmAddFeedsToMFB
             With oDB
                 .MDBPath = lblSelectFeeLibrary.Text
 
-                .DatabaseType = DataSourceType.DATABASE_ACCESS
+                .DatabaseType = DataSourceType.Access
                 .DatabasePassword = gsLibraryFeedbankPassword
                 .OpenConnectionToReadData = True
                 If .OpenConnection() Then

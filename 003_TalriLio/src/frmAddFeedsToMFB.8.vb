@@ -56,7 +56,7 @@ Partial Public Class frmAddFeedsToMFB
             '---------------------------------------------
             '1. Get the number of feeds to import from library
             moFeedsFromLibrary = New cFeed_Master
-            moFeedsFromLibrary.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromLibrary
+            moFeedsFromLibrary.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromFeedLibrary
             moFeedsFromLibrary.JALNENEXLibraryPath = lblSelectFeeLibrary.Text
             'check if master feed bank is empty 
             moFeedFromMaster = New cFeed_Master
@@ -181,14 +181,14 @@ Partial Public Class frmAddFeedsToMFB
 
                                             moFeedFromMaster.FeedSourceID(lIndexNoToModify) = moFeedsFromLibrary.FeedSourceID(lIndexNo)
 
-                                            If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.aUnit_English Then
+                                            If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
                                                 moFeedFromMaster.FeedPrice(lIndexNoToModify) = moFeedsFromLibrary.FeedPrice(lIndexNo)
                                                 moFeedFromMaster.PriceLastEditedOn(lIndexNoToModify) = Now.Date
                                             Else
                                                 ' The master bank keeps prices in English units, so
                                                 ' in any other unit system the library price is
                                                 ' converted before it is stored.
-                                                moFeedFromMaster.FeedPrice(lIndexNoToModify) = moFeedsFromLibrary.ConvertValueToEnglishUnit(moFeedsFromLibrary.FeedPrice(lIndexNo), LanriVex.mGlobal.ConverionFor.aPrice_MFB)
+                                                moFeedFromMaster.FeedPrice(lIndexNoToModify) = moFeedsFromLibrary.ConvertValueToEnglishUnit(moFeedsFromLibrary.FeedPrice(lIndexNo), LanriVex.mGlobal.ConverionFor.ForPrice)
                                                 moFeedFromMaster.PriceLastEditedOn(lIndexNoToModify) = Now.Date
                                             End If
 

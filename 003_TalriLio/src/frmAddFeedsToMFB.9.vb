@@ -268,7 +268,7 @@ Partial Public Class frmAddFeedsToMFB
 
                                         oNewComposite.CompositeJALNENEXSourceID(nCompIdxToSave) = .CompositeJALNENEXSourceID(nComp)
                                         oNewComposite.CompositeJALNENEXName(nCompIdxToSave) = .CompositeJALNENEXName(nComp)
-                                        If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQL Then
+                                        If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
                                             If mnFeedbankVersion < 13 Then
                                                 ' Below version 13 the created date is not copied
                                                 ' and 1/1/1900 is written instead. Day and month are
@@ -441,7 +441,7 @@ Partial Public Class frmAddFeedsToMFB
                                         bDupCompExits = SaveFeedsInComposite(oComposites.FeedsInCompositeFromLibrary, nCompIdxToSave, oNewComposite)
                                         oNewComposite.TotalCompositeAmount_FED = cProgramSettings.DefaultBatchWeight 'Genfe #5146 'per composite is done on screen and is saved without saving the right pane
                                         oNewComposite.ImportMixInMix = mbMixInMix
-                                        oNewComposite.SourceOFComposite = LanriVex.mGlobal.SourceForFeed.fUploadData
+                                        oNewComposite.SourceOFComposite = LanriVex.mGlobal.SourceForFeed.FromFeedLibrary
                                         oNewComposite.JALNENEXLibraryPath = Me.lblSelectFeeLibrary.Text
                                         bDupCompExits = oNewComposite.SaveComposites
                                         ' Only after a successful composite save is the matching

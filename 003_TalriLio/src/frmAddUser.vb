@@ -408,4 +408,20 @@ Public Class frmAddUser
     Private Sub txtUserName_Validating(ByVal sender As Object, ByVal e As CancelEventArgs) Handles txtUserName.Validating
 
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadLanguageSettings()
+        Try
+            Me.Text = GetLangString(1002)
+            grpUserName.Text = GetLangString(926)
+            lblUserName.Text = GetLangString(926)
+            grpSetPassword.Text = GetLangString(1003)
+            lblPassword.Text = GetLangString(40)
+            lblReEnterPwd.Text = GetLangString(931)
+        Catch ex As Exception
+            moexception.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

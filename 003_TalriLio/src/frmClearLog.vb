@@ -164,7 +164,7 @@ Partial Public Class frmClearLog
 
 
             If chkArchivedLog.Checked And chkClearCurrentLog.Checked Then
-                moLogDetails.ClearLogType = LanriVex.cUserLog.ClearLogTypeEnum.BOTH
+                moLogDetails.ClearLogType = LanriVex.cUserLog.ClearLogTypeEnum.FromBoth
 
                 ' Both fetches report through the same NoOfLogDetails property, so each count is
                 ' copied out before the next fetch runs.
@@ -174,13 +174,13 @@ Partial Public Class frmClearLog
                 mnNoOfArchiveLogs = moLogDetails.NoOfLogDetails
 
             ElseIf chkArchivedLog.Checked Then
-                moLogDetails.ClearLogType = LanriVex.cUserLog.ClearLogTypeEnum.ARCHIVE
+                moLogDetails.ClearLogType = LanriVex.cUserLog.ClearLogTypeEnum.FromArchievedLog
                 moLogDetails.GetArchiveLogDetails()
                 mnNoOfArchiveLogs = moLogDetails.NoOfLogDetails
 
 
             ElseIf chkClearCurrentLog.Checked Then
-                moLogDetails.ClearLogType = LanriVex.cUserLog.ClearLogTypeEnum.CURRENT
+                moLogDetails.ClearLogType = LanriVex.cUserLog.ClearLogTypeEnum.FromCurrentLog
                 moLogDetails.GetLogDetails()
                 mnNoOfCurrentLogs = moLogDetails.NoOfLogDetails
             End If
@@ -244,4 +244,20 @@ Partial Public Class frmClearLog
     Private Sub dtpToDate_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dtpToDate.ValueChanged
         btnAccept.Enabled = True
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFie()
+        Try
+            Me.Text = GetLangString(904)
+            grpDateSelection.Text = GetLangString(1004)
+            chkFromDate.Text = GetLangString(1005)
+            chkToDate.Text = GetLangString(1006)
+            chkClearCurrentLog.Text = GetLangString(1007)
+            chkArchivedLog.Text = GetLangString(1008)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

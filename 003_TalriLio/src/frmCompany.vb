@@ -78,6 +78,34 @@ Public Class frmCompany
         AddHandler Me.Load, AddressOf frmCompany_Load
     End Sub
 
+    ''' <summary>
+    ''' Row captions come from the language file; the grid is built, filled and coloured, and Accept
+    ''' waits for an edit. gsPermissions(3) = 2 makes the value column read-only in AddColumnsInGrid.
+    ''' </summary>
+    Private Sub frmCompany_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        InitializeCommonObjects()
+        Try
+            Me.Text = GetLangString(220)
+            msCompanyName = GetLangString(392)
+            msAddress = GetLangString(1075)
+            msAddress2 = GetLangString(1076)
+            msCity = GetLangString(1077)
+            msState = GetLangString(1078)
+            msZip = GetLangString(1079)
+            msCountry = GetLangString(1080)
+            msPhone = GetLangString(394)
+            msFax = GetLangString(412)
+            msEmail = GetLangString(413)
+            AddColumnsInGrid()
+            FillGrid()
+            SetMaxInputLength()
+            FillCompanyDetailsToGrid()
+            btnAccept.Enabled = False
+        Catch ex As Exception
+            moexception.HandleException(ex)
+        End Try
+    End Sub
+
     Private Sub InitializeCommonObjects()
 
         moexception = New PriroZo.cException

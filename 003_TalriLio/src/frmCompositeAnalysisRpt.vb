@@ -14,6 +14,25 @@ Public Class frmCompositeAnalysisRpt
         AddHandler Load, AddressOf frmCompositeAnalysisRpt_Load
     End Sub
 
+    ''' <summary>
+    ''' Fills the mill, decimals and sort lists; GenerateReport compares the sort texts with the
+    ''' same language strings.
+    ''' </summary>
+    Private Sub frmCompositeAnalysisRpt_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        InitializeCommonObjects()
+        Try
+            FillMills()
+            cboNoOfDecimals.Items.AddRange(New Object() {"0", "1", "2", "3", "4"})
+            cboSortBy.Items.AddRange(New Object() {GetLangString(397), GetLangString(474), GetLangString(8)})
+            cboSortOrder.Items.AddRange(New Object() {GetLangString(395), GetLangString(396)})
+            cboSortBy.SelectedIndex = 0
+            cboSortOrder.SelectedIndex = 0
+            SetDefaultValues()
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
 #Region "Constants"
 
     ''' <summary>
@@ -330,7 +349,7 @@ Public Class frmCompositeAnalysisRpt
                 bProcessCurrentSectionSuccess = True
                 ' A section that fails to start is skipped entirely, including its EndSection.
                 If moReport.StartSection(moReport.Sections.Item(iSectionNo).Name) Then
-                    If moReport.Sections.Item(iSectionNo).Type = EnumSectionType.OneTime Then
+                    If moReport.Sections.Item(iSectionNo).Type = EnumSectionType.ValueOnSameRow Then
                         Select Case moReport.Sections.Item(iSectionNo).Name
                             Case msSection_CompositeCode
                                 moReport.RenderObjects.Add(oTextElement)
@@ -368,7 +387,7 @@ Public Class frmCompositeAnalysisRpt
 
                         End Select
 
-                    ElseIf moReport.Sections.Item(iSectionNo).Type = EnumSectionType.Repetitive Then
+                    ElseIf moReport.Sections.Item(iSectionNo).Type = EnumSectionType.ValueOnNextRow Then
                         Select Case moReport.Sections.Item(iSectionNo).Name
                             Case msSection_FeedDetails
                                 If bWriteFeedSection = True Then
@@ -729,7 +748,7 @@ Public Class frmCompositeAnalysisRpt
 
             ' Only the Vitamin A, D and E labels switch to ComponentEnglishUnit outside metric.
             ' The values come from the same properties in both branches.
-            If LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric Then
+            If LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label Then
                 oSection.CellValue(1, 1) = LanriVex.cChemicalComponent.VITAMINES_ChemicalComponents(cChemicalCompEnum.Vit_Vitamin_A).ComponentName & Space(1) & LanriVex.cChemicalComponent.VITAMINES_ChemicalComponents(cChemicalCompEnum.Vit_Vitamin_A).ComponentMetricUnit
                 oSection.CellValue(2, 1) = Format(moMasterComposite.CompositeChemicalComponent_DM(iCompIndex).Vit_Vitamin_A, msNutDecimalFormat)
                 oSection.CellValue(3, 1) = Format(moMasterComposite.CompositeChemicalComponent_FED(iCompIndex).Vit_Vitamin_A, msNutDecimalFormat)
@@ -998,7 +1017,7 @@ Public Class frmCompositeAnalysisRpt
         Try
             moReport.CurrentSection.Columns(0).HeaderText = GetLangString(550) 'Composite
             moReport.CurrentSection.Columns(1).HeaderText = GetLangString(9) 'Feed
-            If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric Then
+            If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label Then
 
                 moReport.CurrentSection.Columns(2).HeaderText = GetLangString(364) 'Amount
                 moReport.CurrentSection.Columns(4).HeaderText = GetLangString(363) ' Percentage
@@ -1187,11 +1206,11 @@ Public Class frmCompositeAnalysisRpt
     Private Sub numTotalWeight_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles numTotalWeight.ValueChanged
         If Not moMasterComposite Is Nothing Then
             moMasterComposite.TotalCompositeAmount_FED = numTotalWeight.Value
-            moMasterComposite.DoConversion(cComposite_Master.CalculationAsPer.Calculation_AsFED)  'amta1-11
-            moMasterComposite.CalculationMode = cComposite_Master.CalculationAsPer.Calculation_AsFED 'amta1-11
+            moMasterComposite.DoConversion(cComposite_Master.CalculationAsPer.AsFed)  'amta1-11
+            moMasterComposite.CalculationMode = cComposite_Master.CalculationAsPer.AsFed 'amta1-11
             moMasterComposite.CalculateChemicalComponents() 'amta1-11
-            moMasterComposite.CalculationMode = cComposite_Master.CalculationAsPer.Calculation_AsDM  'amta1-11
-            moMasterComposite.DoConversion(cComposite_Master.CalculationAsPer.Calculation_AsDM)  ' amta1-11
+            moMasterComposite.CalculationMode = cComposite_Master.CalculationAsPer.AsDM  'amta1-11
+            moMasterComposite.DoConversion(cComposite_Master.CalculationAsPer.AsDM)  ' amta1-11
             moMasterComposite.CalculateChemicalComponents() 'amta1-11
         End If
     End Sub

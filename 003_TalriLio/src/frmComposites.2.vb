@@ -215,7 +215,7 @@ Partial Public Class frmComposites
                 .Name = msGridCol_FeedPrice
                 ' The price header's unit suffix follows the current unit setting, so the grid
                 ' must be rebuilt if that setting changes.
-                If cProgramSettings.CurrentUnit = Units.Tonnes Then
+                If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label Then
                     .HeaderText = GetLangString(96) + "(" + cProgramSettings.Currency + GetLangString(382) + ")"
                 Else
                     .HeaderText = GetLangString(96) + "(" + cProgramSettings.Currency + GetLangString(381) + ")"

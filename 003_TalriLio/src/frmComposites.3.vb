@@ -86,7 +86,7 @@ Partial Public Class frmComposites
             Me.moMasterFeeds.MillIDsToGetFeed = oMillIDsToGetDataData
             ' All sources are searched. Chemical components are not loaded because the grid needs
             ' only names and IDs.
-            Me.moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.AllFeeds
+            Me.moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromMasterFeedbank
             Me.moMasterFeeds.IsChemicalComponentRequired = False
 
 
@@ -426,7 +426,7 @@ Partial Public Class frmComposites
                     grdFeedDetails.Columns(msGridCol_FEDDMPercentValue).Visible = False
                     grdFeedDetails.Columns(msGridCol_DMFeedAmount).Visible = True
                     grdFeedDetails.Columns(msGridCol_DMPercentValue).Visible = True
-                    If LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric Then
+                    If LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label Then
                         grdFeedDetails.Columns(msGridCol_DMFeedAmount).HeaderText = mGlobal.GetLangString(364)
                         grdFeedDetails.Columns(msGridCol_DMPercentValue).HeaderText = mGlobal.GetLangString(363)
                         lblTotalWt.Text = "(" & mGlobal.GetLangString(369) & ")"
@@ -440,7 +440,7 @@ Partial Public Class frmComposites
                     grdFeedDetails.Columns(msGridCol_DMPercentValue).Visible = False
                     grdFeedDetails.Columns(msGridCol_FEDFeedAmount).Visible = True
                     grdFeedDetails.Columns(msGridCol_FEDDMPercentValue).Visible = True
-                    If LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric Then
+                    If LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label Then
                         grdFeedDetails.Columns(msGridCol_FEDFeedAmount).HeaderText = mGlobal.GetLangString(365)
                         grdFeedDetails.Columns(msGridCol_FEDDMPercentValue).HeaderText = mGlobal.GetLangString(362)
                         lblTotalWt.Text = "(" & mGlobal.GetLangString(369) & ")"

@@ -382,16 +382,16 @@ Partial Public Class frmComposites
                         ' then derives the other basis from it.
                         If bForDM Then
 
-                            .CalculationMode = cComposite_Master.CalculationAsPer.DM
+                            .CalculationMode = cComposite_Master.CalculationAsPer.AsDM
                             .CalculatePercentValues(miCompIndex)
 
-                            .DoConversion(cComposite_Master.CalculationAsPer.FED)
+                            .DoConversion(cComposite_Master.CalculationAsPer.AsFed)
                         Else
-                            .CalculationMode = cComposite_Master.CalculationAsPer.FED
+                            .CalculationMode = cComposite_Master.CalculationAsPer.AsFed
 
                             ' As the output will be always as DM, Lets calculate DM Values
                             .CalculatePercentValues(miCompIndex)
-                            .DoConversion(cComposite_Master.CalculationAsPer.DM)
+                            .DoConversion(cComposite_Master.CalculationAsPer.AsDM)
                         End If
 
                         .CalculateCompositePrice(miCompIndex)

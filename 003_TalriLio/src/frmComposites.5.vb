@@ -44,7 +44,7 @@ Partial Public Class frmComposites
 			' currency from cProgramSettings, then a per-ton suffix in brackets. With a currency
 			' of "$", English units append "($/Ton)" and any other unit setting appends "($/MT)".
 			' The row exists only in Col1.
-			If cProgramSettings.CurrentUnit = mGlobal.Units.English Then
+			If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
 				grdOutput.Rows(12).Cells(msOutPut_Col1).Value = GetLangString(96) & "(" & cProgramSettings.Currency & "/Ton)"
 			Else
 
@@ -97,9 +97,9 @@ Partial Public Class frmComposites
 			' Only a few Col4 rows follow CurrentUnit: vitamins A, D and E here, and further down
 			' Yeast, Enzymes, Toxin_Binders, Bambermycin, Neomycin_Base, Tilmicosin and
 			' Zilpaterol. Every other Col4 label, and every Col1 label, uses ComponentMetricUnit
-			' whatever CurrentUnit is. Any CurrentUnit value other than mGlobal.Units.English
+			' whatever CurrentUnit is. Any CurrentUnit value other than LanriVex.mGlobal.Units.English_Label
 			' takes the metric branch.
-			If cProgramSettings.CurrentUnit = mGlobal.Units.English Then
+			If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
 				' Both branches must write the same rows, here 15 to 17. A row left out of one
 				' branch would have no Col4 label in that unit system.
 				grdOutput.Rows(15).Cells(msOutPut_Col4).Value = cChemicalComponent.VITAMINES_ChemicalComponents(cChemicalCompEnum.Vit_Vitamin_A).ComponentName & cChemicalComponent.VITAMINES_ChemicalComponents(cChemicalCompEnum.Vit_Vitamin_A).ComponentEnglishUnit
@@ -126,7 +126,7 @@ Partial Public Class frmComposites
 			grdOutput.Rows(31).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Decoquinate).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Decoquinate).ComponentMetricUnit
 			' Yeast is the only additive up to row 39 whose unit follows CurrentUnit. Both
 			' branches write row 32.
-			If cProgramSettings.CurrentUnit = mGlobal.Units.English Then
+			If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
 				grdOutput.Rows(32).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Yeast).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Yeast).ComponentEnglishUnit
 			Else
 				grdOutput.Rows(32).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Yeast).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Yeast).ComponentMetricUnit
@@ -140,7 +140,7 @@ Partial Public Class frmComposites
 			grdOutput.Rows(39).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Zinc_Bacitracin).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Zinc_Bacitracin).ComponentMetricUnit
 			' Enzymes and Toxin_Binders switch units together. Both branches must keep them at
 			' rows 40 and 41.
-			If cProgramSettings.CurrentUnit = mGlobal.Units.English Then
+			If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
 				grdOutput.Rows(40).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Enzymes).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Enzymes).ComponentEnglishUnit
 				grdOutput.Rows(41).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Toxin_Binders).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Toxin_Binders).ComponentEnglishUnit
 			Else
@@ -155,7 +155,7 @@ Partial Public Class frmComposites
 			grdOutput.Rows(47).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Ractopamine).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Ractopamine).ComponentMetricUnit
 			' Bambermycin at row 48 switches units on its own. The additives on either side of it
 			' always use the metric unit.
-			If cProgramSettings.CurrentUnit = mGlobal.Units.English Then
+			If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
 				grdOutput.Rows(48).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Bambermycin).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Bambermycin).ComponentEnglishUnit
 			Else
 				grdOutput.Rows(48).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Bambermycin).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Bambermycin).ComponentMetricUnit
@@ -167,7 +167,7 @@ Partial Public Class frmComposites
 			grdOutput.Rows(51).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Altosid).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Altosid).ComponentMetricUnit
 			grdOutput.Rows(52).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_MGA).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_MGA).ComponentMetricUnit
 			' Neomycin_Base at row 53 switches units. Rabon at row 54 always uses the metric unit.
-			If cProgramSettings.CurrentUnit = mGlobal.Units.English Then
+			If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
 				grdOutput.Rows(53).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Neomycin_Base).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Neomycin_Base).ComponentEnglishUnit
 			Else
 				grdOutput.Rows(53).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Neomycin_Base).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Neomycin_Base).ComponentMetricUnit
@@ -176,7 +176,7 @@ Partial Public Class frmComposites
 			grdOutput.Rows(54).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Rabon).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Rabon).ComponentMetricUnit
 			' Tilmicosin and Zilpaterol switch units together at rows 55 and 56. Both branches
 			' must keep that pair of rows.
-			If cProgramSettings.CurrentUnit = mGlobal.Units.English Then
+			If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
 				grdOutput.Rows(55).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Tilmicosin).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Tilmicosin).ComponentEnglishUnit
 				grdOutput.Rows(56).Cells(msOutPut_Col4).Value = cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Zilpaterol).ComponentName & cChemicalComponent.Additives_ChemicalComponents(cChemicalCompEnum.ADDITIVES_Zilpaterol).ComponentEnglishUnit
 			Else

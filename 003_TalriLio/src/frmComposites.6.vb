@@ -274,9 +274,9 @@ Partial Public Class frmComposites
                         ' Percent values are calculated on the dry matter basis before the
                         ' conversion to as fed. The chemical components are then worked out from
                         ' the converted values, so this order must be kept.
-                        moMasterComposites.CalculationMode = cComposite_Master.CalculationAsPer.AS_DM
+                        moMasterComposites.CalculationMode = cComposite_Master.CalculationAsPer.AsDM
                         moMasterComposites.CalculatePercentValues(miCompIndex)
-                        moMasterComposites.DoConversion(cComposite_Master.CalculationAsPer.AS_FED)
+                        moMasterComposites.DoConversion(cComposite_Master.CalculationAsPer.AsFed)
                         moMasterComposites.CalculateChemicalComponents()
                         Dim sngCompositeDM As Single
                         sngCompositeDM = moMasterComposites.CompositeChemicalComponent_DM(miCompIndex).General_DM
@@ -557,5 +557,41 @@ Partial Public Class frmComposites
     End Sub
 
 #End Region
+
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFile()
+        Try
+            Me.Text = GetLangString(180)
+            lblProductType.Text = "* " & GetLangString(1009)
+            lblCompCodeToDisplay.Text = "* " & GetLangString(462)
+            lblComposition.Text = "* " & GetLangString(433)
+            lblSelectMill.Text = "* " & GetLangString(1010)
+            optDisplayAsFed.Text = GetLangString(1011)
+            optAsDM.Text = GetLangString(397)
+            lblDisplayValue.Text = "  " & GetLangString(1012)
+            chkSetAmount.Text = GetLangString(1013)
+            chkEditPrice.Text = GetLangString(1014)
+            chkIsLocked.Text = GetLangString(1015)
+            mnuNewComposite.Text = GetLangString(1016)
+            mnuDelete.Text = GetLangString(1017)
+            mnuCompositeAnalysisRpt.Text = GetLangString(167)
+            mnuExport.Text = GetLangString(1018)
+            mnuImport.Text = GetLangString(1019)
+            mnuCancel.Text = GetLangString(914)
+            grpInputOutput.Text = GetLangString(1020)
+            tabPageFeeds.Text = GetLangString(1021)
+            lblMill.Text = GetLangString(93)
+            lblFeed_Type.Text = GetLangString(4)
+            lblSearchFor.Text = GetLangString(956)
+            tabPageOutput.Text = GetLangString(1022)
+            optBoth.Text = GetLangString(1023)
+            optMacroNutrients.Text = GetLangString(1024)
+            optVitamines.Text = GetLangString(1025)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
 
 End Class

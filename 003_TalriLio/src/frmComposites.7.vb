@@ -348,7 +348,7 @@ Partial Public Class frmComposites
         If optAsDM.Checked = True Then
             ' No composite may be loaded yet. The price is refreshed either way.
             If moMasterComposites Is Nothing = False Then
-                moMasterComposites.CalculationMode = cComposite_Master.CalculationAsPer.DryMatter
+                moMasterComposites.CalculationMode = cComposite_Master.CalculationAsPer.AsDM
                 Call AssignFeedDataToScreen(miCompIndex)
             End If
             Call DisplayPrice()
@@ -615,8 +615,8 @@ Partial Public Class frmComposites
                         moMasterComposites.CalculationMode = cComposite_Master.CalculationAsPer.AsFed
                         moMasterComposites.DoConversion(cComposite_Master.CalculationAsPer.AsFed)
                         moMasterComposites.CalculateFeedAmount(miCompIndex)
-                        moMasterComposites.CalculationMode = cComposite_Master.CalculationAsPer.DryMatter
-                        moMasterComposites.DoConversion(cComposite_Master.CalculationAsPer.DryMatter)
+                        moMasterComposites.CalculationMode = cComposite_Master.CalculationAsPer.AsDM
+                        moMasterComposites.DoConversion(cComposite_Master.CalculationAsPer.AsDM)
                         moMasterComposites.CalculateFeedAmount(miCompIndex)
                         moMasterComposites.CalculateChemicalComponents()
                         AssignDataToScreen(miCompIndex)

@@ -161,6 +161,31 @@ Public Class frmDatabaseSettings
 
     End Sub
 
+    Private Sub SetText()
+        Me.Text = GetLangString(905)
+        grpDatabase.Text = GetLangString(296)
+        rdbAccess.Text = GetLangString(292)
+        grpAccess.Text = GetLangString(292)
+        rdbSQLServer.Text = GetLangString(916)
+        grpSQLServer.Text = GetLangString(916)
+        lblDatabasePath.Text = GetLangString(917)
+        lblInitDatabasePath.Text = GetLangString(917)
+        lblInitDatabaseName.Text = GetLangString(918)
+        lblSQLDatabaseName.Text = GetLangString(918)
+        optInitializeDatabase.Text = GetLangString(919)
+        optStartupDatabase.Text = GetLangString(920)
+        optSampleDatabase.Text = GetLangString(921)
+        grpExpressEdition.Text = GetLangString(922)
+        grpTrustedConnection.Text = GetLangString(923)
+        optExpress_YesOption.Text = GetLangString(924)
+        optTrusted_YesOption.Text = GetLangString(924)
+        optExpress_NoOption.Text = GetLangString(925)
+        optTrusted_NoOption.Text = GetLangString(925)
+        lblSQLUserName.Text = GetLangString(926)
+        lblSQLUserPassword.Text = GetLangString(40)
+        lblSQLServerName.Text = GetLangString(927)
+    End Sub
+
 #End Region
 
 #Region "ControlStatus_DatabaseSelection_Changed"

@@ -139,4 +139,17 @@ Public Class frmDateDialog
             moexception.HandleException(ex)
         End Try
     End Sub
+    ''' <summary>
+    ''' Sets the tooltips of the image buttons from the language file.
+    ''' </summary>
+    Private Sub setToolTips()
+        Dim oToolTip As New ToolTip
+        Try
+            oToolTip.SetToolTip(btnAccept, GetLangString(1026))
+            oToolTip.SetToolTip(btnClose, GetLangString(1027))
+        Catch ex As Exception
+            moexception.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

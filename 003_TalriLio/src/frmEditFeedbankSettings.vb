@@ -465,4 +465,26 @@ Public Class frmEditFeedbankSettings
         End Try
     End Function
 
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFile()
+        Try
+            Me.Text = GetLangString(1028)
+            grpFeedbankSettings.Text = GetLangString(223)
+            chkCompanySpc.Text = GetLangString(1029)
+            chkReadOnly.Text = GetLangString(1030)
+            lblValidDays.Text = GetLangString(1031)
+            lblValid.Text = GetLangString(1032)
+            lblNoExpDate.Text = GetLangString(1033)
+            lblLstEdit.Text = GetLangString(1034)
+            lblCreatedDate.Text = GetLangString(1035)
+            lblFeedbankName.Text = GetLangString(1036)
+            lblSelectFile.Text = GetLangString(547)
+            grpFeedSettings.Text = GetLangString(1037)
+        Catch ex As Exception
+            moexception.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

@@ -252,4 +252,22 @@ Public Class frmEmailFeedbank
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFile()
+        Try
+            Me.Text = GetLangString(1038)
+            grpEmailFeedbank.Text = GetLangString(1038)
+            lblEmailId.Text = GetLangString(1039)
+            optSelected.Text = GetLangString(963)
+            optDefault.Text = GetLangString(789)
+            lblEmailTo.Text = GetLangString(1040)
+            lblEditedOn.Text = GetLangString(1034)
+            lblSelectFeedbank.Text = GetLangString(227)
+        Catch ex As Exception
+            moexception.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

@@ -554,11 +554,11 @@ Public Class frmExportComposite
                         ' XF1 exports ingredients as amounts rather than percentages; the other
                         ' formats keep the exporter's own setting.
                         .ExportIngAsPercent = False
-                        .TypeOfExport = LanriVex.mGlobal.ImportExportData.ExportXF1_compositeOnly
+                        .TypeOfExport = LanriVex.mGlobal.ImportExportData.XF1
                     ElseIf Me.optXML.Checked Then
-                        .TypeOfExport = LanriVex.mGlobal.ImportExportData.ExportXML_compositeOnly
+                        .TypeOfExport = LanriVex.mGlobal.ImportExportData.XML
                     ElseIf Me.optTAGS.Checked Then
-                        .TypeOfExport = LanriVex.mGlobal.ImportExportData.ExportTAGS_compositeOnly
+                        .TypeOfExport = LanriVex.mGlobal.ImportExportData.TAGS
                     End If
 
                     .MasterComposites = moMasterComposite
@@ -674,5 +674,24 @@ Public Class frmExportComposite
     End Sub
 #End Region
 
+
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLangugeFile()
+        Try
+            Me.Text = GetLangString(1018)
+            grpSelectFormat.Text = GetLangString(1041)
+            lblExportType.Text = GetLangString(1042)
+            grpCompositeSelection.Text = GetLangString(1043)
+            lblSelectMill.Text = "* " & GetLangString(1010)
+            lblComposite.Text = "* " & GetLangString(550)
+            optSelectComposites.Text = GetLangString(1044)
+            optAllComposites.Text = GetLangString(1045)
+            lblSelectFile.Text = GetLangString(660)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
 
 End Class

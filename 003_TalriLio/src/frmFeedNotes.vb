@@ -126,4 +126,16 @@ Public Class frmFeedNotes
             moException.HandleException(ex)
         End Try
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFile()
+        Try
+            Me.Text = GetLangString(775)
+            lblNote.Text = GetLangString(691)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

@@ -104,7 +104,7 @@ Partial Public Class frmFeedbankReport
                                 If moReport.StartSection(moReport.Sections(l).Name) Then
 
                                     Select Case moReport.Sections(l).Type
-                                        Case EnumSectionType.Table
+                                        Case EnumSectionType.ValueOnNextRow
                                             ' Uses the combo index as the format index, so the
                                             ' combo's item order must match moReportFormat's
                                             ' format order.
@@ -139,7 +139,7 @@ Partial Public Class frmFeedbankReport
                                             moReport.CurrentSection.Columns(0).HeaderText = moReportFormat.FeedDetailsToShowInReport(iUserFeedbankSelIndex, 0)
                                             moReport.CurrentSection.Columns(0).Width = "6"
 
-                                            moReport.CurrentSection.Columns(0).DetailAlignment = PriroZo.mCommonGlobals.Alignments.AlignLeft
+                                            moReport.CurrentSection.Columns(0).DetailAlignment = PriroZo.mCommonGlobals.Alignments.LeftAlign
                                             c = 0
                                             ' One report row per feed. Row i of the report is
                                             ' filled from feed i.
@@ -155,7 +155,7 @@ Partial Public Class frmFeedbankReport
                                             Me.lblStatus.Text = ""
                                             oStatusStrip.Refresh()
 
-                                        Case EnumSectionType.Text
+                                        Case EnumSectionType.ValueOnSameRow
                                             Select Case moReport.Sections(l).Name
                                                 Case msSection_UserFeedbankRptHeader
                                                     moReport.RenderObjects.Add(oTextElement)
@@ -663,4 +663,13 @@ Partial Public Class frmFeedbankReport
 
         End Try
     End Sub
+    Private Sub LoadFromLaguageFile()
+        Me.Text = GetLangString(495)
+        oPageComponents.Text = GetLangString(971)
+        oPageDisplay.Text = GetLangString(972)
+        grpReportFormat.Text = GetLangString(973)
+        lblSelectRptFormat.Text = GetLangString(974)
+        lblSelectFeedbanks.Text = GetLangString(964)
+    End Sub
+
 End Class

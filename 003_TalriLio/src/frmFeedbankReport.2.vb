@@ -66,7 +66,7 @@ Partial Public Class frmFeedbankReport
             With oFeedTypes
                 ' If the lookup fails or returns no feed types, the grid stays empty and no "All"
                 ' row is added.
-                If .GetFeedTypes = True Then
+                If .GetFeedTypes(True) = True Then
                     If .NoOfFeedTypes >= 1 Then
 
                         ' Inserting a new blank row in the grid

@@ -9,7 +9,6 @@ Partial Public Class frmFeedbankReport
     ''' Holds the feeds whose component values are copied into the grid. It must be loaded before
     ''' filling; a Nothing value is caught and reported as a failed fill.
     ''' </summary>
-    Private Property moUserFeedbank As LanriVex.cFeed_UserFeedBank
 #End Region
 
 

@@ -54,6 +54,28 @@ Partial Public Class frmFeedbankReport
     Private Const miRowIndex_FeedName As Integer = 1
     Private Const miRowIndex_SourceID As Integer = 2
     Private Const miRowIndex_PlantCode As Integer = 3
+    ''' <summary>
+    ''' Language ids of the feed type names, the same as the user feedbank form uses.
+    ''' </summary>
+    Private Const LANG_STRING_ALL As Integer = 100
+    Private Const LANG_STRING_FAT As Integer = 104
+    Private Const LANG_STRING_COMPOSITES As Integer = 813
+    Private Const LANG_STRING_ADDITIVES As Integer = 870
+    Private Const LANG_STRING_AMINOACID As Integer = 871
+    Private Const LANG_STRING_ANIMALPROTEIN As Integer = 872
+    Private Const LANG_STRING_COMMERCIALFAT As Integer = 873
+    Private Const LANG_STRING_COMMERCIALMV As Integer = 874
+    Private Const LANG_STRING_COMMERCIALPROTEIN As Integer = 875
+    Private Const LANG_STRING_ENERGY As Integer = 876
+    Private Const LANG_STRING_GRAINTYPEFORAGE As Integer = 877
+    Private Const LANG_STRING_HAYFORAGE As Integer = 878
+    Private Const LANG_STRING_MINVIT As Integer = 879
+    Private Const LANG_STRING_PLANTPROTEIN As Integer = 880
+    Private Const LANG_STRING_TROPICALENERGY As Integer = 881
+    Private Const LANG_STRING_TROPICALGRAINFORAGE As Integer = 882
+    Private Const LANG_STRING_TROPICALHAYCROPFORAGE As Integer = 883
+    Private Const LANG_STRING_TROPICALPROTEIN As Integer = 884
+    Private Const LANG_STRING_CALFLF As Integer = 885
 
     Public Sub New()
         InitializeComponent()

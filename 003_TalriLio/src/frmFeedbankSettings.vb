@@ -346,4 +346,23 @@ Public Class frmFeedbankSettings
             moexception.HandleException(ex)
         End Try
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadLanguageSettings()
+        Try
+            Me.Text = GetLangString(223)
+            grpFeedbankSettings.Text = GetLangString(223)
+            chkCompanySpc.Text = GetLangString(1029)
+            chkReadOnly.Text = GetLangString(1030)
+            lblValidDays.Text = GetLangString(1031)
+            lblNoExpDate.Text = GetLangString(1033)
+            grpFeedSettings.Text = GetLangString(1046)
+            grpImportAnalysis.Text = GetLangString(232)
+            chkSugar.Text = GetLangString(1047)
+        Catch ex As Exception
+            moexception.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

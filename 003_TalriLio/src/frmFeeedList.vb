@@ -435,7 +435,7 @@ Public Class frmFeeedList
                 .FeedSearchString = txtSearchFor.Text
                 .FeedTypesToGetFeed = oFeedTypes
                 .MillIDsToGetFeed = oMillIDs
-                .SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.All
+                .SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromMasterFeedbank
                 .IsChemicalComponentRequired = False
 
                 If .GetFeedDetails Then bResult = True
@@ -2264,6 +2264,25 @@ Public Class frmFeeedList
             moException.HandleException(ex)
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFile()
+        Try
+            Me.Text = GetLangString(235)
+            tabPageFeeds.Text = GetLangString(1021)
+            lblMill.Text = GetLangString(93)
+            lblFeed_Type.Text = GetLangString(4)
+            lblSearchFor.Text = GetLangString(956)
+            grpInputOutput.Text = GetLangString(1020)
+            lblSelectFeedList.Text = GetLangString(547)
+            mnuNewFeedList.Text = GetLangString(235)
+            mnuCancel.Text = GetLangString(914)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
     End Sub
 
 End Class

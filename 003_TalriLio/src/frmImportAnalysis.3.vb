@@ -302,6 +302,71 @@ Partial Public Class frmImportAnalysis
         End Try
     End Function
 
+    ''' <summary>
+    ''' The groups below share one pass. A row whose tag names a key of the group (a
+    ''' cConstantsChemcalComponents property whose name starts with sGroupPrefix) gets the value of
+    ''' the cFeedChemicalComponent property of the same name, then its difference. A key with no
+    ''' property of that name is left out.
+    ''' </summary>
+    Private Function DisplayChemcicalComponentValues_Group(ByVal iColumnIndex As Integer, ByVal oChemicalComp As LanriVex.cFeedChemicalComponent, ByVal sGroupPrefix As String) As Boolean
+        Dim bReturnValue As Boolean = False
+        Dim sText As String
+        Dim oProperty As Reflection.PropertyInfo
+        Try
+            For iRow As Integer = 0 To grdFeedsImported.RowCount - 1
+                sText = Split(CStr(grdFeedsImported.Rows(iRow).Tag), "|")(1).Trim.ToUpper
+                For Each oKey As Reflection.PropertyInfo In GetType(cConstantsChemcalComponents).GetProperties()
+                    If oKey.Name.StartsWith(sGroupPrefix & "_") AndAlso CStr(oKey.GetValue(Nothing, Nothing)).Trim.ToUpper = sText Then
+                        oProperty = GetType(LanriVex.cFeedChemicalComponent).GetProperty(oKey.Name)
+                        If oProperty IsNot Nothing Then
+                            grdFeedsImported.Rows(iRow).Cells(iColumnIndex).Value = oProperty.GetValue(oChemicalComp, Nothing)
+                            CalculateDifferenceInPercent(iRow)
+                        End If
+                        Exit For
+                    End If
+                Next
+            Next
+            bReturnValue = True
+        Catch ex As Exception
+            Me.moException.HandleException(ex)
+        Finally
+            DisplayChemcicalComponentValues_Group = bReturnValue
+        End Try
+    End Function
+
+    Private Function DisplayChemcicalComponentValues_IDS(iColumnIndex As Integer, oChemicalComp As LanriVex.cFeedChemicalComponent) As Boolean
+        Return DisplayChemcicalComponentValues_Group(iColumnIndex, oChemicalComp, "IDS")
+    End Function
+
+    Private Function DisplayChemcicalComponentValues_Rates(iColumnIndex As Integer, oChemicalComp As LanriVex.cFeedChemicalComponent) As Boolean
+        Return DisplayChemcicalComponentValues_Group(iColumnIndex, oChemicalComp, "Rates")
+    End Function
+
+    Private Function DisplayChemcicalComponentValues_AA(iColumnIndex As Integer, oChemicalComp As LanriVex.cFeedChemicalComponent) As Boolean
+        Return DisplayChemcicalComponentValues_Group(iColumnIndex, oChemicalComp, "AA")
+    End Function
+
+    Private Function DisplayChemcicalComponentValues_Minerals(iColumnIndex As Integer, oChemicalComp As LanriVex.cFeedChemicalComponent) As Boolean
+        Return DisplayChemcicalComponentValues_Group(iColumnIndex, oChemicalComp, "Mineral")
+    End Function
+
+    Private Function DisplayChemcicalComponentValues_Vitamins(iColumnIndex As Integer, oChemicalComp As LanriVex.cFeedChemicalComponent) As Boolean
+        Return DisplayChemcicalComponentValues_Group(iColumnIndex, oChemicalComp, "Vit")
+    End Function
+
+    Private Function DisplayChemcicalComponentValues_BioAvails(iColumnIndex As Integer, oChemicalComp As LanriVex.cFeedChemicalComponent) As Boolean
+        Return DisplayChemcicalComponentValues_Group(iColumnIndex, oChemicalComp, "BioAvails")
+    End Function
+
+    Private Function DisplayChemcicalComponentValues_FAT(iColumnIndex As Integer, oChemicalComp As LanriVex.cFeedChemicalComponent) As Boolean
+        Return DisplayChemcicalComponentValues_Group(iColumnIndex, oChemicalComp, "FAT")
+    End Function
+
+    Private Function DisplayChemcicalComponentValues_IDFAs(iColumnIndex As Integer, oChemicalComp As LanriVex.cFeedChemicalComponent) As Boolean
+        Return DisplayChemcicalComponentValues_Group(iColumnIndex, oChemicalComp, "IDFA")
+    End Function
+
 #End Region
+
 
 End Class

@@ -10,7 +10,6 @@ Partial Public Class frmImportAnalysis
     ''' This must be set before the form loads. If it is Nothing, the imported-feed list stays
     ''' empty.
     ''' </summary>
-    Private Property moImportAnalysis As cImportFeedAnalysis
 
 #Region "Fill Chemical Composition For Selected Values"
 
@@ -347,7 +346,6 @@ Partial Public Class frmImportAnalysis
     Private Function TransferValues() As Boolean
         Dim bOk As Boolean = False
         Dim OSelectedChemicalComp As cFeedChemicalComponent
-        Dim oMasterDefnList As cFeedList
         Dim sSelectedFeed As String
         Dim sMFeedDesc As String
 
@@ -357,7 +355,14 @@ Partial Public Class frmImportAnalysis
 
         Try
             If cboMasterFeeds.SelectedIndex <> -1 Then
-
+                ' Grid row i holds imported component i, so each Transfer tick goes back under the
+                ' component's own index and group.
+                For iRow As Integer = 0 To grdFeedsImported.RowCount - 1
+                    moImportAnalysis(cboImportedFeed.SelectedIndex, iRow, moImportAnalysis.ImportedChemicalComponentGroup(cboImportedFeed.SelectedIndex, iRow)) = CBool(grdFeedsImported.Rows(iRow).Cells(msGridCol_Transfer).Value)
+                Next
+                moImportAnalysis.MasterFeeds = moMasterFeeds
+                bOk = moImportAnalysis.TransferValuesToMasterFeed(cboMasterFeeds.SelectedIndex, cboImportedFeed.SelectedIndex)
+                If Not bOk Then MessageBox.Show(moImportAnalysis.ErrorMessage, gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         Catch ex As Exception
             moException.HandleException(ex)
@@ -462,6 +467,247 @@ Partial Public Class frmImportAnalysis
         Catch ex As Exception
             moException.HandleException(ex)
         End Try
+    End Sub
+
+    Private Function GetMaterFeeds() As Boolean
+        Dim bReturnValue As Boolean = False
+        Try
+            ' The values are compared and transferred here, so the chemical components are loaded
+            ' with the feeds.
+            moMasterFeeds = New cFeed_Master
+            With moMasterFeeds
+                .IsChemicalComponentRequired = True
+                .SourceToGetFeeds = SourceForFeed.FromMasterFeedbank
+                bReturnValue = .GetFeedDetails
+                If Not bReturnValue Then
+                    MessageBox.Show(.ErrorMessage, gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
+            End With
+        Catch ex As Exception
+            bReturnValue = False
+            moException.HandleException(ex)
+        Finally
+            GetMaterFeeds = bReturnValue
+        End Try
+    End Function
+
+    Private Sub LoadFromLanguageFile()
+        Me.Text = GetLangString(966)
+        grpImportedFeedDetails.Text = GetLangString(966)
+        grpSearchInGrid.Text = GetLangString(954)
+        lblSearchFor.Text = GetLangString(956)
+        lblMasterFeeds.Text = GetLangString(967)
+        lblImportedFeeds.Text = GetLangString(968)
+        grpLabSampleDetails.Text = GetLangString(969)
+        lblLab.Text = GetLangString(713)
+        lblLabSampleID.Text = GetLangString(714)
+        lblSubmissionDate.Text = GetLangString(970)
+    End Sub
+
+    Private Sub mnuLoadAnalysis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLoadAnalysis.Click
+        Try
+            ' A file handed over by the opener is loaded first; every later load asks for a file.
+            If msFileToImport = "" Then msFileToImport = SelectAnalysisFile()
+            If msFileToImport <> "" Then
+                If moImportAnalysis Is Nothing Then moImportAnalysis = New cImportFeedAnalysis
+                moImportAnalysis.FileToImport = msFileToImport
+                msFileToImport = ""
+                If moImportAnalysis.LoadAnalysisFile() Then
+                    FillImportedFeed()
+                    MakeControlEnableDisable(True)
+                    SetButtonStatus(True, False, True, True)
+                Else
+                    MessageBox.Show(moImportAnalysis.ErrorMessage, gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End If
+            End If
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' One grid row per component of the chosen imported feed, in the feed's own order, so row i
+    ''' is component i when the Transfer ticks are handed back. The row tag is "group|name"; the
+    ''' library names its groups with its texts 28 (General) to 40 (Optimize), which become this
+    ''' program's 101 to 113 that DisplayChemcicalComponentValues_General selects on.
+    ''' </summary>
+    Private Sub cboImportedFeed_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboImportedFeed.SelectedIndexChanged
+        Dim iFeed As Integer = cboImportedFeed.SelectedIndex
+        Dim iComp As Integer = 0
+        Dim iGroup As Integer = 0
+        Dim iRow As Integer = 0
+        Dim sGroup As String = ""
+        Try
+            grdFeedsImported.Rows.Clear()
+            If iFeed >= 0 Then
+                For iComp = 0 To moImportAnalysis.NoOfChemicalComponenets(iFeed) - 1
+                    sGroup = moImportAnalysis.ImportedChemicalComponentGroup(iFeed, iComp)
+                    For iGroup = 0 To 12
+                        If sGroup = LanriVex.mGlobal.GetLangString(28 + iGroup) Then
+                            sGroup = GetLangString(101 + iGroup)
+                            Exit For
+                        End If
+                    Next
+                    iRow = grdFeedsImported.Rows.Add()
+                    With grdFeedsImported.Rows(iRow)
+                        .Tag = sGroup & "|" & moImportAnalysis.ImportedChemicalComponent(iFeed, iComp)
+                        .Cells(msGridCol_ChemCompName).Value = moImportAnalysis.ImportedChemicalComponent(iFeed, iComp)
+                        .Cells(msGridCol_ImportedValues).Value = moImportAnalysis.ImportedChemicalComponentValue(iFeed, iComp)
+                    End With
+                Next
+                txtLab.Text = moImportAnalysis.ImportedAnalysisFeedLab(iFeed)
+                txtLabSampleID.Text = moImportAnalysis.ImportedAnalysisFeedLabSampleID(iFeed)
+                txtSubmissionDate.Text = moImportAnalysis.ImportedAnalysisSampleSubmissionDate(iFeed).ToShortDateString
+            End If
+            cboMasterFeeds_SelectedIndexChanged(sender, e)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the chosen master feed beside the imported values; Accept is then open for the
+    ''' transfer of the ticked rows.
+    ''' </summary>
+    Private Sub cboMasterFeeds_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboMasterFeeds.SelectedIndexChanged
+        Try
+            For Each oRow As DataGridViewRow In grdFeedsImported.Rows
+                oRow.Cells(msGridCol_MasterFeedValues).Value = Nothing
+                oRow.Cells(msGridCol_Varation).Value = Nothing
+                oRow.Cells(msGridCol_Transfer).Value = False
+            Next
+            If cboMasterFeeds.SelectedIndex >= 0 And grdFeedsImported.RowCount > 0 Then
+                DisplayChemcicalComponentValues(grdFeedsImported.Columns(msGridCol_MasterFeedValues).Index, moMasterFeeds.FeedChemicalComponent(cboMasterFeeds.SelectedIndex))
+            End If
+            ChangeStatus(False)
+            btnAccept.Enabled = (cboMasterFeeds.SelectedIndex >= 0 And grdFeedsImported.RowCount > 0)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub btnAccept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAccept.Click
+        Try
+            If TransferValues() Then ChangeStatus(False)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
+        Me.Close()
+    End Sub
+
+    Private Sub mnuCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCancel.Click
+        ' Filling both columns again drops the changed ticks.
+        cboImportedFeed_SelectedIndexChanged(sender, e)
+    End Sub
+
+    Private Sub mnuPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPrint.Click
+        Dim i As Integer = 0
+        Dim iRow As Integer = 0
+        Dim iGridRow As Integer = 0
+        Try
+            moReport = New ElsaNix.cReport
+            moReport.ApplicationName = "JALNENEX"
+            moReport.ReportType = "ImportAnalysisRpt"
+            moReport.ViewReport = False
+            ElsaNix.cReport.ReportIcon = Me.Icon
+            ElsaNix.cReport.ReportCaption = GetLangString(966)
+            If moReport.ReadReport AndAlso moReport.StartReport Then
+                ' The detail section gets one row per grid row: component, imported value, master
+                ' value and difference, as shown.
+                For i = 0 To moReport.Sections.Count - 1
+                    If moReport.StartSection(moReport.Sections(i).Name) Then
+                        Select Case moReport.Sections(i).Name
+                            Case msSection_ImportAnalysisDetails
+                                For iGridRow = 0 To grdFeedsImported.RowCount - 1
+                                    iRow = moReport.CurrentSection.AddRow
+                                    For iCol As Integer = 0 To 3
+                                        moReport.CurrentSection.CellValue(iCol + 1, iRow) = grdFeedsImported.Rows(iGridRow).Cells(iCol).FormattedValue
+                                    Next
+                                Next
+                            Case msSection_ImpFeed
+                                moReport.CurrentSection.CellValue(1) = cboImportedFeed.Text
+                            Case msSection_MstFeed
+                                moReport.CurrentSection.CellValue(1) = cboMasterFeeds.Text
+                            Case msSection_ImpAnalysisRptHeader, msSection_RptHeader
+                                moReport.CurrentSection.CellValue(1) = GetLangString(966)
+                            Case msSection_RptFooter
+                                moReport.CurrentSection.CellValue(1) = Now.ToShortDateString
+                        End Select
+                        moReport.EndSection()
+                    End If
+                Next
+                If moReport.EndReport Then moReport.PrintReport()
+            End If
+            If moReport.ErrorMessage <> "" Then MessageBox.Show(moReport.ErrorMessage, gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub btnSearchInGrid_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearchInGrid.Click
+        Try
+            ' The search matches grid cells against a table of the component column, which is
+            ' column 0 in both.
+            moDataTable = New DataTable
+            moDataTable.Columns.Add(msGridCol_ChemCompName)
+            For Each oRow As DataGridViewRow In grdFeedsImported.Rows
+                moDataTable.Rows.Add("" & oRow.Cells(msGridCol_ChemCompName).Value)
+            Next
+            moSearch = New cSearch
+            With moSearch
+                .SourceSortedColumn = msGridCol_ChemCompName
+                .SourceSortedColumnIndex = 0
+                .SourceSortedOrder = "ASC"
+                .SourceDataTable = moDataTable
+                .SourceGrid = grdFeedsImported
+                .GetDataTableFirstRow(txtSearchForInGrid.Text.Trim)
+                btnNext.Enabled = .SearchNext
+            End With
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
+        Try
+            moSearch.GetDataTableNextRow()
+            btnNext.Enabled = moSearch.SearchNext
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub txtSearchForInGrid_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSearchForInGrid.TextChanged
+        ' Next never goes on with a search made for other text.
+        btnSearchInGrid.Enabled = (txtSearchForInGrid.Text.Trim <> "")
+        btnNext.Enabled = False
+    End Sub
+
+    ''' <summary>
+    ''' The import writes its faults to the application log, which is shown here.
+    ''' </summary>
+    Private Sub btnViewLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnViewLog.Click
+        Dim oLog As cLogDetails = Nothing
+        Try
+            oLog = New cLogDetails
+            oLog.AppendToFile = False
+            oLog.LogFileName = cInit.LogFilePath
+            oLog.ApplicationName = "JALNENEX"
+            oLog.AppProcessType = cLogDetails.ProcessType.Other
+            oLog.ShowLogFile()
+        Catch ex As Exception
+            moException.HandleException(ex)
+        Finally
+            oLog = Nothing
+        End Try
+    End Sub
+
+    Private Sub moImportAnalysis_DisplayMessage(ByVal sMessage As String) Handles moImportAnalysis.DisplayMessage
+        lblStatus.Text = sMessage
+        oStatusStrip.Refresh()
     End Sub
 
 End Class

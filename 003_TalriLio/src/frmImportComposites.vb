@@ -444,7 +444,7 @@ Public Class frmImportComposites
             ' missing-feeds dialog.
             If moMasterFeeds Is Nothing Then
                 moMasterFeeds = New LanriVex.cFeed_Master()
-                moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.GetAllFeeds
+                moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromMasterFeedbank
                 moMasterFeeds.GetFeedDetails()
             End If
 
@@ -946,5 +946,22 @@ Public Class frmImportComposites
     End Sub
 
 #End Region
+
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFormLanguageFile()
+        Try
+            Me.Text = GetLangString(1019)
+            lnkMissingFeeds.Text = GetLangString(1048)
+            lblSelectType.Text = GetLangString(1042)
+            lblPriceUnit.Text = GetLangString(1049)
+            lblSelectPrice.Text = GetLangString(555)
+            lnkMatchinFeed.Text = GetLangString(1050)
+            chkImportPrices.Text = GetLangString(1051)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
 
 End Class

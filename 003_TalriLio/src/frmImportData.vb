@@ -1116,7 +1116,7 @@ Public Class frmImportData
                                 moLog.ImportExportFileName = Me.lblSelectedFile.Text
                                 'process type 
                                 'using enum 
-                                moLog.AppProcessType = LanriVex.cLogDetails.ProcessType.PriceImport
+                                moLog.AppProcessType = LanriVex.cLogDetails.ProcessType.Import
                                 'called log file to store 
                                 moLog.LogFileName = LanriVex.cInit.ApplicationPath & "\ImportFeeds.Log"
                                 btnViewLog.Visible = True
@@ -1192,7 +1192,7 @@ Public Class frmImportData
                     moLog.ImportExportFileName = Me.lblSelectedFile.Text
                     'process type 
                     'using enum 
-                    moLog.AppProcessType = LanriVex.cLogDetails.ProcessType.PriceImport
+                    moLog.AppProcessType = LanriVex.cLogDetails.ProcessType.Import
                     'called log file to store 
                     moLog.LogFileName = LanriVex.cInit.ApplicationPath & "\ImportFeeds.Log"
                     btnViewLog.Visible = True
@@ -2039,7 +2039,7 @@ Public Class frmImportData
             moMasterFeeds = New LanriVex.cFeed_Master
             If Not moMasterFeeds Is Nothing Then
 
-                moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.MasterFeedName
+                moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromMasterFeedbank
 
                 If moMasterFeeds.GetFeedDetails = True Then
 
@@ -2257,7 +2257,7 @@ Public Class frmImportData
             moLog.AppendToFile = False
             moLog.ApplicationName = GetLangString(1)
             moLog.ImportExportFileName = Me.lblSelectedFile.Text
-            moLog.AppProcessType = LanriVex.cLogDetails.ProcessType.PriceImport
+            moLog.AppProcessType = LanriVex.cLogDetails.ProcessType.Import
             moLog.LogFileName = Application.StartupPath & "\ImportPriceLog"
             If ValidateFile() = True Then
                 If optCSV.Checked Then
@@ -2410,24 +2410,24 @@ Public Class frmImportData
         Try
             If nPrice <> 0 Then
                 Select Case uPricingUnit
-                    Case LanriVex.mGlobal.PricingUnit.US_Per_Metric_Ton
+                    Case LanriVex.mGlobal.PricingUnit.Unit_PerLb
                         ' For example, 100 gives 100 * 2000 / 0.907, about 220507.2.
                         iPriceConversionFactor = nPrice * psLbsInTon / psKGInTon
-                    Case LanriVex.mGlobal.PricingUnit.US_Per_US_Ton
+                    Case LanriVex.mGlobal.PricingUnit.Unit_Per100Lb
                         ' For example, 100 gives 100 / 100 * 2000 / 0.907, about 2205.07.
                         iPriceConversionFactor = nPrice / 100 * psLbsInTon / psKGInTon
-                    Case LanriVex.mGlobal.PricingUnit.Cents_Per_Metric_Ton
+                    Case LanriVex.mGlobal.PricingUnit.Unit_PerTon
                         ' For example, 100 gives 100 / 0.907, about 110.25.
                         iPriceConversionFactor = nPrice / psKGInTon
-                    Case LanriVex.mGlobal.PricingUnit.Cents_Per_US_Ton
+                    Case LanriVex.mGlobal.PricingUnit.Unit_PerKg
                         nConversionFactor = 1000
                         ' For example, 100 gives 100000.
                         iPriceConversionFactor = nPrice * nConversionFactor
-                    Case LanriVex.mGlobal.PricingUnit.Metric_Ton
+                    Case LanriVex.mGlobal.PricingUnit.Unit_Per100Kg
                         nConversionFactor = 1000
                         ' The net factor is 10, so 100 gives 1000.
                         iPriceConversionFactor = nPrice / 100 * nConversionFactor
-                    Case LanriVex.mGlobal.PricingUnit.Kg
+                    Case LanriVex.mGlobal.PricingUnit.Unit_PerTonne
                         nConversionFactor = 1
                         ' With a factor of 1 the price passes through unchanged.
                         iPriceConversionFactor = nPrice * nConversionFactor
@@ -2744,7 +2744,7 @@ Public Class frmImportData
             moMasterFeeds = New LanriVex.cFeed_Master
             If Not moMasterFeeds Is Nothing Then
 
-                moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.MasterFeedName
+                moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromMasterFeedbank
 
                 If moMasterFeeds.GetFeedDetails = True Then
 
@@ -2947,4 +2947,28 @@ Public Class frmImportData
         grdFeedsImported.Rows.Clear()
     End Sub
 #End Region
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLangFile()
+        Try
+            Me.Text = GetLangString(231)
+            grpSelectFormat.Text = GetLangString(1041)
+            lblSelectMappingFile.Text = GetLangString(1052)
+            lblMills.Text = GetLangString(226)
+            btnLoad.Text = GetLangString(1053)
+            lblImportPriceFromXML.Text = GetLangString(1054)
+            lblSelectPrice.Text = GetLangString(555)
+            lblSelectType.Text = GetLangString(1042)
+            grpImportedData.Text = GetLangString(231)
+            chkMatchedWithImportFile.Text = GetLangString(1055)
+            lblTransferToMills.Text = GetLangString(1056)
+            lnklblMissMatch.Text = GetLangString(1048)
+            lblImportedFeeds.Text = GetLangString(1057)
+            lblDate.Text = GetLangString(214)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

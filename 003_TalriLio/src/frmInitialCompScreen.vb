@@ -29,6 +29,15 @@ Public Class frmInitialCompScreen
             moexception.HandleException(myException)
         End Try
     End Sub
+    Private Sub LoadLanguageSettings()
+        Me.Text = GetLangString(933)
+        grpCompanyId.Text = GetLangString(928)
+        btnSetCompnayID.Text = GetLangString(929)
+        grpAdminInfo.Text = GetLangString(930)
+        lblAdminName.Text = GetLangString(932)
+        lblPassword.Text = GetLangString(40)
+        lblReEnterPwd.Text = GetLangString(931)
+    End Sub
     Private Function ValidatePassword() As Boolean
         'Compare both passwords
         Dim bRetValue As Boolean = False

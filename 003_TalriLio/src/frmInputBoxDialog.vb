@@ -24,6 +24,16 @@ Public Class frmInputBoxDialog
         AddHandler Me.Activated, AddressOf frmInputBoxDialog_Activated
     End Sub
 
+    ''' <summary>
+    ''' Shows the title, caption and input limit the caller set, and puts the cursor in the box.
+    ''' </summary>
+    Private Sub frmInputBoxDialog_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+        Me.Text = msTitle
+        lblInputLable.Text = msCaption
+        If miMaxLengthOfInput > 0 Then txtInputValue.MaxLength = miMaxLengthOfInput
+        txtInputValue.Focus()
+    End Sub
+
 #Region "Properties"
     Friend ReadOnly Property ReturnValue() As String
         Get

@@ -194,4 +194,18 @@ Public Class frmInputbox
 
         End Try
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadLanguageSettings()
+        Try
+            Me.Text = GetLangString(40)
+            lblPassword.Text = GetLangString(40)
+            btnOk.Text = GetLangString(913)
+            btnCancel.Text = GetLangString(914)
+        Catch ex As Exception
+            moexception.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

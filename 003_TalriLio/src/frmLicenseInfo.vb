@@ -86,6 +86,41 @@ Public Class frmLicenseInfo
 
     End Sub
 
+    ''' <summary>
+    ''' Asks the licence server about the stored licence and returns the days it has left: 0 when
+    ''' no licence is stored or the server refuses it. With no answer the stored expiry stands.
+    ''' </summary>
+    Public Function Check_License_on_Server(ByVal bOnline As Boolean) As Integer
+        Dim oResponse As clsLicense_Response = Nothing
+
+        DaysRemaining = 0
+        If IsNothing(Get_License_Info()) Then
+            Return DaysRemaining
+        End If
+
+        If bOnline And HaveInternetConnection() Then
+            oResponse = Post_Subcription_License(LicInfo.License, LicInfo.Email)
+        End If
+
+        If Not IsNothing(oResponse) Then
+            If oResponse.result = "success" Then
+                LicInfo.Subscription_Type = oResponse.subscription_type
+                Save_License_Info(LicInfo.License, LicInfo.Email, New Date(CInt(oResponse.exp_year), CInt(oResponse.exp_month), CInt(oResponse.exp_day)), If(oResponse.company, LicInfo.Company))
+            Else
+                Log_Message("Licence refused by the server: " & oResponse.reason)
+                Delete_License_Info()
+                Return DaysRemaining
+            End If
+        End If
+
+        License = LicInfo.License
+        Email = LicInfo.Email
+        ExpirationDate = New Date(LicInfo.ExpYear, LicInfo.ExpMonth, LicInfo.ExpDay)
+        DaysRemaining = LicInfo.NumLicenseDaysRemaining
+        Return DaysRemaining
+
+    End Function
+
     Private Sub btnOpenJALNENEXPortal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpenJALNENEXPortal.Click
 
         Dim sMsg As String = ""

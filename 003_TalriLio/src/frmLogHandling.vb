@@ -132,7 +132,6 @@ Public Class frmLogHandling
 
     Private Sub btnAccept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAccept.Click
         Dim loResult As DialogResult
-        Dim loLogDetailAttr As LanriVex.cUserLog.cLogItemDetails
         Dim CollSelection As Collection
         Dim iNoOfLinesDeleted As Integer = 0
 
@@ -195,4 +194,18 @@ Public Class frmLogHandling
     Private Sub dtpToDate_ValueChanged(sender As Object, e As EventArgs) Handles dtpToDate.ValueChanged
         btnAccept.Enabled = True
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFie()
+        Try
+            Me.Text = GetLangString(514)
+            grpDateSelection.Text = GetLangString(1004)
+            chkFromDate.Text = GetLangString(1005)
+            chkToDate.Text = GetLangString(1006)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

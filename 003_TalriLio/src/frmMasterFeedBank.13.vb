@@ -26,7 +26,7 @@ Partial Public Class frmMasterFeedbank
             ' calls do not see feeds added to the bank afterwards.
             If moFeedsData Is Nothing Then
                 With moMasterFeedToCheck
-                    .SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.MasterFeedBank
+                    .SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromMasterFeedbank
                     .IsChemicalComponentRequired = False
                     If .GetFeedDetails() = True Then
                         moFeedsData = .FeedsDataTable
@@ -200,17 +200,17 @@ Partial Public Class frmMasterFeedbank
             ' The search column is chosen by comparing the combo text with localized strings 8 and
             ' 9. Any other text searches no column.
             If cmbSearchIn.Text = GetLangString(8) Then
-                moMasterFeeds.SearchInColumn = LanriVex.mGlobal.SearchInColumn.NAME
+                moMasterFeeds.SearchInColumn = LanriVex.mGlobal.SearchInColumn.InFeedName
             ElseIf cmbSearchIn.Text = GetLangString(9) Then
-                moMasterFeeds.SearchInColumn = LanriVex.mGlobal.SearchInColumn.INGREDIENT_ID
+                moMasterFeeds.SearchInColumn = LanriVex.mGlobal.SearchInColumn.InSourceID
             Else
-                moMasterFeeds.SearchInColumn = LanriVex.mGlobal.SearchInColumn.NONE_SELECTED
+                moMasterFeeds.SearchInColumn = LanriVex.mGlobal.SearchInColumn.None
             End If
 
             moMasterFeeds.FeedSearchString = txtSearchFor.Text
             moMasterFeeds.FeedTypesToGetFeed = oFeedsDataTable
             moMasterFeeds.MillIDsToGetFeed = oMillIDsDataTable
-            moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.MasterFeedBank
+            moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromMasterFeedbank
 
             If moMasterFeeds.GetFeedDetails() = True Then
                 bSucceeded = True

@@ -168,7 +168,7 @@ Partial Public Class frmMasterFeedbank
         Try
             ' Users with viewer permission on permission slot 14 get no change tracking, and Save
             ' is not enabled for them.
-            If gsPermissions(14) <> EnumPermissionTypes.perViewer Then
+            If gsPermissions(14) <> 2 Then
                 ' Only the first change after a successful save does this work. mbChangesMade is
                 ' reset only in btnSave_Click when SaveFeeds returns True.
                 If Not mbChangesMade Then
@@ -213,7 +213,7 @@ Partial Public Class frmMasterFeedbank
         End Try
     End Sub
 
-    Private Sub grdMasterFeeds_RowHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub grdMasterFeeds_RowHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles grdMasterFeeds.RowHeaderMouseClick
         If e.Button = Windows.Forms.MouseButtons.Right Then
             ' The menu only appears when the right-clicked row is already part of the selection.
             ' Copy then works on the selected rows rather than the row under the cursor.
@@ -224,7 +224,7 @@ Partial Public Class frmMasterFeedbank
         End If
     End Sub
 
-    Private Sub mnuCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCopy.Click
         CreateSeletedRowsCollection(False)
         ' Paste is enabled only when the copy actually collected at least one row.
         If moSelectedGridViewRows.Count > 0 Then
@@ -234,7 +234,7 @@ Partial Public Class frmMasterFeedbank
     End Sub
 
 
-    Private Sub mnuPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPaste.Click
         ' The argument is False after a cut (Ctrl+X on the grid) and True after a copy. The paste
         ' controls stay enabled if the paste returns False, so the user can try again.
         If PasteSelectedRows(Not mbControlXPressedOnGrid) Then
@@ -243,12 +243,12 @@ Partial Public Class frmMasterFeedbank
         End If
     End Sub
 
-    Private Sub chklistMill_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chklistMill_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chklistMill.SelectedIndexChanged
         ' Every change to the mill selection saves immediately.
         SaveFeedsAfterChange()
     End Sub
 
-    Private Sub btnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Try
             ' State is reset only after a successful save. On failure mbChangesMade stays True, so
             ' the pending changes are still tracked.
@@ -264,17 +264,17 @@ Partial Public Class frmMasterFeedbank
         End Try
     End Sub
 
-    Private Sub btnSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSelectAll.Click
         SetButtonStatus(True)
     End Sub
 
-    Private Sub btnUnSelectall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnUnSelectall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUnSelectall.Click
         SetButtonStatus(False)
         btnPaste.Enabled = False
 
     End Sub
 
-    Private Sub btnSaveList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSaveList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveList.Click
         Dim bComposite As Boolean = False
         Dim moSaveList As SaveFileDialog = Nothing
         Dim mtSavingData As DataTable = Nothing

@@ -217,14 +217,14 @@ Partial Public Class frmMasterFeedbank
     ''' <summary>
     ''' Changing the search column goes through SaveFeedsAfterChange before anything else happens.
     ''' </summary>
-    Private Sub cmbSearchIn_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbSearchIn_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbSearchIn.SelectedIndexChanged
         SaveFeedsAfterChange()
     End Sub
     ''' <summary>
     ''' Every change to the search text goes through SaveFeedsAfterChange, so it runs once per
     ''' keystroke.
     ''' </summary>
-    Private Sub txtSearchFor_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtSearchFor_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtSearchFor.TextChanged
         SaveFeedsAfterChange()
     End Sub
     ''' <summary>

@@ -49,7 +49,7 @@ Partial Public Class frmMasterFeedbank
 #End Region
 
 #Region "Update Dates"
-    Private Sub btnUpdateDates_Click(sender As Object, e As EventArgs)
+    Private Sub btnUpdateDates_Click(sender As Object, e As EventArgs) Handles btnUpdateDates.Click
         Dim frmDateDialogBox As New frmDateDialog
         Dim sNewDate As String
         Dim sNewPriceLastUpdateDate As String

@@ -26,7 +26,6 @@ Partial Public Class frmMasterFeedbank
 
     Friend WithEvents mnuCopy As System.Windows.Forms.ToolStripMenuItem
 
-    Private Property moMasterFeeds As cFeed_Master
 
 
     ''' <summary>
@@ -34,7 +33,7 @@ Partial Public Class frmMasterFeedbank
     ''' editable column. Rows are matched to moMasterFeeds by the FeedIndex cell, not by grid
     ''' position.
     ''' </summary>
-    Private Sub grdMasterFeeds_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub grdMasterFeeds_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdMasterFeeds.CellContentClick
         Dim bAddMobileNotes As Boolean = False
 
         Try
@@ -193,7 +192,7 @@ Partial Public Class frmMasterFeedbank
     ''' <summary>
     ''' On entering a cell, rows marked "-1" become editable and read-only columns are skipped.
     ''' </summary>
-    Private Sub grdMasterFeeds_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub grdMasterFeeds_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdMasterFeeds.CellEnter
         Try
             ' If we are in a saved row (being edited) we can not
             ' set it back to a saved row unless we save again

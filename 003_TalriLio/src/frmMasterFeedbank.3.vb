@@ -35,7 +35,7 @@ Partial Public Class frmMasterFeedbank
     ''' matched to components only by column Name equal to ComponentName, so renaming either side
     ''' leaves the unit blank for that column.
     ''' </summary>
-    Private Sub grdMasterFeeds_CellMouseMove(sender As Object, e As DataGridViewCellMouseEventArgs)
+    Private Sub grdMasterFeeds_CellMouseMove(sender As Object, e As DataGridViewCellMouseEventArgs) Handles grdMasterFeeds.CellMouseMove
 
         Dim bFoundThat As Boolean = False
         Try
@@ -80,7 +80,7 @@ Partial Public Class frmMasterFeedbank
                             SetCounterStatus()
 
                             ' Any setting other than Metric_Units shows the English unit.
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 lblStatusUnit.Text = "     " & _
                                                      cChemicalComponent.General_ChemicalComponents.Item(iAux).ComponentMetricUnit
 
@@ -102,7 +102,7 @@ Partial Public Class frmMasterFeedbank
 
                             SetCounterStatus()
 
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 ' The AA group is indented with ten spaces, where the other groups
                                 ' use five.
                                 lblStatusUnit.Text = "          " & _
@@ -125,7 +125,7 @@ Partial Public Class frmMasterFeedbank
 
                             SetCounterStatus()
 
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 lblStatusUnit.Text = "     " & _
                                                      cChemicalComponent.Additives_ChemicalComponents.Item(iAux).ComponentMetricUnit
 
@@ -146,7 +146,7 @@ Partial Public Class frmMasterFeedbank
 
                             SetCounterStatus()
 
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 lblStatusUnit.Text = "     " & _
                                                      cChemicalComponent.BioAvails_ChemicalComponents.Item(iAux).ComponentMetricUnit
 
@@ -167,7 +167,7 @@ Partial Public Class frmMasterFeedbank
 
                             SetCounterStatus()
 
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 lblStatusUnit.Text = "     " & _
                                                      cChemicalComponent.CHO_ChemicalComponents.Item(iAux).ComponentMetricUnit
 
@@ -188,7 +188,7 @@ Partial Public Class frmMasterFeedbank
 
                             SetCounterStatus()
 
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 lblStatusUnit.Text = "     " & _
                                                      cChemicalComponent.FAT_ChemicalComponents.Item(iAux).ComponentMetricUnit
 
@@ -209,7 +209,7 @@ Partial Public Class frmMasterFeedbank
 
                             SetCounterStatus()
 
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 lblStatusUnit.Text = "     " & _
                                                      cChemicalComponent.IDs_CHO_PRT_ChemicalComponents.Item(iAux).ComponentMetricUnit
 
@@ -230,7 +230,7 @@ Partial Public Class frmMasterFeedbank
 
                             SetCounterStatus()
 
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 lblStatusUnit.Text = "     " & _
                                                      cChemicalComponent.IDs_FAs_ChemicalComponents.Item(iAux).ComponentMetricUnit
 
@@ -251,7 +251,7 @@ Partial Public Class frmMasterFeedbank
 
                             SetCounterStatus()
 
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 lblStatusUnit.Text = "     " & _
                                                      cChemicalComponent.MINERAL_ChemicalComponents.Item(iAux).ComponentMetricUnit
 
@@ -272,7 +272,7 @@ Partial Public Class frmMasterFeedbank
 
                             SetCounterStatus()
 
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 lblStatusUnit.Text = "     " & _
                                                      cChemicalComponent.Mycotoxin_ChemicalComponents.Item(iAux).ComponentMetricUnit
 
@@ -293,7 +293,7 @@ Partial Public Class frmMasterFeedbank
 
                             SetCounterStatus()
 
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 lblStatusUnit.Text = "     " & _
                                                      cChemicalComponent.PROTINE_ChemicalComponents.Item(iAux).ComponentMetricUnit
 
@@ -314,7 +314,7 @@ Partial Public Class frmMasterFeedbank
 
                             SetCounterStatus()
 
-                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Units) Then
+                            If (cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label) Then
                                 lblStatusUnit.Text = "     " & _
                                                      cChemicalComponent.VITAMINES_ChemicalComponents.Item(iAux).ComponentMetricUnit
 

@@ -45,11 +45,11 @@ Partial Public Class frmMasterFeedbank
                         ' group is checked in the order they appear below, and the last result is
                         ' kept.
                         If sNutName = General_ChemicalComponents(iI).ComponentName Then
-                            If grdRow.Cells(iCol).OwningColumn.Name = cConstantsChemcalComponents.General_Density Then
+                            If grdRow.Cells(iCol).OwningColumn.Name = LanriVex.cConstantsChemcalComponents.General_Density Then
                                 ' Density and vegetable fat are not checked against a general
                                 ' limit. The flag keeps the value from the previous column.
                                 Continue For
-                            ElseIf grdRow.Cells(iCol).OwningColumn.Name = cConstantsChemcalComponents.General_Vegetable_Fat Then
+                            ElseIf grdRow.Cells(iCol).OwningColumn.Name = LanriVex.cConstantsChemcalComponents.General_Vegetable_Fat Then
                                 Continue For
                             Else
                                 ' EditedFormattedValue is the cell's current formatted value,

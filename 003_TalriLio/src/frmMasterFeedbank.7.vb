@@ -8,7 +8,7 @@ Imports PriroZo
 Partial Public Class frmMasterFeedbank
     Inherits System.Windows.Forms.Form
 
-    Private Sub chklistFeedtype_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chklistFeedtype_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chklistFeedtype.SelectedIndexChanged
         ' Order matters: the All and the GetLangString(886) items are tested first because they
         ' overwrite other items' checks, and any other item falls to the last branch.
         If chklistFeedtype.SelectedItem = GetLangString(100) And chklistFeedtype.GetItemChecked(chklistFeedtype.SelectedIndex) Then

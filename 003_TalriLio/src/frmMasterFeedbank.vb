@@ -55,8 +55,60 @@ Partial Public Class frmMasterFeedbank
     Friend WithEvents btnSelectAll_FeedLocked As System.Windows.Forms.Button
     Friend WithEvents btnUnSelectAll_FeedLocked As System.Windows.Forms.Button
     Friend WithEvents lblStatusUnit As System.Windows.Forms.ToolStripStatusLabel
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents btnCopy As System.Windows.Forms.Button
+    Friend WithEvents btnSaveList As System.Windows.Forms.Button
+    Friend WithEvents grpFeedDetails As System.Windows.Forms.GroupBox
+    Friend WithEvents grpSearch As System.Windows.Forms.GroupBox
+    Friend WithEvents lblFeedType As System.Windows.Forms.Label
+    Friend WithEvents lblMill As System.Windows.Forms.Label
+    Friend WithEvents lblSearchFor As System.Windows.Forms.Label
+    Friend WithEvents lblSearchIn As System.Windows.Forms.Label
+    Friend WithEvents lblSearchInGrid As System.Windows.Forms.Label
+    Friend WithEvents lblSearchForGrid As System.Windows.Forms.Label
+    Friend WithEvents oImageList As System.Windows.Forms.ImageList
+    ''' <summary>
+    ''' Grid column names that IsApplyFormatForColumn leaves without numeric formatting; filled by
+    ''' GenerateListForWhichDoNotApplyFormatting.
+    ''' </summary>
+    Private muArrayList As ArrayList
+    Private Const msFeedPWD As String = "PWD"
 
 #End Region
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    Private Sub frmMasterFeedbank_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        InitForm()
+    End Sub
+
+    Private Sub LoadFromLanguageFile()
+        Me.Text = GetLangString(950)
+        grpMasterFeeds.Text = GetLangString(950)
+        grpSearch.Text = GetLangString(951)
+        lblSearchIn.Text = GetLangString(952)
+        lblSearchFor.Text = GetLangString(953)
+        grpFeedDetails.Text = GetLangString(488)
+        grpSearchInGrid.Text = GetLangString(954)
+        lblSearchInGrid.Text = GetLangString(955)
+        lblSearchForGrid.Text = GetLangString(956)
+        btnSearch.Text = GetLangString(957)
+        lblFeedType.Text = GetLangString(4)
+        lblMill.Text = GetLangString(93)
+        mnuCopy.Text = GetLangString(958)
+        mnuPaste.Text = GetLangString(959)
+    End Sub
+
+    Private Sub btnSelectAll_FeedLocked_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        SelectAllFeedsAsLocked()
+    End Sub
+
+    Private Sub btnUnSelectAll_FeedLocked_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        UnSelectAllFeedsAsLocked()
+    End Sub
 
 #Region "Initialisation Of Form"
 
@@ -130,7 +182,7 @@ Partial Public Class frmMasterFeedbank
 #End Region
 
 #Region "Button Click Events"
-    Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSearch.Click
         Dim iGramPerTon As Single = 0.0
         Dim iPorkMem As Single = 0.0
         Dim iFatPercentage As Single = 0.0
@@ -259,7 +311,7 @@ Partial Public Class frmMasterFeedbank
             moException.HandleException(ex)
         End Try
     End Function
-    Private Sub btnCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCopy.Click
         Try
             CreateSeletedRowsCollection(False)
             If Not moSelectedGridViewRows Is Nothing Then
@@ -273,7 +325,7 @@ Partial Public Class frmMasterFeedbank
             moException.HandleException(ex)
         End Try
     End Sub
-    Private Sub btnPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnPaste.Click
         Try
             If PasteSelectedRows(True) = True Then
                 ChangesDone(sender, e)
@@ -468,7 +520,7 @@ Partial Public Class frmMasterFeedbank
         End Try
     End Function
 
-    Private Sub btnDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDelete.Click
         Dim i As Integer = 0
         Dim ResultDialog As DialogResult
         Dim oDataTable As DataTable = Nothing
@@ -563,7 +615,7 @@ Partial Public Class frmMasterFeedbank
     End Sub
 
 #End Region
-    Private Sub moMasterFeeds_DisplayMessage(ByVal sMessage As String)
+    Private Sub moMasterFeeds_DisplayMessage(ByVal sMessage As String) Handles moMasterFeeds.DisplayMessage
         lblStatus.Text = GetLangString(73) & Space(1) & sMessage
         oStatusStrip.Refresh()
         miCounter = miCounter + 1

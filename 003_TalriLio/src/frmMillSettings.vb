@@ -164,4 +164,20 @@ Public Class frmMillSettings
     Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
 
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguage()
+        Try
+            Me.Text = GetLangString(224)
+            lblSelectDefaultMill.Text = GetLangString(1058)
+            mnuNewIngredeint.Text = GetLangString(1059)
+            mnuDelete.Text = GetLangString(1060)
+            mnuCopyIngredient.ToolTipText = GetLangString(789)
+            grpMillSetings.Text = GetLangString(1061)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

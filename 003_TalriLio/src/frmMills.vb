@@ -880,4 +880,17 @@ Public Class frmMills
             moexception.HandleException(ex)
         End Try
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFile()
+        Try
+            Me.Text = GetLangString(226)
+            tsbNew.ToolTipText = GetLangString(1059)
+            tsbDelete.ToolTipText = GetLangString(1060)
+        Catch ex As Exception
+            moexception.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

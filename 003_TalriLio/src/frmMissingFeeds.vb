@@ -222,13 +222,13 @@ Partial Public Class frmMissingFeeds
                     For i = 0 To .NoOfMisMatchingFeeds - 1
                         'Add in the grid
                         grdFeedLibrary.Rows.Add()
-                        grdFeedLibrary.Rows(i).Cells(1).Value = .FeedSourceID(i)
+                        grdFeedLibrary.Rows(i).Cells(1).Value = .FeedSourceID(i, False)
                         grdFeedLibrary.Rows(i).Cells(2).Value = .FeedMillID(i)
-                        grdFeedLibrary.Rows(i).Cells(0).Value = .FeedName(i)
+                        grdFeedLibrary.Rows(i).Cells(0).Value = .FeedName(i, False)
                         ' The row keeps the import's own feed index, and IsInvalidToSave uses it
                         ' to address the import data. The grid row number is only the position in
                         ' the mismatch list.
-                        grdFeedLibrary.Rows(i).Tag = .FeedIndex(i)
+                        grdFeedLibrary.Rows(i).Tag = .FeedIndex(i, False)
                         iIndex = .FeedIndexAssignedToMisMatchCol(i)
                         'get values from master and update the grid
                         If iIndex <> -1 Then
@@ -343,11 +343,11 @@ Partial Public Class frmMissingFeeds
                         ' Assignments are written to the import data row by row while the check
                         ' runs. Rows mapped before an unmapped one stay written, whatever the
                         ' result.
-                        moImportData.FeedSourceID(iRowIndex) = CStr(grdFeedLibrary.Rows(i).Cells(1).Value)
+                        moImportData.FeedSourceID(iRowIndex, False) = CStr(grdFeedLibrary.Rows(i).Cells(1).Value)
                         ' The FeedIndex value picked from the lookup is used here as a position in
                         ' moMasterFeeds.
-                        moImportData.PlantCode(iRowIndex) = moMasterFeeds.FeedMillID(iIndex)
-                        moImportData.IsFeedNameAssignedToMisMatchCol(iRowIndex) = True
+                        moImportData.PlantCode(iRowIndex, False) = moMasterFeeds.FeedMillID(iIndex)
+                        moImportData.IsFeedNameAssignedToMisMatchCol(iRowIndex, False) = True
                         moImportData.FeedIndexAssignedToMisMatchCol(iRowIndex) = iIndex
                     End If
                 Else
@@ -495,4 +495,16 @@ Partial Public Class frmMissingFeeds
     End Sub
 
     
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLangFile()
+        Try
+            Me.Text = GetLangString(1048)
+            grpMissingFeeds.Text = GetLangString(1062)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

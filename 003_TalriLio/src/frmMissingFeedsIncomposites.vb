@@ -52,6 +52,13 @@ Public Class frmMissingFeedsIncomposites
     Const miCol_Lookup As Integer = 6
     Const miCol3_Index As Integer = 7
 
+    'Language ids of the column captions, as frmMissingFeeds uses them
+    Const iLngFeedName As Integer = 8
+    Const iLngSourceID As Integer = 9
+    Const iLngMillID As Integer = 93
+    'No import source sets this format any more (LanriVex.ImportExportData has no such member)
+    Const Sharepoint_MillRunBuilder As ImportExportData = CType(5, ImportExportData)
+
     ''' <summary>
     ''' This is shown as the imported plant on every row, so it must be set before the form is first
     ''' activated.
@@ -561,7 +568,7 @@ Public Class frmMissingFeedsIncomposites
             ' The combo's SelectedIndex is used directly as the master feed index, so the combo
             ' items must be in master feed bank order.
             grdFeedLibrary.CurrentRow.Cells("FeedIndex").Value = sender.selectedIndex
-            If muImportDataFormat = ImportExportData.Sharepoint_MillRunBuilder Then
+            If muImportDataFormat = Sharepoint_MillRunBuilder Then
                 grdFeedLibrary.CurrentRow.Cells(msCol_FeedName).Value = moMasterFeeds.FeedName(sender.selectedIndex)
             End If
 
@@ -648,7 +655,7 @@ Public Class frmMissingFeedsIncomposites
 
                         ' Only Sharepoint_MillRunBuilder imports take the library feed name. Other
                         ' formats keep the imported name.
-                        If muImportDataFormat = ImportExportData.Sharepoint_MillRunBuilder Then
+                        If muImportDataFormat = Sharepoint_MillRunBuilder Then
                             moImportData.MisMatchFeedsInComposites.FeedName(iFeedIndexInMissingFeeds) = moMasterFeeds.FeedName(iFeedIndexValueFromGrid)
                         End If
 
@@ -711,4 +718,16 @@ Public Class frmMissingFeedsIncomposites
         End Try
 
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLangFile()
+        Try
+            Me.Text = GetLangString(1048)
+            grpMissingFeeds.Text = GetLangString(1062)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

@@ -92,7 +92,7 @@ Public Class frmProgramSettings
 
             mGlobal.GetTotalBatchWeight()
             mbDataLoading = True
-            If LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.JALNENEX_English Then
+            If LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
                 Me.cboMetricOrEng.SelectedIndex = 0
             Else
                 Me.cboMetricOrEng.SelectedIndex = 1
@@ -163,9 +163,9 @@ Public Class frmProgramSettings
         Try
 
             If cboMetricOrEng.SelectedIndex = 0 Then
-                LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.JALNENEX_English
+                LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label
             Else
-                LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.JALNENEX_Metric
+                LanriVex.cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label
             End If
 
             LanriVex.cProgramSettings.Currency = Me.txtCurrency.Text
@@ -275,4 +275,21 @@ Public Class frmProgramSettings
         End Try
 
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadLanguageSetting()
+        Try
+            Me.Text = GetLangString(222)
+            grpUnits.Text = GetLangString(1063)
+            lblCurrency.Text = GetLangString(1064)
+            lblMetricOrEng.Text = GetLangString(1065)
+            grpFolderLocation.Text = GetLangString(1066)
+            lblSelectFolder.Text = GetLangString(1067)
+            lblLabWorkedWith.Text = GetLangString(713)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

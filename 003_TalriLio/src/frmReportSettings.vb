@@ -157,4 +157,18 @@ Public Class frmReportSettings
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
         Me.Close()
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadLanguageSetting()
+        Try
+            Me.Text = GetLangString(225)
+            grpReportControl.Text = GetLangString(225)
+            lblHeader.Text = GetLangString(1068)
+            lblFooter.Text = GetLangString(1069)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

@@ -146,4 +146,17 @@ Public Class frmSampleSubmissionDate
     End Sub
 
 
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFile()
+        Try
+            Me.Text = GetLangString(782)
+            grpSubmissionDate.Text = GetLangString(782)
+            chkSampleSubmissionDate.Text = GetLangString(782)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

@@ -1399,7 +1399,7 @@ Public Class frmSetComponents
                     For iSection = 0 To moReport.Sections.Count - 1
 
                         If moReport.StartSection(moReport.Sections(iSection).Name) Then
-                            If moReport.Sections(iSection).Type = ElsaNix.mEnumerations.EnumSectionType.SECTIONTYPE_HEADER Then
+                            If moReport.Sections(iSection).Type = ElsaNix.mEnumerations.EnumSectionType.ValueOnSameRow Then
 
                                 Select Case moReport.Sections(iSection).Name
 
@@ -1429,7 +1429,7 @@ Public Class frmSetComponents
 
                                 End Select
 
-                            ElseIf moReport.Sections(iSection).Type = ElsaNix.mEnumerations.EnumSectionType.SECTIONTYPE_DETAIL Then
+                            ElseIf moReport.Sections(iSection).Type = ElsaNix.mEnumerations.EnumSectionType.ValueOnNextRow Then
 
                                 Select Case moReport.Sections(iSection).Name
 
@@ -1571,4 +1571,19 @@ Public Class frmSetComponents
         End If
 
     End Sub
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFile()
+        Try
+            Me.Text = GetLangString(163)
+            grpFeedComponentMapping.Text = GetLangString(163)
+            lblSelectFile.Text = GetLangString(1052)
+            tsbSaveMapping.ToolTipText = GetLangString(287)
+            tsbPrintMapping.ToolTipText = GetLangString(496)
+        Catch ex As Exception
+            moexception.HandleException(ex)
+        End Try
+    End Sub
+
 End Class

@@ -597,7 +597,7 @@ PROC_EXIT:
                 ' run.
                 moMasterFeeds = New cFeed_Master
                 If Not moMasterFeeds Is Nothing Then
-                    moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.MFB
+                    moMasterFeeds.SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromMasterFeedbank
                     If moMasterFeeds.GetFeedDetails Then
                         moDT_MasterFeedDetails = moMasterFeeds.FeedsDataTable
                     End If
@@ -729,7 +729,7 @@ PROC_EXIT:
             moLog.AppendToFile = False
             moLog.ApplicationName = mGlobal.GetLangString(1)                                                                '*** Set Application Name.
             moLog.ImportExportFileName = lblSelectedFile.Text                                                               '*** Import File Path.
-            moLog.AppProcessType = cLogDetails.ProcessType.ProcessingStarted                                                '*** Processing Start
+            moLog.AppProcessType = cLogDetails.ProcessType.Other                                                '*** Processing Start
             moLog.LogFileName = Application.StartupPath & "\" & "SingleMillImportPriceLog"                                  '*** Set Log File Name.
 
             'Force Grid to Commit any Edits Possibly Done.
@@ -863,30 +863,30 @@ PROC_EXIT:
         Try
             If nPrice <> 0 Then
                 Select Case uPricingUnit
-                    Case LanriVex.mGlobal.PricingUnit.Pricing_Unit_PER_MT        '== 0
+                    Case LanriVex.mGlobal.PricingUnit.Unit_PerLb        '== 0
                         ' Example: 100 becomes 100 * 2000 / 0.907, about 220507.2.
                         nVal = nPrice * 2000 / 0.907
 
-                    Case LanriVex.mGlobal.PricingUnit.Pricing_Unit_PER_100kg     '== 1  = MT / 100kg  
+                    Case LanriVex.mGlobal.PricingUnit.Unit_Per100Lb     '== 1  = MT / 100kg  
                         ' The price is first brought from per 100 to per 1, so 50 gives 0.5 * 2000
                         ' / 0.907, about 1102.5.
                         nVal = (nPrice / 100) * 2000 / 0.907
 
-                    Case LanriVex.mGlobal.PricingUnit.Pricing_Unit_PER_ST        '== 2
+                    Case LanriVex.mGlobal.PricingUnit.Unit_PerTon        '== 2
                         ' Example: 100 / 0.907 is about 110.25.
                         nVal = nPrice / 0.907
 
-                    Case LanriVex.mGlobal.PricingUnit.Pricing_Unit_PER_LT        '== 3
+                    Case LanriVex.mGlobal.PricingUnit.Unit_PerKg        '== 3
                         nFactor = 1000
                         ' Example: 2 becomes 2000.
                         nVal = nPrice * nFactor
 
-                    Case LanriVex.mGlobal.PricingUnit.Pricing_Unit_PER_100lb     '== 4 = LT / 100 lb
+                    Case LanriVex.mGlobal.PricingUnit.Unit_Per100Kg     '== 4 = LT / 100 lb
                         nFactor = 1000
                         ' Example: 250 becomes 2.5 * 1000 = 2500.
                         nVal = (nPrice / 100) * nFactor
 
-                    Case LanriVex.mGlobal.PricingUnit.Pricing_Unit_PER_lbs       '== 5
+                    Case LanriVex.mGlobal.PricingUnit.Unit_PerTonne       '== 5
                         nFactor = 1
                         ' A factor of 1 leaves the price as it is.
                         nVal = nPrice * nFactor
@@ -1204,5 +1204,25 @@ PROC_EXIT:
     End Sub
 
 #End Region
+
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLangFile()
+        Try
+            Me.Text = GetLangString(1)
+            grpImportedData.Text = GetLangString(1)
+            lblSelectedMill.Text = GetLangString(1070)
+            lblImportedFeeds.Text = GetLangString(1057)
+            lblDate.Text = GetLangString(214)
+            grpSelectFormat.Text = GetLangString(660)
+            lblPriceUnit.Text = GetLangString(1049)
+            lblSelectMill.Text = GetLangString(1010)
+            btnLoad.Text = GetLangString(1053)
+            lblSelectFile.Text = GetLangString(684)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
 
 End Class

@@ -14,9 +14,7 @@ Partial Public Class frmUserFeedbank
 
 #Region "Properties"
 
-    Private Property moUserFeedbankFeeds As cFeed_UserFeedBank
 
-    Private Property moMasterFeeds As cFeed_Master
 
 #End Region
 
@@ -115,16 +113,16 @@ Partial Public Class frmUserFeedbank
             ' Compared against the same strings used for the Name and Source column headers. Any
             ' other text sets the search to no column.
             If cmbSearchIn.Text = GetLangString(8) Then
-                moMasterFeeds.SearchInColumn = SearchInColumn.eFeedName
+                moMasterFeeds.SearchInColumn = SearchInColumn.InFeedName
             ElseIf cmbSearchIn.Text = GetLangString(9) Then
-                moMasterFeeds.SearchInColumn = SearchInColumn.eSourceID
+                moMasterFeeds.SearchInColumn = SearchInColumn.InSourceID
             Else
-                moMasterFeeds.SearchInColumn = SearchInColumn.eColumnNone
+                moMasterFeeds.SearchInColumn = SearchInColumn.None
             End If
             moMasterFeeds.FeedSearchString = txtSearchFor.Text
             moMasterFeeds.FeedTypesToGetFeed = loFeedTypeTable
             moMasterFeeds.MillIDsToGetFeed = loMillTable
-            moMasterFeeds.SourceToGetFeeds = SourceForFeed.UserFeedbank
+            moMasterFeeds.SourceToGetFeeds = SourceForFeed.FromMasterFeedbank
 
             If moMasterFeeds.GetFeedDetails Then
                 llRet = True

@@ -49,7 +49,7 @@ Partial Public Class frmUserFeedbank
                     ' Set before GetFeedDetails. AssignChemicalComponents later reads
                     ' FeedChemicalComponent(0) from this same object.
                     .IsChemicalComponentRequired = True
-                    .SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.Master
+                    .SourceToGetFeeds = LanriVex.mGlobal.SourceForFeed.FromMasterFeedbank
                     'Get the Feed details from the Master database
                     oMasterFeedDT = .GetCloneTableForFeedsDeleted
                     ' A one-row table with Name, SourceID and Mill_ID filled in is passed to
@@ -63,8 +63,8 @@ Partial Public Class frmUserFeedbank
                     If .GetFeedDetails() Then
                         sFeedName = System.Convert.ToString(grdSelectedFeeds.Rows(iGrdRowIndex).Cells(msFeedName).Value)
                         sFeedMill_ID = System.Convert.ToString(grdSelectedFeeds.Rows(iGrdRowIndex).Cells(msMill_ID).Value)
-                        sFeedSourceID = .FeedSourceID
-                        sFeedType = .FeedType
+                        sFeedSourceID = .FeedSourceID(0)
+                        sFeedType = .FeedType(0)
                         ' All three values must be non-blank. Name and mill ID come from the grid
                         ' row, while the source ID comes from the master lookup.
                         If sFeedName.Trim <> "" And sFeedMill_ID.Trim <> "" And sFeedSourceID.Trim <> "" Then
@@ -81,31 +81,31 @@ Partial Public Class frmUserFeedbank
                                     ' FeedSourceID.
                                     .FeedSource(iselectedindex) = cCompany.CompanyId
                                     .FeedSourceID(iselectedindex) = sFeedSourceID
-                                    .FeedType(iselectedindex) = oMasterFeed.FeedType
+                                    .FeedType(iselectedindex) = oMasterFeed.FeedType(0)
                                     .IsFeedEdited(iselectedindex) = True
                                     ' The current user is recorded as the editor of the new copy.
                                     .LastEditedBy(iselectedindex) = cInit.CurrentLoggedInUser
-                                    .FeedPrice(iselectedindex) = oMasterFeed.FeedPrice
-                                    .IsFeedLockedForEditing(iselectedindex) = Not oMasterFeed.IsFeedLockedForEditing
-                                    .FeedPassword(iselectedindex) = oMasterFeed.FeedPassword
-                                    .IsFeedHasIndependentWkgPrice(iselectedindex) = oMasterFeed.IsWorkingPriceofFeed
-                                    .FeedNote(iselectedindex) = oMasterFeed.FeedNote
-                                    .IsFeedPurchased(iselectedindex) = oMasterFeed.IsFeedPurchased
-                                    .LastEditedOn(iselectedindex) = oMasterFeed.LastEditedOn
-                                    .PriceLastEditedOn(iselectedindex) = oMasterFeed.PriceLastEditedOn
-                                    .FeedLab(iselectedindex) = oMasterFeed.FeedLab
-                                    .FeedLabSampleID(iselectedindex) = oMasterFeed.FeedLabSampleID
-                                    .SampleSubmissionDate(iselectedindex) = oMasterFeed.SampleSubmissionDate
-                                    .TAG_ID(iselectedindex) = oMasterFeed.TAG_ID
-                                    .ALT_ID_1(iselectedindex) = oMasterFeed.ALT_ID_1
-                                    .ALT_ID_2(iselectedindex) = oMasterFeed.ALT_ID_2
-                                    .ALT_ID_3(iselectedindex) = oMasterFeed.ALT_ID_3
-                                    .ALT_ID_4(iselectedindex) = oMasterFeed.ALT_ID_4
-                                    .AMTSID(iselectedindex) = oMasterFeed.AMTSID
-                                    .JALNENEX_Name(iselectedindex) = oMasterFeed.JALNENEX_Name
-                                    .JALNENEX_CreateDate(iselectedindex) = oMasterFeed.JALNENEX_CreateDate
-                                    .ProductType(iselectedindex) = oMasterFeed.ProductType
-                                    .DisplayNutrientsSpecs(iselectedindex) = oMasterFeed.DisplayNutrientsSpecs
+                                    .FeedPrice(iselectedindex) = oMasterFeed.FeedPrice(0)
+                                    .IsFeedLockedForEditing(iselectedindex) = Not oMasterFeed.IsFeedLockedForEditing(0)
+                                    .FeedPassword(iselectedindex) = oMasterFeed.FeedPassword(0)
+                                    .IsFeedHasIndependentWkgPrice(iselectedindex) = oMasterFeed.IsWorkingPriceofFeed(0)
+                                    .FeedNote(iselectedindex) = oMasterFeed.FeedNote(0)
+                                    .IsFeedPurchased(iselectedindex) = oMasterFeed.IsFeedPurchased(0)
+                                    .LastEditedOn(iselectedindex) = oMasterFeed.LastEditedOn(0)
+                                    .PriceLastEditedOn(iselectedindex) = oMasterFeed.PriceLastEditedOn(0)
+                                    .FeedLab(iselectedindex) = oMasterFeed.FeedLab(0)
+                                    .FeedLabSampleID(iselectedindex) = oMasterFeed.FeedLabSampleID(0)
+                                    .SampleSubmissionDate(iselectedindex) = oMasterFeed.SampleSubmissionDate(0)
+                                    .TAG_ID(iselectedindex) = oMasterFeed.TAG_ID(0)
+                                    .ALT_ID_1(iselectedindex) = oMasterFeed.ALT_ID_1(0)
+                                    .ALT_ID_2(iselectedindex) = oMasterFeed.ALT_ID_2(0)
+                                    .ALT_ID_3(iselectedindex) = oMasterFeed.ALT_ID_3(0)
+                                    .ALT_ID_4(iselectedindex) = oMasterFeed.ALT_ID_4(0)
+                                    .AMTSID(iselectedindex) = oMasterFeed.AMTSID(0)
+                                    .JALNENEX_Name(iselectedindex) = oMasterFeed.JALNENEX_Name(0)
+                                    .JALNENEX_CreateDate(iselectedindex) = oMasterFeed.JALNENEX_CreateDate(0)
+                                    .ProductType(iselectedindex) = oMasterFeed.ProductType(0)
+                                    .DisplayNutrientsSpecs(iselectedindex) = oMasterFeed.DisplayNutrientsSpecs(0)
                                     ' The Boolean from AssignChemicalComponents is not checked. A
                                     ' nutrient group that fails reports through HandleException
                                     ' and msErrorMessage, but ValidateData still returns True for

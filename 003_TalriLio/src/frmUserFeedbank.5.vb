@@ -344,6 +344,146 @@ Partial Public Class frmUserFeedbank
         Return bRetVal
     End Function
 
+    ''' <summary>
+    ''' Copies the bio availability figures of master entry 0 into user feed slot iIndex. It returns False and
+    ''' sets message 85 on an exception.
+    ''' </summary>
+    Private Function AssignChemicalComponents_BioAvails(ByVal oMasterFeed As cFeed_Master, ByVal iIndex As Integer) As Boolean
+        Dim bRetVal As Boolean = False
+        Dim iRow As Integer = 0
+        Try
+            With moUserFeedbankFeeds.FeedChemicalComponent(iIndex)
+                .BioAvails_Ca = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_Ca
+                .BioAvails_CL = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_CL
+                .BioAvails_CO = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_CO
+                .BioAvails_CU = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_CU
+                .BioAvails_FE = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_FE
+                .BioAvails_I = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_I
+                .BioAvails_INOUTTED_DCAD1 = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_INOUTTED_DCAD1
+                .BioAvails_INOUTTED_DCAD2 = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_INOUTTED_DCAD2
+                .BioAvails_K = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_K
+                .BioAvails_Mg = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_Mg
+                .BioAvails_MN = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_MN
+                .BioAvails_Na = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_Na
+                .BioAvails_P = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_P
+                .BioAvails_S = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_S
+                .BioAvails_SE = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_SE
+                .BioAvails_VIT_A = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_VIT_A
+                .BioAvails_VIT_D = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_VIT_D
+                .BioAvails_VIT_E = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_VIT_E
+                .BioAvails_ZN = oMasterFeed.FeedChemicalComponent(iRow).BioAvails_ZN
+            End With
+            bRetVal = True
+        Catch ex As Exception
+            msErrorMessage = GetLangString(85)
+            moException.HandleException(ex)
+        End Try
+        Return bRetVal
+    End Function
+
+    ''' <summary>
+    ''' Copies the amino acid figures of master entry 0 into user feed slot iIndex. It returns False and
+    ''' sets message 86 on an exception.
+    ''' </summary>
+    Private Function AssignChemicalComponents_AmioAcids(ByVal oMasterFeed As cFeed_Master, ByVal iIndex As Integer) As Boolean
+        Dim bRetVal As Boolean = False
+        Dim iRow As Integer = 0
+        Try
+            With moUserFeedbankFeeds.FeedChemicalComponent(iIndex)
+                .AA_ARG = oMasterFeed.FeedChemicalComponent(iRow).AA_ARG
+                .AA_HIS = oMasterFeed.FeedChemicalComponent(iRow).AA_HIS
+                .AA_ILE = oMasterFeed.FeedChemicalComponent(iRow).AA_ILE
+                .AA_LEU = oMasterFeed.FeedChemicalComponent(iRow).AA_LEU
+                .AA_LYS = oMasterFeed.FeedChemicalComponent(iRow).AA_LYS
+                .AA_MET = oMasterFeed.FeedChemicalComponent(iRow).AA_MET
+                .AA_PHE = oMasterFeed.FeedChemicalComponent(iRow).AA_PHE
+                .AA_THR = oMasterFeed.FeedChemicalComponent(iRow).AA_THR
+                .AA_TRP = oMasterFeed.FeedChemicalComponent(iRow).AA_TRP
+                .AA_VAL = oMasterFeed.FeedChemicalComponent(iRow).AA_VAL
+                .AA_Leucine = oMasterFeed.FeedChemicalComponent(iRow).AA_Leucine
+                .AA_Isoleucine = oMasterFeed.FeedChemicalComponent(iRow).AA_Isoleucine
+                .AA_Valine = oMasterFeed.FeedChemicalComponent(iRow).AA_Valine
+            End With
+            bRetVal = True
+        Catch ex As Exception
+            msErrorMessage = GetLangString(86)
+            moException.HandleException(ex)
+        End Try
+        Return bRetVal
+    End Function
+
+    ''' <summary>
+    ''' Copies the fatty acid ID figures of master entry 0 into user feed slot iIndex. It returns False and
+    ''' sets message 87 on an exception.
+    ''' </summary>
+    Private Function AssignChemicalComponents_FAIDs(ByVal oMasterFeed As cFeed_Master, ByVal iIndex As Integer) As Boolean
+        Dim bRetVal As Boolean = False
+        Dim iRow As Integer = 0
+        Try
+            With moUserFeedbankFeeds.FeedChemicalComponent(iIndex)
+                .IDFA_C12_0 = oMasterFeed.FeedChemicalComponent(iRow).IDFA_C12_0
+                .IDFA_C14_0 = oMasterFeed.FeedChemicalComponent(iRow).IDFA_C14_0
+                .IDFA_C16_0 = oMasterFeed.FeedChemicalComponent(iRow).IDFA_C16_0
+                .IDFA_C16_1 = oMasterFeed.FeedChemicalComponent(iRow).IDFA_C16_1
+                .IDFA_C18_0 = oMasterFeed.FeedChemicalComponent(iRow).IDFA_C18_0
+                .IDFA_C18_1_Cis = oMasterFeed.FeedChemicalComponent(iRow).IDFA_C18_1_Cis
+                .IDFA_C18_1_Trans = oMasterFeed.FeedChemicalComponent(iRow).IDFA_C18_1_Trans
+                .IDFA_C18_2 = oMasterFeed.FeedChemicalComponent(iRow).IDFA_C18_2
+                .IDFA_C18_3 = oMasterFeed.FeedChemicalComponent(iRow).IDFA_C18_3
+                .IDFA_FAT = oMasterFeed.FeedChemicalComponent(iRow).IDFA_FAT
+                .IDFA_Lipolysis_Rate = oMasterFeed.FeedChemicalComponent(iRow).IDFA_Lipolysis_Rate
+                .IDFA_OtherLipid_ID = oMasterFeed.FeedChemicalComponent(iRow).IDFA_OtherLipid_ID
+                .IDFA_Adj_Factor = oMasterFeed.FeedChemicalComponent(iRow).IDFA_Adj_Factor
+                .IDFA_Ash = oMasterFeed.FeedChemicalComponent(iRow).IDFA_Ash
+                .IDFA_C18_4_ID = oMasterFeed.FeedChemicalComponent(iRow).IDFA_C18_4_ID
+                .IDFA_DHA_ID = oMasterFeed.FeedChemicalComponent(iRow).IDFA_DHA_ID
+                .IDFA_EPA_ID = oMasterFeed.FeedChemicalComponent(iRow).IDFA_EPA_ID
+                .IDFA_DPA_ID = oMasterFeed.FeedChemicalComponent(iRow).IDFA_DPA_ID
+            End With
+            bRetVal = True
+        Catch ex As Exception
+            msErrorMessage = GetLangString(87)
+            moException.HandleException(ex)
+        End Try
+        Return bRetVal
+    End Function
+
+    ''' <summary>
+    ''' Copies the mycotoxin figures of master entry 0 into user feed slot iIndex. It returns False and
+    ''' sets message 673 on an exception.
+    ''' </summary>
+    Private Function AssignChemicalComponents_Mycotoxin(ByVal oMasterFeed As cFeed_Master, ByVal iIndex As Integer) As Boolean
+        Dim bRetVal As Boolean = False
+        Dim iRow As Integer = 0
+        Try
+            With moUserFeedbankFeeds.FeedChemicalComponent(iIndex)
+                .Mycotoxin_Aflatoxin_B1 = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Aflatoxin_B1
+                .Mycotoxin_Aflatoxin_B2 = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Aflatoxin_B2
+                .Mycotoxin_Aflatoxin_G1 = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Aflatoxin_G1
+                .Mycotoxin_Aflatoxin_G2 = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Aflatoxin_G2
+                .Mycotoxin_Citrinin = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Citrinin
+                .Mycotoxin_DON_15_Acetyl = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_DON_15_Acetyl
+                .Mycotoxin_DON_3_Acetyl = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_DON_3_Acetyl
+                .Mycotoxin_Ergot = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Ergot
+                .Mycotoxin_Fumonisin_B1 = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Fumonisin_B1
+                .Mycotoxin_Fumonisin_B2 = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Fumonisin_B2
+                .Mycotoxin_Fumonisin_B3 = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Fumonisin_B3
+                .Mycotoxin_Mold = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Mold
+                .Mycotoxin_Ochratoxin = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Ochratoxin
+                .Mycotoxin_Patulin = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Patulin
+                .Mycotoxin_Slaframine = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Slaframine
+                .Mycotoxin_T2 = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_T2
+                .Mycotoxin_Vomitoxin = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Vomitoxin
+                .Mycotoxin_Zearalenone = oMasterFeed.FeedChemicalComponent(iRow).Mycotoxin_Zearalenone
+            End With
+            bRetVal = True
+        Catch ex As Exception
+            msErrorMessage = GetLangString(673)
+            moException.HandleException(ex)
+        End Try
+        Return bRetVal
+    End Function
+
 #End Region 'User Feedbank Feed
 
 End Class

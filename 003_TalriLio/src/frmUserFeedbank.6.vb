@@ -36,14 +36,14 @@ Partial Public Class frmUserFeedbank
                     sQuery = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("Biotin Updated", False)
                     ' Prefixing with "" turns a missing DBInfo row into an empty string, which
                     ' counts as not updated.
-                    sBiotinUpdatedStatus = "" & .ExecuteQuery(mCommonGlobals.CommandType.Scalar, sQuery)
+                    sBiotinUpdatedStatus = "" & .ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sQuery)
 
                     sQuery = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("Cholin Updated", False)
-                    sCholinUpdatedStatus = "" & .ExecuteQuery(mCommonGlobals.CommandType.Scalar, sQuery)
+                    sCholinUpdatedStatus = "" & .ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sQuery)
 
                     'If the current database is not having 10.0 values
                     sQuery = "SELECT Feedbank_Version FROM Feedbank_Properties"
-                    feedbank_version = moGlobalGen.CSng1("" & .ExecuteQuery(mCommonGlobals.CommandType.Scalar, sQuery))
+                    feedbank_version = moGlobalGen.CSng1("" & .ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sQuery))
                     ' Databases already at version 10 or above are left untouched and reported
                     ' as success.
                     If feedbank_version < 10 Then
@@ -53,7 +53,7 @@ Partial Public Class frmUserFeedbank
                         If UCase(sBiotinUpdatedStatus) <> "TRUE" And UCase(sCholinUpdatedStatus) <> "TRUE" Then
                             'Updating Biotin Values
                             sQuery = "UPDATE Feeds_Chemical SET Biotin = Biotin * 10000"
-                            .ExecuteQuery(mCommonGlobals.CommandType.NonQuery, sQuery)
+                            .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                             If .ErrorMsg = "" Then
                                 bDatabaseExits = True
                             Else
@@ -61,7 +61,7 @@ Partial Public Class frmUserFeedbank
                             End If
                             If bDatabaseExits = True Then
                                 sQuery = "UPDATE CompositeFeeds_Chemical SET Biotin = Biotin * 10000"
-                                .ExecuteQuery(mCommonGlobals.CommandType.NonQuery, sQuery)
+                                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                 If .ErrorMsg = "" Then
                                     bDatabaseExits = True
                                 Else
@@ -72,7 +72,7 @@ Partial Public Class frmUserFeedbank
                             'Updating Cholin Values
                             If bDatabaseExits = True Then
                                 sQuery = "UPDATE Feeds_Chemical SET Choline = Choline * 10000"
-                                .ExecuteQuery(mCommonGlobals.CommandType.NonQuery, sQuery)
+                                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                 If .ErrorMsg = "" Then
                                     bDatabaseExits = True
                                 Else
@@ -82,7 +82,7 @@ Partial Public Class frmUserFeedbank
 
                             If bDatabaseExits = True Then
                                 sQuery = "UPDATE CompositeFeeds_Chemical SET Choline = Choline * 10000"
-                                .ExecuteQuery(mCommonGlobals.CommandType.NonQuery, sQuery)
+                                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                 If .ErrorMsg = "" Then
                                     bDatabaseExits = True
                                 Else
@@ -97,7 +97,7 @@ Partial Public Class frmUserFeedbank
                                 ' stops a later run from multiplying the values again, even if
                                 ' saving the flags fails.
                                 sQuery = "UPDATE Feedbank_Properties SET Feedbank_Version = 10"
-                                .ExecuteQuery(mCommonGlobals.CommandType.NonQuery, sQuery)
+                                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                 If .ErrorMsg = "" Then
                                     bDatabaseExits = True
                                 Else
@@ -152,7 +152,7 @@ Partial Public Class frmUserFeedbank
                         Else
                             ' if the update is already performed Then update the feedbank version to 10
                             sQuery = "UPDATE Feedbank_Properties SET Feedbank_Version = 10"
-                            .ExecuteQuery(mCommonGlobals.CommandType.NonQuery, sQuery)
+                            .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                             ' If biotin and cholin values are already changed then update the Feedbank_Version in Feedbank_Property Table
                             If .ErrorMsg = "" Then
                                 bDatabaseExits = True
@@ -635,6 +635,302 @@ Partial Public Class frmUserFeedbank
         Catch ex As Exception
             moException.HandleException(ex)
         End Try
+    End Sub
+
+#End Region
+
+#Region "Added Handlers and Routines"
+
+    Private Sub LoadFromLanguageFile()
+        Me.Text = GetLangString(236)
+        grpMasterFeeds.Text = GetLangString(950)
+        lblFeedType.Text = GetLangString(4)
+        lblMill.Text = GetLangString(93)
+        grpSearch.Text = GetLangString(951)
+        lblfilterIn.Text = GetLangString(952)
+        lblFilterFor.Text = GetLangString(953)
+        btnSearch.Text = GetLangString(957)
+        grpFeedDetails.Text = GetLangString(488)
+        grpSearchInGrid.Text = GetLangString(954)
+        lblSearchIn.Text = GetLangString(955)
+        lblSearchFor.Text = GetLangString(956)
+        grpFeedbanks.Text = GetLangString(960)
+        grpFeedSelection.Text = GetLangString(961)
+        optFeedList.Text = GetLangString(962)
+        optSelectedFeeds.Text = GetLangString(963)
+        lblSelectedFeedbanks.Text = GetLangString(964)
+    End Sub
+
+    Private Sub SetCounterStatus()
+        Try
+            If moMasterFeeds IsNot Nothing Then
+                ' The count is shown as the value plus one, so 4 displays "(5)".
+                If moMasterFeeds.NoOfFeedsInMasterFeedBank >= 0 Then
+                    lblStatus.Text = "    (" & (moMasterFeeds.NoOfFeedsInMasterFeedBank + 1) & ") " & GetLangString(72)
+                Else
+                    lblStatus.Text = "    " & GetLangString(71)
+                End If
+            End If
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Viewers of the user feedbanks (permission 2) get neither delete nor save.
+    ''' </summary>
+    Private Sub SetFeedbankSecurity()
+        Try
+            If gsPermissions(22) = 2 Then
+                btnDeleteFeedbank.Visible = False
+                btnSave.Visible = False
+            End If
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A feedbank can be filled only when it is not read-only; its Biotin and Choline values are
+    ''' brought up to version 10 first. iIndex is the position in chkFeedbanks, which FillFeedbank
+    ''' fills in the order of GetFeedBanksDetails.
+    ''' </summary>
+    Private Function ValidateUserFeedbank(ByVal iIndex As Integer) As Boolean
+        Dim oFeedbank As cFeedbank = Nothing
+        Dim sErrorMsg As String = ""
+        Dim bValid As Boolean = False
+        Try
+            oFeedbank = New cFeedbank
+            If oFeedbank.GetFeedBanksDetails(True) Then
+                If oFeedbank.IsFeedbankReadOnly(iIndex) Then
+                    MessageBox.Show(chkFeedbanks.Items(iIndex).ToString & ": " & GetLangString(156), gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Else
+                    bValid = UpdateUserFeedbank_Biotin_Choline_Values(oFeedbank.UserFeedbankConnectionObject(iIndex), sErrorMsg)
+                    If Not bValid Then
+                        MessageBox.Show(GetLangString(731) & vbNewLine & sErrorMsg, gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End If
+                End If
+            Else
+                MessageBox.Show(oFeedbank.ErrorMessage, gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+        Catch ex As Exception
+            bValid = False
+            moException.HandleException(ex)
+        Finally
+            oFeedbank = Nothing
+            ValidateUserFeedbank = bValid
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Loads the feeds of the checked feedbank into the selected grid, each with status "O".
+    ''' </summary>
+    Private Sub GetUserFeeds()
+        Dim dtable As DataTable = Nothing
+        Dim nRow As Integer = 0
+        Dim iNewRow As Integer = 0
+        Try
+            dtable = New DataTable
+            dtable.Columns.Add(New DataColumn("Feedbank"))
+            For nRow = 0 To chkFeedbanks.CheckedItems.Count - 1
+                dtable.Rows.Add(chkFeedbanks.CheckedItems(nRow).ToString)
+            Next
+            moUserFeedbankFeeds = New cFeed_UserFeedBank
+            moUserFeedbankFeeds.FeedbanksToGetFeeds = dtable
+            mbDataLoading = True
+            grdSelectedFeeds.Rows.Clear()
+            If moUserFeedbankFeeds.GetFeedDetails() Then
+                For nRow = 0 To CInt(moUserFeedbankFeeds.NoOfFeedsInUserFeedBank) - 1
+                    iNewRow = grdSelectedFeeds.Rows.Add()
+                    With grdSelectedFeeds.Rows(iNewRow)
+                        .Cells(msFeedName).Value = moUserFeedbankFeeds.FeedName(nRow)
+                        .Cells(msSourceID).Value = moUserFeedbankFeeds.FeedSourceID(nRow)
+                        .Cells(msFeedIndex).Value = nRow
+                        .Cells(msMill_ID).Value = moUserFeedbankFeeds.FeedMillID(nRow)
+                        .Cells(msFeedStatus).Value = "O"
+                    End With
+                Next
+                ApplyColorSettings(grdSelectedFeeds)
+            ElseIf moUserFeedbankFeeds.ErrorMessage <> "" Then
+                MessageBox.Show(moUserFeedbankFeeds.ErrorMessage, gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+            mbDataLoading = False
+        Catch ex As Exception
+            mbDataLoading = False
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A row can be saved only with a feed name and a source ID.
+    ''' </summary>
+    Private Function ValidateSelectedFeeds(ByVal iRow As Integer) As Boolean
+        Dim bValid As Boolean = False
+        Try
+            If ("" & grdSelectedFeeds.Rows(iRow).Cells(msFeedName).Value).Trim = "" Then
+                MessageBox.Show(GetLangString(68), gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            ElseIf ("" & grdSelectedFeeds.Rows(iRow).Cells(msSourceID).Value).Trim = "" Then
+                MessageBox.Show(GetLangString(69), gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Else
+                bValid = True
+            End If
+        Catch ex As Exception
+            bValid = False
+            moException.HandleException(ex)
+        Finally
+            ValidateSelectedFeeds = bValid
+        End Try
+    End Function
+
+    Private Sub frmUserFeedbank_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        Me.StartPosition = FormStartPosition.CenterScreen
+    End Sub
+
+    Private Sub btnDeleteFeedbank_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDeleteFeedbank.Click
+        Dim oFeedbank As cFeedbank = Nothing
+        Dim nRow As Integer = 0
+        Try
+            If MessageBox.Show(GetLangString(540), gsMessageBox_Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                oFeedbank = New cFeedbank
+                ' The registry row goes and the file moves to the backup folder.
+                For nRow = 0 To chkFeedbanks.CheckedItems.Count - 1
+                    If Not oFeedbank.DeleteUserFeedbank(chkFeedbanks.CheckedItems(nRow).ToString) Then
+                        MessageBox.Show(oFeedbank.ErrorMessage, gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End If
+                Next
+                FillFeedbank()
+                grdSelectedFeeds.Rows.Clear()
+                SetFeedBankSelectionStatus()
+            End If
+        Catch ex As Exception
+            moException.HandleException(ex)
+        Finally
+            oFeedbank = Nothing
+        End Try
+    End Sub
+
+    Private Sub btnOpenFeedbankSettings_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOpenFeedbankSettings.Click
+        Dim dtable As DataTable = Nothing
+        Dim oSettings As frmEditFeedbankSettings = Nothing
+        Dim nRow As Integer = 0
+        Try
+            dtable = New DataTable
+            dtable.Columns.Add(New DataColumn("Feedbank_Name"))
+            For nRow = 0 To chkFeedbanks.CheckedItems.Count - 1
+                dtable.Rows.Add(chkFeedbanks.CheckedItems(nRow).ToString)
+            Next
+            oSettings = New frmEditFeedbankSettings
+            oSettings.FeedbanksToDisplay = dtable
+            ShowFormWithProperties(oSettings)
+            ' The list is read again, since the settings may have changed what can be filled.
+            FillFeedbank()
+            grdSelectedFeeds.Rows.Clear()
+            SetFeedBankSelectionStatus()
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub btnShowLog_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnShowLog.Click
+        moUserFeedbankFeeds.ShowLogFile()
+    End Sub
+
+    ''' <summary>
+    ''' As in the master feedbank: All (100) checks or clears every type; Other (886) does so for
+    ''' every type except All and composites (813); any other type clears All and the last item,
+    ''' the composites. The grid then no longer matches the filter and is cleared.
+    ''' </summary>
+    Private Sub chklistFeedtype_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chklistFeedtype.SelectedIndexChanged
+        Dim iFeedType As Integer = 0
+        Dim bChecked As Boolean = False
+        Try
+            If chklistFeedtype.SelectedIndex >= 0 Then
+                bChecked = chklistFeedtype.GetItemChecked(chklistFeedtype.SelectedIndex)
+                If chklistFeedtype.SelectedItem = GetLangString(100) Then
+                    For iFeedType = 0 To chklistFeedtype.Items.Count - 1
+                        chklistFeedtype.SetItemChecked(iFeedType, bChecked)
+                    Next
+                ElseIf chklistFeedtype.SelectedItem = GetLangString(886) Then
+                    For iFeedType = 0 To chklistFeedtype.Items.Count - 1
+                        If chklistFeedtype.Items(iFeedType).ToString <> GetLangString(100) And chklistFeedtype.Items(iFeedType).ToString <> GetLangString(813) Then
+                            chklistFeedtype.SetItemChecked(iFeedType, bChecked)
+                        ElseIf bChecked Then
+                            chklistFeedtype.SetItemChecked(iFeedType, False)
+                        End If
+                    Next
+                    chklistFeedtype.SetItemChecked(0, False)
+                Else
+                    chklistFeedtype.SetItemChecked(chklistFeedtype.Items.Count - 1, False)
+                    chklistFeedtype.SetItemChecked(0, False)
+                End If
+            End If
+            mHandleFeedForm.ClearFeedFromGrid(sender, e)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub chklistMill_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chklistMill.SelectedIndexChanged
+        mHandleFeedForm.ClearFeedFromGrid(sender, e)
+    End Sub
+
+    Private Sub cmbSearchIn_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSearchIn.SelectedIndexChanged
+        mHandleFeedForm.ClearFeedFromGrid(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' A read-only cell hands the focus on to the row's select box. CurrentCell may not change
+    ''' inside CellEnter, so the move waits until the event is over.
+    ''' </summary>
+    Private Sub grdMasterFeeds_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdMasterFeeds.CellEnter
+        Try
+            If grdMasterFeeds.Columns(e.ColumnIndex).ReadOnly And grdMasterFeeds.Columns(msSelect).Visible Then
+                Me.BeginInvoke(New MethodInvoker(Sub() grdMasterFeeds.CurrentCell = grdMasterFeeds.Rows(e.RowIndex).Cells(msSelect)))
+            End If
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub grdSelectedFeeds_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdSelectedFeeds.CellValueChanged
+        Try
+            ' The status column itself is skipped, or setting it would raise this event again.
+            If Not mbDataLoading And e.RowIndex >= 0 And grdSelectedFeeds.Columns(e.ColumnIndex).Name <> msFeedStatus Then
+                grdSelectedFeeds.Rows(e.RowIndex).Cells(msFeedStatus).Value = "C"
+                btnSave.Enabled = IsUserFeedbankChanged()
+            End If
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' One question covers all the rows of one delete: miDeleteCounter counts down the rows still
+    ''' to come and mbDeleteMessageAsk keeps the answer. A saved feed leaves the feedbank at once;
+    ''' a row not yet saved ("C") only leaves the grid.
+    ''' </summary>
+    Private Sub grdSelectedFeeds_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles grdSelectedFeeds.UserDeletingRow
+        Try
+            If miDeleteCounter <= 0 Then
+                miDeleteCounter = grdSelectedFeeds.SelectedRows.Count
+                mbDeleteMessageAsk = (MessageBox.Show(GetLangString(70), gsMessageBox_Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes)
+            End If
+            miDeleteCounter = miDeleteCounter - 1
+            If Not mbDeleteMessageAsk Then
+                e.Cancel = True
+            ElseIf "" & e.Row.Cells(msFeedStatus).Value <> "C" Then
+                e.Cancel = Not moUserFeedbankFeeds.DeleteFeed("" & e.Row.Cells(msFeedName).Value, "" & e.Row.Cells(msSourceID).Value, "" & e.Row.Cells(msMill_ID).Value)
+            End If
+            SetCounterStatus()
+        Catch ex As Exception
+            e.Cancel = True
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
+    Private Sub moUserFeedbankFeeds_DisplayMessage(ByVal sMessage As String) Handles moUserFeedbankFeeds.DisplayMessage
+        lblStatus.Text = GetLangString(546) & sMessage
+        oStatusStrip.Refresh()
     End Sub
 
 #End Region

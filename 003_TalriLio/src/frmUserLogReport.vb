@@ -98,7 +98,7 @@ Public Class frmUserLogReport
                 With oLookup
                     .AllowMultiSelect = True
                     .ShowSortingOptions = False
-                    .ButtonsPosition = PriroZo.mGlobal.SetButtonsPosition.Right
+                    .ButtonsPosition = PriroZo.mGlobal.SetButtonsPosition.OnBottom
                     .DataSet = oUser.UserDataSet
                     .Caption = mGlobal.GetLangString(501)
                     .FormIcon = Me
@@ -269,7 +269,7 @@ Public Class frmUserLogReport
                             For i = 0 To moReport.Sections.Count - 1
                                 If moReport.StartSection(moReport.Sections(i).Name) Then
                                     Select Case moReport.Sections(i).Type
-                                        Case EnumSectionType.UDT_DATA_SECTION
+                                        Case EnumSectionType.ValueOnNextRow
                                             moReport.CurrentSection.Columns(0).HeaderText = mGlobal.GetLangString(214)
                                             moReport.CurrentSection.Columns(1).HeaderText = mGlobal.GetLangString(511)
                                             moReport.CurrentSection.Columns(2).HeaderText = mGlobal.GetLangString(512)
@@ -302,7 +302,7 @@ Public Class frmUserLogReport
                                                 moReport.CurrentSection.CellValue(2, iRow) = vbTab
                                                 moReport.CurrentSection.CellValue(3, iRow) = vbTab
                                             Next
-                                        Case EnumSectionType.UDT_HEADER_SECTION
+                                        Case EnumSectionType.ValueOnSameRow
                                             ' Header-type sections are told apart by the names in
                                             ' the constants above; a section with any other name
                                             ' is started and ended with no content.
@@ -334,6 +334,7 @@ Public Class frmUserLogReport
                     ' PrintReport method.
                     moReport.PrintReport()
                 End If
+                blnRet = True
             End If
         Catch ex As Exception
             blnRet = False
@@ -504,5 +505,22 @@ Public Class frmUserLogReport
         'DO NOT REMOVE THIS EMPTY EVENT HANDLER - THIS IS NEEDED TO TURN OFF THE OLD VB6 CODE HERE
     End Sub
 #End Region
+
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFie()
+        Try
+            Me.Text = GetLangString(169)
+            grpDateSelection.Text = GetLangString(1004)
+            chkFromDate.Text = GetLangString(1005)
+            chkToDate.Text = GetLangString(1006)
+            grpUserSelection.Text = GetLangString(1071)
+            optSelectedUsers.Text = GetLangString(1072)
+            optAllUsers.Text = GetLangString(1073)
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
 
 End Class

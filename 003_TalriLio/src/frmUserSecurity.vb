@@ -299,7 +299,7 @@ Public Class frmUserSecurity
       If ocUser.GetUsers(True) Then
         With ocLookup
           .AllowMultiSelect = False
-          .ButtonsPosition = PriroZo.mGlobal.SetButtonsPosition.Button_Position_Bottom
+          .ButtonsPosition = PriroZo.mGlobal.SetButtonsPosition.OnBottom
           .DataSet = ocUser.UserDataSet
           ' 473 = Users
           .Caption = GetLangString(473)
@@ -1334,4 +1334,18 @@ Public Class frmUserSecurity
   Private Sub grdUserSecurity_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles grdUserSecurity.Scroll
     grdUserSecurity.Refresh()
   End Sub
+  ''' <summary>
+  ''' Sets the captions of the screen from the language file.
+  ''' </summary>
+  Private Sub LoadFromLanguage()
+    Try
+      Me.Text = GetLangString(902)
+      grpLoginDetails.Text = GetLangString(1074)
+      lblUserId.Text = GetLangString(140)
+      grpUserAccess.Text = GetLangString(251)
+    Catch ex As Exception
+      moException.HandleException(ex)
+    End Try
+  End Sub
+
 End Class

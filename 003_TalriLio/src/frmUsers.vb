@@ -97,8 +97,8 @@ Public Class frmUsers
                 With PasswordCol
                     .MinimumWidth = 15
                     ' The password column is hidden but still holds the value that is saved and
-                    ' compared.
-                    .Width = 0
+                    ' compared. Its width is the least the column takes (Mono refuses one below MinimumWidth).
+                    .Width = .MinimumWidth
                     .MaxInputLength = 32767
                     .HeaderText = GetLangString(26)
                     .ReadOnly = True
@@ -776,5 +776,16 @@ Public Class frmUsers
     End Sub
 
 #End Region
+
+    ''' <summary>
+    ''' Sets the captions of the screen from the language file.
+    ''' </summary>
+    Private Sub LoadFromLanguageFile()
+        Try
+            Me.Text = GetLangString(27)
+        Catch ex As Exception
+            moexception.HandleException(ex)
+        End Try
+    End Sub
 
 End Class

@@ -136,7 +136,7 @@ Friend Module mComponentHandling
                     ' English units show the price per ton, and all other units per metric ton, in
                     ' the currency from program settings. This writes the unit column, so the grid
                     ' needs that column even when units are otherwise shown in the name column.
-                    If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.english Then
+                    If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
                         .Cells(msJALNENEXComponentUnit).Value = GetLangString(96) & "(" & cProgramSettings.Currency & "/Ton)"
                     Else
                         .Cells(msJALNENEXComponentUnit).Value = GetLangString(96) & "(" & cProgramSettings.Currency & "/MT)"
@@ -578,7 +578,7 @@ Friend Module mComponentHandling
                         lnCurrentRow = grdComponents.Rows.Add()
                         ' Vitamins are the only group whose unit follows the metric or English
                         ' setting. Every other group always shows the metric unit.
-                        If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.metric Then
+                        If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.Metric_Label Then
                             lsCurrentUnit = cChemicalComponent.VITAMINES_ChemicalComponents.Item(i).ComponentMetricUnit
                         Else : lsCurrentUnit = cChemicalComponent.VITAMINES_ChemicalComponents.Item(i).ComponentEnglishUnit
                         End If

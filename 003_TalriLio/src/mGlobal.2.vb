@@ -5,7 +5,6 @@ Imports System.IO
 Imports System.Drawing.Printing
 Imports PriroZo.mCommonGlobals
 Imports PriroZo
-Imports DBModifyNet
 Imports System.Configuration
 Imports ElsaNix
 #End Region
@@ -227,7 +226,7 @@ Partial Public Module mGlobal
             If bReconstruct Then
                 ' DBKey is the primary key, so a second row with the same key is rejected.
                 sSQLQuery = "CREATE TABLE DBINFO (DBKey TEXT(50) PRIMARY KEY, DBValue TEXT(50))"
-                oDatabase.ExecuteQuery(CommandType.DML, sSQLQuery)
+                oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLQuery)
 
                 If oDatabase.ErrorMsg = "" Then
                     bAnswer = True
@@ -252,7 +251,7 @@ Partial Public Module mGlobal
                 ' Prefixing "" turns a null MAX, as on an empty table, into a string before
                 ' conversion. The result is True whenever the query ran, even if no version was
                 ' stored.
-                nFeedbankVersion = moGlobalGen.CSng1("" & oDatbase.ExecuteQuery(CommandType.SingleValue, sSQLQuery))
+                nFeedbankVersion = moGlobalGen.CSng1("" & oDatbase.ExecuteQuery(CommandType.ExecuteScalar, sSQLQuery))
                 bAnswer = True
                 oDatbase.CloseConnection()
             End If
@@ -272,7 +271,7 @@ Partial Public Module mGlobal
                 ' never lowered. With gnFeedbankVersion 5, rows holding 3 and 4 become 5 and a row
                 ' holding 6 stays 6.
                 sSQLQuery = "UPDATE Feedbank_Properties Set Feedbank_Version = " & gnFeedbankVersion & " WHERE Feedbank_Version < " & gnFeedbankVersion
-                oDatbase.ExecuteQuery(CommandType.DML, sSQLQuery)
+                oDatbase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLQuery)
                 bAnswer = True
                 oDatbase.CloseConnection()
             End If
@@ -332,7 +331,7 @@ Partial Public Module mGlobal
                 bAnswer = True
                 ' Declining the rebuild fails validation, and the caller gets the failure text
                 ' without the question.
-                If MsgBox(sMsg, MsgBoxStyle.YesNo, gsTitle) = MsgBoxResult.Yes Then
+                If MsgBox(sMsg, MsgBoxStyle.YesNo, gsMessageBox_Title) = MsgBoxResult.Yes Then
                     ShowDBModify(oDatbase, bForUserFeedbank)
 
                     ' cCheckDBVersion.ValidateDBVersion returns True when the database still needs

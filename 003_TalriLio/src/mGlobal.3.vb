@@ -405,7 +405,7 @@ Partial Public Module mGlobal
 
             ' The config file is restored from the copy only when it is missing, so an existing
             ' file is never overwritten.
-            sConfigPrevFile = Application.StartupPath & "\OBVEVEX.1.exe.Config"
+            sConfigPrevFile = Application.StartupPath & "\OBVEVEX.1.exe.config"
             sConfigCopyFile = Application.StartupPath & "\OBVEVEX.1Cpy.exe.config"
             If Not File.Exists(sConfigPrevFile) Then
                 If File.Exists(sConfigCopyFile) Then
@@ -610,16 +610,16 @@ Partial Public Module mGlobal
                 sQuery = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("2DHA Updated", False)
                 ' Prefixing "" turns a missing result into an empty string, so the Trim below
                 ' never works on Nothing.
-                bDHA_Updated = "" & oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sQuery)
+                bDHA_Updated = "" & oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sQuery)
 
                 sQuery = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("2EPA Updated", False)
-                bEPA_Updated = "" & oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sQuery)
+                bEPA_Updated = "" & oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sQuery)
 
                 ' Runs the conversion only when neither DBInfo flag reads TRUE, ignoring case and
                 ' surrounding spaces. If either one does, nothing is changed and True is returned.
                 ' Running it again would divide the stored values a second time.
                 If Not UCase(bDHA_Updated.Trim()) = "TRUE" And Not UCase(bEPA_Updated.Trim()) = "TRUE" Then
-                    If cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.Access Then
+                    If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access Then
                         ' This SQL statement only applies for Access.
                         '- Convert DHA to %TFA basis by first dividing by %TFA then multiplying by EE (all divided by 100)
                         '- Convert EPA to %TFA basis by first dividing by %TFA then multiplying by EE (all divided by 100)
@@ -627,14 +627,14 @@ Partial Public Module mGlobal
                             " ON (Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) AND (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name) " &
                             " SET Feeds_Data_3.DHA = ((Feeds_Data_3.DHA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100)" &
                             " WHERE (Feeds_Data_1.TFA_EE <> 0 AND Feeds_Data_3.DHA <> 0 AND Feeds_Data_1.EE <> 0)"
-                    ElseIf cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.SQLServer Then
+                    ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
                         sQuery = "UPDATE Feeds_Data_3 SET Feeds_Data_3.DHA =(select ((Feeds_Data_3.DHA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100) " &
                             " from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name) and (Feeds_Data_1.TFA_EE != 0 AND Feeds_Data_3.DHA != 0 AND Feeds_Data_1.EE != 0)) "
                     End If
                     ' Worked example: DHA 0.5 with TFA_EE 80 and EE 5 becomes 0.5 / ((80 / 100) *
                     ' 5) * 100 = 12.5. The non-zero conditions keep the divisor away from zero and
                     ' leave a zero DHA as it is.
-                    oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.StoredProcedure, sQuery)
+                    oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                     If oDatabase.ErrorMsg = "" Then
                         bUpdated = True
                     Else
@@ -645,16 +645,16 @@ Partial Public Module mGlobal
 
                     ' EPA is converted only after the DHA update reported no error.
                     If bUpdated Then
-                        If cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.Access Then
+                        If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access Then
                             sQuery = "UPDATE Feeds_Data_3 INNER JOIN Feeds_Data_1 " &
                                " ON (Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) AND (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name)" &
                                " SET Feeds_Data_3.EPA = ((Feeds_Data_3.EPA /((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100)" &
                                " WHERE (Feeds_Data_1.TFA_EE <> 0 AND Feeds_Data_3.EPA <> 0 AND Feeds_Data_1.EE <> 0)"
-                        ElseIf cInit.Database.DatabaseType = mCommonGlobals.DataSourceType.SQLServer Then
+                        ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
                             sQuery = "UPDATE Feeds_Data_3 SET Feeds_Data_3.EPA =(select ((Feeds_Data_3.EPA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100) " &
                         " from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name) and (Feeds_Data_1.TFA_EE != 0 AND Feeds_Data_3.EPA != 0 AND Feeds_Data_1.EE != 0)) "
                         End If
-                        oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.StoredProcedure, sQuery)
+                        oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                         If oDatabase.ErrorMsg = "" Then
                             bUpdated = True
                         Else

@@ -40,7 +40,7 @@ Partial Public Module mGlobal
                     sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("AllowNulls", False)
                     ' The "" & prefix keeps the result a String, so Trim cannot fail when the
                     ' query returns nothing.
-                    Dim sAllowNulls As String = "" & oDatabase.ExecuteQuery(mCommonGlobals.CommandType.SQLSTATEMENT, sSQL)
+                    Dim sAllowNulls As String = "" & oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sSQL)
                     If UCase(sAllowNulls.Trim) <> "TRUE" Then
                         If oDatabase.DatabaseType = DataSourceType.SQLSERVER Then
                             ' This SQLOLEDB string is for the ADODB connection through which the
@@ -196,7 +196,7 @@ Partial Public Module mGlobal
             If oDatabase.OpenConnection Then
                 If oDatabase.DatabaseType = DataSourceType.SQLSERVER Then
                     sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("NoNullColumns", False)
-                    Dim sAllowNulls As String = "" & oDatabase.ExecuteQuery(mCommonGlobals.CommandType.SQLSTATEMENT, sSQL)
+                    Dim sAllowNulls As String = "" & oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sSQL)
                     If UCase(sAllowNulls.Trim) <> "TRUE" Then
                         If oDatabase.DatabaseType = DataSourceType.SQLSERVER Then
                             sConnection = "Provider=SQLOLEDB.1;"
@@ -340,9 +340,9 @@ Partial Public Module mGlobal
             Dim oDatabase As cDatabase = cInit.Database
             If oDatabase.OpenConnection Then
                 sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("Biotin Updated", False)
-                sBiotin = "" & oDatabase.ExecuteQuery(mCommonGlobals.CommandType.SQLSTATEMENT, sSQL)
+                sBiotin = "" & oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sSQL)
                 sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("Cholin Updated", False)
-                sCholin = "" & oDatabase.ExecuteQuery(mCommonGlobals.CommandType.SQLSTATEMENT, sSQL)
+                sCholin = "" & oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sSQL)
                 ' The step runs only while neither marker reads TRUE; if either one does, both
                 ' scalings are skipped and success is returned.
                 If UCase(sBiotin.Trim) <> "TRUE" And UCase(sCholin.Trim) <> "TRUE" Then
@@ -350,7 +350,7 @@ Partial Public Module mGlobal
                     ' while 15000 stays 15000; the DBInfo markers, not this guard, keep a scaled
                     ' value below 10000 from being scaled twice.
                     sSQL = "UPDATE Feeds_Data_2 SET Biotin = Biotin * 10000 WHERE Biotin<10000"
-                    oDatabase.ExecuteQuery(mCommonGlobals.CommandType.SQLNONQUERY, sSQL)
+                    oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     If oDatabase.ErrorMsg = "" Then
                         bReturnValue = True
                     Else
@@ -363,7 +363,7 @@ Partial Public Module mGlobal
                         ' no marker is saved, so the next run scales any Biotin value still under
                         ' 10000 again.
                         sSQL = "UPDATE Feeds_Data_2 SET Choline = Choline * 10000 WHERE Choline<10000"
-                        oDatabase.ExecuteQuery(mCommonGlobals.CommandType.SQLNONQUERY, sSQL)
+                        oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                         If oDatabase.ErrorMsg = "" Then
                             bReturnValue = True
                         Else
@@ -443,13 +443,13 @@ Partial Public Module mGlobal
             Dim oDatabase As cDatabase = cInit.Database
             If oDatabase.OpenConnection Then
                 sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("DefaultPurchased", False)
-                sDefaultPurchased = "" & oDatabase.ExecuteQuery(mCommonGlobals.CommandType.SQLSTATEMENT, sSQL)
+                sDefaultPurchased = "" & oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sSQL)
                 If UCase(sDefaultPurchased.Trim) <> "TRUE" Then
                     'First we will update the Feeds to have the proper Purchased flag
                     sSQL = "UPDATE Feeds SET IsPurchased = -1"
                     ' No WHERE clause, so every feed is set; -1 is the integer value of True in
                     ' VB.
-                    oDatabase.ExecuteQuery(mCommonGlobals.CommandType.SQLNONQUERY, sSQL)
+                    oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     If oDatabase.ErrorMsg = "" Then
                         bReturnValue = True
                     Else
@@ -463,7 +463,7 @@ Partial Public Module mGlobal
                         ' Runs only after the Feeds update succeeded; if this fails, Feeds stays
                         ' updated and no marker is saved, so both updates run again next time and
                         ' leave the same result.
-                        oDatabase.ExecuteQuery(mCommonGlobals.CommandType.SQLNONQUERY, sSQL)
+                        oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                         If oDatabase.ErrorMsg = "" Then
                             bReturnValue = True
                         Else

@@ -45,7 +45,7 @@ Partial Public Module mGlobal
                 sSQLString = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("AlterFeedsTbl", False)
                 ' Prefixing with "" turns a missing flag row into an empty string, so the Trim
                 ' below works on it.
-                sDBValue = "" & oDatabase.ExecuteQuery(CommandType.Scalar, sSQLString)
+                sDBValue = "" & oDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSQLString)
 
                 ' The flag test trims and ignores case, so " true " counts as done. Any other
                 ' value, including no row at all, runs the upgrade.
@@ -53,7 +53,7 @@ Partial Public Module mGlobal
                     ' The copy has to come before the column is dropped. Once the drop runs, the
                     ' old values cannot be read back.
                     sSQLString = "UPDATE Feeds SET JALNENEX_SourceID = Feed_JALNENEX_ID"
-                    oDatabase.ExecuteQuery(CommandType.Exec, sSQLString)
+                    oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLString)
                     ' Success of each statement is read from ErrorMsg, not from a return value or
                     ' an exception.
                     If oDatabase.ErrorMsg = ("") Then
@@ -66,7 +66,7 @@ Partial Public Module mGlobal
                         ' This runs only when the copy succeeded, so the source column is never
                         ' removed while its data has not been moved.
                         sSQLString = "ALTER TABLE Feeds DROP COLUMN Feed_JALNENEX_ID"
-                        oDatabase.ExecuteQuery(CommandType.Exec, sSQLString)
+                        oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLString)
                         If oDatabase.ErrorMsg = ("") Then
                             bSuccess = True
                         Else
@@ -166,20 +166,20 @@ Partial Public Module mGlobal
             If oDatabase.OpenConnection = True Then
 
                 sSQLString = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("TAGProductType", False)
-                sDBValue = "" & oDatabase.ExecuteQuery(CommandType.Scalar, sSQLString)
+                sDBValue = "" & oDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSQLString)
 
                 If UCase(sDBValue.Trim) <> "TRUE" Then
                     ' The literal in the third column depends on the provider: True/False for
                     ' OleDb and 1/0 for the ODBC CSV source. Only Supplement gets True or 1.
-                    If oDatabase.DatabaseType = DataSourceType.eOleDbConn Then
+                    If oDatabase.DatabaseType = DataSourceType.Access Then
                         sSQLString = "INSERT INTO ProductTypes values('Supplement','Supplement',True)"
-                    ElseIf oDatabase.DatabaseType = DataSourceType.ODBCCSV Then
+                    ElseIf oDatabase.DatabaseType = DataSourceType.SQLServer Then
                         sSQLString = "INSERT INTO ProductTypes values('Supplement','Supplement',1)"
 
                     End If
                     ' The inserts do not check for existing rows. If a later statement fails, the
                     ' flag stays unset and these inserts are sent again on the next run.
-                    oDatabase.ExecuteQuery(CommandType.Exec, sSQLString)
+                    oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLString)
                     If oDatabase.ErrorMsg = ("") Then
                         bSuccess = True
                     Else
@@ -187,13 +187,13 @@ Partial Public Module mGlobal
                         sErrorMsg = oDatabase.ErrorMsg & vbNewLine & vbNewLine & GetLangString(816) & Space(1) & GetLangString(833)
                     End If
                     If bSuccess Then
-                        If oDatabase.DatabaseType = DataSourceType.eOleDbConn Then
+                        If oDatabase.DatabaseType = DataSourceType.Access Then
                             sSQLString = "INSERT INTO ProductTypes values('Complete','Complete',False)"
-                        ElseIf oDatabase.DatabaseType = DataSourceType.ODBCCSV Then
+                        ElseIf oDatabase.DatabaseType = DataSourceType.SQLServer Then
                             sSQLString = "INSERT INTO ProductTypes values('Complete','Complete',0)"
 
                         End If
-                        oDatabase.ExecuteQuery(CommandType.Exec, sSQLString)
+                        oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLString)
                         If oDatabase.ErrorMsg = ("") Then
                             bSuccess = True
                         Else
@@ -203,13 +203,13 @@ Partial Public Module mGlobal
                     End If
 
                     If bSuccess Then
-                        If oDatabase.DatabaseType = DataSourceType.eOleDbConn Then
+                        If oDatabase.DatabaseType = DataSourceType.Access Then
                             sSQLString = "INSERT INTO ProductTypes values('Mineral','Mineral',False)"
-                        ElseIf oDatabase.DatabaseType = DataSourceType.ODBCCSV Then
+                        ElseIf oDatabase.DatabaseType = DataSourceType.SQLServer Then
                             sSQLString = "INSERT INTO ProductTypes values('Mineral','Mineral',0)"
 
                         End If
-                        oDatabase.ExecuteQuery(CommandType.Exec, sSQLString)
+                        oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLString)
                         If oDatabase.ErrorMsg = ("") Then
                             bSuccess = True
                         Else
@@ -221,7 +221,7 @@ Partial Public Module mGlobal
                         ' There is no WHERE clause, so every composite becomes Supplement,
                         ' whatever its current type.
                         sSQLString = "UPDATE Composite_Feeds SET Product_Type = 'Supplement'"
-                        oDatabase.ExecuteQuery(CommandType.Exec, sSQLString)
+                        oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLString)
                         If oDatabase.ErrorMsg = ("") Then
                             bSuccess = True
                         Else
@@ -309,14 +309,14 @@ Partial Public Module mGlobal
             If oDatabase.OpenConnection = True Then
 
                 sSQLString = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("ProductTypeFeed", False)
-                sDBValue = "" & oDatabase.ExecuteQuery(CommandType.Scalar, sSQLString)
+                sDBValue = "" & oDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSQLString)
 
                 If UCase(sDBValue.Trim) <> "TRUE" Then
 
                     ' There is no WHERE clause, so every feed is overwritten. The flag check above
                     ' is what keeps types chosen after the upgrade from being reset.
                     sSQLString = "UPDATE Feeds SET Product_Type = 'Supplement'"
-                    oDatabase.ExecuteQuery(CommandType.Exec, sSQLString)
+                    oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLString)
                     If oDatabase.ErrorMsg = ("") Then
                         bSuccess = True
                     Else
@@ -403,13 +403,13 @@ Partial Public Module mGlobal
 
                 'Alter compositeFeeds table
                 sSQLString = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("Feed_JALNENEX_ID", False)
-                sDBValue = "" & oDatabase.ExecuteQuery(CommandType.Scalar, sSQLString)
+                sDBValue = "" & oDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSQLString)
 
                 If UCase(sDBValue.Trim) <> "TRUE" Then
                     ' The copy has to come before the column is dropped below, or the source IDs
                     ' would be lost.
                     sSQLString = "UPDATE Composite_Feeds_Data SET JALNENEX_SourceID = Feed_JALNENEX_ID"
-                    oDatabase.ExecuteQuery(CommandType.Exec, sSQLString)
+                    oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLString)
                     If oDatabase.ErrorMsg = ("") Then
                         bSuccess = True
                     Else
@@ -418,7 +418,7 @@ Partial Public Module mGlobal
                     End If
                     If bSuccess Then
                         sSQLString = "ALTER TABLE Composite_Feeds_Data DROP COLUMN Feed_JALNENEX_ID"
-                        oDatabase.ExecuteQuery(CommandType.Exec, sSQLString)
+                        oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLString)
                         If oDatabase.ErrorMsg = ("") Then
                             bSuccess = True
                         Else
@@ -509,13 +509,13 @@ Partial Public Module mGlobal
 
                 'Alter Feeds table
                 sSQLString = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("Display_Formula", False)
-                sDBValue = "" & oDatabase.ExecuteQuery(CommandType.Scalar, sSQLString)
+                sDBValue = "" & oDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSQLString)
 
                 If UCase(sDBValue.Trim) <> "TRUE" Then
                     ' The copy has to come before the drop below. If the copy fails, the old
                     ' column is kept and the flag is not written.
                     sSQLString = "UPDATE Feeds SET Display_Formula = Display_Nutrient_Specs"
-                    oDatabase.ExecuteQuery(CommandType.Exec, sSQLString)
+                    oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLString)
                     If oDatabase.ErrorMsg = ("") Then
                         bSuccess = True
                     Else
@@ -526,7 +526,7 @@ Partial Public Module mGlobal
                         ' This runs only after the copy succeeded, so Display_Nutrient_Specs is
                         ' never dropped while Display_Formula is still unfilled.
                         sSQLString = "ALTER TABLE Feeds DROP COLUMN Display_Nutrient_Specs"
-                        oDatabase.ExecuteQuery(CommandType.Exec, sSQLString)
+                        oDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQLString)
                         If oDatabase.ErrorMsg = ("") Then
                             bSuccess = True
                         Else

@@ -27,14 +27,14 @@ Partial Public Module mGlobal
 					sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("UPDAMTSSourceID", False)
 					' Prefixing "" makes a missing key read as an empty string, which counts as
 					' "not done yet".
-					sRetMsg = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Ask, sSQL)
+					sRetMsg = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL)
 					' The flag is trimmed and compared without regard to case, so "True" and "true
 					' " both mean the step already ran.
 					If UCase(sRetMsg.Trim) <> "TRUE" Then
 						' Only rows whose JALNENEX source equals their own SourceID are marked
 						' 'NONE'. Other rows keep their value.
 						sSQL = "UPDATE Feeds SET JALNENEX_SourceID = 'NONE' WHERE JALNENEX_SourceID = SourceID"
-						.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NoAnswer, sSQL)
+						.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 						If .ErrorMsg = "" Then
 							Success = True
 						Else
@@ -45,7 +45,7 @@ Partial Public Module mGlobal
 						End If
 						If Success = True Then
 							sSQL = "UPDATE Feeds SET JALNENEX_Name = 'NONE' WHERE JALNENEX_Name = Name"
-							.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NoAnswer, sSQL)
+							.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 							If .ErrorMsg = "" Then
 								Success = True
 							Else
@@ -63,7 +63,7 @@ Partial Public Module mGlobal
 							Else
 								sSQL = "UPDATE Feeds SET JALNENEX_CreateDate = " & Date.Parse("1/1/1900")
 							End If
-							.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NoAnswer, sSQL)
+							.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 							If .ErrorMsg = "" Then
 								Success = True
 							Else
@@ -145,9 +145,9 @@ Partial Public Module mGlobal
 		Try
 			With LanriVex.cInit.Database
 				If .OpenConnection = True Then
-					If .DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQL Then
+					If .DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
 						sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("ProductTypesSQL", False)
-						sRetMsg = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Ask, sSQL)
+						sRetMsg = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL)
 						If UCase(sRetMsg.Trim) <> "TRUE" Then
 							sSQL = "SELECT * FROM ProductTypes"
 							oProductTypesTable = .GetDataTableUsingDataReader(sSQL, "ProductTypes")
@@ -159,14 +159,14 @@ Partial Public Module mGlobal
 								If oProductTypesTable.Columns("ProductTypeID").DataType.ToString.Equals("System.Int64") Then
 									Success = False
 									sSQL = "Select name FROM sys.key_constraints   WHERE type = 'PK' AND OBJECT_NAME(parent_object_id) = 'ProductTypes'"
-									sPKConstraint = CType(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Ask, sSQL), String)
+									sPKConstraint = CType(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL), String)
 									' If no primary key is found, Success stays False and nothing
 									' further is changed or flagged.
 									If sPKConstraint <> "" Then
 										' Any ] in the constraint name is doubled so the name
 										' stays inside its bracket quoting.
 										sSQL = "ALTER TABLE ProductTypes DROP CONSTRAINT [" & sPKConstraint.Replace("]", "]]") & "]"
-										.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NoAnswer, sSQL)
+										.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 										If .ErrorMsg = "" Then
 											Success = True
 										End If
@@ -176,13 +176,13 @@ Partial Public Module mGlobal
 										' NOT NULL is required for the column to be part of the
 										' re-created primary key.
 										sSQL = "ALTER TABLE ProductTypes ALTER COLUMN ProductTypeID nvarchar(255) NOT NULL"
-										.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NoAnswer, sSQL)
+										.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 										If .ErrorMsg = "" Then
 											Success = True
 										End If
 
 										sSQL = "ALTER TABLE ProductTypes ADD CONSTRAINT [" & sPKConstraint.Replace("]", "]]") & "] PRIMARY KEY CLUSTERED (ProductTypeID)"
-										.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NoAnswer, sSQL)
+										.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 										If .ErrorMsg = "" Then
 											Success = True
 										End If
@@ -193,7 +193,7 @@ Partial Public Module mGlobal
 									' only if the table is empty. After a conversion, iRecordCount
 									' stays 0, so the defaults are always inserted.
 									sSQL = "SELECT count(*) from ProductTypes"
-									iRecordCount = .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Ask, sSQL)
+									iRecordCount = .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL)
 								End If
 
 							End If
@@ -204,7 +204,7 @@ Partial Public Module mGlobal
 									' Supplement gets 1 in the last column; Complete and Mineral
 									' get 0.
 									sSQL = "INSERT INTO ProductTypes values('Supplement','Supplement',1)"
-									.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NoAnswer, sSQL)
+									.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 									If .ErrorMsg = "" Then
 										Success = True
 									Else
@@ -221,7 +221,7 @@ Partial Public Module mGlobal
 							If Success = True Then
 								If iRecordCount = 0 Then
 									sSQL = "INSERT INTO ProductTypes values('Complete','Complete',0)"
-									.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NoAnswer, sSQL)
+									.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 									If .ErrorMsg = "" Then
 										Success = True
 									Else
@@ -236,7 +236,7 @@ Partial Public Module mGlobal
 							If Success = True Then
 								If iRecordCount = 0 Then
 									sSQL = "INSERT INTO ProductTypes values('Mineral','Mineral',0)"
-									.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NoAnswer, sSQL)
+									.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 									If .ErrorMsg = "" Then
 										Success = True
 									Else
@@ -251,7 +251,7 @@ Partial Public Module mGlobal
 									' not the defaults were just inserted.
 									sSQL = "UPDATE Composite_Feeds SET Product_Type = 'Supplement'"
 
-									.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NoAnswer, sSQL)
+									.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
 									If .ErrorMsg = "" Then
 										Success = True
@@ -345,7 +345,7 @@ Partial Public Module mGlobal
 			With LanriVex.cInit.Database
 				If .OpenConnection = True Then
 					sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("UpdatePlantCodes", False)
-					sRetMsg = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Ask, sSQL)
+					sRetMsg = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL)
 
 					If UCase(sRetMsg.Trim) <> "TRUE" Then
 
@@ -357,7 +357,7 @@ Partial Public Module mGlobal
 						' the same code. NULL codes do not match = '' and are left unchanged.
 						sSQL = "UPDATE Mills SET PlantCode = LEFT(Mill_ID, 5) WHERE PlantCode = ''"
 
-						.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NoAnswer, sSQL)
+						.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 
 						If .ErrorMsg = "" Then
 							Success = True
@@ -368,7 +368,7 @@ Partial Public Module mGlobal
 							' are kept.
 							oLogDetails.LogFileName = LanriVex.cInit.ApplicationPath + "\RedundantPlants.Log"
 							oLogDetails.ApplicationName = "JALNENEX"
-							oLogDetails.AppProcessType = cLogDetails.ProcessType.Release
+							oLogDetails.AppProcessType = cLogDetails.ProcessType.Other
 							bFlagRedundantPlants = oLogDetails.OpenLogFile
 						Else
 							Success = False

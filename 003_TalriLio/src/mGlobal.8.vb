@@ -74,6 +74,14 @@ Partial Public Module mGlobal
     End Enum
 
     ''' <summary>
+    ''' The first security slot GetUserPermissions fills, and the permission id for no access.
+    ''' </summary>
+    Public Enum DBSecurity
+        MODULE_SETUP_DATABUILD = 1
+        USER_NONE = 1
+    End Enum
+
+    ''' <summary>
     ''' This is a one-time step. It zeroes DHA and then EPA in Feeds_Data_3 for feeds matched in
     ''' Feeds_Data_1 on Mill_ID, SourceID and Name. It then stamps DBDate and adds the keys "2DHA
     ''' Updated 0" and "2EPA Updated 0". It returns True when the step is done or was already done.
@@ -93,10 +101,10 @@ Partial Public Module mGlobal
             With LanriVex.cInit.Database
                 If .OpenConnection Then
                     sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("2DHA Updated 0", False)
-                    sDHAAndEPAUpdatedValue = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TextOther, sSQL)
+                    sDHAAndEPAUpdatedValue = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL)
 
                     sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("2EPA Updated 0", False)
-                    sDHAAndEPAUpdatedValue2 = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TextOther, sSQL)
+                    sDHAAndEPAUpdatedValue2 = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL)
 
                     ' The step runs only when neither key reads True, compared after Trim and
                     ' UCase. If either key alone is True, both the DHA and the EPA updates are
@@ -107,7 +115,7 @@ Partial Public Module mGlobal
                         '''''''''''''''''''''''''''''''''''''''''''
                         ' Per TFA 0 DHA'
                         '''''''''''''''''''''''''''''''''''''''''''
-                        If LanriVex.cInit.Database.DatabaseType = DataSourceType.eSQLServer Then
+                        If LanriVex.cInit.Database.DatabaseType = DataSourceType.Access Then
                             sSQL = "UPDATE Feeds_Data_3 INNER JOIN Feeds_Data_1 " & _
                                   " ON (Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID)" & _
                                  " AND (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID)" & _
@@ -115,14 +123,14 @@ Partial Public Module mGlobal
                                  " SET Feeds_Data_3.DHA = 0" & _
                                  " WHERE (Feeds_Data_1.TFA_EE = 0 OR Feeds_Data_3.DHA = 0 OR Feeds_Data_1.EE = 0)"
 
-                        ElseIf LanriVex.cInit.Database.DatabaseType = DataSourceType.eAccess Then
+                        ElseIf LanriVex.cInit.Database.DatabaseType = DataSourceType.SQLServer Then
                             sSQL = "UPDATE Feeds_Data_3 SET Feeds_Data_3.DHA =(select 0  from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID)" & _
                                 " And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID)" & _
                                  " AND (Feeds_Data_3.Name = Feeds_Data_1.Name)" & _
                                  " and (Feeds_Data_1.TFA_EE = 0 OR Feeds_Data_3.DHA = 0 OR Feeds_Data_1.EE = 0)) "
                         End If
 
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TextCRUD, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                         ' ExecuteQuery reports failure through .ErrorMsg rather than by throwing,
                         ' so success here means the message is empty.
                         If .ErrorMsg = "" Then
@@ -137,14 +145,14 @@ Partial Public Module mGlobal
                         ' Per TFA 0 EPA'
                         '''''''''''''''''''''''''''''''''''''''''''
                         If blnSuccess Then
-                            If LanriVex.cInit.Database.DatabaseType = DataSourceType.eSQLServer Then
+                            If LanriVex.cInit.Database.DatabaseType = DataSourceType.Access Then
                                 sSQL = "UPDATE Feeds_Data_3 INNER JOIN Feeds_Data_1 " & _
                                        " ON (Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID)" & _
                                       " AND (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID)" & _
                                       " AND (Feeds_Data_3.Name = Feeds_Data_1.Name)" & _
                                       " SET Feeds_Data_3.EPA = 0" & _
                                       " WHERE (Feeds_Data_1.TFA_EE = 0 OR Feeds_Data_3.EPA = 0 OR Feeds_Data_1.EE = 0)"
-                            ElseIf LanriVex.cInit.Database.DatabaseType = DataSourceType.eAccess Then
+                            ElseIf LanriVex.cInit.Database.DatabaseType = DataSourceType.SQLServer Then
                                 sSQL = "UPDATE Feeds_Data_3 SET Feeds_Data_3.EPA =(select 0  from  Feeds_Data_1 " & _
                                                     " where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID)" & _
                                                     " And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID)" & _
@@ -152,7 +160,7 @@ Partial Public Module mGlobal
                                                     " and (Feeds_Data_1.TFA_EE = 0 OR Feeds_Data_3.EPA = 0 OR Feeds_Data_1.EE = 0)) "
                             End If
 
-                            .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TextCRUD, sSQL)
+                            .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                             If .ErrorMsg = "" Then
                                 blnSuccess = True
                             Else
@@ -250,7 +258,7 @@ Partial Public Module mGlobal
             With LanriVex.cInit.Database
                 If .OpenConnection Then
                     sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("0ToLeuciIsoVali", False)
-                    sLeucineIsoVali0 = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TextOther, sSQL)
+                    sLeucineIsoVali0 = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL)
 
                     ' A missing key or any value other than True makes the step run.
                     If UCase(sLeucineIsoVali0.Trim) <> "TRUE" Then
@@ -258,7 +266,7 @@ Partial Public Module mGlobal
                         ' IsoLeucine and Valine set to 0.
                         sSQL = "UPDATE Feeds_Data_2 SET Leucine= 0,IsoLeucine=0,Valine=0"
 
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TextCRUD, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                         If .ErrorMsg = "" Then
                             blnSuccess = True
                         Else
@@ -333,7 +341,7 @@ Partial Public Module mGlobal
             With LanriVex.cInit.Database
                 If .OpenConnection Then
                     sSQL = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("SGDefaultValues", False)
-                    sSGDefaultValue = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TextOther, sSQL)
+                    sSGDefaultValue = "" & .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL)
 
                     If UCase(sSGDefaultValue.Trim) <> "TRUE" Then
                         '''''''''''''''''''''''''''''''''''''''''''
@@ -348,7 +356,7 @@ Partial Public Module mGlobal
                                " DG_Opt_Min = 0, DG_Opt_Max= 0, DG_Opt_SafeMin = 0, DG_Opt_SafeMax = 0, " & _
                                " GS_Opt_Min = 0, GS_Opt_Max= 0, GS_Opt_SafeMin = 0, GS_Opt_SafeMax = 0, " & _
                                " GG_Opt_Min = 0, GG_Opt_Max= 0, GG_Opt_SafeMin = 0, GG_Opt_SafeMax = 0"
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TextCRUD, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                         If .ErrorMsg = "" Then
                             blnSuccess = True
                         Else

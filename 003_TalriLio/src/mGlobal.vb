@@ -151,14 +151,14 @@ Partial Public Module mGlobal
                         ' Only "2" and "1" are recognised; any other value leaves
                         ' guUserSelectedDatabase as it was.
                         If sReadDatabase = "2" Then
-                            guUserSelectedDatabase = DataSourceType.MSAccess
+                            guUserSelectedDatabase = DataSourceType.Access
                         ElseIf sReadDatabase = "1" Then
-                            guUserSelectedDatabase = DataSourceType.MSSQLser
+                            guUserSelectedDatabase = DataSourceType.SQLServer
                         End If
                         GetKeyValueFromConfig("DebugEquations", gsDebugEquations)
                         ' With no database type chosen, SetDatabaseProperties is not tried and
                         ' bStartup stays False, which sends the user to the settings form below.
-                        If guUserSelectedDatabase <> DataSourceType.NotSelected Then
+                        If guUserSelectedDatabase <> DataSourceType.NotSet Then
                             If SetDatabaseProperties(sMsg) = True Then
                                 bStartup = True
                             Else
@@ -184,7 +184,7 @@ Partial Public Module mGlobal
                         ShowFormWithProperties(oDBSelection, True)
                         ' If the form leaves the type unselected, bStartup stays False and the
                         ' application exits.
-                        If guUserSelectedDatabase <> DataSourceType.NotSelected Then
+                        If guUserSelectedDatabase <> DataSourceType.NotSet Then
                             If SetDatabaseProperties(sMsg) = True Then
                                 bStartup = True
 
@@ -208,7 +208,7 @@ Partial Public Module mGlobal
             If CheckSSIReportData(sMsg) = True Then
                 ' The report setup store is always a local Access file, whatever database type the
                 ' user chose.
-                cReport.Database.DatabaseType = DataSourceType.MSAccess
+                cReport.Database.DatabaseType = DataSourceType.Access
                 cReport.Database.MDBPath = Application.StartupPath & "\Database\JALNENEXReportSetup.mdb"
                 cReport.ReportIcon = frmMainScreen.Icon
                 bStartup = True
@@ -295,7 +295,7 @@ Partial Public Module mGlobal
                                                                                                                                     ' Only an Access database is a local file that
                                                                                                                                     ' BackupMaster can copy; a SQL Server database is
                                                                                                                                     ' not backed up here.
-                                                                                                                                    If guUserSelectedDatabase = DataSourceType.MSAccess Then
+                                                                                                                                    If guUserSelectedDatabase = DataSourceType.Access Then
                                                                                                                                         BackupMaster(sMyDocumentsPath)
                                                                                                                                     End If
                                                                                                                                     My.Forms.frmMainScreen.ShowDialog()
@@ -308,7 +308,7 @@ Partial Public Module mGlobal
                                                                                                                                 ' and the loop goes round to validation and login
                                                                                                                                 ' again.
                                                                                                                                 If My.Forms.frmLogin.IsLoginSuccessfull Then
-                                                                                                                                    If guUserSelectedDatabase = DataSourceType.MSAccess Then
+                                                                                                                                    If guUserSelectedDatabase = DataSourceType.Access Then
                                                                                                                                         BackupMaster(sMyDocumentsPath)
                                                                                                                                     End If
                                                                                                                                     My.Forms.frmMainScreen.ShowDialog()
@@ -609,10 +609,10 @@ Partial Public Module mGlobal
         Try
             oModDB = New DBModifyNet.cModifyDatabase
             'The value of ENUM enumDatabaseType is changed becouse of changes is DBModifyNet.dll 
-            If oDatbase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.MSAccess Then
+            If oDatbase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access Then
                 ' DatabaseType is reached through the class name, so it is a shared value; setting
                 ' it here changes it for every cModifyDatabase, not only oModDB.
-                DBModifyNet.cModifyDatabase.DatabaseType = DBModifyNet.mGlobal.EnumDatabaseType.MSAccess
+                DBModifyNet.cModifyDatabase.DatabaseType = DBModifyNet.mGlobal.EnumDatabaseType.Access
                 sDatabaseFilePath = IO.Path.GetDirectoryName(oDatbase.MDBPath)
                 sDatabasefile = oDatbase.DatabaseName
                 oModDB.DatabaseFilePath = sDatabaseFilePath
@@ -620,19 +620,19 @@ Partial Public Module mGlobal
                 ' takes them separately.
                 oModDB.DatabaseFile = IO.Path.GetFileName(oDatbase.MDBPath)
                 oModDB.Password = oDatbase.DatabasePassword
-            ElseIf oDatbase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.MSSQLser Then
-                DBModifyNet.cModifyDatabase.DatabaseType = DBModifyNet.mGlobal.EnumDatabaseType.MSSQLserver
+            ElseIf oDatbase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
+                DBModifyNet.cModifyDatabase.DatabaseType = DBModifyNet.mGlobal.EnumDatabaseType.SqlServer
                 oModDB.ServerName = oDatbase.DatabaseServer
                 oModDB.Password = oDatbase.SQLPassword
                 oModDB.LoginId = oDatbase.SQLLoginId
                 oModDB.DatabaseFile = oDatbase.DatabaseName
                 oModDB.TrustedConnnection = oDatbase.TrustedConnection
             End If
-            oModDB.ShowDatabaseTypes = DBModifyNet.mGlobal.EnumShowDatabaseTypes.Both
+            oModDB.ShowDatabaseTypes = DBModifyNet.mGlobal.EnumShowDatabaseTypes.ShowAll
             If Not bForUserFeedbank Then
 
 
-                If oDatbase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.MSAccess Then
+                If oDatbase.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access Then
                     sDatFilePath = Application.StartupPath & "\Database\AMTSMODIFY.DAT"
                 Else
                     sDatFilePath = Application.StartupPath & "\Database\AMTSMODIFY_SQL.dat"

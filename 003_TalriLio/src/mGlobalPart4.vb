@@ -34,15 +34,15 @@ Partial Public Module mGlobal
                 sSqlStmt = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("C18_4_ID Updated", False)
                 ' Prefixing "" turns a Nothing result into an empty string, so a missing flag row
                 ' counts as not done.
-                bValue = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlStmt)
+                bValue = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlStmt)
                 sSqlStmt = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("DHA_ID Updated", False)
-                sDHA_True_NullKey = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlStmt)
+                sDHA_True_NullKey = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlStmt)
 
                 sSqlStmt = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("EPA_ID Updated", False)
-                sEPA_ID_True_NullKey = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlStmt)
+                sEPA_ID_True_NullKey = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlStmt)
 
                 sSqlStmt = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("DPA_ID Updated", False)
-                sDPA_ID_True_NullKey = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlStmt)
+                sDPA_ID_True_NullKey = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlStmt)
 
 
                 ' Runs only when none of the four flags reads TRUE, so any one flag being set
@@ -51,7 +51,7 @@ Partial Public Module mGlobal
                 If UCase(bValue.Trim) <> "TRUE" And UCase(sDHA_True_NullKey.Trim) <> "TRUE" And UCase(sEPA_ID_True_NullKey.Trim) <> "TRUE" And UCase(sDPA_ID_True_NullKey.Trim) <> "TRUE" Then
                     'Update the new nutrient IDs in Feeds_Data_1 table
                     sSqlStmt = "UPDATE Feeds_Data_1 SET C18_4_ID = OtherLipid_ID,DHA_ID = OtherLipid_ID,EPA_ID = OtherLipid_ID,DPA_ID = OtherLipid_ID"
-                    Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Transaction, sSqlStmt)
+                    Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlStmt)
                     ' An empty ErrorMsg is the only success test; the return value of ExecuteQuery
                     ' is not checked. The localized context text is appended after the database
                     ' message.
@@ -154,12 +154,12 @@ Partial Public Module mGlobal
             Database = cInit.Database
             If Database.OpenConnection = True Then
                 sSqlStmt = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("DefaultNutValues", False)
-                bValue = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlStmt)
+                bValue = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlStmt)
 
                 If UCase(bValue.Trim) <> "TRUE" Then
                     'Update the New Nutrient values in Feeds_Data_1 table
                     sSqlStmt = "UPDATE Feeds_Data_1 SET C18_4 = 0,DPA=0"
-                    Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Transaction, sSqlStmt)
+                    Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlStmt)
                     If Database.ErrorMsg = "" Then
                         bRetValue = True
                     Else
@@ -172,7 +172,7 @@ Partial Public Module mGlobal
                         sSqlStmt = "UPDATE Feeds_Data_2 SET Calibrate_Starch = 0,Calibrate_Fiber=0,GPN=0,FPN=0"
                         ' Runs only if the Feeds_Data_1 update succeeded. Both updates must
                         ' succeed before the flag is written.
-                        Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Transaction, sSqlStmt)
+                        Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlStmt)
                         If Database.ErrorMsg = "" Then
                             bRetValue = True
                         Else
@@ -245,16 +245,16 @@ Partial Public Module mGlobal
             Database = cInit.Database
             If Database.OpenConnection = True Then
                 sSqlStmt = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("2OtherLipid", False)
-                bValue = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlStmt)
+                bValue = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlStmt)
 
                 If UCase(bValue.Trim) <> "TRUE" Then
-                    If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.AccessDatabase Then
+                    If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access Then
                         ' Access (Jet) needs the UPDATE ... INNER JOIN form. Rows with no
                         ' Feeds_Data_3 match on Mill_ID, SourceID and Name keep their old value.
                         ' OtherLipid becomes 100 minus the listed columns, so a sum of 92.5 gives
                         ' 7.5.
                         sSqlStmt = "UPDATE Feeds_Data_1 INNER JOIN Feeds_Data_3 ON (Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) AND (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name)  SET OtherLipid = (100 - (C12_0 + C14_0 + C16_0+ C16_1 + C18_0 + C18_1_Trans + C18_1_Cis + C18_2+ C18_3 + C18_4 + Feeds_Data_3.DHA + Feeds_Data_3.EPA + DPA))"
-                    ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLDatabase Then
+                    ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
                         ' The SQL Server form uses a correlated subquery. A Feeds_Data_1 row with
                         ' no match in Feeds_Data_3 gets NULL, and more than one match makes the
                         ' statement fail. A NULL in any summed column also gives NULL.
@@ -262,7 +262,7 @@ Partial Public Module mGlobal
                     End If
                     ' Sent as a transaction command; whether it took effect is judged only by
                     ' ErrorMsg below.
-                    Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Transaction, sSqlStmt)
+                    Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlStmt)
                     If Database.ErrorMsg = "" Then
                         bRetValue = True
                     Else
@@ -273,7 +273,7 @@ Partial Public Module mGlobal
                     If bRetValue = True Then
                         'Update the OtherLipid <=0 values in Feeds_Data_1 table
                         sSqlStmt = "UPDATE Feeds_Data_1  SET OtherLipid = 0 WHERE OtherLipid <= 0"
-                        Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Transaction, sSqlStmt)
+                        Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlStmt)
                         If Database.ErrorMsg = "" Then
                             bRetValue = True
                         Else
@@ -347,20 +347,20 @@ Partial Public Module mGlobal
             Database = cInit.Database
             If Database.OpenConnection = True Then
                 sSqlStmt = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("DisplayFormula", False)
-                bValue = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlStmt)
+                bValue = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlStmt)
 
                 If UCase(bValue.Trim) <> "TRUE" Then
-                    If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.AccessDatabase Then
+                    If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access Then
                         ' Copies Display_Formula from the Feeds row with the same Mill_ID,
                         ' SourceID and Name. Unmatched composite rows keep their value.
                         sSqlStmt = "UPDATE Composite_Feeds_Data INNER JOIN Feeds  ON (Composite_Feeds_Data.Mill_ID = Feeds.Mill_ID) AND (Composite_Feeds_Data.SourceID = Feeds.SourceID) AND (Composite_Feeds_Data.Name = Feeds.Name)  SET Composite_Feeds_Data.Display_Formula = Feeds.Display_Formula"
-                    ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLDatabase Then
+                    ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
                         ' For matched rows this does the same as the Access form. Composite rows
                         ' with no matching Feeds row get NULL, and duplicate matches make the
                         ' statement fail.
                         sSqlStmt = "UPDATE Composite_Feeds_Data   SET Composite_Feeds_Data.Display_Formula = (select Display_Formula  FROM Feeds   WHERE (Feeds.Mill_ID = Composite_Feeds_Data.Mill_ID) AND (Feeds.SourceID = Composite_Feeds_Data.SourceID) AND (Feeds.Name = Composite_Feeds_Data.Name)) "
                     End If
-                    Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Transaction, sSqlStmt)
+                    Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlStmt)
                     If Database.ErrorMsg = "" Then
                         bRetValue = True
                     Else
@@ -436,11 +436,11 @@ Partial Public Module mGlobal
             If Database.OpenConnection = True Then
                 ' Only Access has this column property. Other database types return True without
                 ' writing a flag.
-                If Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.AccessDatabase Then
+                If Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access Then
                     sSqlStmt = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("AllowZeroLength", False)
-                    bValue = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Text, sSqlStmt)
+                    bValue = "" & Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSqlStmt)
                     If UCase(bValue.Trim()) <> "TRUE" Then
-                        If Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.AccessDatabase Then
+                        If Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access Then
                             ' ADOX works over an ADO (COM) connection, so a separate ADODB
                             ' connection is opened with the Access connection's string.
                             StrConnection = Database.AccessConnection.ConnectionString

@@ -616,6 +616,11 @@ Module mod_Licensing
 
         End If
 
+        'The stored licence and the company logo
+        mod_Licensing.licPath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "JALNENEX", "FBM")
+        mod_Licensing.licPathName = System.IO.Path.Combine(licPath, "license.dat")
+        mod_Licensing.logoPathName = System.IO.Path.Combine(licPath, "logo.png")
+
         Dim fstudysum As frmLicenseInfo
         fstudysum = New frmLicenseInfo
 

@@ -1015,7 +1015,6 @@ Imports System.Globalization
         moRange.Font.Size = mnFontSize
         moRange.Font.Bold = mbFontBold
 
-        System.Windows.Forms.MessageBox.Show(i)
         ' RangeValue must be set before the call. A single value fills every cell of the range,
         ' and an array fills it by position. The font comes from the current font fields.
         moRange.Value = moObject
@@ -1039,10 +1038,6 @@ Imports System.Globalization
 
             sEndCol = Chr(64 + iEndColOfRange)
 
-            moWorkSheet.Cells(1, 1) = 10
-            moWorkSheet.Cells(1, 2) = 10
-            moWorkSheet.Cells(1, 3) = 10
-            moWorkSheet.Cells(1, 4) = 10
 
             ' Column letters come from Chr(64 + index), so both columns must be in 1 to 26.
             ' Example: columns 2 and 4, rows 3 to 7 give =Sum(B3:D7). The result cell keeps the
@@ -1076,10 +1071,6 @@ Imports System.Globalization
 
             sEndCol = Chr(64 + iEndColOfRange)
 
-            moWorkSheet.Cells(1, 1) = 10
-            moWorkSheet.Cells(1, 2) = 10
-            moWorkSheet.Cells(1, 3) = 10
-            moWorkSheet.Cells(1, 4) = 10
 
 
             ' Uses the same single-letter rule as the sum. Example: columns 1 and 3, rows 2 to 5

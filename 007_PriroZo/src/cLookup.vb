@@ -423,8 +423,6 @@ Option Explicit On
 				moFrmLookup = New frmLookup
 			End If
 			ofrm = moFrmLookup
-			AddHandler moFrmLookup.IndexChanged, AddressOf moFrmLookup_IndexChanged
-			AddHandler moFrmLookup.OpenMaintenanceClick, AddressOf moFrmLookup_OpenMaintenanceClick
 
 			' The checks run in this order: caption, then a dataset or a non-empty combo box, then
 			' a filter when a user list is allowed. The first failure sets ErrorMsg, and the

@@ -239,15 +239,15 @@ Public Class cColumn : Implements ICloneable
     ''' </summary>
     Private Sub SetDefaults()
         moHeaderFontColor = System.Drawing.Color.Black
-        muHeaderAlignment = Alignments.HA_Left
+        muHeaderAlignment = Alignments.LeftAlign
         moDetailFontColor = System.Drawing.Color.Black
-        muDetailAlignment = Alignments.HA_Left
+        muDetailAlignment = Alignments.LeftAlign
         mnDetailWidth = 0.5
         mnWidth = 0.5
         msFormat = "String"
         mbVisible = True
         ' New columns start as OSS_New, which UpdateStatus leaves unchanged.
-        muStatus = ModifyStatus.OSS_New
+        muStatus = ModifyStatus.NEW_RCD
     End Sub
 
     Private msErrorMsg As String
@@ -285,8 +285,8 @@ Public Class cColumn : Implements ICloneable
     Sub UpdateStatus()
         ' Only the Clean to Modified transition happens here. New and any other state are
         ' kept.
-        If muStatus = ModifyStatus.OSS_Clean Then
-            muStatus = ModifyStatus.OSS_Modified
+        If muStatus = ModifyStatus.OLD_RCD Then
+            muStatus = ModifyStatus.MOD_RCD
         End If
     End Sub
 

@@ -290,7 +290,7 @@ Public Class cDBCheck
                     ' Master updates at or below the client's highest recorded UpdateVersion were
                     ' applied in an earlier run.
                     sSQL = "SELECT MAX(UpdateVersion) as ClientVersion FROM UpDatedReports"
-                    lDBReportDataVersion = moGlobalGen.CLng1(oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TEXT, sSQL))
+                    lDBReportDataVersion = moGlobalGen.CLng1(oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL))
 
                     iEnd = 0
                     'Find Out the Datatables for which Report Updates are required..
@@ -321,11 +321,11 @@ Public Class cDBCheck
                                 ' do not pile up copies.
                                 sSQL = "DELETE FROM tblReportName WHERE Application_Name=" & moGlobalGen.QuotedString(Updates(i).sAppName) & _
                                      " AND ReportType=" & moGlobalGen.QuotedString(Updates(i).sReportType) & " AND SystemReport=" & moGlobalGen.QuotedString("Y")
-                                oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NONQUERY, sSQL)
+                                oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                             Next
 
                             sSQL = "SELECT MAX(ReportID) as MaxReportId FROM tblReportName"
-                            lReportId = moGlobalGen.CLng1(oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TEXT, sSQL))
+                            lReportId = moGlobalGen.CLng1(oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL))
                             ' New IDs continue from the client's highest ReportID, one per pair.
                             ' For example, with a client maximum of 40 and two pairs, the pairs
                             ' get 41 and 42.
@@ -411,7 +411,7 @@ Public Class cDBCheck
                                             sReportType = dtReportNames.Rows(i).Item(msField_ReportType)
                                             sSQL = "UPDATE tblReportName SET IsDefault=" & moGlobalGen.QuotedString("N") & _
                                                    " WHERE ReportType=" & moGlobalGen.QuotedString(sReportType) & " AND SystemReport=" & moGlobalGen.QuotedString("Y")
-                                            oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NONQUERY, sSQL)
+                                            oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                                         End If
                                     Next
                                 End If
@@ -429,7 +429,7 @@ Public Class cDBCheck
                                         sReportType = dtReportNames.Rows(j).Item(msField_ReportType)
                                         sSQL = "UPDATE tblReportName SET IsDefault=" & moGlobalGen.QuotedString("Y") & _
                                                " WHERE ReportType=" & moGlobalGen.QuotedString(sReportType) & " AND SystemReport=" & moGlobalGen.QuotedString("Y")
-                                        oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NONQUERY, sSQL)
+                                        oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                                     Next
                                 End If
                             End If
@@ -439,7 +439,7 @@ Public Class cDBCheck
                                 sSQL = "INSERT INTO UpDatedReports(AppName,ReportType,UpdateVersion) VALUES(" & moGlobalGen.QuotedString(Updates(k).sAppName) & _
                                        "," & moGlobalGen.QuotedString(Updates(k).sReportType) & _
                                        "," & Updates(k).iVersion & ")"
-                                oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NONQUERY, sSQL)
+                                oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                             Next
 
                         End If
@@ -450,10 +450,10 @@ Public Class cDBCheck
 
                         ' Zero rows updated means the key is absent, so it is inserted instead.
                         ' This runs even when there were no new updates.
-                        nUpdateCount = CLng(oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TEXT, sSQL))
+                        nUpdateCount = CLng(oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL))
                         If nUpdateCount = 0 Then
                             sSQL = "INSERT INTO DbInfo(DBKey,DBValue) VALUES(" & moGlobalGen.QuotedString(msConst_ReportDataVersion) & "," & moGlobalGen.QuotedString(msReportDataVersion) & ")"
-                            oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NONQUERY, sSQL)
+                            oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                         End If
 
                         oSsiDbComm.CommitTrans()
@@ -586,14 +586,14 @@ Public Class cDBCheck
                                 ' Creates DBInfo first so the version lookup below has a table to
                                 ' read.
                                 sSQL = " CREATE TABLE DBInfo(DBKey TEXT(30) PRIMARY KEY NOT NULL,DBValue TEXT(50))"
-                                .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NONQUERY, sSQL)
+                                .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                             End If
 
                             If bReturn Then
                                 'Check whether Any Updated to DB Required at all.
                                 ' Check versions as numbers and not strings!
                                 sSQL = " SELECT DBValue FROM DBInfo WHERE DBKey=" & moGlobalGen.QuotedString(msConst_DBVersion)
-                                sDBVersion = .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.TEXT, sSQL)
+                                sDBVersion = .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL)
 
                                 ' Inconsistent version numbers casuses an error when
                                 ' comparing version being loaded and version stored 
@@ -672,7 +672,7 @@ Public Class cDBCheck
                         sSQL = " CREATE TABLE tblPositions( ReportId Number,SectionId Number, " & _
                                " PositionOnReport TEXT(2), PRIMARY KEY (ReportId,SectionId,PositionOnReport))"
 
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NONQUERY, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                         If .ErrorMsg = "" Then
 
                             bReturn = True
@@ -745,19 +745,19 @@ Public Class cDBCheck
                     sSQL = "UPDATE DBInfo SET DBValue = " & moGlobalGen.QuotedString(sUpdateVersion) & _
                            " WHERE DBKey = '" & msConst_DBVersion & "'"
 
-                    lRecordesAffected = moGlobalGen.CLng1(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NONQUERY, sSQL))
+                    lRecordesAffected = moGlobalGen.CLng1(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL))
                     If lRecordesAffected = 0 Then
                         sSQL = "INSERT INTO DBInfo( DBKey ,DBValue) VALUES(" & moGlobalGen.QuotedString(msConst_DBVersion) & "," & moGlobalGen.QuotedString(sUpdateVersion) & ")"
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NONQUERY, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     End If
                     ' The date is stored as text in the DBValue column.
                     sSQL = "UPDATE DBInfo SET DBValue = " & moGlobalGen.QuotedString(Today.Date) & _
                            " WHERE DBKey = '" & msConst_DBDate & "'"
 
-                    lRecordesAffected = moGlobalGen.CLng1(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NONQUERY, sSQL))
+                    lRecordesAffected = moGlobalGen.CLng1(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL))
                     If lRecordesAffected = 0 Then
                         sSQL = "INSERT INTO DBInfo( DBKey ,DBValue) VALUES(" & moGlobalGen.QuotedString(msConst_DBDate) & "," & moGlobalGen.QuotedString(Today.Date) & ")"
-                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.NONQUERY, sSQL)
+                        .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                     End If
                     bReturn = True
                     .CloseConnection()
@@ -780,7 +780,7 @@ Public Class cDBCheck
         Dim bDBConnected As Boolean = False
         Dim sSQL As String = ""
         Dim sReportVersion As String = ""
-        Dim oDataReader As OleDbDataReader = Nothing
+        Dim oDataReader As IDataReader = Nothing
 
         Try
             sSQL = "SELECT DBVALUE FROM DBINFO WHERE DBKEY=" & moGlobalGen.QuotedString(msConst_ReportDataVersion)
@@ -792,7 +792,7 @@ Public Class cDBCheck
 
             If oSsiDb.OpenConnection Then
                 bDBConnected = True
-                oDataReader = oSsiDb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.READER, sSQL)
+                oDataReader = oSsiDb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteReader, sSQL)
                 If oDataReader IsNot Nothing Then
                     If oDataReader.Read Then
                         sReportVersion = "" & oDataReader("DBVALUE")
@@ -827,7 +827,7 @@ Public Class cDBCheck
         Dim bDBConnected As Boolean = False
         Dim sSQL As String = ""
         Dim sReportVersion As String = ""
-        Dim oDataReader As OleDbDataReader = Nothing
+        Dim oDataReader As IDataReader = Nothing
 
         Try
             sSQL = "SELECT DBVALUE FROM DBINFO WHERE DBKEY=" & moGlobalGen.QuotedString(msConst_DBVersion)
@@ -840,7 +840,7 @@ Public Class cDBCheck
 
             If oSsiDb.OpenConnection Then
                 bDBConnected = True
-                oDataReader = oSsiDb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.READER, sSQL)
+                oDataReader = oSsiDb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteReader, sSQL)
                 If oDataReader IsNot Nothing Then
                     If oDataReader.Read Then
                         sReportVersion = "" & oDataReader("DBVALUE")

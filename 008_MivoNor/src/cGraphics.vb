@@ -151,7 +151,7 @@ Public Class cGraphics
 #Region " Private Methods "
 
     Private Sub SetDefault()
-        muAlign = Alignments.LeftJustify
+        muAlign = Alignments.LeftAlign
         mnHeight = 1.5
         mnWidth = 1.5
         mbSkipLineAfter = False

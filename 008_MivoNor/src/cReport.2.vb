@@ -21,11 +21,11 @@ Partial Public Class cReport
                 ' An unrecognised alignment leaves the existing value.
                 Select Case sAlign
                     Case "Left"
-                        .Alignment = Alignments.Left
+                        .Alignment = Alignments.LeftAlign
                     Case "Center"
-                        .Alignment = Alignments.Center
+                        .Alignment = Alignments.CenterAlign
                     Case "Right"
-                        .Alignment = Alignments.Right
+                        .Alignment = Alignments.RightAlign
                 End Select
                 .Height = nHeight
                 .Width = nWidth
@@ -116,7 +116,7 @@ Partial Public Class cReport
             & " WHERE tblSections.ReportId=" & mlReportId _
             & " ORDER BY tblSections.SequenceNo,tblSections.SectionId,tblReportDetails.ColNumber"
 
-            oDataReader = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.SQLStatement, sSelect)
+            oDataReader = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteReader, sSelect)
             If moDatabase.ErrorMsg = "" Then
                 ' This first Read positions the reader for ReadSection; all later Reads happen
                 ' inside ReadColumns. With no rows the function still returns True and leaves
@@ -128,7 +128,7 @@ Partial Public Class cReport
                         If ReadSections Then
                             ' A section is added only after all its columns were read, and it is
                             ' marked Unchanged as loaded.
-                            oTmpSection.Status = ModifyStatus.Unchanged
+                            oTmpSection.Status = ModifyStatus.OLD_RCD
                             moSections.Add(oTmpSection)
                         Else
                             ' Stops at the first section that fails. Sections already added stay
@@ -242,14 +242,14 @@ Partial Public Class cReport
                     ' leaves both as they were.
                     Select Case sTitleAlign
                         Case "Left"
-                            .Align = Alignments.Left
-                            oSection.Align = Alignments.Left
+                            .Align = Alignments.LeftAlign
+                            oSection.Align = Alignments.LeftAlign
                         Case "Center"
-                            .Align = Alignments.Center
-                            oSection.Align = Alignments.Center
+                            .Align = Alignments.CenterAlign
+                            oSection.Align = Alignments.CenterAlign
                         Case "Right"
-                            .Align = Alignments.Right
-                            oSection.Align = Alignments.Right
+                            .Align = Alignments.RightAlign
+                            oSection.Align = Alignments.RightAlign
                     End Select
                 End With
 
@@ -406,7 +406,7 @@ Partial Public Class cReport
                 If iSectionId = oSection.Id Then
                     bSuccess = ReadColumn(oDataReader, oColumn)
                     If bSuccess Then
-                        oColumn.Status = ModifyStatus.Unchanged
+                        oColumn.Status = ModifyStatus.OLD_RCD
                         oSection.Columns.Add(oColumn)
                     Else
                         ReadColumns = False
@@ -524,11 +524,11 @@ Partial Public Class cReport
                 .Reader_GetFieldValue(oDataReader, sHeaderAlign, "HeaderAlign")
                 Select Case sHeaderAlign
                     Case "Left"
-                        oColumn.HeaderAlignment = Alignments.Left
+                        oColumn.HeaderAlignment = Alignments.LeftAlign
                     Case "Center"
-                        oColumn.HeaderAlignment = Alignments.Center
+                        oColumn.HeaderAlignment = Alignments.CenterAlign
                     Case "Right"
-                        oColumn.HeaderAlignment = Alignments.Right
+                        oColumn.HeaderAlignment = Alignments.RightAlign
                 End Select
 
                 .Reader_GetFieldValue(oDataReader, lHeaderColor, "HeaderColor")
@@ -561,11 +561,11 @@ Partial Public Class cReport
                 .Reader_GetFieldValue(oDataReader, sDetailAlign, "DetailAlign")
                 Select Case sDetailAlign
                     Case "Left"
-                        oColumn.DetailAlignment = Alignments.Left
+                        oColumn.DetailAlignment = Alignments.LeftAlign
                     Case "Center"
-                        oColumn.DetailAlignment = Alignments.Center
+                        oColumn.DetailAlignment = Alignments.CenterAlign
                     Case "Right"
-                        oColumn.DetailAlignment = Alignments.Right
+                        oColumn.DetailAlignment = Alignments.RightAlign
                 End Select
 
                 .Reader_GetFieldValue(oDataReader, lDetailColor, "DetailColor")

@@ -40,7 +40,7 @@ Partial Public Class cReport
 
             SaveGeneralData = True
 
-            If muStatus = ModifyStatus.msModified Then
+            If muStatus = ModifyStatus.MOD_RCD Then
                 ' This query loads the row and is also handed to Save_To_Database with the table,
                 ' so both must refer to the same ReportId.
                 sqlQuery = "SELECT * FROM tblGeneral WHERE ReportId=" & mlReportId
@@ -80,20 +80,20 @@ Partial Public Class cReport
 
                     ' An enum value not listed here leaves PageLocation as it was in the database.
                     Select Case muPageNoLocation
-                        Case mEnumerations.EnumPageNoLocation.ePageInFooter
+                        Case mEnumerations.EnumPageNoLocation.Footer
                             .Item("PageLocation") = "Footer"
-                        Case mEnumerations.EnumPageNoLocation.ePageInHeader
+                        Case mEnumerations.EnumPageNoLocation.Header
                             .Item("PageLocation") = "Header"
-                        Case mEnumerations.EnumPageNoLocation.ePageNone
+                        Case mEnumerations.EnumPageNoLocation.None
                             .Item("PageLocation") = "None"
                     End Select
 
                     ' Only header or none is written. Any other date location leaves DateLocation
                     ' unchanged.
                     Select Case muDateLocation
-                        Case mEnumerations.EnumDateLocation.eDateInHeader
+                        Case mEnumerations.EnumDateLocation.Header
                             .Item("DateLocation") = "Header"
-                        Case mEnumerations.EnumDateLocation.eDateNone
+                        Case mEnumerations.EnumDateLocation.None
                             .Item("DateLocation") = "None"
                     End Select
 
@@ -412,7 +412,7 @@ Partial Public Class cReport
                 ' After a delete, the database renumbers the later SectionIDs down by one. This
                 ' mirrors that in memory. For example, with Ids 1 to 4 and section 2 deleted,
                 ' sections 3 and 4 become 2 and 3 in both places.
-                If moSections.Item(i).Status = ModifyStatus.msDeleted Then
+                If moSections.Item(i).Status = ModifyStatus.DEL_RCD Then
                     iMaxSubIndex = moSections.Count - 1
                     For j = i + 1 To iMaxSubIndex
                         moSections.Item(j).Id = moSections.Item(j).Id - 1
@@ -453,7 +453,7 @@ Partial Public Class cReport
             SaveSection = True
 
             ' modified section
-            If oSection.Status = ModifyStatus.msModified Then
+            If oSection.Status = ModifyStatus.MOD_RCD Then
                 ' oSection.Id must match the stored SectionId. If no row matches, Rows(0) throws
                 ' and the Catch returns False.
                 sqlQuery = "SELECT * FROM tblSections " & _
@@ -508,15 +508,15 @@ Partial Public Class cReport
                     .Item("SectionType") = oSection.Type
 
                     Select Case oSection.PositionOnReport
-                        Case mEnumerations.EnumPosOnReport.ePosRptHdr
+                        Case mEnumerations.EnumPosOnReport.ReportHeader
                             .Item("PosOnReport") = "RH"
-                        Case mEnumerations.EnumPosOnReport.ePosPageHdr
+                        Case mEnumerations.EnumPosOnReport.PageHeader
                             .Item("PosOnReport") = "PH"
-                        Case mEnumerations.EnumPosOnReport.ePosRptDtl
+                        Case mEnumerations.EnumPosOnReport.ReportDetail
                             .Item("PosOnReport") = "RD"
-                        Case mEnumerations.EnumPosOnReport.ePosPageFtr
+                        Case mEnumerations.EnumPosOnReport.PageFooter
                             .Item("PosOnReport") = "PF"
-                        Case mEnumerations.EnumPosOnReport.ePosRptFtr
+                        Case mEnumerations.EnumPosOnReport.ReportFooter
                             .Item("PosOnReport") = "RF"
                     End Select
 
@@ -541,7 +541,7 @@ Partial Public Class cReport
                 oDS = Nothing
 
                 ' new Section
-            ElseIf oSection.Status = ModifyStatus.msNew Then
+            ElseIf oSection.Status = ModifyStatus.NEW_RCD Then
 
                 ' NoOfSections is set to the new section's Id, so the most recently added
                 ' section's Id becomes the stored count.
@@ -551,7 +551,7 @@ Partial Public Class cReport
 
                 ' The section is inserted only if the tblGeneral update affected a row for this
                 ' ReportId.
-                If moDatabase.ExecuteQuery(CommandType.msUpdate, sqlQuery) > 0 Then
+                If moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sqlQuery) > 0 Then
                     If InsertIntoTable_Sections(oSection) Then
                         For i As Integer = 0 To oSection.Columns.Count - 1
                             Dim blnretval As Boolean = InsertIntoTable_ReportDetails(oSection.Columns.Item(i), oSection.Id)
@@ -560,7 +560,7 @@ Partial Public Class cReport
                     End If
                 End If
 
-            ElseIf oSection.Status = ModifyStatus.msDeleted Then
+            ElseIf oSection.Status = ModifyStatus.DEL_RCD Then
 
                 ' Order matters: detail rows, then the section row, then the count, then the
                 ' renumbering. Each step runs only if the one before it affected at least one row.
@@ -568,13 +568,13 @@ Partial Public Class cReport
                             mlReportId & " AND SectionID  = " & _
                             oSection.Id
 
-                If moDatabase.ExecuteQuery(CommandType.msUpdate, sqlQuery) > 0 Then
+                If moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sqlQuery) > 0 Then
 
                     sqlQuery = "DELETE  * FROM tblSections WHERE ReportID = " & _
                                 mlReportId & " AND SectionID = " & _
                                 oSection.Id
 
-                    If moDatabase.ExecuteQuery(CommandType.msUpdate, sqlQuery) > 0 Then
+                    If moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sqlQuery) > 0 Then
 
                         ' The deleted section is still in moSections, hence the minus one. For
                         ' example, 5 entries with one deleted gives 4.
@@ -583,7 +583,7 @@ Partial Public Class cReport
                             & " WHERE ReportID = " & mlReportId
 
 
-                        If moDatabase.ExecuteQuery(CommandType.msUpdate, sqlQuery) > 0 Then
+                        If moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sqlQuery) > 0 Then
 
                             ' Closes the gap left by the deleted SectionID in the database.
                             ' SaveSections applies the same shift to the in-memory Ids.
@@ -591,7 +591,7 @@ Partial Public Class cReport
                                  & "WHERE ReportID = " & mlReportId _
                                  & " AND SectionID > " & oSection.Id
 
-                            If moDatabase.ExecuteQuery(CommandType.msUpdate, sqlQuery) > 0 Then
+                            If moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sqlQuery) > 0 Then
                                 SaveSection = True
                             End If
                         End If
@@ -632,7 +632,7 @@ Partial Public Class cReport
         Try
             sqlQuery = "DELETE FROM tblPositions WHERE ReportId=" & mlReportId & _
                        " AND SectionId=" & oSection.Id
-            moDatabase.ExecuteQuery(CommandType.msUpdate, sqlQuery)
+            moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sqlQuery)
 
             ' The position rows are rebuilt only when the delete left no error message.
             If moDatabase.ErrorMsg = "" Then
@@ -655,15 +655,15 @@ Partial Public Class cReport
                         bFound = False
 
                         Select Case eImp(j)
-                            Case mEnumerations.EnumPosOnReport.ePosRptHdr
+                            Case mEnumerations.EnumPosOnReport.ReportHeader
                                 sPosOnReport = "RH"
-                            Case mEnumerations.EnumPosOnReport.ePosPageHdr
+                            Case mEnumerations.EnumPosOnReport.PageHeader
                                 sPosOnReport = "PH"
-                            Case mEnumerations.EnumPosOnReport.ePosRptDtl
+                            Case mEnumerations.EnumPosOnReport.ReportDetail
                                 sPosOnReport = "RD"
-                            Case mEnumerations.EnumPosOnReport.ePosPageFtr
+                            Case mEnumerations.EnumPosOnReport.PageFooter
                                 sPosOnReport = "PF"
-                            Case mEnumerations.EnumPosOnReport.ePosRptFtr
+                            Case mEnumerations.EnumPosOnReport.ReportFooter
                                 sPosOnReport = "RF"
                             Case Else
                                 ' With Option Strict Off, the enum is converted to its numeric
@@ -722,7 +722,7 @@ Partial Public Class cReport
                 SaveColumns = SaveColumn(oSection.Columns.Item(i), iSectionId)
                 ' ColIds from this position onward are shifted down by one in memory after a
                 ' deletion.
-                If oSection.Columns.Item(i).Status = ModifyStatus.msDeleted Then
+                If oSection.Columns.Item(i).Status = ModifyStatus.DEL_RCD Then
                     For j = i To oSection.Columns.Count - 1
                         oSection.Columns.Item(j).ColId = oSection.Columns.Item(j).ColId - 1
                     Next

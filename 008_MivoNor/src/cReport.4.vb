@@ -38,7 +38,7 @@ Partial Public Class cReport
             RaiseEvent ShowStatus(sTempStr)
 
             SaveColumn = True
-            If oColumn.Status = ModifyStatus.Update Then
+            If oColumn.Status = ModifyStatus.MOD_RCD Then
                 ' Save the COlumn on the Database
                 sSql = "SELECT * FROM tblReportDetails WHERE ReportId=" & mlReportId & " AND SectionId=" & CStr(iSectionId) & " AND ColNumber=" & oColumn.ColId
                 oData = moDatabase.GetDataSet(sSql, "tblReportDetails")
@@ -105,18 +105,18 @@ Partial Public Class cReport
                 oData.Dispose()
                 oData = Nothing
             Else
-                If oColumn.Status = ModifyStatus.New_Renamed Then
+                If oColumn.Status = ModifyStatus.NEW_RCD Then
                     ' the below line is modified as per the Sec. Name (it was Section.)
                     sSql = "UPDATE tblsections SET  NoOfColumns = " & oColumn.ColId & " WHERE REportID = " & mlReportId & " AND SectionID = " & CStr(iSectionId)
                     ' The detail row is inserted only when a matching tblSections row was updated.
                     ' With no such section nothing is inserted, but the function still returns
                     ' True.
-                    If moDatabase.ExecuteQuery(CommandType.NonQuery, sSql) > 0 Then
+                    If moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSql) > 0 Then
                         'Update thsi in tblReport Details 
                         InsertIntoTable_ReportDetails(oColumn, iSectionId)
                     End If
                 Else
-                    If oColumn.Status = ModifyStatus.Deleted Then
+                    If oColumn.Status = ModifyStatus.DEL_RCD Then
                         'Update the Number of Column in tblSection
                         ' Back the column in Section Object, Name renaming was again made as menstioned above.
                         oSection = New cSection
@@ -133,16 +133,16 @@ Partial Public Class cReport
                         ' The order is delete the row, then store the new count, then renumber.
                         ' Each step runs only when the previous one changed at least one row.
                         sSql = "DELETE  * FROM tblReportDetails WHERE ReportID = " & mlReportId & " AND SectionID = " & CStr(iSectionId) & " AND ColNumber  = " & oColumn.ColId
-                        If moDatabase.ExecuteQuery(CommandType.NonQuery, sSql) > 0 Then
+                        If moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSql) > 0 Then
                             'Number of Column Field in tblSection
                             sSql = "UPDATE tblSections SET NoOfColumns = " & iColCount & " WHERE ReportID = " & mlReportId & " AND SectionID = " & CStr(iSectionId)
-                            If moDatabase.ExecuteQuery(CommandType.NonQuery, sSql) > 0 Then
+                            If moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSql) > 0 Then
                                 ' This shifts later columns down so numbers stay contiguous.
                                 ' Example: deleting column 2 of 1..5 turns 3, 4, 5 into 2, 3, 4.
                                 ' It runs only if the delete and the count update both touched
                                 ' rows. Deleting the last column affects 0 rows here.
                                 sSql = "UPDATE tblReportDetails SET ColNumber = ColNumber - 1 WHERE ReportID = " & mlReportId & " AND SectionID = " & CStr(iSectionId) & " AND ColNumber > " & oColumn.ColId
-                                If moDatabase.ExecuteQuery(CommandType.NonQuery, sSql) > 0 Then
+                                If moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSql) > 0 Then
                                     SaveColumn = True
                                 End If
                             End If
@@ -168,8 +168,8 @@ Partial Public Class cReport
     Private Sub UpdateStatus()
         ' Only Unchanged moves to Update. New_Renamed and Deleted are kept, so a later save still
         ' inserts or deletes instead of updating.
-        If muStatus = ModifyStatus.Unchanged Then
-            muStatus = ModifyStatus.Update
+        If muStatus = ModifyStatus.OLD_RCD Then
+            muStatus = ModifyStatus.MOD_RCD
         End If
     End Sub
 
@@ -236,7 +236,7 @@ Partial Public Class cReport
                            " AND Application_Name=" & moGlobalGen.QuotedString(msApplicationName, False)
                     moDatabase.BeginTrans()
                     bTransStarted = True
-                    i = moDatabase.ExecuteQuery(CommandType.NonQuery, sSql)
+                    i = moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSql)
                     ' Statement failures are reported through ErrorMsg rather than as exceptions.
                     ' An empty ErrorMsg means success.
                     If moDatabase.ErrorMsg = "" Then
@@ -250,7 +250,7 @@ Partial Public Class cReport
                            " AND IsDefault='Y'"
                             ' This counts inside the same transaction after the delete, so a
                             ' deleted default is no longer counted.
-                            iDefaultCount = CInt(moDatabase.ExecuteQuery(CommandType.Scalar, sSql))
+                            iDefaultCount = CInt(moDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSql))
                             If moDatabase.ErrorMsg = "" Then
                                 If iDefaultCount = 0 Then
                                     ' If promoting the system report fails, the whole transaction
@@ -393,7 +393,7 @@ Partial Public Class cReport
                 ' Each table is copied with a single INSERT ... SELECT, with the new id supplied
                 ' as a literal column. Type and application come from the source row.
                 sSql = "INSERT INTO tblReportName " & sSql
-                moDatabase.ExecuteQuery(CommandType.NonQuery, sSql)
+                moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSql)
                 ' Throwing sends control to the Catch block, which rolls back every table copied
                 ' so far. A partial copy is therefore never committed.
                 If moDatabase.ErrorMsg <> "" Then
@@ -410,7 +410,7 @@ Partial Public Class cReport
                        "CommentsFontSize,CommentsBold,CommentsItalic,CommentsAlign,CommentsColor,NoOfSections" & _
                        " FROM tblGeneral WHERE ReportId=" & oldReportId
                 sSql = "INSERT INTO tblGeneral " & sSql
-                moDatabase.ExecuteQuery(CommandType.NonQuery, sSql)
+                moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSql)
                 If moDatabase.ErrorMsg <> "" Then
                     Throw New Exception("Error occurred while copying report")
                 End If
@@ -424,7 +424,7 @@ Partial Public Class cReport
                 ' SectionId values are kept unchanged, so the copied positions and details still
                 ' point at the matching copied sections.
                 sSql = "INSERT INTO tblSections " & sSql
-                moDatabase.ExecuteQuery(CommandType.NonQuery, sSql)
+                moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSql)
                 If moDatabase.ErrorMsg <> "" Then
                     Throw New Exception("Error occurred while copying report")
                 End If
@@ -433,7 +433,7 @@ Partial Public Class cReport
                 sSql = "SELECT " & newReportId & " AS ReportId,SectionId,PositionOnReport" & _
                        " FROM tblPositions WHERE ReportId=" & oldReportId
                 sSql = "INSERT INTO tblPositions " & sSql
-                moDatabase.ExecuteQuery(CommandType.NonQuery, sSql)
+                moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSql)
                 If moDatabase.ErrorMsg <> "" Then
                     Throw New Exception("Error occurred while copying report")
                 End If
@@ -444,7 +444,7 @@ Partial Public Class cReport
                       "HeaderColor,DetailFont,DetailSize,DetailBold,DetailAlign,DetailColor,OrderNo,DetailWidth" & _
                       " FROM tblReportDetails WHERE ReportId=" & oldReportId
                 sSql = "INSERT INTO tblReportDetails " & sSql
-                moDatabase.ExecuteQuery(CommandType.NonQuery, sSql)
+                moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSql)
                 If moDatabase.ErrorMsg <> "" Then
                     Throw New Exception("Error occurred while copying report")
                 End If
@@ -483,7 +483,7 @@ Partial Public Class cReport
         Try
             Cursor.Current = Cursors.WaitCursor
             sSql = "SELECT MAX(ReportId) FROM tblReportName"
-            oRetVal = moDatabase.ExecuteQuery(CommandType.Scalar, sSql)
+            oRetVal = moDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSql)
             'exectue the query
             If Not oRetVal Is Nothing AndAlso oRetVal IsNot System.DBNull.Value Then
                 lReportId = moGlobalGen.CLng1(oRetVal)
@@ -553,7 +553,7 @@ Partial Public Class cReport
                     " WHERE ReportType=" & moGlobalGen.QuotedString(msReportType, False) & _
                     " AND ReportName=" & moGlobalGen.QuotedString(sRptName, False) & _
                     " AND Application_Name=" & moGlobalGen.QuotedString(msApplicationName, False)
-            lReportId = moDatabase.ExecuteQuery(CommandType.Scalar, sSql)
+            lReportId = moDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSql)
             If moDatabase.ErrorMsg = "" Then
                 IsExists = True
             Else

@@ -20,16 +20,16 @@ Partial Public Class cReport
 	''' </summary>
 	Private Sub SetStatus()
 		System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-		muStatus = PriroZo.mCommonGlobals.ModifyStatus.Edited
+		muStatus = PriroZo.mCommonGlobals.ModifyStatus.OLD_RCD
 		mbDefaultTemplateChanged = False
 
 		Dim i As Integer
 		Dim j As Integer
 
 		For i = 0 To moSections.Count - 1
-			moSections(i).Status = PriroZo.mCommonGlobals.ModifyStatus.Edited
+			moSections(i).Status = PriroZo.mCommonGlobals.ModifyStatus.OLD_RCD
 			For j = 0 To moSections(i).Columns.Count - 1
-				moSections(i).Columns(j).Status = PriroZo.mCommonGlobals.ModifyStatus.Edited
+				moSections(i).Columns(j).Status = PriroZo.mCommonGlobals.ModifyStatus.OLD_RCD
 			Next
 		Next
 
@@ -185,11 +185,11 @@ Partial Public Class cReport
 							.Cells(lRowId, lCnt).Text = oColumn.HeaderText
 							.Cells(lRowId, lCnt).Style.TextColor = oColumn.HeaderFontColor
 							Select Case oColumn.HeaderAlignment
-								Case mCommonGlobals.Alignments.Near
+								Case mCommonGlobals.Alignments.LeftAlign
 									.Cells(lRowId, lCnt).Style.TextAlignHorz = AlignHorzEnum.Left
-								Case mCommonGlobals.Alignments.Center
+								Case mCommonGlobals.Alignments.CenterAlign
 									.Cells(lRowId, lCnt).Style.TextAlignHorz = AlignHorzEnum.Center
-								Case mCommonGlobals.Alignments.Far
+								Case mCommonGlobals.Alignments.RightAlign
 									.Cells(lRowId, lCnt).Style.TextAlignHorz = AlignHorzEnum.Right
 							End Select
 
@@ -199,11 +199,11 @@ Partial Public Class cReport
 								.Cols.Item(lCnt).Style.Font = oFont
 								.Cols.Item(lCnt).Style.TextColor = oColumn.DetailFontColor
 								Select Case oColumn.DetailAlignment
-									Case mCommonGlobals.Alignments.Near
+									Case mCommonGlobals.Alignments.LeftAlign
 										.Cols.Item(lCnt).Style.TextAlignHorz = AlignHorzEnum.Left
-									Case mCommonGlobals.Alignments.Center
+									Case mCommonGlobals.Alignments.CenterAlign
 										.Cols.Item(lCnt).Style.TextAlignHorz = AlignHorzEnum.Center
-									Case mCommonGlobals.Alignments.Far
+									Case mCommonGlobals.Alignments.RightAlign
 										.Cols.Item(lCnt).Style.TextAlignHorz = AlignHorzEnum.Right
 								End Select
 
@@ -215,9 +215,9 @@ Partial Public Class cReport
 									' values that pass IsNumeric; other values are shown as raw
 									' text.
 									If oColumn.ColumnFormat = "String" Then
-										.Rows.Item(lCnt1).Item(lCnt).Text = CStr(oSection.Item(oColumn.ColId, lCnt1))
+										.Rows.Item(lCnt1).Item(lCnt).Text = CStr(oSection.CellValue(oColumn.ColId, lCnt1))
 									ElseIf oColumn.ColumnFormat = "Date" Then
-										.Rows.Item(lCnt1).Item(lCnt).Text = CStr(oSection.Item(oColumn.ColId, lCnt1))
+										.Rows.Item(lCnt1).Item(lCnt).Text = CStr(oSection.CellValue(oColumn.ColId, lCnt1))
 									Else
 										bIsNmericVal = False
 
@@ -226,7 +226,7 @@ Partial Public Class cReport
 										' symbol is put back in front of the formatted number,
 										' because Format with the column pattern alone would drop
 										' it.
-										If ("" & oSection.Item(oColumn.ColId, lCnt1)).ToString.Contains(sValForDisplay) Then
+										If ("" & oSection.CellValue(oColumn.ColId, lCnt1)).ToString.Contains(sValForDisplay) Then
 											bIsNmericVal = True
 										Else
 											bIsNmericVal = False
@@ -234,8 +234,8 @@ Partial Public Class cReport
 
 										dValue = 0
 
-										If IsNumeric("" & oSection.Item(oColumn.ColId, lCnt1)) Then
-											dValue = moGlobalGen.CDbl1("" & oSection.Item(oColumn.ColId, lCnt1))
+										If IsNumeric("" & oSection.CellValue(oColumn.ColId, lCnt1)) Then
+											dValue = moGlobalGen.CDbl1("" & oSection.CellValue(oColumn.ColId, lCnt1))
 
 											If bIsNmericVal Then
 												.Rows.Item(lCnt1).Item(lCnt).Text = sValForDisplay & Format(dValue, oColumn.ColumnFormat)
@@ -243,7 +243,7 @@ Partial Public Class cReport
 												.Rows.Item(lCnt1).Item(lCnt).Text = Format(dValue, oColumn.ColumnFormat)
 											End If
 										Else
-											.Rows.Item(lCnt1).Item(lCnt).Text = CStr(oSection.Item(oColumn.ColId, lCnt1))
+											.Rows.Item(lCnt1).Item(lCnt).Text = CStr(oSection.CellValue(oColumn.ColId, lCnt1))
 										End If
 									End If
 								Next lCnt1
@@ -555,11 +555,11 @@ Cleanup:
 								.Rows.Item(0).Item(lColCnt).Text = oColumn.HeaderText
 							End If
 							Select Case oColumn.HeaderAlignment
-								Case mCommonGlobals.Alignments.Near
+								Case mCommonGlobals.Alignments.LeftAlign
 									.Rows.Item(0).Item(lColCnt).Style.TextAlignHorz = AlignHorzEnum.Left
-								Case mCommonGlobals.Alignments.Center
+								Case mCommonGlobals.Alignments.CenterAlign
 									.Rows.Item(0).Item(lColCnt).Style.TextAlignHorz = AlignHorzEnum.Center
-								Case mCommonGlobals.Alignments.Far
+								Case mCommonGlobals.Alignments.RightAlign
 									.Rows.Item(0).Item(lColCnt).Style.TextAlignHorz = AlignHorzEnum.Right
 							End Select
 
@@ -571,35 +571,35 @@ Cleanup:
 								.Rows.Item(0).Item(lColCntDetails).Style.Font = oFont
 								.Rows.Item(0).Item(lColCntDetails).Style.TextColor = oColumn.DetailFontColor
 								Select Case oColumn.DetailAlignment
-									Case mCommonGlobals.Alignments.Near
+									Case mCommonGlobals.Alignments.LeftAlign
 										.Rows.Item(0).Item(lColCntDetails).Style.TextAlignHorz = AlignHorzEnum.Left
-									Case mCommonGlobals.Alignments.Center
+									Case mCommonGlobals.Alignments.CenterAlign
 										.Rows.Item(0).Item(lColCntDetails).Style.TextAlignHorz = AlignHorzEnum.Center
-									Case mCommonGlobals.Alignments.Far
+									Case mCommonGlobals.Alignments.RightAlign
 										.Rows.Item(0).Item(lColCntDetails).Style.TextAlignHorz = AlignHorzEnum.Right
 								End Select
 
 								If oColumn.ColumnFormat = "String" Then
-									.Rows.Item(0).Item(lColCntDetails).Text = CStr(oSection.Item(oColumn.ColId))
+									.Rows.Item(0).Item(lColCntDetails).Text = CStr(oSection.CellValue(oColumn.ColId))
 								ElseIf oColumn.ColumnFormat = "Date" Then
-									.Rows.Item(0).Item(lColCntDetails).Text = CStr(oSection.Item(oColumn.ColId))
+									.Rows.Item(0).Item(lColCntDetails).Text = CStr(oSection.CellValue(oColumn.ColId))
 								Else
 									bIsNmericVal = False
-									If ("" & oSection.Item(oColumn.ColId)).ToString.Contains(sValForDisplay) Then
+									If ("" & oSection.CellValue(oColumn.ColId)).ToString.Contains(sValForDisplay) Then
 										bIsNmericVal = True
 									Else
 										bIsNmericVal = False
 									End If
 									dValue = 0
-									If IsNumeric("" & oSection.Item(oColumn.ColId)) Then
-										dValue = moGlobalGen.CDbl1("" & oSection.Item(oColumn.ColId))
+									If IsNumeric("" & oSection.CellValue(oColumn.ColId)) Then
+										dValue = moGlobalGen.CDbl1("" & oSection.CellValue(oColumn.ColId))
 										If bIsNmericVal Then
 											.Rows.Item(0).Item(lColCntDetails).Text = sValForDisplay & Format(dValue, oColumn.ColumnFormat)
 										Else
 											.Rows.Item(0).Item(lColCntDetails).Text = Format(dValue, oColumn.ColumnFormat)
 										End If
 									Else
-										.Rows.Item(0).Item(lColCntDetails).Text = CStr("" & oSection.Item(oColumn.ColId))
+										.Rows.Item(0).Item(lColCntDetails).Text = CStr("" & oSection.CellValue(oColumn.ColId))
 									End If
 								End If
 							Else

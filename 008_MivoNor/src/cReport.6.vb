@@ -120,12 +120,12 @@ Partial Public Class cReport
           ' Clear the current default first and only then mark this report. In the reverse order
           ' the clearing query would also reset this report whenever it shares the type and
           ' application, leaving no default at all.
-          moDatabase.ExecuteQuery(CommandType.Update, sSQL)
+          moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
           ' The second update runs only when the first one reported no error.
           If moDatabase.ErrorMsg = "" Then
             ' then make the current one default
             sSQL = "UPDATE tblReportName SET IsDefault='Y' WHERE ReportId=" & mlReportId
-            moDatabase.ExecuteQuery(CommandType.Update, sSQL)
+            moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
             If Not moDatabase.ErrorMsg = "" Then
               SaveAsDefault = False
               msErrorMsg = moDatabase.ErrorMsg
@@ -139,7 +139,7 @@ Partial Public Class cReport
           ' Turning the default off for this report hands the default back to the system report of
           ' the same type, so the type is not left without a default.
           sSQL = "UPDATE tblReportName SET IsDefault='N' WHERE ReportId=" & mlReportId
-          moDatabase.ExecuteQuery(CommandType.Update, sSQL)
+          moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
 
           If moDatabase.ErrorMsg = "" Then
 
@@ -180,7 +180,7 @@ Partial Public Class cReport
         & moGlobalGen.QuotedString(msApplicationName, False) _
         & " AND SystemReport='Y'"
 
-      moDatabase.ExecuteQuery(CommandType.Update, sSQL)
+      moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
       If moDatabase.ErrorMsg = "" Then
 
         ' if every thing works well
@@ -605,11 +605,11 @@ Partial Public Class cReport
 
       ' Any other alignment value keeps the default horizontal alignment.
       Select Case oGraphics.Alignment
-        Case Alignments.Left
+        Case Alignments.LeftAlign
           alignImage.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Left
-        Case Alignments.Centre
+        Case Alignments.CenterAlign
           alignImage.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Center
-        Case Alignments.Right
+        Case Alignments.RightAlign
           alignImage.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Right
       End Select
 
@@ -658,11 +658,11 @@ Partial Public Class cReport
       If DisplayText Then
         renderableText.Style.Font = oFont
         Select Case oText.Align
-          Case Alignments.Left
+          Case Alignments.LeftAlign
             renderableText.Style.TextAlignHorz = C1.C1Preview.AlignHorzEnum.Left
-          Case Alignments.Centre
+          Case Alignments.CenterAlign
             renderableText.Style.TextAlignHorz = C1.C1Preview.AlignHorzEnum.Center
-          Case Alignments.Right
+          Case Alignments.RightAlign
             renderableText.Style.TextAlignHorz = C1.C1Preview.AlignHorzEnum.Right
         End Select
         renderableText.Style.TextColor = oText.Color
@@ -704,7 +704,7 @@ Partial Public Class cReport
 				Case EnumOututFormat.PDF
 					PrepareOutput = ExportToPDF()
 
-				Case EnumOututFormat.RichText
+				Case EnumOututFormat.WORD
 					PrepareOutput = ExportToWord()
 
 				Case EnumOututFormat.HTML

@@ -102,7 +102,7 @@ Partial Public Class cReport
 
             ' Success is judged only by moDatabase.ErrorMsg being empty afterwards. moDatabase
             ' is Shared, so all cReport instances use the same database object.
-            moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Insert, sStatement)
+            moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sStatement)
             If moDatabase.ErrorMsg = "" Then
                 bRetVal = True
 
@@ -197,7 +197,7 @@ Partial Public Class cReport
             ' ending with SequenceNo.
             sStatement = "INSERT INTO tblSections VALUES(" & s & ")"
 
-            moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Insert, sStatement)
+            moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sStatement)
             If moDatabase.ErrorMsg = "" Then
                 bRetVal = True
             Else
@@ -272,7 +272,7 @@ Partial Public Class cReport
             ' columns.
             sStatement = "INSERT INTO tblReportDetails VALUES(" & s & ")"
 
-            moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Insert, sStatement)
+            moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sStatement)
             If moDatabase.ErrorMsg = "" Then
                 bRetVal = True
             Else

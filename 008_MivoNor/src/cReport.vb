@@ -145,9 +145,9 @@ Partial Public Class cReport
             bInTrans = True
             bRollBackTrans = False
 
-            ' The scalar result is taken as the number of rows changed. Zero or less means no
+            ' The result is the number of rows changed. Zero or less means no
             ' tblCustomerSettings row matched the application name.
-            lRows = CType(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Scalar, sSql), Long)
+            lRows = CType(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSql), Long)
             If lRows <= 0 Then
               bAns = False
               ' When the database reports no error, msErrorMsg keeps its earlier value.
@@ -226,7 +226,7 @@ Partial Public Class cReport
                 " WHERE ReportType=" & moGlobalGen.QuotedString(msReportType, False) & _
                 " AND Application_Name=" & moGlobalGen.QuotedString(msApplicationName, False)
 
-          Dim oDataReader As IDataReader = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.SetOfValues, sSql)
+          Dim oDataReader As IDataReader = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteReader, sSql)
 
           If moDatabase.ErrorMsg = "" Then
             While oDataReader.Read
@@ -338,7 +338,7 @@ Partial Public Class cReport
                     " WHERE tblReportName.ReportType=" & moGlobalGen.QuotedString(msReportType, False) & " AND tblReportName.IsDefault='Y' AND tblReportName.Application_Name=" & moGlobalGen.QuotedString(msApplicationName, False)
             End If
 
-            oDataReader = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.SetOfValues, sSql)
+            oDataReader = moDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteReader, sSql)
 
             If .ErrorMsg <> "" Then
               msErrorMsg = .ErrorMsg
@@ -366,7 +366,7 @@ Partial Public Class cReport
 
                 bAns = ReadGeneralProperties(oDataReader)
                 If bAns Then
-                  muStatus = ModifyStatus.ReadSuccessful
+                  muStatus = ModifyStatus.OLD_RCD
                 End If
               Else
                 bAns = False
@@ -468,7 +468,7 @@ Partial Public Class cReport
           bOpenedConnection = .OpenConnection
           If bOpenedConnection Then
 
-            oDataReader = .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.SetOfValues, sSql)
+            oDataReader = .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteReader, sSql)
 
             If .ErrorMsg <> "" Then
               msErrorMsg = .ErrorMsg
@@ -780,11 +780,11 @@ Partial Public Class cReport
         ' was.
         Select Case sAlign
           Case "Left"
-            .Align = Alignments.Left
+            .Align = Alignments.LeftAlign
           Case "Center"
-            .Align = Alignments.Center
+            .Align = Alignments.CenterAlign
           Case "Right"
-            .Align = Alignments.Right
+            .Align = Alignments.RightAlign
         End Select
 
         ' Color.FromArgb(Integer) takes a full ARGB value, so the stored colour must carry the

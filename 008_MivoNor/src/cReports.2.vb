@@ -67,13 +67,13 @@ Partial Public Class cReport
                 oImage.Height = moLogo1.Height
                 oImage.Width = moLogo1.Width
                 Select Case moLogo1.Alignment
-                    Case Alignments.Centre
+                    Case Alignments.CenterAlign
                         lAlignGrid = 1
                         oImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Center
-                    Case Alignments.Left
+                    Case Alignments.LeftAlign
                         lAlignGrid = 0
                         oImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Left
-                    Case Alignments.Right
+                    Case Alignments.RightAlign
                         lAlignGrid = 2
                         oImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Right
                 End Select
@@ -93,13 +93,13 @@ Partial Public Class cReport
                 oImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Right
 
                 Select Case moLogo2.Alignment
-                    Case Alignments.Centre
+                    Case Alignments.CenterAlign
                         lAlignGrid = 1
                         oImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Center
-                    Case Alignments.Left
+                    Case Alignments.LeftAlign
                         lAlignGrid = 0
                         oImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Left
-                    Case Alignments.Right
+                    Case Alignments.RightAlign
                         lAlignGrid = 2
                         oImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Right
                 End Select
@@ -120,13 +120,13 @@ Partial Public Class cReport
                     oImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Right
 
                     Select Case moCustLogo.Alignment
-                        Case Alignments.Centre
+                        Case Alignments.CenterAlign
                             lAlignGrid = 1
                             oImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Center
-                        Case Alignments.Left
+                        Case Alignments.LeftAlign
                             lAlignGrid = 0
                             oImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Left
-                        Case Alignments.Right
+                        Case Alignments.RightAlign
                             lAlignGrid = 2
                             oImage.Style.ImageAlign.AlignHorz = ImageAlignHorzEnum.Right
                     End Select
@@ -198,11 +198,11 @@ Partial Public Class cReport
                         oPageHeaderTable.Rows(lCurRow)(0).Style.Font = oMyFont
                         oPageHeaderTable.Rows(lCurRow)(0).Style.TextColor = moPageHeader.Color
                         Select Case moPageHeader.Align
-                            Case Alignments.Centre
+                            Case Alignments.CenterAlign
                                 oPageHeaderTable.Rows(lCurRow)(0).Style.TextAlignHorz = AlignHorzEnum.Center
-                            Case Alignments.Right
+                            Case Alignments.RightAlign
                                 oPageHeaderTable.Rows(lCurRow)(0).Style.TextAlignHorz = AlignHorzEnum.Right
-                            Case Alignments.Left
+                            Case Alignments.LeftAlign
                                 oPageHeaderTable.Rows(lCurRow)(0).Style.TextAlignHorz = AlignHorzEnum.Left
                         End Select
 
@@ -352,11 +352,11 @@ Partial Public Class cReport
                     .Style.Font = oFont
                     .Style.TextColor = oText.Color
                     Select Case oText.Align
-                        Case Alignments.Centre
+                        Case Alignments.CenterAlign
                             .Style.TextAlignHorz = AlignHorzEnum.Center
-                        Case Alignments.Left
+                        Case Alignments.LeftAlign
                             .Style.TextAlignHorz = AlignHorzEnum.Left
-                        Case Alignments.Right
+                        Case Alignments.RightAlign
                             .Style.TextAlignHorz = AlignHorzEnum.Right
                     End Select
                 End With
@@ -464,11 +464,11 @@ Partial Public Class cReport
             sAlignment = ""
 
             Select Case uAlign
-                Case Alignments.Centre
+                Case Alignments.CenterAlign
                     sAlignment = "Center"
-                Case Alignments.Left
+                Case Alignments.LeftAlign
                     sAlignment = "Right"
-                Case Alignments.Right
+                Case Alignments.RightAlign
                     sAlignment = "Left"
             End Select
 
@@ -579,15 +579,15 @@ Partial Public Class cReport
             sLocation = ""
 
             Select Case uLocation
-                Case EnumPosOnReport.FooterPage
+                Case EnumPosOnReport.PageFooter
                     sLocation = "PF"
-                Case EnumPosOnReport.HeaderPage
+                Case EnumPosOnReport.PageHeader
                     sLocation = "PH"
-                Case EnumPosOnReport.Rectangle
+                Case EnumPosOnReport.ReportDetail
                     sLocation = "RD"
-                Case EnumPosOnReport.FooterReport
+                Case EnumPosOnReport.ReportFooter
                     sLocation = "RF"
-                Case EnumPosOnReport.HeaderReport
+                Case EnumPosOnReport.ReportHeader
                     sLocation = "RH"
             End Select
 
@@ -645,7 +645,7 @@ Partial Public Class cReport
 
             sSql = "INSERT INTO tblReportName " & _
                "VALUES (" & sValue & ")"
-            moDatabase.ExecuteQuery(CommandType.Text, sSql)
+            moDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSql)
 
             If moDatabase.ErrorMsg = "" Then
                 InsertIntoTable_ReportName = True

@@ -75,19 +75,19 @@ Partial Public Class cReport
             With oTable
 
                 ' Borders are made transparent first, so only the gridlines chosen below show.
-                ' NoBorders relies on this and sets nothing else.
+                ' None relies on this and sets nothing else.
                 ClearStyleBorders(oTable.Style)
 
                 Select Case uBorderStyle
 
-                    Case EnumTableBorderStyle.NoBorders 'ok
+                    Case EnumTableBorderStyle.None 'ok
 
-                    Case EnumTableBorderStyle.Above 'ok
+                    Case EnumTableBorderStyle.Top 'ok
 
                         oRTRow = .Rows(lRowIndex)
                         oRTRow.Style.GridLines.Top = oLineDef
 
-                    Case EnumTableBorderStyle.AboveBelow 'ok
+                    Case EnumTableBorderStyle.TopBottom 'ok
 
                         oRTRow = .Rows(lRowIndex)
                         oRTRow.Style.GridLines.Bottom = oLineDef
@@ -111,12 +111,12 @@ Partial Public Class cReport
                         .Style.GridLines.Left = oLineDef
                         .Style.GridLines.Vert = oLineDef
 
-                    Case EnumTableBorderStyle.Grid 'ok
+                    Case EnumTableBorderStyle.All 'ok
 
                         .Style.GridLines.All = oLineDef
                         .Style.GridLines.Vert = oLineDef
 
-                    Case EnumTableBorderStyle.HorzLines 'ok
+                    Case EnumTableBorderStyle.BoxRows 'ok
 
                         .Style.GridLines.Right = oLineDef
                         .Style.GridLines.Left = oLineDef
@@ -124,7 +124,7 @@ Partial Public Class cReport
                         .Style.GridLines.Top = oLineDef
                         .Style.GridLines.Horz = oLineDef
 
-                    Case EnumTableBorderStyle.Interval 'ok
+                    Case EnumTableBorderStyle.BoxColumns 'ok
 
                         .RepeatGridLinesHorz = True
                         oRTRow = .Rows(lRowIndex)
@@ -135,7 +135,7 @@ Partial Public Class cReport
                         .Style.GridLines.Bottom = oLineDef
                         .Style.GridLines.Vert = oLineDef
 
-                    Case EnumTableBorderStyle.UnderLine 'ok
+                    Case EnumTableBorderStyle.BelowHeader 'ok
 
                         oRTRow = .Rows(lRowIndex)
                         ' With ValueOnSameRow the value shares the header row, so the line goes
@@ -146,7 +146,7 @@ Partial Public Class cReport
                             oRTRow.Style.GridLines.Bottom = oLineDef
                         End If
 
-                    Case EnumTableBorderStyle.SingleLine 'ok
+                    Case EnumTableBorderStyle.TableHeaderFooter 'ok
 
                         oRTRow = .Rows(lRowIndex)
                         oRTRow.Style.GridLines.Bottom = oLineDef

@@ -339,14 +339,14 @@ Public Class cSection
     Private Sub SetDefaults()
         mbVisible = True
         muSectionType = mEnumerations.EnumSectionType.ValueOnNextRow
-        muAlign = mCommonGlobals.Alignments.Left
+        muAlign = mCommonGlobals.Alignments.LeftAlign
         muBorderStyle = mEnumerations.EnumTableBorderStyle.None
 
         muSpacing = mEnumerations.EnumLineSpacing.Spacing_Default
         mbNewPageBefore = False
         ' NewUnchanged is not moved by UpdateStatus, so property edits on a new section leave
         ' Status as it is.
-        muStatus = mCommonGlobals.ModifyStatus.NewUnchanged
+        muStatus = mCommonGlobals.ModifyStatus.NEW_RCD
         ' On the question result row (in quesions (for the moment))
         miNoOfRows = 0
         ' Initially set 1-col & 1-row
@@ -377,9 +377,9 @@ Public Class cSection
                 For ctr = 0 To moColumns.Count - 1
                     ' Columns with status DeletedNewRow are ignored on both sides of the
                     ' comparison.
-                    If moColumns(ctr).Status <> mCommonGlobals.ModifyStatus.DeletedNewRow Then
+                    If moColumns(ctr).Status <> mCommonGlobals.ModifyStatus.DEL_RCD Then
                         For ctr2 = ctr + 1 To moColumns.Count - 1
-                            If moColumns(ctr2).Status <> mCommonGlobals.ModifyStatus.DeletedNewRow Then
+                            If moColumns(ctr2).Status <> mCommonGlobals.ModifyStatus.DEL_RCD Then
                                 If moColumns(ctr).OrderNo = moColumns(ctr2).OrderNo Then
                                     msErrorMsg = GetLangString(304)
                                     msErrorMsg = msErrorMsg & ControlChars.NewLine & GetLangString(413) & " " & moColumns(ctr).ColId & " " & _
@@ -411,8 +411,8 @@ Public Class cSection
     ''' left unchanged.
     ''' </summary>
     Public Sub UpdateStatus()
-        If muStatus = mCommonGlobals.ModifyStatus.ExistingUnchanged Then
-            muStatus = mCommonGlobals.ModifyStatus.ExistingModified
+        If muStatus = mCommonGlobals.ModifyStatus.OLD_RCD Then
+            muStatus = mCommonGlobals.ModifyStatus.MOD_RCD
         End If
     End Sub
 

@@ -114,18 +114,18 @@ Partial Public Class frmReportSetup
             'Graphics
             lblGraFileDisp.Text = mocReport.LogoFile1.FilePath
             lblGraFileDisp2.Text = mocReport.LogoFile2.FilePath
-            If mocReport.LogoFile1.Alignment = Alignments.Left Then
+            If mocReport.LogoFile1.Alignment = Alignments.LeftAlign Then
                 cboGraAlign.Text = msLeft
-            ElseIf mocReport.LogoFile1.Alignment = Alignments.Center Then
+            ElseIf mocReport.LogoFile1.Alignment = Alignments.CenterAlign Then
                 cboGraAlign.Text = msCenter
-            ElseIf mocReport.LogoFile1.Alignment = Alignments.Right Then
+            ElseIf mocReport.LogoFile1.Alignment = Alignments.RightAlign Then
                 cboGraAlign.Text = msRight
             End If
-            If mocReport.LogoFile2.Alignment = Alignments.Left Then
+            If mocReport.LogoFile2.Alignment = Alignments.LeftAlign Then
                 cboGraAlign2.Text = msLeft
-            ElseIf mocReport.LogoFile2.Alignment = Alignments.Center Then
+            ElseIf mocReport.LogoFile2.Alignment = Alignments.CenterAlign Then
                 cboGraAlign2.Text = msCenter
-            ElseIf mocReport.LogoFile2.Alignment = Alignments.Right Then
+            ElseIf mocReport.LogoFile2.Alignment = Alignments.RightAlign Then
                 cboGraAlign2.Text = msRight
             End If
             If mocReport.LogoWidth <> 0 Then
@@ -144,11 +144,11 @@ Partial Public Class frmReportSetup
             lblTitleFontSizeDisp.Text = mocReport.ReportHeader.Font.Size
             chkTitleBold.Checked = mocReport.ReportHeader.Font.Bold
             chkTitleItalic.Checked = mocReport.ReportHeader.Font.Italic
-            If mocReport.ReportHeader.Align = Alignments.Left Then
+            If mocReport.ReportHeader.Align = Alignments.LeftAlign Then
                 cboTitleAlign.Text = msLeft
-            ElseIf mocReport.ReportHeader.Align = Alignments.Center Then
+            ElseIf mocReport.ReportHeader.Align = Alignments.CenterAlign Then
                 cboTitleAlign.Text = msCenter
-            ElseIf mocReport.ReportHeader.Align = Alignments.Right Then
+            ElseIf mocReport.ReportHeader.Align = Alignments.RightAlign Then
                 cboTitleAlign.Text = msRight
             End If
             lblTitleColorDisp.BackColor = mocReport.ReportHeader.Color
@@ -158,11 +158,11 @@ Partial Public Class frmReportSetup
             lblHeadFontSizeDisp.Text = mocReport.PageHeader.Font.Size
             chkHeadBold.Checked = mocReport.PageHeader.Font.Bold
             chkHeadItalic.Checked = mocReport.PageHeader.Font.Italic
-            If mocReport.PageHeader.Align = Alignments.Left Then
+            If mocReport.PageHeader.Align = Alignments.LeftAlign Then
                 cboHeaderAlign.Text = msLeft
-            ElseIf mocReport.PageHeader.Align = Alignments.Center Then
+            ElseIf mocReport.PageHeader.Align = Alignments.CenterAlign Then
                 cboHeaderAlign.Text = msCenter
-            ElseIf mocReport.PageHeader.Align = Alignments.Right Then
+            ElseIf mocReport.PageHeader.Align = Alignments.RightAlign Then
                 cboHeaderAlign.Text = msRight
             End If
             lblHeadColorDisp.BackColor = mocReport.PageHeader.Color
@@ -173,11 +173,11 @@ Partial Public Class frmReportSetup
             lblFootFontSizeDisp.Text = mocReport.PageFooter.Font.Size
             chkFootBold.Checked = mocReport.PageFooter.Font.Bold
             chkFootItalic.Checked = mocReport.PageFooter.Font.Italic
-            If mocReport.PageFooter.Align = Alignments.Left Then
+            If mocReport.PageFooter.Align = Alignments.LeftAlign Then
                 cboFooterAlign.Text = msLeft
-            ElseIf mocReport.PageFooter.Align = Alignments.Center Then
+            ElseIf mocReport.PageFooter.Align = Alignments.CenterAlign Then
                 cboFooterAlign.Text = msCenter
-            ElseIf mocReport.PageFooter.Align = Alignments.Right Then
+            ElseIf mocReport.PageFooter.Align = Alignments.RightAlign Then
                 cboFooterAlign.Text = msRight
             End If
             lblFootColorDisp.BackColor = mocReport.PageFooter.Color
@@ -188,11 +188,11 @@ Partial Public Class frmReportSetup
             lblCommentsFontSize.Text = mocReport.ReportFooter.Font.Size
             chkCommentsBold.Checked = mocReport.ReportFooter.Font.Bold
             chkCommentsItalic.Checked = mocReport.ReportFooter.Font.Italic
-            If mocReport.ReportFooter.Align = Alignments.Left Then
+            If mocReport.ReportFooter.Align = Alignments.LeftAlign Then
                 cboCommentsAlign.Text = msLeft
-            ElseIf mocReport.ReportFooter.Align = Alignments.Center Then
+            ElseIf mocReport.ReportFooter.Align = Alignments.CenterAlign Then
                 cboCommentsAlign.Text = msCenter
-            ElseIf mocReport.ReportFooter.Align = Alignments.Right Then
+            ElseIf mocReport.ReportFooter.Align = Alignments.RightAlign Then
                 cboCommentsAlign.Text = msRight
             End If
             lblCommentsColor.BackColor = mocReport.ReportFooter.Color
@@ -230,7 +230,7 @@ Partial Public Class frmReportSetup
             For icount = 0 To mocReport.Sections.Count - 1
                 ' Sections marked for deletion stay in the collection but are left out of the
                 ' list.
-                If mocReport.Sections(icount).Status <> ModifyStatus.Delete Then
+                If mocReport.Sections(icount).Status <> ModifyStatus.DEL_RCD Then
                     cmbSections.Items.Add(mocReport.Sections(icount).Name)
                 End If
             Next icount
@@ -314,7 +314,7 @@ Partial Public Class frmReportSetup
 
 #Region "Event"
 
-    Private Sub frmReportSetup_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmReportSetup_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             ' A disabled Save button means there is nothing to save, so any pending change flags
             ' are dropped and no prompt appears.
@@ -382,7 +382,7 @@ Partial Public Class frmReportSetup
         End Try
     End Sub
 
-    Private Sub frmReportSetup_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmReportSetup_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Try
             ' Both modes are cleared after closing, so each new showing must set them again.
             mbNewReport = False
@@ -392,7 +392,7 @@ Partial Public Class frmReportSetup
         End Try
     End Sub
 
-    Private Sub frmReportSetup_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmReportSetup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' The language strings must be loaded first. The align lists, the location combos and
             ' ShowReportContent all use msLeft, msHeader, msNone and the others.

@@ -141,7 +141,7 @@ Partial Public Class frmReportSetup
     Private Sub SetColumnWidthForSectionOnNewRow()
         Dim iCol As Integer
         'Width for Section on new row
-        Dim iColWidths As Integer() = {40, 90, 40, 50, 50, 50, 100, 60, 40, 60, 60, 35, 60, 40, 60, 60, 35, 0}
+        Dim iColWidths As Integer() = {40, 90, 40, 50, 50, 50, 100, 60, 40, 60, 60, 35, 60, 40, 60, 60, 35, 5}
         Try
             For iCol = 0 To grdDetails.ColumnCount - 1
                 grdDetails.Columns(iCol).Width = iColWidths(iCol)
@@ -205,9 +205,9 @@ Partial Public Class frmReportSetup
                         .HeaderText = sHeaderText
                         .CellTemplate = New DataGridViewComboBoxCell
                         .Width = 90
-                        oList.Add(New cAlignItem(msLeft, Alignments.cLeft))
-                        oList.Add(New cAlignItem(msCenter, Alignments.cCenter))
-                        oList.Add(New cAlignItem(msRight, Alignments.cRight))
+                        oList.Add(New cAlignItem(msLeft, Alignments.LeftAlign))
+                        oList.Add(New cAlignItem(msCenter, Alignments.CenterAlign))
+                        oList.Add(New cAlignItem(msRight, Alignments.RightAlign))
                         .DataSource = oList
                         .DisplayMember = "AlignText"
                         .ValueMember = "Align"
@@ -497,9 +497,9 @@ Partial Public Class frmReportSetup
         Dim oAlignList As New ArrayList
         Try
             With cbo
-                oAlignList.Add(New cAlignItem(msLeft, Alignments.cLeft))
-                oAlignList.Add(New cAlignItem(msCenter, Alignments.cCenter))
-                oAlignList.Add(New cAlignItem(msRight, Alignments.cRight))
+                oAlignList.Add(New cAlignItem(msLeft, Alignments.LeftAlign))
+                oAlignList.Add(New cAlignItem(msCenter, Alignments.CenterAlign))
+                oAlignList.Add(New cAlignItem(msRight, Alignments.RightAlign))
                 .DataSource = oAlignList
                 .DisplayMember = "AlignText"
                 .ValueMember = "Align"

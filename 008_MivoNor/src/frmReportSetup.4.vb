@@ -495,7 +495,7 @@ Partial Class frmReportSetup
                 .Item(5, iRowIndex).Value = GetLangString(273) 'data field
 
                 .Item(9, iRowIndex).Value = EnumFontStyle.Regular
-                .Item(miColHeadAlign, iRowIndex).Value = Alignments.Left
+                .Item(miColHeadAlign, iRowIndex).Value = Alignments.LeftAlign
                 ' Colours are kept as the cell's BackColor, not its Value, so the cell itself
                 ' shows the swatch.
                 .Item(miColHeadColor, iRowIndex).Style.BackColor = System.Drawing.Color.Black
@@ -503,7 +503,7 @@ Partial Class frmReportSetup
                 .Item(miColDetailFont, iRowIndex).Value = f.Name
                 .Item(miColDetailSize, iRowIndex).Value = f.Size
                 .Item(miColDetailStyle, iRowIndex).Value = EnumFontStyle.Regular
-                .Item(miColDetailAlign, iRowIndex).Value = Alignments.Left
+                .Item(miColDetailAlign, iRowIndex).Value = Alignments.LeftAlign
                 .Item(16, iRowIndex).Style.BackColor = System.Drawing.Color.Black
             End With
 
@@ -565,7 +565,7 @@ Partial Class frmReportSetup
             If oDB.OpenConnection Then
                 ' The scalar is a row count; any value above zero means the name is already taken,
                 ' and the result becomes False.
-                If oDB.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.Scalar, sSQL) > 0 Then
+                If oDB.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL) > 0 Then
                     ValidateReportType = False
                 End If
                 ' The connection is only closed on the path where OpenConnection succeeded.

@@ -155,11 +155,11 @@ Partial Public Class frmReportSetup
             oSection.CustomSpacing = Val(txtCustomSpacing.Text)
 
             If cboSectionTitleAlign.Text = msLeft Then
-                oSection.Align = mCommonGlobals.Alignments.Left
+                oSection.Align = mCommonGlobals.Alignments.LeftAlign
             ElseIf cboSectionTitleAlign.Text = msCenter Then
-                oSection.Align = mCommonGlobals.Alignments.Center
+                oSection.Align = mCommonGlobals.Alignments.CenterAlign
             ElseIf cboSectionTitleAlign.Text = msRight Then
-                oSection.Align = mCommonGlobals.Alignments.Right
+                oSection.Align = mCommonGlobals.Alignments.RightAlign
             End If
 
             oSection.WrapText = chkColHeaderWrap.Checked
@@ -228,7 +228,7 @@ Partial Public Class frmReportSetup
                     Else
                         Dim oColumn As New cColumn
                         SaveColumn(oColumn, i1)
-                        oColumn.Status = mCommonGlobals.ModifyStatus.[New]
+                        oColumn.Status = mCommonGlobals.ModifyStatus.NEW_RCD
                         oSection.Columns.Add(oColumn)
                     End If
                 Next
@@ -316,6 +316,8 @@ Partial Public Class frmReportSetup
     ''' value. Non-empty text is converted to Single.
     ''' </summary>
     Private Sub txtSequenceNo_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtSequenceNo.Validating
+        ' Mono validates hidden controls too when the form closes; a hidden box is never left.
+        If Not txtSequenceNo.Visible Then Exit Sub
         If txtSequenceNo.Text <> "" Then
             mnSeqNo = txtSequenceNo.Text
         Else
@@ -454,11 +456,11 @@ Partial Public Class frmReportSetup
                 txtCustomSpacing.Text = mocReport.Sections.Item(iSectionIndex).CustomSpacing
             End If
 
-            If mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.Left Then
+            If mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.LeftAlign Then
                 cboSectionTitleAlign.Text = msLeft
-            ElseIf mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.Center Then
+            ElseIf mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.CenterAlign Then
                 cboSectionTitleAlign.Text = msCenter
-            ElseIf mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.Right Then
+            ElseIf mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.RightAlign Then
                 cboSectionTitleAlign.Text = msRight
             End If
 

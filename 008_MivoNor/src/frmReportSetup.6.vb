@@ -290,7 +290,7 @@ Partial Public Class frmReportSetup
                     ' A saved report keeps the section in the collection and only marks it, so the
                     ' save can delete its database row. Counts and lists must skip marked
                     ' sections.
-                    mocReport.Sections.Item(miIndex - 1).Status = PriroZo.mCommonGlobals.ModifyStatus.DeleteFromDB
+                    mocReport.Sections.Item(miIndex - 1).Status = PriroZo.mCommonGlobals.ModifyStatus.DEL_RCD
                 End If
                 grdDetails.Rows.Clear()
                 FillSectionName()
@@ -340,7 +340,7 @@ Partial Public Class frmReportSetup
                                 mocReport.Sections.Item(miIndex - 1).Columns.Item(lIdx2).ColId = lIdx2
                                 grdDetails.Rows(lIdx2).Cells(0).Value = lIdx2
                             Next
-                            mocReport.Sections.Item(miIndex - 1).Columns.Item(lIdx1).Status = PriroZo.mCommonGlobals.ModifyStatus.DeleteFromDB
+                            mocReport.Sections.Item(miIndex - 1).Columns.Item(lIdx1).Status = PriroZo.mCommonGlobals.ModifyStatus.DEL_RCD
                         End If
                         mbDetailChangeMade = True
                         ButtonStatus(False, True, False, True)
@@ -447,7 +447,7 @@ Partial Public Class frmReportSetup
         Dim lCounter As Integer, lIdx1 As Integer
         Try
             For lIdx1 = 0 To mocReport.Sections.Count - 1
-                If mocReport.Sections.Item(lIdx1).Status <> PriroZo.mCommonGlobals.ModifyStatus.DeleteFromDB Then
+                If mocReport.Sections.Item(lIdx1).Status <> PriroZo.mCommonGlobals.ModifyStatus.DEL_RCD Then
                     lCounter = lCounter + 1
                 End If
             Next
@@ -456,7 +456,7 @@ Partial Public Class frmReportSetup
             moException.HandleException(ex)
         End Try
     End Function
-    Private Sub frmReportSetup_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmReportSetup_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
         If e.KeyCode = Keys.Escape Then
             Me.Close()
         End If

@@ -146,7 +146,7 @@ Partial Public Class frmReportSetup
     ''' fractional value such as 1.5.
     ''' </summary>
     Private mnSeqNo As Single
-    Private moException As cException
+    Private moException As New cException
 
     ''' <summary>
     ''' This attribute marks the method as non-user code, so the debugger steps over it when Just My

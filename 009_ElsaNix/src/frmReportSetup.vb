@@ -165,6 +165,6 @@ Partial Public Class frmReportSetup
     ''' stored as 16,777,216.
     ''' </summary>
     Private mnSeqNo As Single
-    Private moGlobalGen As PriroZo.cGlobalGen
-    Private moException As PriroZo.cException
+    Private moGlobalGen As New PriroZo.cGlobalGen
+    Private moException As New PriroZo.cException
 End Class

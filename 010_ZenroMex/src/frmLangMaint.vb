@@ -463,7 +463,7 @@ Public Class frmLangMaint
     Private Sub txt_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         ' Records that the cell was typed in, so txt_Leave knows to stamp the date.
         mbKeyPressed = True
-        mobjLangMaint.ColorSettings.ApplyColor_ForGridCellValueChange(grdLanguage)
+        If mbColorSettings Then mobjLangMaint.ColorSettings.ApplyColor_ForGridCellValueChange(grdLanguage)
     End Sub
 
     Private Sub txt_Leave(ByVal sender As Object, ByVal e As System.EventArgs)

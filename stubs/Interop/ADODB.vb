@@ -16,7 +16,8 @@ Namespace ADODB
             If sProvider.ToUpper.StartsWith("SQLOLEDB") Then
                 moConnection = New SqlClient.SqlConnection(oBuilder.ConnectionString)
             Else
-                moConnection = New Mono.Data.Sqlite.SqliteConnection("Data Source=" & CStr(oBuilder("Data Source")).Replace("\", "/") & ";FailIfMissing=True")
+                ' In WAL, as the OleDb stand-in opens it: another journal mode locks while that one is open.
+                moConnection = New Mono.Data.Sqlite.SqliteConnection("Data Source=" & CStr(oBuilder("Data Source")).Replace("\", "/") & ";FailIfMissing=True;Journal Mode=WAL")
             End If
             moConnection.Open()
         End Sub

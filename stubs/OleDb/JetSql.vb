@@ -1,8 +1,9 @@
 ' Part of the stand-in for the Jet OLE DB provider (System.Data.OleDb): turns the Jet SQL the
 ' program writes into SQLite SQL. It covers what the program's SQL uses: #date# literals, True and
 ' False, SELECT @@IDENTITY, DELETE * FROM, LEFT(), UPDATE ... INNER JOIN ... SET, DROP INDEX ... ON,
-' and the Jet DDL (WITH COMPRESSION, Counter/AutoIncrement, Memo, ALTER TABLE ... ALTER COLUMN, ADD
-' and DROP CONSTRAINT). Jet type names stay as declared; OleDbDataReader reads them back.
+' INSERT INTO ... SELECT without a column list, and the Jet DDL (WITH COMPRESSION, Counter/
+' AutoIncrement, Memo, ALTER TABLE ... ALTER COLUMN, ADD and DROP CONSTRAINT). Jet type names stay
+' as declared; OleDbDataReader reads them back.
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
@@ -50,6 +51,10 @@ Namespace Global.System.Data.OleDb
             If oMatch.Success Then
                 sSql = UpdateJoin(oConnection, oMatch.Groups(1).Value, oMatch.Groups(2).Value, oMatch.Groups(3).Value, oMatch.Groups(4).Value, oMatch.Groups(6).Value)
             End If
+            ' Jet fills INSERT INTO t SELECT ... by the names the SELECT gives its columns.
+            oMatch = Regex.Match(sSql, "^\s*INSERT\s+INTO\s+(\[[^\]]+\]|[^\s(]+)\s+SELECT\s+(.+?)(\s+FROM\b|$)", miOptions)
+            Dim sNames As String = If(oMatch.Success, SelectNames(oMatch.Groups(2).Value), Nothing)
+            If sNames IsNot Nothing Then sSql = sSql.Insert(oMatch.Groups(1).Index + oMatch.Groups(1).Length, " (" & sNames & ")")
             oMatch = Regex.Match(sSql, "^\s*ALTER\s+TABLE\s+(\[[^\]]+\]|\S+)\s+(.*?)\s*$", miOptions)
             If oMatch.Success Then
                 sSql = AlterTable(oConnection, Unbracket(oMatch.Groups(1).Value), oMatch.Groups(2).Value)
@@ -71,6 +76,18 @@ Namespace Global.System.Data.OleDb
             sSet = Regex.Replace(sSet, "(^|,)\s*\[?\w+\]?\.(\[?\w+\]?\s*=)", "$1 $2")
             Return "UPDATE " & If(bSecond, sTable2, sTable1) & " SET " & sSet & " FROM " & If(bSecond, sTable1, sTable2) & _
                    " WHERE (" & sOn & ")" & If(sWhere = "", "", " AND (" & sWhere & ")")
+        End Function
+
+        ' The names a SELECT list gives its columns (the alias, or the column without its table), or
+        ' Nothing when one has none.
+        Private Function SelectNames(ByVal sList As String) As String
+            Dim oNames As New List(Of String)
+            For Each sItem As String In Regex.Split(sList, ",(?![^(]*\))")
+                Dim oName As Match = Regex.Match(sItem, "(\bAS\s+|^\s*([\w\[\]]+\.)?)(\[[^\]]+\]|[A-Za-z_]\w*)\s*$", miOptions)
+                If Not oName.Success Then Return Nothing
+                oNames.Add(oName.Groups(3).Value)
+            Next
+            Return String.Join(", ", oNames)
         End Function
 
         ' SQLite alters little in place: a primary key, a changed column, or a new column that is a
@@ -95,6 +112,8 @@ Namespace Global.System.Data.OleDb
             oMatch = Regex.Match(sAction, "^(ADD|ALTER)\s+(COLUMN\s+)?(\[[^\]]+\]|\S+)\s+(.*)$", miOptions)
             If oMatch.Success AndAlso (oMatch.Groups(1).Value.ToUpper() = "ALTER" OrElse Regex.IsMatch(oMatch.Groups(4).Value, "PRIMARY\s+KEY|NOT\s+NULL", miOptions)) Then
                 Dim sColumn As String = Unbracket(oMatch.Groups(3).Value)
+                ' Jet alters only a column the table has.
+                If oMatch.Groups(1).Value.ToUpper() = "ALTER" AndAlso CLng(Scalar(oConnection, "SELECT COUNT(*) FROM pragma_table_info(@p0) WHERE name = @p1 COLLATE NOCASE", sTable, sColumn)) = 0 Then Throw New DataException("Field '" & sColumn & "' not found in table '" & sTable & "'.")
                 Return Rebuild(oConnection, sTable, sColumn, "[" & sColumn & "] " & oMatch.Groups(4).Value, Nothing, Nothing)
             End If
             Return "ALTER TABLE [" & sTable & "] " & sAction

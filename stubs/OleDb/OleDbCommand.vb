@@ -93,7 +93,8 @@ Namespace Global.System.Data.OleDb
         ' Jet SQL writes them (True as -1, dates as text that sorts and compares in order).
         Private Function SqliteCommand() As SqliteCommand
             moCommand.Connection = moConnection.moConnection
-            moCommand.Transaction = If(moTransaction Is Nothing, Nothing, moTransaction.moTransaction)
+            ' As the provider does, a transaction already committed or rolled back (no connection left) is let go.
+            moCommand.Transaction = If(moTransaction Is Nothing OrElse moTransaction.moTransaction.Connection Is Nothing, Nothing, moTransaction.moTransaction)
             moCommand.CommandText = JetSql.ToSqlite(msCommandText, moConnection.moConnection)
             For Each oParameter As SqliteParameter In moCommand.Parameters
                 If TypeOf oParameter.Value Is Boolean Then
@@ -108,11 +109,17 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Protected Overrides Function ExecuteDbDataReader(ByVal uBehavior As CommandBehavior) As DbDataReader
-            Return New OleDbDataReader(SqliteCommand().ExecuteReader(uBehavior))
+            Return New OleDbDataReader(SqliteCommand().ExecuteReader(uBehavior), moCommand, uBehavior)
         End Function
 
+        ' The statements are let go after each run (here, or when the reader closes): SQLite keeps a
+        ' closed connection's file, and its WAL with the last writes, open while any are left.
         Public Overrides Function ExecuteNonQuery() As Integer
-            Return SqliteCommand().ExecuteNonQuery()
+            Try
+                Return SqliteCommand().ExecuteNonQuery()
+            Finally
+                moCommand.Connection = Nothing
+            End Try
         End Function
 
         ' Read through OleDbDataReader so the value has the column's Jet type.
@@ -130,9 +137,13 @@ Namespace Global.System.Data.OleDb
         Inherits DbDataReader
 
         Private moReader As SqliteDataReader
+        Private moCommand As SqliteCommand
+        Private muBehavior As CommandBehavior
 
-        Friend Sub New(ByVal oReader As SqliteDataReader)
+        Friend Sub New(ByVal oReader As SqliteDataReader, ByVal oCommand As SqliteCommand, ByVal uBehavior As CommandBehavior)
             moReader = oReader
+            moCommand = oCommand
+            muBehavior = uBehavior
         End Sub
 
         ' The Jet type of a column, from the type name it was declared with; a computed column keeps
@@ -166,11 +177,15 @@ Namespace Global.System.Data.OleDb
         End Function
 
         ' SQLite's schema with the Jet types put in, for DataAdapter.Fill and the command builder.
+        ' As Jet, it marks key and unique columns only when asked for key info (so DataTable.Load sets no key).
         Public Overrides Function GetSchemaTable() As DataTable
             Dim oSchema As DataTable = moReader.GetSchemaTable()
             oSchema.Columns("DataType").ReadOnly = False
+            oSchema.Columns("IsKey").ReadOnly = False
+            oSchema.Columns("IsUnique").ReadOnly = False
             For Each oRow As DataRow In oSchema.Rows
                 oRow("DataType") = GetFieldType(CInt(oRow("ColumnOrdinal")))
+                If (muBehavior And CommandBehavior.KeyInfo) = 0 Then oRow("IsKey") = False : oRow("IsUnique") = False
             Next
             Return oSchema
         End Function
@@ -227,6 +242,7 @@ Namespace Global.System.Data.OleDb
 
         Public Overrides Sub Close()
             moReader.Close()
+            moCommand.Connection = Nothing
         End Sub
 
         Public Overrides Function Read() As Boolean

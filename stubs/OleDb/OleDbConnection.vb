@@ -32,7 +32,11 @@ Namespace Global.System.Data.OleDb
                 ' The native library sees no MONO_IOMAP, so Windows separators are turned here.
                 oSqliteKeys.DataSource = msDataSource.Replace("\", "/")
                 oSqliteKeys.FailIfMissing = True
-                moConnection.ConnectionString = oSqliteKeys.ConnectionString
+                ' Jet lets one connection hold a transaction open while others write: in SQLite that
+                ' takes WAL, where readers do not block writers, and a BEGIN that locks nothing
+                ' until used (ReadCommitted gives a deferred BEGIN). The builder knows no WAL value.
+                oSqliteKeys.DefaultIsolationLevel = IsolationLevel.ReadCommitted
+                moConnection.ConnectionString = oSqliteKeys.ConnectionString & ";Journal Mode=WAL"
             End Set
         End Property
 
@@ -64,8 +68,21 @@ Namespace Global.System.Data.OleDb
             moConnection.Open()
         End Sub
 
+        ' The writes are put in the file itself, not left in its WAL, so that a copy of the file is
+        ' whole, as with Jet, while other connections keep it open (SQLite does this itself on the
+        ' last close, and then removes the WAL). A connection of its own does it: this one may still
+        ' have a reader open, which would stop it.
         Public Overrides Sub Close()
+            Dim bOpen As Boolean = moConnection.State = ConnectionState.Open
             moConnection.Close()
+            If bOpen AndAlso IO.File.Exists(msDataSource & "-wal") Then
+                Using oConnection As New SqliteConnection(moConnection.ConnectionString)
+                    oConnection.Open()
+                    Using oCommand As New SqliteCommand("PRAGMA wal_checkpoint", oConnection)
+                        oCommand.ExecuteNonQuery()
+                    End Using
+                End Using
+            End If
         End Sub
 
         Public Overrides Sub ChangeDatabase(ByVal sDatabaseName As String)

@@ -14,9 +14,8 @@ Module MakeDb
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(sDbFile))
         IO.File.WriteAllBytes(sWorkFile, New Byte() {})
         If sArgs(1) <> "-" Then
-            ' The engine asks before appending to an earlier log, so each run starts a new one.
-            IO.File.Delete(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MODIFYDB.Log"))
-            Dim oModDB As New DBModifyNet.cModifyDatabase
+            ' The engine asks before appending to an earlier log, so each run (builds may run at once) has its own.
+            Dim oModDB As New DBModifyNet.cModifyDatabase With {.LogFileName = Guid.NewGuid().ToString("N") & ".Log"}
             DBModifyNet.cModifyDatabase.DatabaseType = DBModifyNet.mGlobal.EnumDatabaseType.Access
             oModDB.DatabaseFilePath = sWorkFile
             oModDB.DatFilePath = IO.Path.GetFullPath(sArgs(1))
@@ -24,6 +23,7 @@ Module MakeDb
                 Console.Error.WriteLine(sArgs(1) & ": " & oModDB.ErrMessage)
                 Return 1
             End If
+            IO.File.Delete(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, oModDB.LogFileName))
         End If
         oDatabase.DatabaseType = DataSourceType.Access
         oDatabase.MDBPath = sWorkFile

@@ -1,0 +1,53 @@
+Imports System.IO
+Imports Xunit
+Imports DBModifyNet
+
+Public Class DBModifyTests
+    Private ReadOnly msDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "dbm" & Guid.NewGuid().ToString("N"))).FullName
+    Private ReadOnly msLog As String = "dbm" & Guid.NewGuid().ToString("N") & ".Log"
+
+    Public Sub New()
+        ' The shipped language files, which the build writes beside the tests.
+        Dim sLang As String = Path.Combine(Path.GetDirectoryName(GetType(DBModifyTests).Assembly.Location), "LanguageFile")
+        PriroZo.cLangInitialize.LanguageFilePath = sLang
+        GetType(cModifyDatabase).Assembly.GetType("DBModifyNet.cLangInitialize").GetProperty("LanguageFilePath").SetValue(Nothing, sLang)
+    End Sub
+
+    ' Runs a script with no dialog, as 003's ShowDBModify does, and returns the log it wrote.
+    Private Function Run(ByVal sMdb As String, ByVal ParamArray asLines() As String) As String
+        File.WriteAllLines(Path.Combine(msDir, "m.dat"), asLines)
+        cModifyDatabase.DatabaseType = EnumDatabaseType.Access
+        Dim o As New cModifyDatabase With {.DatabaseFilePath = sMdb, .DatFilePath = Path.Combine(msDir, "m.dat"), .LogFileName = msLog}
+        Assert.True(o.StartDBModification(False))
+        Dim sLogPath As String = Path.Combine(Application.StartupPath, msLog)
+        Dim sLog As String = File.ReadAllText(sLogPath)
+        File.Delete(sLogPath)
+        Return sLog
+    End Function
+
+    <Fact>
+    Public Sub Script_BuildsSchema_SkipsOlderLine_LogsMalformedOne_StampsVersion()
+        Dim sMdb As String = Path.Combine(msDir, "m.mdb")
+        File.WriteAllBytes(sMdb, {})
+        Run(sMdb, "; customers",
+            "v1.0,2024-01-15,AT,Customer",
+            "v1.0,2024-01-15,AF,Customer,Id,Long Integer,NOT NULL",
+            "v1.0,2024-01-15,AF,Customer,Name,Text,50,NULL",
+            "v1.0,2024-01-15,AP,Customer,PK_Customer,Id",
+            "v1.1,2024-01-16,AI,Customer,IX_Name,Name")
+        Dim sLog As String = Run(sMdb,
+            "v1.1,2024-01-16,AF,Customer,Old,Text,10",
+            "v1.2,2024-01-17,AF,Customer,Extra,Text,10",
+            "v1.3,2024-01-18,XX,Customer")
+
+        Dim oDb As New PriroZo.cDatabase With {.DatabaseType = PriroZo.DataSourceType.Access, .MDBPath = sMdb, .DatabaseName = "m.mdb"}
+        Assert.True(oDb.OpenConnection())
+        Dim asCols = oDb.GetDataSet("SELECT * FROM Customer WHERE 1=0", "Customer").Tables(0).Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName)
+        Assert.Equal({"Id", "Name", "Extra"}, asCols)
+        Assert.Contains(oDb.AccessConnection.GetSchema("Indexes").Rows.Cast(Of DataRow), Function(r) CStr(r("INDEX_NAME")) = "IX_Name")
+        Assert.Equal("1.2", oDb.ExecuteQuery(PriroZo.CommandType.ExecuteScalar, "SELECT DBValue FROM DBINFO WHERE DBKey = 'DBVersion'"))
+        oDb.CloseConnection()
+        Assert.Contains("not enough information: v1.3,2024-01-18,XX,Customer", sLog)
+        Assert.DoesNotContain("Customer,Old", sLog)
+    End Sub
+End Class

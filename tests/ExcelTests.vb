@@ -1,0 +1,55 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+Imports ZenroMex
+
+' The language editor's Export to .xls and the import dialog's Accept, with PriroZo's cExcelClass as
+' ClsLangMaint.ExcelExport and the Excel stand-in (stubs/Excel) under it.
+Public Class ExcelTests
+    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ' Runs a form's private handler or routine.
+    Private Shared Sub Run(ByVal oForm As Form, ByVal sName As String, ParamArray aoArgs() As Object)
+        oForm.GetType().GetMethod(sName, Flags).Invoke(oForm, If(aoArgs.Length = 0, {oForm, EventArgs.Empty}, aoArgs))
+    End Sub
+
+    Private Shared Function Ctl(ByVal oForm As Form, ByVal sName As String) As Object
+        Return oForm.GetType().GetProperty(sName, Flags).GetValue(oForm)
+    End Function
+
+    Private Shared Function Msg(ByVal iId As Short, ByVal sText As String) As ClsLangMaint.MessageRcd
+        Return New ClsLangMaint.MessageRcd With {.MessageID = iId, .MessageDate = Now, .Message = sText.ToCharArray}
+    End Function
+
+    <Fact>
+    Public Sub ExportsLanguageFileToXlsAndImportsItBack()
+        Dim sDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "xl" & Guid.NewGuid().ToString("N"))).FullName
+        Dim sXls As String = Path.Combine(Application.StartupPath, "XTENG.xls")
+        File.Delete(sXls)
+        Dim oSource As New ClsLangMaint With {.ProgramID = "XT", .LanguageFile = Path.Combine(sDir, "XTENG.LANG"), .Messages = {Nothing, Msg(1, "Open file"), Msg(2, "Zürich 007")}}
+        oSource.mbCreateNewFile = True
+        Assert.True(oSource.SaveLanguageFile())
+        ClsLangMaint.ExcelExport = New PriroZo.cExcelClass
+
+        ' The timer closes any message box the forms show (Accept ends with one).
+        Using oTimer As New Timer With {.Interval = 200, .Enabled = True}, oEditor As New frmLangMaint, oImport As New frmImport
+            AddHandler oTimer.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot oEditor).ToList.ForEach(Sub(f) f.Close())
+            oEditor.Show()
+            Run(oEditor, "ReadFile", "XT", "ENG", sDir, False)
+            Run(oEditor, "mnuExport_Click")
+            Assert.True(File.Exists(sXls))
+
+            CType(Ctl(oImport, "lblExcelFileDisplay"), Label).Text = sXls
+            CType(Ctl(oImport, "txtExcelCol"), TextBox).Text = "A"
+            CType(Ctl(oImport, "rdbNew"), RadioButton).Checked = True
+            CType(Ctl(oImport, "txtTargetLangPath"), TextBox).Text = Path.Combine(sDir, "XUENG.LANG")
+            Run(oImport, "mnuAccept_Click")
+
+            Dim oResult As New ClsLangMaint With {.ProgramID = "XU", .LanguageID = "ENG", .LanguageFilePath = sDir}
+            Assert.True(oResult.LoadLanguageFileNewFormat())
+            Assert.Equal({"Open file", "Zürich 007", ""}, {oResult.GetLanguageString("1"), oResult.GetLanguageString("2"), oResult.GetLanguageString("3")})
+        End Using
+        File.Delete(sXls)
+        File.Delete(Path.Combine(Application.StartupPath, "LanguageImport.Log"))
+    End Sub
+End Class

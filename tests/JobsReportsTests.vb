@@ -1,0 +1,177 @@
+Imports System.IO
+Imports Xunit
+Imports LanriVex
+
+' Issue 20, jobs 11-15 (reports, log, database settings, colours and language, backup), each through its form
+' on JobSetup's start-up.
+Public Class JobsReportsTests
+
+    ' Job 12: the session's log row is archived on the user's OK, then the archive is cleared.
+    <Fact>
+    Public Sub UserLog_ArchivedAndCleared()
+        StartJobs()
+        Assert.True(cInit.UserLog.SaveToLog())
+        Dim oArchive As New TalriLio.frmLogHandling, oClear As New TalriLio.frmClearLog, oLog As New cUserLog
+        oArchive.Show()
+        Assert.Equal(2, Answered(Sub() Invoke(oArchive, "btnAccept_Click"), Sub(f) Reply(f, DialogResult.OK)).Count)
+        Assert.True(oLog.GetLogDetails() AndAlso oLog.NoOfLogDetails = 0 AndAlso oLog.GetArchiveLogDetails() AndAlso oLog.NoOfLogDetails = 1)
+        oClear.Show()
+        Assert.Single(Answered(Sub() Invoke(oClear, "btnAccept_Click")))
+        Assert.True(oLog.GetArchiveLogDetails() AndAlso oLog.NoOfLogDetails = 0)
+        oArchive.Dispose()
+        oClear.Dispose()
+    End Sub
+
+    ' Job 11: the user log report is shown and saved from its preview as PDF (the stand-in writes text).
+    <Fact>
+    Public Sub UserLogReport_Exported()
+        StartJobs()
+        Assert.True(cInit.UserLog.SaveToLog())
+        Dim oForm As New TalriLio.frmUserLogReport, sFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".pdf")
+        oForm.Show()
+        Assert.Equal(2, Answered(Sub() Invoke(oForm, "mnuShowReport_Click"), Sub(f) If TypeOf f Is ElsaNix.frmReport Then CType(Field(f, "mnuPDF"), ToolStripItem).PerformClick() Else Reply(f, DialogResult.OK, sFile, "Save")).Count)
+        Assert.Contains("tester", File.ReadAllText(sFile))
+        oForm.Dispose()
+    End Sub
+
+    ' Job 15: the master is backed up at login; an older master is upgraded by DBModifyNet's script on the user's Yes.
+    <Fact>
+    Public Sub Master_BackedUpAndUpgraded()
+        Dim sMaster As String = StartJobs(), sDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Invoke(Nothing, "BackupMaster", sDir)
+        Assert.StartsWith(Path.GetFileNameWithoutExtension(sMaster) & "(", Path.GetFileName(Directory.GetFiles(Path.Combine(sDir, "Backup")).Single))
+        Dim oDb As PriroZo.cDatabase = cInit.Database, aArgs() As Object = {oDb, "", False}
+        Assert.True(oDb.OpenConnection())
+        oDb.ExecuteQuery(PriroZo.CommandType.ExecuteNonQuery, "UPDATE DBInfo SET DBValue = '3.0' WHERE DBKey = 'DBVersion'")
+        oDb.CloseConnection()
+        Dim asForms As List(Of String) = Answered(Sub() Assert.True(CBool(Invoke(Nothing, "ValidateDatabase", aArgs)), CStr(aArgs(1))),
+                                                  Sub(f) If f.GetType().Name = "frmModifyDatabase" Then CType(Field(f, "btnAccept"), Button).PerformClick() Else Reply(f, DialogResult.Yes))
+        Assert.Contains("frmModifyDatabase[]", asForms)
+        Assert.True(oDb.OpenConnection())
+        Assert.Equal("3.1", oDb.ExecuteQuery(PriroZo.CommandType.ExecuteScalar, "SELECT DBValue FROM DBInfo WHERE DBKey = 'DBVersion'"))
+        oDb.CloseConnection()
+    End Sub
+
+    ' Job 13: another Access master is chosen in the file dialog, then a new one is made from the template.
+    <Fact>
+    Public Sub DatabaseSettings_OtherMasterChosenAndNewMade()
+        Dim sOther As String = StartJobs().Replace(".jalnenex_mfb", "B.jalnenex_mfb"), aArgs() As Object = {"DatabasePath", ""}
+        File.Copy(cInit.Database.MDBPath, sOther)
+        Dim oForm As New TalriLio.frmDatabaseSettings
+        oForm.Show()
+        Answered(Sub() Invoke(oForm, "btnOpenDatabase_Click"), Sub(f) Reply(f, DialogResult.OK, sOther, "Open"))
+        Assert.Empty(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
+        Invoke(Nothing, "GetKeyValueFromConfig", aArgs)
+        Assert.Equal(sOther, aArgs(1))
+        Field(oForm, "optInitializeDatabase").Checked = True
+        Field(oForm, "lblInitDbPath").Text = Path.GetDirectoryName(sOther)
+        Field(oForm, "txtDbName").Text = "New" & Path.GetFileName(sOther)
+        Assert.Empty(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
+        Invoke(Nothing, "GetKeyValueFromConfig", aArgs)
+        Assert.Equal(sOther.Replace(Path.GetFileName(sOther), "New" & Path.GetFileName(sOther)), CStr(aArgs(1)).Replace("\", "/"))
+        Assert.True(File.Exists(CStr(aArgs(1))))
+        oForm.Dispose()
+    End Sub
+
+    ' Job 14: a colour changed in the colour editor is saved and read back.
+    <Fact>
+    Public Sub Colours_ChangedAndSaved()
+        StartJobs()
+        Dim iOld As Integer = PriroZo.cColorSetting.OddColor.ToArgb
+        Answered(Sub() Call New PriroZo.cColorSetting().ShowColorEditor(), Sub(f)
+                                                                              Field(f, "grdColorSettings").Rows(0).Cells(2).Style.BackColor = Color.Red
+                                                                              Invoke(f, "btnAccept_Click")
+                                                                          End Sub)
+        Assert.True(PriroZo.cColorSetting.GetColorSettings())
+        Assert.Equal(Color.Red.ToArgb, PriroZo.cColorSetting.OddColor.ToArgb)
+        PriroZo.cColorSetting.SetColors(1) = iOld
+        PriroZo.cColorSetting.SaveColorSettings()
+    End Sub
+
+    ' Job 14: French is set up in language setup, then chosen in language selection (its files copied from English).
+    <Fact>
+    Public Sub Language_SetUpAndChosen()
+        StartJobs()
+        Dim sDir As String = Path.Combine(Application.StartupPath, "LanguageFile"), oLang As Type = GetType(TalriLio.cLangInitialize)
+        For Each sFile As String In Directory.GetFiles(sDir, "*ENG.LANG")
+            File.Copy(sFile, sFile.Replace("ENG.LANG", "FRE.LANG"), True)
+        Next
+        Dim Run As Action(Of String, String, String) = Sub(sMethod, sCombo, sLanguage) Answered(Sub() oLang.GetMethod(sMethod, AnyMember).Invoke(Nothing, {False}), Sub(f)
+                If sCombo = "cboLangID" Then CType(Field(f, "mnuAdd"), ToolStripItem).PerformClick()
+                Field(f, sCombo).Text = sLanguage
+                CType(Field(f, "mnuAccept"), ToolStripItem).PerformClick()
+            End Sub)
+        Run("LanguageSetup", "cboLangID", "French")
+        Try
+            Run("LanguageSelection", "cboLanguage", "French")
+            Assert.Equal("FRE", TalriLio.cLangInitialize.LanguageId)
+        Finally
+            Run("LanguageSelection", "cboLanguage", "English")
+        End Try
+        Assert.Equal("ENG", TalriLio.cLangInitialize.LanguageId)
+    End Sub
+
+    ' Job 11: in report maintenance (main menu) the feedbank report's template is looked up, copied, retitled and
+    ' saved as the default (on a copy of the report database).
+    <Fact>
+    Public Sub ReportTemplate_EditedInMaintenance()
+        StartJobs()
+        Dim sDb As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mdb"), sShipped As String = ElsaNix.cReport.Database.MDBPath
+        File.Copy(sShipped, sDb)
+        ElsaNix.cReport.Database.MDBPath = sDb
+        Try
+            Using oMain As New TalriLio.frmMainScreen
+                Answered(Sub() oMain.GetType().GetMethod("ShowReportMaintenance", AnyMember).Invoke(oMain, Nothing), Sub(f)
+                    Select Case f.GetType().Name
+                        Case "frmReportSetup"
+                            Field(f, "btnRptLookup").PerformClick()
+                            Field(f, "btnCopyReport").PerformClick()
+                            Field(f, "cmbSections").SelectedIndex = 1
+                            Field(f, "txtTitle").Text = "Edited title"
+                            Field(f, "chkSetDefault").Checked = True
+                            Invoke(f, "btnSave_Click")
+                        Case "frmReportNameLookUp"
+                            Field(f, "grdReports").Item(0, 0).Value = True
+                            Invoke(f, "btnAccept_Click")
+                        Case "Form"
+                            Reply(f, DialogResult.OK, "Mine")
+                    End Select
+                End Sub)
+            End Using
+            Dim oReport As New ElsaNix.cReport With {.ApplicationName = "JALNENEX", .ReportType = "UserFeedbankRpt"}
+            Assert.True(oReport.ReadReport(), oReport.ErrorMessage)
+            Assert.Equal("Mine:Edited title", oReport.ReportName & ":" & oReport.ReportHeader.Text)
+        Finally
+            ElsaNix.cReport.Database.MDBPath = sShipped
+        End Try
+    End Sub
+
+    ' Job 11: a saved composite picked in the lookup, its analysis report saved from the preview as PDF.
+    <Fact>
+    Public Sub CompositeAnalysisReport_Exported()
+        StartJobs()
+        Dim oMill As New cMill, oFeeds As New cFeed_Master, oComp As New cComposite_Master, i, j As Integer
+        Assert.True(oMill.AddMill(i, "M1") AndAlso oMill.SaveMills())
+        oFeeds.AddFeed(i, "Corn", "Corn1", "M1")
+        oFeeds.FeedType(i) = "Energy"
+        oFeeds.FeedChemicalComponent(i).General_DM = 80
+        oFeeds.IsFeedEdited(i) = True
+        Assert.True(oFeeds.SaveFeedDetails() AndAlso oComp.AddComposite(i, "Mix", "M1", "C1") AndAlso oComp.AddFeedInComposite(i, j, "Corn", "M1", "Corn1"))
+        oComp.FeedAmount_AsFed(i, j) = 1000
+        oComp.IsCompositeEdited(i) = True
+        Dim sProbe As String = oComp.FeedDetails(i).NoOfFeedsInComposites & ":" & oComp.FeedDetails(i).FeedName(0)
+        Assert.True(oComp.SaveComposites(), oComp.ErrorMessage)
+        Assert.True(False, sProbe & "/" & i & ":" & j & ":" & oComp.FeedDetails(i).NoOfFeedsInComposites & ":" & cInit.Database.ErrorMsg)
+        Dim oForm As New TalriLio.frmCompositeAnalysisRpt, sFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".pdf")
+        oForm.Show()
+        Field(oForm, "cboMill").SelectedItem = "M1"
+        Dim a1 = Answered(Sub() Invoke(oForm, "btnSelectComposite_Click"), Sub(f)
+                                                                      Field(f, "grdLookup")(Field(f, "miSelect"), 0).Value = True
+                                                                      Invoke(f, "btnAccept_Click")
+                                                                  End Sub)
+        Dim a2 = Answered(Sub() Invoke(oForm, "btnAccept_Click"), Sub(f) If TypeOf f Is ElsaNix.frmReport Then CType(Field(f, "mnuPDF"), ToolStripItem).PerformClick() Else Reply(f, DialogResult.OK, sFile, "Save"))
+        Assert.True(File.Exists(sFile), String.Join("|", a1) & "##" & String.Join("|", a2))
+        Assert.Contains("Mix", File.ReadAllText(sFile))
+        oForm.Dispose()
+    End Sub
+End Class

@@ -1,0 +1,186 @@
+Imports Xunit
+Imports LanriVex
+
+' Jobs 1-5 of the main window (issue 20): settings, lists, users and component mapping, each through its form.
+Public Class JobsSettingsTests
+
+    ' Job 1: an edited company address and e-mail are saved; a bad e-mail is refused with a message.
+    <Fact>
+    Public Sub Company_EditedAndSaved()
+        StartJobs()
+        Dim oForm As New TalriLio.frmCompany
+        oForm.Show()
+        Dim oGrid As DataGridView = Field(oForm, "grdCompany")
+        TypeIn(oGrid, 1, 1, "1 Mill Road")
+        TypeIn(oGrid, 9, 1, "bad")
+        Assert.Single(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
+        TypeIn(oGrid, 9, 1, "info@test.example")
+        Assert.Empty(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
+        cCompany.GetCompanyDetails()
+        Assert.Equal({"1 Mill Road", "info@test.example"}, {cCompany.Address1, cCompany.Email})
+        oForm.Dispose()
+    End Sub
+
+    ' Job 2: units and currency, default feedbank expiry, the default mill and the report header are saved.
+    <Fact>
+    Public Sub Settings_Saved()
+        StartJobs()
+        Dim oAdd As New cMill
+        Assert.True(oAdd.AddMill(0, "M1") AndAlso oAdd.AddMill(0, "M2") AndAlso oAdd.SaveMills())
+        Dim oProgram As New TalriLio.frmProgramSettings, oFeedbank As New TalriLio.frmFeedbankSettings
+        Dim oMill As New TalriLio.frmMillSettings, oReport As New TalriLio.frmReportSettings
+        For Each oForm As Form In {oProgram, oFeedbank, oMill, oReport}
+            oForm.Show()
+        Next
+        Field(oProgram, "cboMetricOrEng").SelectedIndex = 0
+        Field(oProgram, "txtCurrency").Text = "EUR"
+        Field(oFeedbank, "chkIsNotExpire").Checked = False
+        Field(oFeedbank, "numOfDays").Value = 30
+        Dim oMills As ComboBox = Field(oMill, "cboMills")
+        oMills.SelectedIndex = oMills.Items.Count - 1
+        Field(oReport, "cboHeaderSettings").SelectedIndex = 2
+        For Each oForm As Form In {oProgram, oFeedbank, oMill, oReport}
+            Assert.True(Answered(Sub() Invoke(oForm, If(oForm Is oProgram Or oForm Is oReport, "btnSave_Click", "btnAccept_Click"))).Count = 0, oForm.Name)
+            oForm.Dispose()
+        Next
+        Dim oSaved As New cMill
+        Assert.True(cProgramSettings.GetProgramSettings() AndAlso cFeedbankSettings.GetDefaultSettings() AndAlso cReportSettings.GetReportSettings() AndAlso oSaved.GetMills(True))
+        Assert.Equal({"English_Label", "EUR", "30", "[Long Date]"}, {cProgramSettings.CurrentUnit.ToString, cProgramSettings.Currency, CStr(cFeedbankSettings.NoOfDaysToExpire), cReportSettings.HeaderSettings})
+        Assert.True(oSaved.IsMillSetAsDefault(oMills.Items.Count - 1))
+    End Sub
+
+    ' Job 3: mills added through the input box, one renamed, one deleted on the user's Yes.
+    <Fact>
+    Public Sub Mills_AddedEditedDeleted()
+        StartJobs()
+        Dim oForm As New TalriLio.frmMills
+        oForm.Show()
+        Dim oGrid As DataGridView = Field(oForm, "grdMills")
+        For Each sMill As String In {"M1", "M2"}
+            Assert.Equal({"frmInputBoxDialog[]"}, Answered(Sub() Invoke(oForm, "tsbNew_Click"), Sub(f) Reply(f, DialogResult.OK, sMill)))
+            TypeIn(oGrid, oGrid.RowCount - 1, 1, "Mill " & sMill)
+            TypeIn(oGrid, oGrid.RowCount - 1, 4, "P" & sMill)
+            Assert.Empty(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
+        Next
+        TypeIn(oGrid, 0, 1, "Central mill")
+        Assert.Empty(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
+        oGrid.ClearSelection()
+        oGrid.Rows(1).Selected = True
+        Assert.Single(Answered(Sub() Invoke(oForm, "tsbDelete_Click"), Sub(f) Reply(f, DialogResult.Yes)))
+        Dim oSaved As New cMill
+        Assert.True(oSaved.GetMills(True))
+        Assert.Equal({"M1:Central mill:PM1:True"}, Enumerable.Range(0, oSaved.NoOfMills).Select(Function(i) oSaved.MillID(i) & ":" & oSaved.MillName(i) & ":" & oSaved.PlantCode(i) & ":" & oSaved.IsMillSetAsDefault(i)))
+        oForm.Dispose()
+    End Sub
+
+    ' Job 3: a product type added and named, another deleted; feed password labels added and one deleted.
+    <Fact>
+    Public Sub ProductTypesAndPasswordLabels_AddedAndDeleted()
+        StartJobs()
+        Dim oTypes As New TalriLio.frmProductTypes, oPasswords As New TalriLio.frmFeedPasswords
+        oTypes.Show()
+        oPasswords.Show()
+        Dim oGrid As DataGridView = Field(oTypes, "grdProductTypes")
+        Answered(Sub() Invoke(oTypes, "tsbNew_Click"), Sub(f) Reply(f, DialogResult.OK, "Premix"))
+        TypeIn(oGrid, 3, 1, "Premix feed")
+        Assert.Empty(Answered(Sub() Invoke(oTypes, "btnAccept_Click")))
+        oGrid.Rows(1).Selected = True
+        Assert.Single(Answered(Sub() Invoke(oTypes, "tsbDelete_Click"), Sub(f) Reply(f, DialogResult.Yes)))
+        Dim oSaved As New cProductTypes
+        Assert.True(oSaved.GetProductTypes(True))
+        Assert.Equal({"Complete:Complete", "Premix:Premix feed", "Supplement:Supplement"}, Enumerable.Range(0, oSaved.NoOfProductTypes).Select(Function(i) oSaved.ProductTypeID(i) & ":" & oSaved.ProductType(i)).OrderBy(Function(x) x))
+        oGrid = Field(oPasswords, "grdFeedPassword")
+        For Each sLabel As String In {"Lab A", "Lab B"}
+            Answered(Sub() Invoke(oPasswords, "tsbNew_Click"), Sub(f) Reply(f, DialogResult.OK, sLabel))
+            TypeIn(oGrid, oGrid.RowCount - 1, 1, "pw " & sLabel)
+            Assert.Empty(Answered(Sub() Invoke(oPasswords, "btnAccept_Click")))
+        Next
+        oGrid.ClearSelection()
+        oGrid.Rows(0).Selected = True
+        Assert.Single(Answered(Sub() Invoke(oPasswords, "tsbDelete_Click"), Sub(f) Reply(f, DialogResult.Yes)))
+        Dim oLabels As New cPasswordLabel
+        Assert.True(oLabels.GetPasswordLabels(True))
+        Assert.Equal({"Lab B:" & oLabels.GetHashPassword("pw Lab B")}, Enumerable.Range(0, oLabels.NoOfPasswordLabels).Select(Function(i) oLabels.PasswordLabel(i) & ":" & oLabels.Password(i)))
+        oTypes.Dispose()
+        oPasswords.Dispose()
+    End Sub
+
+    ' Job 4: a user added, given a new password, set to no access on company information (which the main
+    ' window's menu then disables), and deleted.
+    <Fact>
+    Public Sub Users_AddedEditedSecuredDeleted()
+        StartJobs()
+        Dim oForm As New TalriLio.frmUsers
+        oForm.Show()
+        Dim oGrid As DataGridView = Field(oForm, "grdUsers")
+        For Each sPassword As String In {"pw1", "pw2"}
+            Assert.Equal({"frmAddUser[]"}, Answered(Sub() If sPassword = "pw1" Then Invoke(oForm, "tsbNew_Click") Else Invoke(oForm, "grdUsers_RowHeaderMousesingleClick", oGrid, New DataGridViewCellMouseEventArgs(-1, 1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))),
+                                                    Sub(f)
+                                                        If sPassword = "pw1" Then Field(f, "txtUserName").Text = "clerk"
+                                                        Field(f, "txtPassword").Text = sPassword
+                                                        Field(f, "txtReEnterPwd").Text = sPassword
+                                                        Invoke(f, "btnAccept_Click")
+                                                    End Sub))
+            Assert.Empty(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
+            oGrid.CurrentCell = oGrid.Rows(1).Cells(0)
+        Next
+        Dim oSecurity As New TalriLio.frmUserSecurity
+        Answered(Sub() oSecurity.Show(), Sub(f)
+                                             Dim oLookup As DataGridView = Field(f, "grdLookup")
+                                             oLookup(Field(f, "miSelect"), oLookup.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) "clerk".Equals(c.Value))).Index).Value = True
+                                             Invoke(f, "btnAccept_Click")
+                                         End Sub)
+        oGrid = Field(oSecurity, "grdUserSecurity")
+        oGrid.CurrentCell = oGrid.Rows(2).Cells(3)
+        ' The access combo as the grid shows it (Mono's BeginEdit fails on this combo cell), set to No Access.
+        Dim oCell As DataGridViewComboBoxCell = oGrid.CurrentCell
+        Dim oCombo As New DataGridViewComboBoxEditingControl With {.BindingContext = New BindingContext, .DataSource = oCell.DataSource, .ValueMember = oCell.ValueMember, .DisplayMember = oCell.DisplayMember}
+        oCombo.SelectedValue = "1"
+        Invoke(oSecurity, "GridCellComboBox_SelectedIndexChanged", oCombo, EventArgs.Empty)
+        Assert.Empty(Answered(Sub() Invoke(oSecurity, "btnSave_Click")))
+        cInit.CurrentLoggedInUser = "clerk"
+        Invoke(Nothing, "GetUserPermissions")
+        Using oMain As New TalriLio.frmMainScreen
+            oMain.Show()
+            Dim oPreferences As ToolStripMenuItem = CType(oMain.MainMenuStrip.Items(0), ToolStripMenuItem).DropDownItems(0)
+            Assert.Equal({False, True}, {"Company Information", "Program Settings"}.Select(Function(s) oPreferences.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = s).Enabled))
+        End Using
+        Dim oUser As New cUser
+        Assert.True(oUser.GetUsers(True) AndAlso oUser.UserName(1) = "clerk" AndAlso oUser.UserPassword(1) = "pw2")
+        oGrid = Field(oForm, "grdUsers")
+        oGrid.Rows(1).Selected = True
+        Assert.Empty(Answered(Sub() Invoke(oForm, "tsbDelete_Click"), Sub(f) Reply(f, DialogResult.Yes)).Skip(1))
+        Assert.True(oUser.GetUsers(True) AndAlso oUser.NoOfUsers = 1)
+        oSecurity.Dispose()
+        oForm.Dispose()
+    End Sub
+
+    ' Job 5: an XML component mapping typed in, a formula on an unknown code refused, the mapping saved to a
+    ' file and printed through the report preview.
+    <Fact>
+    Public Sub ComponentMapping_MadeCheckedSavedPrinted()
+        StartJobs()
+        Dim sFile As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".FBM"), sPrinted As String = sFile & ".txt"
+        Invoke(Nothing, "SaveKeyToConfig", "LastXMLMappingFile", "")
+        Dim oForm As New TalriLio.frmSetComponents
+        oForm.GetType().GetProperty("MappingFileFor", AnyMember).SetValue(oForm, TalriLio.mGlobal.MappingFor.ForXML)
+        oForm.Show()
+        Dim oGrid As DataGridView = Field(oForm, "grdComponentMap")
+        ' A click on the first group's title opens its rows.
+        oGrid.GetType().GetMethod("OnCellContentClick", AnyMember).Invoke(oGrid, {New DataGridViewCellEventArgs(1, oGrid.Rows.GetFirstRow(DataGridViewElementStates.Visible))})
+        Dim aiRows() As Integer = oGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.ReadOnly AndAlso r.Visible).Select(Function(r) r.Index).Take(2).ToArray
+        TypeIn(oGrid, aiRows(0), 3, "DMX")
+        TypeIn(oGrid, aiRows(1), 3, "CPX")
+        TypeIn(oGrid, aiRows(1), 5, "NOPE*2")
+        Assert.Single(Answered(Sub() Invoke(oForm, "tsbSaveMapping_Click")))
+        TypeIn(oGrid, aiRows(1), 5, "*10")
+        Assert.Single(Answered(Sub() Invoke(oForm, "tsbSaveMapping_Click"), Sub(f) Reply(f, DialogResult.OK, sFile, "Save")))
+        Assert.Contains("|CPX||*10|", IO.File.ReadAllText(sFile))
+        Answered(Sub() Invoke(oForm, "tsbPrintMapping_Click"), Sub(f)
+                                                                  Field(f, "C1PrintPreview").Document.Export(sPrinted)
+                                                                  f.Close()
+                                                              End Sub)
+        Assert.Contains("CPX", IO.File.ReadAllText(sPrinted))
+        oForm.Dispose()
+    End Sub
+End Class

@@ -1,0 +1,115 @@
+Imports System.IO
+Imports Xunit
+Imports MivoNor
+Imports PriroZo
+
+' The earlier report library (report DB 7.0) on report-setup databases built here.
+Public Class MivoNorTests
+    Private ReadOnly msDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mn" & Guid.NewGuid().ToString("N"))).FullName
+
+    Public Sub New()
+        MivoNor.cLangInitialize.LanguageFilePath = Path.Combine(Path.GetDirectoryName(GetType(MivoNorTests).Assembly.Location), "LanguageFile")
+    End Sub
+
+    Private Shared Function Txt(ByVal s As String) As String
+        Return $"{s} {s}FontName {s}FontSize# {s}Bold {s}Italic {s}Align {s}Color# "
+    End Function
+
+    ' Table name, then its columns in order; # marks a number, ! a key column.
+    Private Shared ReadOnly masTables() As String = {
+        "tblReportName ReportId#! ReportName Application_Name ReportType SystemReport IsDefault",
+        "tblGeneral ReportId#! ReportDesc ReportFontName ReportFontSize# GraphicsFileName GraphicsFileAlign GraphicsFileName2 GraphicsFileAlign2 MarginUnit MarginLeft# MarginRight# MarginTop# MarginBottom# GraphicsMaxHeight# GraphicsMaxWidth# PageLocation DateLocation " &
+            Txt("Title") & Txt("Header") & Txt("Footer") & "PrintPortrait " & Txt("Comments") & "NoOfSections#",
+        "tblSections ReportId#! SectionId#! SectionVisible SectionName DefFontName TitleText TitleFontSize# TitleFontBold TitleFontItalic TitleAlign TitleColor# TitleWrap ColHeaderFontSize# ColHeaderFontBold ColHeaderFontItalic " &
+            "ColHeaderFontColor# ColHeaderWrap DetailFontSize# DetailFontBold DetailFontItalic DetailFontColor# DetailWrap NoOfColumns# NewpageBefore TableBorderStyle# LineSpacing# CustomSpacing# SectionType# PosOnReport SequenceNo#",
+        "tblReportDetails ReportId#! SectionId#! ColNumber#! ColDesc ColVisible ColWidth# ColFormat ColText HeaderFont HeaderSize# HeaderBold HeaderAlign HeaderColor# DetailFont DetailSize# DetailBold DetailAlign DetailColor# OrderNo# DetailWidth#",
+        "tblCustomerSettings Application_Name! UserName Header Comments CustomerLogoFile CustomerLogoAlignment",
+        "UpDatedReports AppName ReportType UpdateVersion#", "DBInfo DBKey! DBValue"}
+
+    Private Function Open(ByVal sName As String) As cDatabase
+        Dim oDb As New cDatabase With {.DatabaseType = mCommonGlobals.DataSourceType.Access, .MDBPath = Path.Combine(msDir, sName)}
+        Assert.True(oDb.OpenConnection(), oDb.ErrorMsg)
+        Return oDb
+    End Function
+
+    Private Shared Function Exec(ByVal oDb As cDatabase, ByVal sSql As String, Optional ByVal uType As mCommonGlobals.CommandType = mCommonGlobals.CommandType.ExecuteNonQuery) As Object
+        Exec = oDb.ExecuteQuery(uType, sSql)
+        Assert.True(oDb.ErrorMsg = "", oDb.ErrorMsg & " " & sSql)
+    End Function
+
+    ' One default template 'Tpl' of type 'T': a same-row section 'Head' and a next-row section
+    ' 'Rows', two columns each. An old (6.0) database lacks tblPositions.
+    Private Function NewDb(ByVal sName As String, Optional ByVal bOld As Boolean = False) As String
+        File.Create(Path.Combine(msDir, sName)).Dispose()
+        Dim oDb As cDatabase = Open(sName)
+        For Each sTable As String In masTables.Concat(If(bOld, {}, {"tblPositions ReportId#! SectionId#! PositionOnReport!"}))
+            Dim asCol() As String = sTable.Split(" "c)
+            Dim asKey() As String = asCol.Where(Function(s) s.EndsWith("!")).Select(Function(s) s.TrimEnd("#"c, "!"c)).ToArray()
+            Exec(oDb, "CREATE TABLE " & asCol(0) & " (" & String.Join(",", asCol.Skip(1).Select(Function(s) s.TrimEnd("!"c)).Select(Function(s) If(s.EndsWith("#"), s.TrimEnd("#"c) & " Number", s & " TEXT(255)"))) &
+                      If(asKey.Any(), ", PRIMARY KEY (" & String.Join(",", asKey) & ")", "") & ")")
+        Next
+        Exec(oDb, $"INSERT INTO DBInfo VALUES ('DBVersion', '{If(bOld, "6.0", "7.0")}')")
+        Exec(oDb, "INSERT INTO tblReportName VALUES (1, 'Tpl', 'JALNENEX', 'T', 'Y', 'Y')")
+        Exec(oDb, "INSERT INTO tblGeneral (ReportId, ReportDesc, MarginLeft, MarginRight, MarginTop, MarginBottom, PageLocation, DateLocation, Title, TitleAlign, PrintPortrait, NoOfSections) " &
+                  "VALUES (1, 'Test', 0.5, 0.5, 0.5, 0.5, 'None', 'None', 'Feed report', 'Left', 'Y', 2)")
+        For Each asSec As String() In {({"1", "Head", "2", "RH"}), ({"2", "Rows", "1", "RD"})}
+            Exec(oDb, $"INSERT INTO tblSections (ReportId, SectionId, SectionVisible, SectionName, TitleFontSize, TitleAlign, SectionType, PosOnReport, SequenceNo) VALUES (1, {asSec(0)}, 'Y', '{asSec(1)}', 8, 'Left', {asSec(2)}, '{asSec(3)}', {asSec(0)})")
+            For iCol As Integer = 1 To 2
+                Exec(oDb, "INSERT INTO tblReportDetails (ReportId, SectionId, ColNumber, ColVisible, ColWidth, ColFormat, ColText, HeaderSize, HeaderAlign, DetailSize, DetailAlign, OrderNo, DetailWidth) " &
+                          $"VALUES (1, {asSec(0)}, {iCol}, 'Y', 1.5, 'String', '{asSec(1)}{iCol}', 8, 'Left', 8, 'Left', 0, 1)")
+            Next
+        Next
+        Exec(oDb, "INSERT INTO tblCustomerSettings (Application_Name, UserName) VALUES ('JALNENEX', 'Tester')")
+        oDb.CloseConnection()
+        Return Path.Combine(msDir, sName)
+    End Function
+
+    <Fact>
+    Public Sub ReportFromDefaultTemplate_ExportsTheFilledSections()
+        cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
+        cReport.Database.MDBPath = NewDb("rpt.mdb")
+        Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T", .SaveToFile = True, .OutPutFormat = EnumOututFormat.PDF, .ExportPath = msDir}
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        Assert.Equal("Tpl", oReport.ReportName)
+        Assert.True(oReport.StartSection("Head"))
+        oReport.CurrentSection(1) = "Mill A"
+        oReport.CurrentSection(2) = "2024"
+        Assert.True(oReport.EndSection())
+        Assert.True(oReport.StartSection("Rows"))
+        For Each sFeed As String In {"Corn", "Soy"}
+            Dim iRow As Integer = oReport.CurrentSection.AddRow()
+            oReport.CurrentSection(1, iRow) = sFeed
+            oReport.CurrentSection(2, iRow) = sFeed.Length & " kg"
+        Next
+        Assert.True(oReport.EndSection())
+        Assert.False(oReport.StartSection("Nope"))
+        Assert.True(oReport.EndReport(), oReport.ErrorMessage)
+        Assert.Equal({"Feed report", "Head1|Mill A", "Head2|2024", "", "Rows1|Rows2", "Corn|4 kg", "Soy|3 kg"},
+                     File.ReadAllLines(Path.Combine(msDir, "Tpl.PDF")).Select(Function(s) s.Replace(ControlChars.Tab, "|")))
+    End Sub
+
+    <Fact>
+    Public Sub DBCheck_UpgradesOldDatabaseAndCopiesNewSystemReports()
+        Dim sClient As String = NewDb("client.mdb", True), sMaster As String = NewDb("master.mdb")
+        Dim oDb As cDatabase = Open("client.mdb")
+        Exec(oDb, "UPDATE tblReportName SET SystemReport = 'N'")
+        oDb.CloseConnection()
+        oDb = Open("master.mdb")
+        Exec(oDb, "INSERT INTO UpDatedReports VALUES ('JALNENEX', 'T', 1)")
+        Exec(oDb, "UPDATE tblGeneral SET Title = 'New title'")
+        Exec(oDb, "INSERT INTO tblPositions VALUES (1, 1, 'RH')")
+        oDb.CloseConnection()
+        Dim oCheck As New cDBCheck With {.ClientDatabasePath = sClient, .MasterDatabasePath = sMaster, .ReportDataVersion = "1.0"}
+        Assert.True(oCheck.UpdateReportData())
+        Dim sVersion As String = ""
+        Assert.True(oCheck.GetReportDataVersion(sVersion))
+        Assert.Equal("1.0", sVersion)
+        oDb = Open("client.mdb")
+        Assert.Equal("7.0", Exec(oDb, "SELECT DBValue FROM DBInfo WHERE DBKey = 'DBVersion'", mCommonGlobals.CommandType.ExecuteScalar))
+        Assert.Equal("New title", Exec(oDb, "SELECT Title FROM tblGeneral INNER JOIN tblReportName ON tblGeneral.ReportId = tblReportName.ReportId WHERE SystemReport = 'Y'", mCommonGlobals.CommandType.ExecuteScalar))
+        Assert.Equal("N", Exec(oDb, "SELECT IsDefault FROM tblReportName WHERE SystemReport = 'Y'", mCommonGlobals.CommandType.ExecuteScalar))
+        oDb.CloseConnection()
+        Assert.True(oCheck.ValidReportDataVersion("1.0"))
+        Assert.False(oCheck.ValidReportDataVersion("1.1"))
+    End Sub
+End Class
