@@ -115,6 +115,8 @@ Public Class DatabaseTests
             Assert.True(CBool(Run(sStep, oArgs)), sStep & ": " & oArgs(0))
             Assert.Equal("", oArgs(0))
         Next
+        ' The chain's last steps leave cInit.Database open on the copy; a later StartJobs would go on using it.
+        LanriVex.cInit.Database.CloseConnection()
         File.Delete(sCopy)
     End Sub
 End Class

@@ -76,6 +76,8 @@ Friend Module JobSetup
         Invoke(Nothing, "SetComponentLanguage", aArgs)
         TalriLio.mGlobal.gsMessageBox_Title = TalriLio.mGlobal.GetLangString(TalriLio.mGlobal.GetLangString(35))
         Invoke(Nothing, "SaveKeyToConfig", "DatabasePath", StartJobs)
+        ' A connection an earlier test left open would keep cInit.Database on that test's file.
+        cInit.Database.CloseConnection()
         TalriLio.mGlobal.guUserSelectedDatabase = PriroZo.mCommonGlobals.DataSourceType.Access
         Dim sSteps As String = "SetDatabaseProperties CheckSSIReportData ValidateAllDatbases UpdateMasterFeedbank_Biotin_Choline_Values UpdateDefaultValuesToPurchasedFlag AddNewFeedType " &
             "AlterFeedsTableMFFeed_JALNENEX_ID AlterFeedsTableMFDisplay_Nutrient_Specs AlterCompositeFeedsDataTableMFFeed_JALNENEX_ID " &

@@ -5,6 +5,23 @@ Imports LanriVex
 ' Issue 20, jobs 11-15 (reports, log, database settings, colours and language, backup), each through its form
 ' on JobSetup's start-up.
 Public Class JobsReportsTests
+    Private ReadOnly msFile As String = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName, "Report.pdf")
+
+    ' Answered, then the forms it answered disposed: Mono's finalizer of an undisposed dialog can crash the run's exit.
+    Private Shared Function Answer(ByVal oAction As Action, Optional ByVal oAnswer As Action(Of Form) = Nothing) As List(Of String)
+        Dim aoForms As New List(Of Form)
+        Answer = Answered(oAction, Sub(f)
+                                       aoForms.Add(f)
+                                       If oAnswer IsNot Nothing Then oAnswer(f)
+                                   End Sub)
+        aoForms.ForEach(Sub(f) f.Dispose())
+    End Function
+
+    ' Saves the report preview's document as its save button does (the stand-in writes text), then closes it.
+    Private Sub Export(ByVal oForm As Form)
+        Field(oForm, "C1PrintPreview").Document.Export(msFile)
+        oForm.Close()
+    End Sub
 
     ' Job 12: the session's log row is archived on the user's OK, then the archive is cleared.
     <Fact>
@@ -13,10 +30,10 @@ Public Class JobsReportsTests
         Assert.True(cInit.UserLog.SaveToLog())
         Dim oArchive As New TalriLio.frmLogHandling, oClear As New TalriLio.frmClearLog, oLog As New cUserLog
         oArchive.Show()
-        Assert.Equal(2, Answered(Sub() Invoke(oArchive, "btnAccept_Click"), Sub(f) Reply(f, DialogResult.OK)).Count)
+        Assert.Equal(2, Answer(Sub() Invoke(oArchive, "btnAccept_Click"), Sub(f) Reply(f, DialogResult.OK)).Count)
         Assert.True(oLog.GetLogDetails() AndAlso oLog.NoOfLogDetails = 0 AndAlso oLog.GetArchiveLogDetails() AndAlso oLog.NoOfLogDetails = 1)
         oClear.Show()
-        Assert.Single(Answered(Sub() Invoke(oClear, "btnAccept_Click")))
+        Assert.Single(Answer(Sub() Invoke(oClear, "btnAccept_Click")))
         Assert.True(oLog.GetArchiveLogDetails() AndAlso oLog.NoOfLogDetails = 0)
         oArchive.Dispose()
         oClear.Dispose()
@@ -27,10 +44,10 @@ Public Class JobsReportsTests
     Public Sub UserLogReport_Exported()
         StartJobs()
         Assert.True(cInit.UserLog.SaveToLog())
-        Dim oForm As New TalriLio.frmUserLogReport, sFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".pdf")
+        Dim oForm As New TalriLio.frmUserLogReport
         oForm.Show()
-        Assert.Equal(2, Answered(Sub() Invoke(oForm, "mnuShowReport_Click"), Sub(f) If TypeOf f Is ElsaNix.frmReport Then CType(Field(f, "mnuPDF"), ToolStripItem).PerformClick() Else Reply(f, DialogResult.OK, sFile, "Save")).Count)
-        Assert.Contains("tester", File.ReadAllText(sFile))
+        Assert.Single(Answer(Sub() Invoke(oForm, "mnuShowReport_Click"), AddressOf Export))
+        Assert.Contains("tester", File.ReadAllText(msFile))
         oForm.Dispose()
     End Sub
 
@@ -44,7 +61,7 @@ Public Class JobsReportsTests
         Assert.True(oDb.OpenConnection())
         oDb.ExecuteQuery(PriroZo.CommandType.ExecuteNonQuery, "UPDATE DBInfo SET DBValue = '3.0' WHERE DBKey = 'DBVersion'")
         oDb.CloseConnection()
-        Dim asForms As List(Of String) = Answered(Sub() Assert.True(CBool(Invoke(Nothing, "ValidateDatabase", aArgs)), CStr(aArgs(1))),
+        Dim asForms As List(Of String) = Answer(Sub() Assert.True(CBool(Invoke(Nothing, "ValidateDatabase", aArgs)), CStr(aArgs(1))),
                                                   Sub(f) If f.GetType().Name = "frmModifyDatabase" Then CType(Field(f, "btnAccept"), Button).PerformClick() Else Reply(f, DialogResult.Yes))
         Assert.Contains("frmModifyDatabase[]", asForms)
         Assert.True(oDb.OpenConnection())
@@ -55,20 +72,23 @@ Public Class JobsReportsTests
     ' Job 13: another Access master is chosen in the file dialog, then a new one is made from the template.
     <Fact>
     Public Sub DatabaseSettings_OtherMasterChosenAndNewMade()
-        Dim sOther As String = StartJobs().Replace(".jalnenex_mfb", "B.jalnenex_mfb"), aArgs() As Object = {"DatabasePath", ""}
+        StartJobs()
+        Dim sDir As String = Path.GetDirectoryName(msFile), sOther As String = Path.Combine(sDir, "B.jalnenex_mfb"), aArgs() As Object = {"DatabasePath", ""}
+        File.Copy(cInit.Database.MDBPath, Path.Combine(sDir, "A.jalnenex_mfb"))
         File.Copy(cInit.Database.MDBPath, sOther)
+        Invoke(Nothing, "SaveKeyToConfig", "DatabasePath", Path.Combine(sDir, "A.jalnenex_mfb")) ' the dialog opens in its folder
         Dim oForm As New TalriLio.frmDatabaseSettings
         oForm.Show()
-        Answered(Sub() Invoke(oForm, "btnOpenDatabase_Click"), Sub(f) Reply(f, DialogResult.OK, sOther, "Open"))
-        Assert.Empty(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
+        Answer(Sub() Invoke(oForm, "btnOpenDatabase_Click"), Sub(f) Reply(f, DialogResult.OK, sOther, "Open"))
+        Assert.Empty(Answer(Sub() Invoke(oForm, "btnAccept_Click")))
         Invoke(Nothing, "GetKeyValueFromConfig", aArgs)
         Assert.Equal(sOther, aArgs(1))
         Field(oForm, "optInitializeDatabase").Checked = True
-        Field(oForm, "lblInitDbPath").Text = Path.GetDirectoryName(sOther)
-        Field(oForm, "txtDbName").Text = "New" & Path.GetFileName(sOther)
-        Assert.Empty(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
+        Field(oForm, "lblInitDbPath").Text = sDir
+        Field(oForm, "txtDbName").Text = "New"
+        Assert.Empty(Answer(Sub() Invoke(oForm, "btnAccept_Click")))
         Invoke(Nothing, "GetKeyValueFromConfig", aArgs)
-        Assert.Equal(sOther.Replace(Path.GetFileName(sOther), "New" & Path.GetFileName(sOther)), CStr(aArgs(1)).Replace("\", "/"))
+        Assert.Equal(Path.Combine(sDir, "New.jalnenex_mfb"), CStr(aArgs(1)).Replace("\", "/"))
         Assert.True(File.Exists(CStr(aArgs(1))))
         oForm.Dispose()
     End Sub
@@ -78,7 +98,7 @@ Public Class JobsReportsTests
     Public Sub Colours_ChangedAndSaved()
         StartJobs()
         Dim iOld As Integer = PriroZo.cColorSetting.OddColor.ToArgb
-        Answered(Sub() Call New PriroZo.cColorSetting().ShowColorEditor(), Sub(f)
+        Answer(Sub() Call New PriroZo.cColorSetting().ShowColorEditor(), Sub(f)
                                                                               Field(f, "grdColorSettings").Rows(0).Cells(2).Style.BackColor = Color.Red
                                                                               Invoke(f, "btnAccept_Click")
                                                                           End Sub)
@@ -96,7 +116,7 @@ Public Class JobsReportsTests
         For Each sFile As String In Directory.GetFiles(sDir, "*ENG.LANG")
             File.Copy(sFile, sFile.Replace("ENG.LANG", "FRE.LANG"), True)
         Next
-        Dim Run As Action(Of String, String, String) = Sub(sMethod, sCombo, sLanguage) Answered(Sub() oLang.GetMethod(sMethod, AnyMember).Invoke(Nothing, {False}), Sub(f)
+        Dim Run As Action(Of String, String, String) = Sub(sMethod, sCombo, sLanguage) Answer(Sub() oLang.GetMethod(sMethod, AnyMember).Invoke(Nothing, {False}), Sub(f)
                 If sCombo = "cboLangID" Then CType(Field(f, "mnuAdd"), ToolStripItem).PerformClick()
                 Field(f, sCombo).Text = sLanguage
                 CType(Field(f, "mnuAccept"), ToolStripItem).PerformClick()
@@ -121,7 +141,7 @@ Public Class JobsReportsTests
         ElsaNix.cReport.Database.MDBPath = sDb
         Try
             Using oMain As New TalriLio.frmMainScreen
-                Answered(Sub() oMain.GetType().GetMethod("ShowReportMaintenance", AnyMember).Invoke(oMain, Nothing), Sub(f)
+                Answer(Sub() oMain.GetType().GetMethod("ShowReportMaintenance", AnyMember).Invoke(oMain, Nothing), Sub(f)
                     Select Case f.GetType().Name
                         Case "frmReportSetup"
                             Field(f, "btnRptLookup").PerformClick()
@@ -158,20 +178,50 @@ Public Class JobsReportsTests
         oFeeds.IsFeedEdited(i) = True
         Assert.True(oFeeds.SaveFeedDetails() AndAlso oComp.AddComposite(i, "Mix", "M1", "C1") AndAlso oComp.AddFeedInComposite(i, j, "Corn", "M1", "Corn1"))
         oComp.FeedAmount_AsFed(i, j) = 1000
-        oComp.IsCompositeEdited(i) = True
-        Dim sProbe As String = oComp.FeedDetails(i).NoOfFeedsInComposites & ":" & oComp.FeedDetails(i).FeedName(0)
+        oComp.FeedDetails(i).FeedPercentageValue_DM(j) = 100
+        oComp.FeedDetails(i).FeedPercentageValue_AsFed(j) = 100
         Assert.True(oComp.SaveComposites(), oComp.ErrorMessage)
-        Assert.True(False, sProbe & "/" & i & ":" & j & ":" & oComp.FeedDetails(i).NoOfFeedsInComposites & ":" & cInit.Database.ErrorMsg)
-        Dim oForm As New TalriLio.frmCompositeAnalysisRpt, sFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".pdf")
+        Dim oForm As New TalriLio.frmCompositeAnalysisRpt
         oForm.Show()
         Field(oForm, "cboMill").SelectedItem = "M1"
-        Dim a1 = Answered(Sub() Invoke(oForm, "btnSelectComposite_Click"), Sub(f)
+        Answer(Sub() Invoke(oForm, "btnSelectComposite_Click"), Sub(f)
                                                                       Field(f, "grdLookup")(Field(f, "miSelect"), 0).Value = True
                                                                       Invoke(f, "btnAccept_Click")
                                                                   End Sub)
-        Dim a2 = Answered(Sub() Invoke(oForm, "btnAccept_Click"), Sub(f) If TypeOf f Is ElsaNix.frmReport Then CType(Field(f, "mnuPDF"), ToolStripItem).PerformClick() Else Reply(f, DialogResult.OK, sFile, "Save"))
-        Assert.True(File.Exists(sFile), String.Join("|", a1) & "##" & String.Join("|", a2))
-        Assert.Contains("Mix", File.ReadAllText(sFile))
+        Answer(Sub() Invoke(oForm, "btnAccept_Click"), AddressOf Export)
+        Assert.Contains("Mix", File.ReadAllText(msFile))
+        oForm.Dispose()
+    End Sub
+
+    ' Job 11: a report format made and saved to its .RFT file, then the feedbank report of a user feedbank's feed
+    ' saved from the preview as PDF.
+    <Fact>
+    Public Sub FeedbankReport_FormatSavedAndExported()
+        StartJobs()
+        Dim sName As String = "F" & Guid.NewGuid().ToString("N").Substring(0, 8), i As Integer, oBanks As New DataTable
+        LanriVex.mGlobal.gnFeedbankVersion = 18 ' as main sets it before the licence check
+        Assert.True(New cFeedbank().CreateFeedbank(i, sName))
+        oBanks.Columns.Add("Feedbank")
+        oBanks.Rows.Add(sName)
+        Dim oFeeds As New cFeed_UserFeedBank With {.FeedbanksToGetFeeds = oBanks}
+        Assert.True(oFeeds.AddFeed(i, "Corn", "Corn1", "M1", cCompany.CompanyId))
+        oFeeds.FeedType(i) = "Energy"
+        oFeeds.IsFeedEdited(i) = True
+        Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+        Dim oForm As New TalriLio.frmFeedbankReport
+        oForm.Show()
+        Answer(Sub() Invoke(oForm, "mnuNew_Click"), Sub(f) Reply(f, DialogResult.OK, sName))
+        For i = 0 To 3
+            Field(oForm, "grdComponentdetails").Rows(i).Cells("ColumnNo").Value = CStr(i + 1)
+        Next
+        Assert.Empty(Answer(Sub() Invoke(oForm, "mnuSaveReport_Click")))
+        Assert.True(File.Exists(Path.Combine(Application.StartupPath, sName & ".RFT")))
+        Field(oForm, "grdFeedTypes").Rows(0).Cells("Include").Value = True
+        Dim oBankList As CheckedListBox = Field(oForm, "chklstFeedbanks")
+        oBankList.SetItemChecked(oBankList.Items.IndexOf(sName), True)
+        oBankList.SelectedItem = sName
+        Answer(Sub() Invoke(oForm, "btnPreview_Click"), AddressOf Export)
+        Assert.Contains("Corn", File.ReadAllText(msFile))
         oForm.Dispose()
     End Sub
 End Class

@@ -4,7 +4,7 @@ Imports Xunit
 Imports PriroZo
 
 ' PriroZo's shared helpers: SQL literals and converters, the grid search, grid colours in the exe's
-' .config, and the Users password encoding.
+' .config, the Users password encoding, and a keystroke in ZenroMex's language editor.
 Public Class PriroZoTests
 
     <Fact>

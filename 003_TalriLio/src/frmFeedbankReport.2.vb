@@ -257,6 +257,7 @@ Partial Public Class frmFeedbankReport
         moException = New PriroZo.cException
         moGlobalGen = New PriroZo.cGlobalGen
         moReportFormat = New LanriVex.cReportFormat
+        moStringArray = {GetLangString(8), GetLangString(9), GetLangString(195), GetLangString(95), GetLangString(96), GetLangString(4), GetLangString(522)}
 
 
     End Sub

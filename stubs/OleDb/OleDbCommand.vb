@@ -93,8 +93,8 @@ Namespace Global.System.Data.OleDb
         ' Jet SQL writes them (True as -1, dates as text that sorts and compares in order).
         Private Function SqliteCommand() As SqliteCommand
             moCommand.Connection = moConnection.moConnection
-            ' As the provider does, a transaction already committed or rolled back (no connection left) is let go.
-            moCommand.Transaction = If(moTransaction Is Nothing OrElse moTransaction.moTransaction.Connection Is Nothing, Nothing, moTransaction.moTransaction)
+            ' As the provider does, a transaction already committed or rolled back, or whose connection was closed, is let go.
+            moCommand.Transaction = If(moTransaction Is Nothing OrElse moTransaction.moTransaction.Connection Is Nothing OrElse moTransaction.moTransaction.Connection.State <> ConnectionState.Open, Nothing, moTransaction.moTransaction)
             moCommand.CommandText = JetSql.ToSqlite(msCommandText, moConnection.moConnection)
             For Each oParameter As SqliteParameter In moCommand.Parameters
                 If TypeOf oParameter.Value Is Boolean Then
