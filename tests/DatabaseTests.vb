@@ -83,40 +83,12 @@ Public Class DatabaseTests
         Assert.Equal(sSections.Split(" "c), oReport.Sections.Cast(Of ElsaNix.cSection).Select(Function(o) o.Name))
     End Sub
 
-    ' Sub main's start-up chain, behind the licence check, from ValidateAllDatbases to
-    ' UpdateDefaultAmountsForFeeds, on a copy of the sample master the shipped config names (found
-    ' from the program folder, the working folder here): each step passes and leaves no message.
+    ' The shipped config names the sample master, found from the program folder (the working folder
+    ' here). Sub main's steps on it run in StartupTests.
     <Fact>
-    Public Sub StartupChain_RunsThroughOnSampleMaster()
+    Public Sub ShippedConfig_PointsAtSampleMaster()
         Dim oMap As New Configuration.ExeConfigurationFileMap With {.ExeConfigFilename = Path.Combine(msDir, "OBVEVEX.1.exe.config")}
         Dim sMaster As String = Configuration.ConfigurationManager.OpenMappedExeConfiguration(oMap, Configuration.ConfigurationUserLevel.None).AppSettings.Settings("DatabasePath").Value
         Assert.True(File.Exists(sMaster), sMaster)
-        Dim sCopy As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".jalnenex_mfb")
-        File.Copy(sMaster, sCopy)
-        ' The runner's own config is the exe config here, so the master is set as SetAccessDatabaseProperties sets it.
-        TalriLio.mGlobal.guUserSelectedDatabase = mCommonGlobals.DataSourceType.Access
-        With LanriVex.cInit.Database
-            .DatabaseType = mCommonGlobals.DataSourceType.Access
-            .MDBPath = sCopy
-            .DatabaseName = Path.GetFileName(sCopy)
-            .DatabasePassword = "<DATABASE_PASSWORD>"
-        End With
-        Dim Run = Function(sName As String, oArgs() As Object) GetType(TalriLio.mGlobal).GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, oArgs)
-        Assert.True(CBool(Run("InitMyLanguage", {})))
-        Run("SetComponentLanguage", {""})
-        For Each sStep As String In ("ValidateAllDatbases UpdateMasterFeedbank_Biotin_Choline_Values UpdateDefaultValuesToPurchasedFlag AddNewFeedType " &
-                "AlterFeedsTableMFFeed_JALNENEX_ID AlterFeedsTableMFDisplay_Nutrient_Specs AlterCompositeFeedsDataTableMFFeed_JALNENEX_ID " &
-                "AlterCompositeFeedsDataJALNENEX_Source_IDToJALNENEX_SourceID UpdateDefaultJALNENEXSourceIDAndName UpdateTAGToBlank " &
-                "UpdateDefaultTAGAndProductType UpdateNewNutrientValues UpdateDefaultProductTypeInFeeds UpdateDefaultLangIDInFeedbankReportFormat " &
-                "UpdateJALNENEXSourceIDNameAndCreateDate InsertDefaultProductTypesForSQL UpdateDHAAndEPAValuesToPerTFA UpdateDHAAndEPAValuesToPerTFA0 " &
-                "UpdateMasterFeedbank_IDFAs_Values UpdateDefaultValuesToNewNutrient UpdateOtherLipidValues UpdateStringColumnsAllowZeroLength " &
-                "UpdatePlantCodeWithMillID UpdateStringColumnsDisAllowNullSQL UpdateDisplayFormulaInCompositeFeedsData Update0ToLeucineIsoValine UpdateDefaultAmountsForFeeds").Split(" "c)
-            Dim oArgs() As Object = {""}
-            Assert.True(CBool(Run(sStep, oArgs)), sStep & ": " & oArgs(0))
-            Assert.Equal("", oArgs(0))
-        Next
-        ' The chain's last steps leave cInit.Database open on the copy; a later StartJobs would go on using it.
-        LanriVex.cInit.Database.CloseConnection()
-        File.Delete(sCopy)
     End Sub
 End Class
