@@ -70,6 +70,8 @@ Public Class ElsaNixTests
     End Function
 
     Private Function NewReport(ByVal sDbFile As String) As cReport
+        ' Another test may have left the shared connection open on its own file.
+        cReport.Database.CloseConnection()
         cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
         cReport.Database.MDBPath = sDbFile
         Return New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T"}

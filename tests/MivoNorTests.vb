@@ -66,6 +66,8 @@ Public Class MivoNorTests
 
     <Fact>
     Public Sub ReportFromDefaultTemplate_ExportsTheFilledSections()
+        ' Another test may have left the shared connection open on its own file.
+        cReport.Database.CloseConnection()
         cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
         cReport.Database.MDBPath = NewDb("rpt.mdb")
         Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T", .SaveToFile = True, .OutPutFormat = EnumOututFormat.PDF, .ExportPath = msDir}
