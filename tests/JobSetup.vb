@@ -70,6 +70,7 @@ Friend Module JobSetup
     ' sUser (password "pw", every permission 4) added and logged in as frmLogin does; returns the copy's path.
     Friend Function StartJobs(Optional ByVal sUser As String = "tester") As String
         Dim aArgs() As Object = {""}
+        LanriVex.mGlobal.gnFeedbankVersion = 18 ' as main sets it before the licence check
         StartJobs = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".jalnenex_mfb")
         File.Copy(Path.Combine(Application.StartupPath, "Database", "Master Feedbank_SampleData.jalnenex_mfb"), StartJobs)
         Assert.True(CBool(Invoke(Nothing, "InitMyLanguage")))

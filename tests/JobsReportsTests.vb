@@ -199,7 +199,6 @@ Public Class JobsReportsTests
     Public Sub FeedbankReport_FormatSavedAndExported()
         StartJobs()
         Dim sName As String = "F" & Guid.NewGuid().ToString("N").Substring(0, 8), i As Integer, oBanks As New DataTable
-        LanriVex.mGlobal.gnFeedbankVersion = 18 ' as main sets it before the licence check
         Assert.True(New cFeedbank().CreateFeedbank(i, sName))
         oBanks.Columns.Add("Feedbank")
         oBanks.Rows.Add(sName)
