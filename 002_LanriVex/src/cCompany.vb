@@ -26,7 +26,7 @@ Public Class cCompany
     ''' </summary>
     Private Shared msErrorMessage As String = ""
     Private Shared moGlobalGen As cGlobalGen = Nothing
-    Private Shared moException As cException = Nothing
+    Private Shared moException As New cException
     ''' <summary>
     ''' All state is Shared, so the process holds one copy of the company record and every
     ''' property acts on its first row.

@@ -26,7 +26,7 @@ Public Class cComponentMapping
         Dim mbIsMatchWith_JALNENEX As Boolean
     End Structure
 
-    Dim moException As cException
+    Dim moException As New cException
     Dim moGlobalGen As cGlobalGen
     ''' <summary>
     ''' Entries are addressed by zero-based position.

@@ -7,7 +7,7 @@ Imports System.Collections.ObjectModel
 ''' </summary>
 Public MustInherit Class cComposite
     Private muaCompositeDetails As Collection(Of CompositeDetails)
-    Private moException As PriroZo.cException
+    Private moException As New PriroZo.cException
     ''' <summary>
     ''' This is a value type, so any change made through a copy must be stored back into the list to
     ''' take effect.

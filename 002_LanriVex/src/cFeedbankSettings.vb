@@ -21,7 +21,7 @@ Public Class cFeedbankSettings
     'Local variables
     Private Shared msErrorMessage As String = ""
     Private Shared moGlobalGen As PriroZo.cGlobalGen = Nothing
-    Private Shared moException As PriroZo.cException = Nothing
+    Private Shared moException As New PriroZo.cException
     ''' <summary>
     ''' Holds the DefaultSettings table; all properties read and write its first row only.
     ''' </summary>

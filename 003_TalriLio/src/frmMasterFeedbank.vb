@@ -22,7 +22,7 @@ Partial Public Class frmMasterFeedbank
     Private Const msFeedIndex As String = "FeedIndex"   'temp use for make corosponding row in collection
     Private Const msCopiedFeedIndex As String = "CopiedFeedIndex" 'use when search
     Private mbDataLoading As Boolean
-    Private moException As cException
+    Private moException As New cException
     Private moSelectedGridViewRows As DataGridViewRowCollection
     Private maiSelectedRowsIndex As ArrayList
     Private moMills As DataTable

@@ -35,7 +35,7 @@ Public Class cHandleDateRange
     Private mdtFinYrEnd As Date
     Private muDateRangeType As DateRangeType
     Private msErrorMessage As String
-    Private moException As cException
+    Private moException As New cException
 
     Public Property IsWebApplication() As Boolean
         Get
