@@ -48,8 +48,9 @@ Partial Public Class cImportExportFeeds
     End Function
 
     ''' <summary>
-    ''' Price-only import: the imported price goes into the master feed with the same source ID at
-    ''' each chosen mill; nutrients are left as they are.
+    ''' Price-only import: the imported price, converted from the chosen pricing unit as ImportData does
+    ''' for an XF1 price file, goes into the master feed with the same source ID at each chosen mill;
+    ''' nutrients are left as they are.
     ''' </summary>
     Private Function SaveMatchingFeedsPrices() As Boolean
         Dim bRetVal As Boolean = False
@@ -60,7 +61,7 @@ Partial Public Class cImportExportFeeds
                 For Each sMillID As String In uFeed.oColMillToTransfer
                     iMasterIndex = GetMasterFeedIndex(uFeed.oFeedDetails.sFeedSourceID, sMillID)
                     If iMasterIndex >= 0 Then
-                        moMasterFeeds.FeedPrice(iMasterIndex) = uFeed.oFeedDetails.nFeedPrice
+                        moMasterFeeds.FeedPrice(iMasterIndex) = mGlobal.ConvertPrice(uFeed.oFeedDetails.nFeedPrice, muPricingUnit)
                         moMasterFeeds.PriceLastEditedOn(iMasterIndex) = Now
                         moMasterFeeds.IsFeedEdited(iMasterIndex) = True
                     End If

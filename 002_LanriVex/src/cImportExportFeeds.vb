@@ -711,6 +711,7 @@ Partial Public Class cImportExportFeeds
             ' The message differs only by log mode. It is raised only when the matching prices
             ' were saved.
             If Me.SaveMatchingFeedsPrices() Then       'If Matching FeedPrices are Imported
+                SaveImportedFeedPricesOnly = True
                 If mbShowLogFile Then
                     RaiseEvent ImportFeedData(mGlobal.GetLangString(276))
                 Else
