@@ -1725,12 +1725,12 @@ Public Class frmImportData
 
             ' Item order matters here. SelectedIndex is used as the PricingUnit value in
             ' ConvertImportedPrice and is also handed to the XF1/XML importer as PricingUnit.
-            Me.cboPriceUnit.Items.Add(GetLangString(557)) ' $ / metric Ton"
-            Me.cboPriceUnit.Items.Add(GetLangString(558)) ' $/ US Ton"
-            Me.cboPriceUnit.Items.Add(GetLangString(559)) 'Cent/ Metric Ton"
-            Me.cboPriceUnit.Items.Add(GetLangString(560)) 'Cent/ US Ton"
-            Me.cboPriceUnit.Items.Add(GetLangString(561)) 'Metric Ton"
-            Me.cboPriceUnit.Items.Add(GetLangString(562)) 'Kg"
+            Me.cboPriceUnit.Items.Add(GetLangString(557)) '$ / lb
+            Me.cboPriceUnit.Items.Add(GetLangString(558)) '$ / 100 lb
+            Me.cboPriceUnit.Items.Add(GetLangString(559)) '$ / US ton
+            Me.cboPriceUnit.Items.Add(GetLangString(560)) '$ / kg
+            Me.cboPriceUnit.Items.Add(GetLangString(561)) '$ / 100 kg
+            Me.cboPriceUnit.Items.Add(GetLangString(562)) '$ / metric ton
 
             ' Index 1 is the default selection. Changing SelectedIndex raises
             ' SelectedIndexChanged, which clears the grid.

@@ -91,14 +91,14 @@ Public Class frmSingleMillImportPriceCSV
     Private Sub FillPricingUnit()
         Try
             cboPriceUnit.Items.Clear()
-            cboPriceUnit.Items.Add(mGlobal.GetLangString(557))                                      '/unit
-            cboPriceUnit.Items.Add(mGlobal.GetLangString(558))                                      '/MT
-            cboPriceUnit.Items.Add(mGlobal.GetLangString(559))                                      '/100 kg
-            cboPriceUnit.Items.Add(mGlobal.GetLangString(560))                                      '/ST
-            cboPriceUnit.Items.Add(mGlobal.GetLangString(561))                                      '/100 lb
-            cboPriceUnit.Items.Add(mGlobal.GetLangString(562))                                      '/LT
+            cboPriceUnit.Items.Add(mGlobal.GetLangString(557)) '$ / lb
+            cboPriceUnit.Items.Add(mGlobal.GetLangString(558)) '$ / 100 lb
+            cboPriceUnit.Items.Add(mGlobal.GetLangString(559)) '$ / US ton
+            cboPriceUnit.Items.Add(mGlobal.GetLangString(560)) '$ / kg
+            cboPriceUnit.Items.Add(mGlobal.GetLangString(561)) '$ / 100 kg
+            cboPriceUnit.Items.Add(mGlobal.GetLangString(562)) '$ / metric ton
             ' Index 1 is the default. This index is what SaveFeedPrice passes as the pricing unit.
-            cboPriceUnit.SelectedIndex = 1                                                          '/MT
+            cboPriceUnit.SelectedIndex = 1
 
         Catch ex As Exception
             moException.HandleException(ex)
