@@ -279,7 +279,7 @@ Partial Public Class cFeed_UserFeedBank
                 sSQLFeedString = "DELETE * FROM Feeds " & _
                                  "WHERE FeedName=" & moGlobalGen.QuotedString(sFeedName, False) & " " & _
                                  "AND SourceID=" & moGlobalGen.QuotedString(sSourceID, False) & " " & _
-                                 "AND Source=" & moGlobalGen.QuotedString(sMillID, False)
+                                 "AND Mill_ID=" & moGlobalGen.QuotedString(sMillID, False)
 
                 ' The in-memory index is looked up first so that the feed can be dropped from
                 ' muaUserFeedbanksFeeds after the database delete.
@@ -301,14 +301,14 @@ Partial Public Class cFeed_UserFeedBank
                             sSQLFeedString = "DELETE * FROM Feeds_Chemical " & _
                                         "WHERE FeedName=" & moGlobalGen.QuotedString(sFeedName, False) & " " & _
                                         "AND SourceID=" & moGlobalGen.QuotedString(sSourceID, False) & " " & _
-                                        "AND Source=" & moGlobalGen.QuotedString(sMillID, False)
+                                        "AND Mill_ID=" & moGlobalGen.QuotedString(sMillID, False)
                             .ExecuteQuery(CommandType.ExecuteNonQuery, sSQLFeedString)
 
                             If .ErrorMsg = "" Then
                                 sSQLFeedString = "DELETE * FROM Feeds_DefaultJalnenex " & _
                                                 "WHERE FeedName=" & moGlobalGen.QuotedString(sFeedName, False) & " " & _
                                                 "AND SourceID=" & moGlobalGen.QuotedString(sSourceID, False) & " " & _
-                                                "AND Source=" & moGlobalGen.QuotedString(sMillID, False)
+                                                "AND Mill_ID=" & moGlobalGen.QuotedString(sMillID, False)
                                 .ExecuteQuery(CommandType.ExecuteNonQuery, sSQLFeedString)
 
                                 'delete into feeds charactristics
@@ -316,7 +316,7 @@ Partial Public Class cFeed_UserFeedBank
                                     sSQLFeedString = "DELETE * FROM Feeds_Chemical_II " & _
                                                    "WHERE FeedName=" & moGlobalGen.QuotedString(sFeedName, False) & " " & _
                                                    "AND SourceID=" & moGlobalGen.QuotedString(sSourceID, False) & " " & _
-                                                   "AND Source=" & moGlobalGen.QuotedString(sMillID, False)
+                                                   "AND Mill_ID=" & moGlobalGen.QuotedString(sMillID, False)
                                     .ExecuteQuery(CommandType.ExecuteNonQuery, sSQLFeedString)
                                     If .ErrorMsg = "" Then
 

@@ -10,7 +10,7 @@ Partial Public Class frmMasterFeedbank
     Dim mbChangesMade As Boolean
     Dim mbAllowKey As Boolean
     Dim mbControlXPressedOnGrid As Boolean
-    Dim muChagedFeedsAsPerTab As System.Collections.ObjectModel.Collection(Of ChangedDataAsPerTab)
+    Dim muChagedFeedsAsPerTab As New System.Collections.ObjectModel.Collection(Of ChangedDataAsPerTab)
     Dim miCurrentRowIndex As Integer
     Dim miCurrentColIndex As Integer
     Dim mbDateUpdatedManually As Boolean

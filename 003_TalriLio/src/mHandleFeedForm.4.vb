@@ -239,7 +239,7 @@ Partial Module mHandleFeedForm
                         .Cells(msFeedIWP).Value = oFeedDetails.IsWorkingPriceofFeed(iFeedIndex)
 
                         ' msFeedNoteDesc will now be the stripped note (i.e. there is a note) or be empty string (i.e. no note).
-                        .Cells(msFeedNoteDesc).Value = oFeedDetails.FeedsDataTable.Rows(iFeedIndex)(msFeedNoteDesc)
+                        .Cells(msFeedNoteDesc).Value = oFeedDetails.FeedNote(iFeedIndex)
                         If mbForUserFeedbankScrren = False Then
                             If ("" & .Cells(msFeedNoteDesc).Value) <> "" Then
                                 Dim cFeedNoteBnt As DataGridViewButtonCell

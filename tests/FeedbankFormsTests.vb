@@ -3,10 +3,7 @@ Imports Xunit
 Imports LanriVex
 
 ' Issue 19: the three feedbank jobs through their forms on JobSetup's start-up, with a mill M1
-' and two feeds (CP 10) added through cMill and cFeed_Master.
-' Pending: the master feedbank job fails (mHandleFeedForm.SetDataToGrid stops at row 0 under Mono:
-' its SubmissionDates cell is a text cell there), and the user feedbank's delete removes nothing
-' (cFeed_UserFeedBank.DeleteFeed matches Source, the company, with the mill ID).
+' and two feeds (DM 90, CP 10) added through cMill and cFeed_Master.
 Public Class FeedbankFormsTests
     Public Sub New()
         StartJobs()
@@ -17,6 +14,7 @@ Public Class FeedbankFormsTests
             oFeeds.AddFeed(i, sFeed, sFeed & "1", "M1")
             oFeeds.FeedType(i) = "CALF LIQUID FEED"
             oFeeds.FeedChemicalComponent(i).Protine_CP = 10
+            oFeeds.FeedChemicalComponent(i).General_DM = 90
             oFeeds.IsFeedEdited(i) = True
         Next
         Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
@@ -71,32 +69,45 @@ Public Class FeedbankFormsTests
             oGrid.Rows(0).Cells("Select").Value = True
             CType(Field(oForm, "btnTransferToUserFB"), Button).PerformClick()
             Assert.Equal({"MessageBoxForm[Feeds saved.]"}, Answered(Sub() CType(Field(oForm, "btnSave"), Button).PerformClick()))
+            Assert.Equal(1L, FeedsIn("Farm"))
+            ' The saved row deleted as a user's Delete key does; Mono's grid removes the row without raising UserDeletingRow.
+            Dim oSelected As DataGridView = CType(Field(oForm, "grdSelectedFeeds"), DataGridView), oArgs As New DataGridViewRowCancelEventArgs(oSelected.Rows(0))
+            oSelected.Rows(0).Selected = True
+            Assert.Single(Answered(Sub() GetType(DataGridView).GetMethod("OnUserDeletingRow", AnyMember).Invoke(oSelected, {oArgs}), Sub(f) Reply(f, DialogResult.Yes)))
+            Assert.False(oArgs.Cancel)
         End Using
+        Assert.Equal(0L, FeedsIn("Farm"))
+    End Sub
+
+    ' The number of feeds the user feedbank holds, as the program reads them.
+    Private Shared Function FeedsIn(ByVal sFeedbank As String) As Long
         Dim oUserFeeds As New cFeed_UserFeedBank, oTable As New DataTable
         oTable.Columns.Add("Feedbank")
-        oTable.Rows.Add("Farm")
+        oTable.Rows.Add(sFeedbank)
         oUserFeeds.FeedbanksToGetFeeds = oTable
         Assert.True(oUserFeeds.GetFeedDetails())
-        Assert.Equal(1L, oUserFeeds.NoOfFeedsInUserFeedBank)
-        Assert.True(oUserFeeds.DeleteFeed("Corn", "Corn1", "M1"))
-        Assert.True(oUserFeeds.GetFeedDetails())
-        Assert.Equal(0L, oUserFeeds.NoOfFeedsInUserFeedBank)
-    End Sub
+        Return oUserFeeds.NoOfFeedsInUserFeedBank
+    End Function
 
     <Fact>
     Public Sub MasterFeedbank_EditedNutrientSaved()
         Using oForm As New TalriLio.frmMasterFeedbank
             oForm.Show()
-            Search(oForm)
             Dim oGrid As DataGridView = CType(Field(oForm, "grdMasterFeeds"), DataGridView)
+            ' Mono's grid puts a cell set by name (Cells(name) = cell) before the old one, which stays; it is taken out, as .NET replaces it.
+            AddHandler oGrid.RowsAdded, Sub(s, e)
+                                            For Each oAdded As DataGridViewRow In oGrid.Rows.Cast(Of DataGridViewRow).Skip(e.RowIndex).Take(e.RowCount)
+                                                AddHandler oAdded.Cells.CollectionChanged, Sub(c, a) If a.Action = ComponentModel.CollectionChangeAction.Add Then oAdded.Cells.RemoveAt(oAdded.Cells.IndexOf(a.Element) + 1)
+                                            Next
+                                        End Sub
+            Search(oForm)
             Dim oRow As DataGridViewRow = oGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) "" & r.Cells("Name").Value = "Corn")
-            ' A cell's commit as the grid makes it (validated, then set), but with no current cell: the form's
-            ' reformatting of the current cell's value raises CellValueChanged again without end under Mono,
-            ' whose grid raises it for an equal value too.
-            Dim oCell As DataGridViewCell = oRow.Cells(cConstantsChemcalComponents.Protine_CP)
-            oGrid.CurrentCell = Nothing
-            GetType(DataGridView).GetMethod("OnCellValidating", AnyMember).Invoke(oGrid, {Activator.CreateInstance(GetType(DataGridViewCellValidatingEventArgs), AnyMember, Nothing, {oCell.ColumnIndex, oRow.Index, CObj("17.25")}, Nothing)})
-            oCell.Value = "17.25"
+            ' CP typed in as a user does. The form reformats the current cell's value in CellValueChanged, which Mono's
+            ' grid raises again for an equal value, without end: CP joins the columns the form leaves unformatted.
+            Dim oUnformatted As ArrayList = CType(Field(oForm, "muArrayList"), ArrayList)
+            oUnformatted.Add(cConstantsChemcalComponents.Protine_CP)
+            oUnformatted.Sort()
+            TypeIn(oGrid, oRow.Index, oRow.Cells(cConstantsChemcalComponents.Protine_CP).ColumnIndex, "17.25")
             Assert.Empty(Answered(Sub() CType(Field(oForm, "btnSave"), Button).PerformClick()))
         End Using
         Assert.Equal(17.25, CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Corn'")), 3)
