@@ -13,6 +13,7 @@ Public Class JobsFeedsTests
         Dim oMill As New cMill, oFeeds As New cFeed_Master, i As Integer
         Assert.True(oMill.AddMill(i, "M1"), oMill.ErrorMessage)
         oMill.IsMillSetAsDefault(i) = True
+        oMill.MillName(i) = "M1" ' as frmInitialCompScreen names the default mill
         Assert.True(oMill.SaveMills(), oMill.ErrorMessage)
         For Each sFeed As String In {"Corn", "Soy"}
             oFeeds.AddFeed(i, sFeed, sFeed & "1", "M1")
@@ -76,38 +77,108 @@ Public Class JobsFeedsTests
         Composites.GetComposites(False)
     End Function
 
+    ' Makes and saves in oForm the composite "Mix" of Corn 600 and Soy 400 as fed.
+    Private Shared Sub MakeMix(ByVal oForm As TalriLio.frmComposites)
+        Assert.Equal({"frmInputBoxDialog"}, Answering(Sub() CType(Field(oForm, "mnuNewComposite"), ToolStripItem).PerformClick(), Sub(f) Reply(f, "C1")))
+        CType(Field(oForm, "txtComposite"), TextBox).Text = "Mix"
+        Invoke(oForm, "txtComposite_Validating", Nothing, New ComponentModel.CancelEventArgs)
+        Tick(CType(Field(oForm, "grdMasterFeedbank"), DataGridView), "Select")
+        CType(Field(oForm, "btnAddFeedToComposite"), Button).PerformClick()
+        SetAmounts(oForm, "600", "400")
+        Assert.Empty(Answering(Sub() CType(Field(oForm, "btnAccept"), Button).PerformClick(), Sub(f) f.Close()))
+    End Sub
+
+    ' Sets feed rows 0 and 1's as-fed amounts in frmComposites' grid as a user does in set-amount mode.
+    Private Shared Sub SetAmounts(ByVal oForm As TalriLio.frmComposites, ByVal sFirst As String, ByVal sSecond As String)
+        Dim oGrid As DataGridView = CType(Field(oForm, "grdFeedDetails"), DataGridView)
+        oGrid.EditMode = DataGridViewEditMode.EditProgrammatically
+        CType(Field(oForm, "chkSetAmount"), CheckBox).Checked = True
+        Type(oGrid, 1, "FED_FeedAmout", sSecond)
+        Type(oGrid, 0, "FED_FeedAmout", sFirst)
+    End Sub
+
+    ' Exports all composites through frmExportComposite as sType to sFile; returns sFile.
+    Private Shared Function Export(ByVal sType As String, ByVal sFile As String) As String
+        Using oExport As New TalriLio.frmExportComposite
+            oExport.Show()
+            CType(Field(oExport, "optAllComposites"), RadioButton).Checked = True
+            CType(Field(oExport, "opt" & sType), RadioButton).Checked = True
+            CType(Field(oExport, "lblFileToExport"), Label).Text = sFile
+            Assert.Empty(Answering(Sub() Invoke(oExport, "btnExport_Click"), Sub(f) f.Close()))
+        End Using
+        Return sFile
+    End Function
+
     ' Job 10: a composite of both feeds made and saved, exported to XF1, XML and TAGS, then deleted.
     <Fact>
     Public Sub Composites_MadeExportedAndDeleted()
         Using oForm As New TalriLio.frmComposites
             oForm.Show()
-            Assert.Equal({"frmInputBoxDialog"}, Answering(Sub() CType(Field(oForm, "mnuNewComposite"), ToolStripItem).PerformClick(), Sub(f) Reply(f, "C1")))
-            CType(Field(oForm, "txtComposite"), TextBox).Text = "Mix"
-            Invoke(oForm, "txtComposite_Validating", Nothing, New ComponentModel.CancelEventArgs)
-            Dim oMaster As DataGridView = CType(Field(oForm, "grdMasterFeedbank"), DataGridView)
-            Tick(oMaster, "Select")
-            CType(Field(oForm, "btnAddFeedToComposite"), Button).PerformClick()
-            Dim oGrid As DataGridView = CType(Field(oForm, "grdFeedDetails"), DataGridView)
-            oGrid.EditMode = DataGridViewEditMode.EditProgrammatically
-            Dim oSetAmount As CheckBox = CType(Field(oForm, "chkSetAmount"), CheckBox)
-            oSetAmount.Checked = True
-            Type(oGrid, 1, "FED_FeedAmout", "400")
-            Type(oGrid, 0, "FED_FeedAmout", "600")
-            Assert.Empty(Answering(Sub() CType(Field(oForm, "btnAccept"), Button).PerformClick(), Sub(f) f.Close()))
+            MakeMix(oForm)
             Assert.Equal(60.0F, Composites().FeedDetails(0).FeedPercentageValue_AsFed(0), 3)
-            Using oExport As New TalriLio.frmExportComposite
-                oExport.Show()
-                CType(Field(oExport, "optAllComposites"), RadioButton).Checked = True
-                For Each sType As String In {"XF1", "XML", "TAGS"}
-                    CType(Field(oExport, "opt" & sType), RadioButton).Checked = True
-                    CType(Field(oExport, "lblFileToExport"), Label).Text = Path.Combine(msDir, sType & If(sType = "XF1", ".XF1", ".XML"))
-                    Assert.Empty(Answering(Sub() Invoke(oExport, "btnExport_Click"), Sub(f) f.Close()))
-                    Assert.Contains("Mix", File.ReadAllText(Path.Combine(msDir, sType & If(sType = "XF1", ".XF1", ".XML"))))
-                Next
-            End Using
+            For Each sType As String In {"XF1", "XML", "TAGS"}
+                Assert.Contains("Mix", File.ReadAllText(Export(sType, Path.Combine(msDir, sType & If(sType = "XF1", ".XF1", ".XML")))))
+            Next
             Assert.Single(Answering(Sub() CType(Field(oForm, "mnuDelete"), ToolStripItem).PerformClick(), Sub(f) Reply(f, "")))
             Assert.Equal(0, Composites().NoOfCompositesInMasterFeedbank)
         End Using
+    End Sub
+
+    ' Job 10: the composite opened again through its lookup, an amount changed and saved.
+    <Fact>
+    Public Sub Composites_EditedAndSaved()
+        Using oForm As New TalriLio.frmComposites
+            oForm.Show()
+            MakeMix(oForm)
+        End Using
+        Using oForm As New TalriLio.frmComposites
+            oForm.Show()
+            Assert.Equal({"frmLookup"}, Answering(Sub() CType(Field(oForm, "btnSelectComposite"), Button).PerformClick(), Sub(f)
+                Invoke(f, "mnuSelectAll_Click")
+                Invoke(f, "btnAccept_Click")
+            End Sub))
+            SetAmounts(oForm, "300", "700")
+            Assert.Empty(Answering(Sub() CType(Field(oForm, "btnAccept"), Button).PerformClick(), Sub(f) f.Close()))
+        End Using
+        Assert.Equal(30.0F, Composites().FeedDetails(0).FeedPercentageValue_AsFed(0), 3)
+    End Sub
+
+    ' Job 10: the composite exported to XML by frmExportComposite, then imported through frmImportComposites
+    ' with one feed (Soy) renamed to one the master lacks, which frmMissingFeedsIncomposites maps to Soy.
+    <Fact>
+    Public Sub Composites_Imported()
+        Dim sFile As String = Path.Combine(msDir, "Mix.XML")
+        Using oForm As New TalriLio.frmComposites
+            oForm.Show()
+            MakeMix(oForm)
+            Export("XML", sFile)
+            Assert.Single(Answering(Sub() CType(Field(oForm, "mnuDelete"), ToolStripItem).PerformClick(), Sub(f) Reply(f, "")))
+        End Using
+        File.WriteAllText(sFile, File.ReadAllText(sFile).Replace("<Name>Soy</Name>", "<Name>Oat</Name>"))
+        Using oImport As New TalriLio.frmImportComposites
+            oImport.GetType().GetProperty("SelectedMillID", AnyMember).SetValue(oImport, "M1")
+            oImport.Show()
+            CType(Field(oImport, "optXML"), RadioButton).Checked = True
+            Assert.Equal({"DialogForm[]"}, Answered(Sub() Invoke(oImport, "btnSelectFile_Click"), Sub(f) JobSetup.Reply(f, DialogResult.OK, sFile, "Open")))
+            Tick(CType(Field(oImport, "grdFeedsImported"), DataGridView), "Select")
+            Assert.Equal({"frmMissingFeedsIncomposites[]", "frmLookup[]"}, Answered(Sub() Invoke(oImport, "lnkMissingFeeds_LinkClicked", Nothing, Nothing), Sub(f)
+                If TypeOf f Is PriroZo.frmLookup Then Pick(f, "Soy") : Return
+                GetType(Form).GetMethod("OnActivated", AnyMember).Invoke(f, {EventArgs.Empty}) ' Xvfb has no window manager to activate it
+                Invoke(f, "grdFeedLibrary_CellContentClick", Field(f, "grdFeedLibrary"), New DataGridViewCellEventArgs(6, 0))
+                Invoke(f, "btnAccept_Click")
+            End Sub))
+            Assert.Empty(Answered(Sub() Invoke(oImport, "btnImport_Click")))
+        End Using
+        Dim oComposites As cComposite_Master = Composites()
+        Assert.Equal("Mix", oComposites.CompositeName(0))
+        Assert.Equal({"Corn", "Oat"}, {oComposites.FeedDetails(0).FeedName(0), oComposites.FeedDetails(0).FeedName(1)})
+    End Sub
+
+    ' Ticks the row of a lookup that shows sName and accepts it.
+    Private Shared Sub Pick(ByVal oLookup As Form, ByVal sName As String)
+        Dim oGrid As DataGridView = CType(Field(oLookup, "grdLookup"), DataGridView)
+        oGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) "" & c.Value = sName)).Cells(CInt(Field(oLookup, "miSelect"))).Value = True
+        Invoke(oLookup, "btnAccept_Click")
     End Sub
 
     ' Job 9: a user feedbank e-mailed through the Outlook stand-in, which leaves the mail in its Outbox.

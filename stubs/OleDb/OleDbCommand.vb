@@ -97,6 +97,7 @@ Namespace Global.System.Data.OleDb
             moCommand.Transaction = If(moTransaction Is Nothing OrElse moTransaction.moTransaction.Connection Is Nothing OrElse moTransaction.moTransaction.Connection.State <> ConnectionState.Open, Nothing, moTransaction.moTransaction)
             moCommand.CommandText = JetSql.ToSqlite(msCommandText, moConnection.moConnection)
             For Each oParameter As SqliteParameter In moCommand.Parameters
+                oParameter.ResetDbType() ' an adapter's command builder reuses a parameter for another column
                 If TypeOf oParameter.Value Is Boolean Then
                     oParameter.DbType = DbType.Int32
                     oParameter.Value = If(CBool(oParameter.Value), -1, 0)
