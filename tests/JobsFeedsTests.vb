@@ -13,7 +13,7 @@ Public Class JobsFeedsTests
         Dim oMill As New cMill, oFeeds As New cFeed_Master, i As Integer
         Assert.True(oMill.AddMill(i, "M1"), oMill.ErrorMessage)
         oMill.IsMillSetAsDefault(i) = True
-        oMill.MillName(i) = "M1" ' as frmInitialCompScreen names the default mill
+        oMill.MillName(i) = "Main" ' a name apart from its ID: composite files name mills by ID
         Assert.True(oMill.SaveMills(), oMill.ErrorMessage)
         For Each sFeed As String In {"Corn", "Soy"}
             oFeeds.AddFeed(i, sFeed, sFeed & "1", "M1")
@@ -172,6 +172,41 @@ Public Class JobsFeedsTests
         Dim oComposites As cComposite_Master = Composites()
         Assert.Equal("Mix", oComposites.CompositeName(0))
         Assert.Equal({"Corn", "Oat"}, {oComposites.FeedDetails(0).FeedName(0), oComposites.FeedDetails(0).FeedName(1)})
+    End Sub
+
+    ' Job 10: with no default mill, a file's feed with no mill that mills M1 and M2 both hold gets, in
+    ' frmMatchingFeeds, the mill the user picks (M2), which the imported composite keeps.
+    <Fact>
+    Public Sub Composites_ImportedWithMatchingFeed()
+        Dim oMill As New cMill, oFeeds As New cFeed_Master, i As Integer, sFile As String = Path.Combine(msDir, "Mix.XML")
+        oMill.GetMills(True)
+        oMill.IsMillSetAsDefault(0) = False
+        Assert.True(oMill.AddMill(i, "M2") AndAlso oMill.SaveMills(), oMill.ErrorMessage)
+        oFeeds.AddFeed(i, "Corn", "Corn1", "M2")
+        oFeeds.FeedType(i) = "Energy"
+        oFeeds.IsFeedEdited(i) = True
+        Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+        File.WriteAllText(sFile, "<JALNENEX.FBM.Composites><Composite><Name>Mix</Name><Source/><Source_ID>C1</Source_ID><Mill_ID/><Independent_Working_Price/><Working_Price/>" &
+                          "<Feeds><Feed><Name>Corn</Name><Source/><Source_ID>Corn1</Source_ID><Mill_ID/><DM_Per>100</DM_Per></Feed></Feeds></Composite></JALNENEX.FBM.Composites>")
+        Using oImport As New TalriLio.frmImportComposites
+            oImport.GetType().GetProperty("SelectedMillID", AnyMember).SetValue(oImport, "M1")
+            oImport.Show()
+            CType(Field(oImport, "optXML"), RadioButton).Checked = True
+            Assert.Equal({"DialogForm[]"}, Answered(Sub() Invoke(oImport, "btnSelectFile_Click"), Sub(f) JobSetup.Reply(f, DialogResult.OK, sFile, "Open")))
+            Tick(CType(Field(oImport, "grdFeedsImported"), DataGridView), "Select")
+            Assert.True(CType(Field(oImport, "lnkMatchinFeed"), LinkLabel).Visible)
+            Assert.Equal({"frmMatchingFeeds[]"}, Answered(Sub() Invoke(oImport, "lnkMatchinFeed_LinkClicked", Nothing, Nothing), Sub(f)
+                Dim oGrid As DataGridView = CType(Field(f, "grdSelectedFeeds"), DataGridView)
+                For Each i In {1, 2} ' Mono's grid keeps its first current cell on the first move
+                    oGrid.CurrentCell = oGrid.Rows(0).Cells("MillID") ' which opens the row's combo of mills (EditOnEnter)
+                Next
+                CType(oGrid.EditingControl, ComboBox).SelectedIndex = 1
+                Invoke(f, "btnAccept_Click")
+            End Sub))
+            Assert.Empty(Answered(Sub() Invoke(oImport, "btnImport_Click")))
+        End Using
+        Dim oFeed As cCompositeFeed = Composites().FeedDetails(0)
+        Assert.Equal({"Corn", "M2"}, {oFeed.FeedName(0), oFeed.FeedMillID(0)})
     End Sub
 
     ' Ticks the row of a lookup that shows sName and accepts it.

@@ -654,6 +654,7 @@ Partial Public Class cFeed_Master
 
         Try
             With cInit.Database
+                bOpenConnectionSuccess = .OpenConnection()
                 sSelQuery = " SELECT * FROM Feeds WHERE Name =" & moGlobalGen.QuotedString(sFeedName, False) & " AND SOurceID= " & moGlobalGen.QuotedString(sSourceID, False)
                 oDataTableFeeds = .GetDataTableUsingDataReader(sSelQuery, msTable_Feeds)
                 If Not oDataTableFeeds Is Nothing Then

@@ -315,7 +315,7 @@ Partial Public Class cImportExportComposites
             For iMillID = 0 To moMill.NoOfMills - 1
                 ' Only the first default mill is taken; with none, msDefaultMill stays empty.
                 If moMill.IsMillSetAsDefault(iMillID) = True Then
-                    msDefaultMill = moMill.MillName(iMillID)
+                    msDefaultMill = moMill.MillID(iMillID)
                     Exit For
                 End If
             Next
@@ -332,10 +332,10 @@ Partial Public Class cImportExportComposites
 
         Try
             If muSourceOfImportExport = ImportExportData.XML Then
-                ' XML sources carry the mill name itself, so it is compared directly and no name
+                ' XML sources carry the mill ID itself, so it is compared directly and nothing
                 ' is returned.
                 For iIndex = 0 To moMill.NoOfMills - 1
-                    If moMill.MillName(iIndex) = sMillIDToValidate Then
+                    If moMill.MillID(iIndex) = sMillIDToValidate Then
                         bRetVal = True
                         Exit For
                     End If
@@ -346,12 +346,12 @@ Partial Public Class cImportExportComposites
                 ' default mill wins.
                 For iIndex = 0 To moMill.NoOfMills - 1
                     If moMill.IsMillSetAsDefault(iIndex) Then
-                        sMill = moMill.MillName(iIndex)
+                        sMill = moMill.MillID(iIndex)
                     End If
-                    ' Plant codes are compared trimmed, and the mill name, not the code, is
+                    ' Plant codes are compared trimmed, and the mill ID, not the code, is
                     ' returned.
                     If moMill.PlantCode(iIndex) = sMillIDToValidate.Trim Then
-                        sMillIDToReturn = moMill.MillName(iIndex)
+                        sMillIDToReturn = moMill.MillID(iIndex)
                         bRetVal = True
                         Exit For
                     End If
