@@ -30,7 +30,7 @@ Partial Public Class cFeed_UserFeedBank
         Dim sUpdateValues As String = ""
         Try
             Dim oFeed As cFeedChemicalComponent
-            ' The same iFeedIndex also selects FeedSourceId, FeedMillId and Me(iFeedIndex) below.
+            ' The same iFeedIndex also selects FeedSourceId, FeedMillId and FeedName(iFeedIndex) below.
             ' All four lookups must refer to the same feed, or the amounts would be saved under
             ' another feed's key.
             oFeed = FeedChemicalComponent(iFeedIndex)
@@ -151,7 +151,7 @@ Partial Public Class cFeed_UserFeedBank
                                          "GG_Opt_SafeMax= " & moGlobalGen.QuotedString(oFeed.Optimize_GG_Safe_Max, False) &
                                 " WHERE Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & " And  SourceID = " & _
                             moGlobalGen.QuotedString(FeedSourceId(iFeedIndex), False) & " And  FeedName = " & _
-                            moGlobalGen.QuotedString(Me(iFeedIndex), False) & " And  Mill_ID = " & moGlobalGen.QuotedString(FeedMillId(iFeedIndex), False)
+                            moGlobalGen.QuotedString(FeedName(iFeedIndex), False) & " And  Mill_ID = " & moGlobalGen.QuotedString(FeedMillId(iFeedIndex), False)
             Else
                 ' Same 48 values and order as the metric branch, each converted with
                 ' ConverionFor.ForOther before quoting. Any amount added to or removed from one
@@ -283,7 +283,7 @@ Partial Public Class cFeed_UserFeedBank
                                 moGlobalGen.QuotedString(ConvertValueToMetricUnit(oFeed.Optimize_GG_Safe_Max, ConverionFor.ForOther), False) &
                                 " WHERE Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & " And  SourceID = " & _
                                 moGlobalGen.QuotedString(FeedSourceId(iFeedIndex), False) & " And  FeedName = " & _
-                                moGlobalGen.QuotedString(Me(iFeedIndex), False) & " And  Mill_ID = " & moGlobalGen.QuotedString(FeedMillId(iFeedIndex), False)
+                                moGlobalGen.QuotedString(FeedName(iFeedIndex), False) & " And  Mill_ID = " & moGlobalGen.QuotedString(FeedMillId(iFeedIndex), False)
             End If
 
 
@@ -309,7 +309,7 @@ Partial Public Class cFeed_UserFeedBank
                                  "GS_Opt_Min, GS_Opt_Max, GS_Opt_SafeMin, GS_Opt_SafeMax ,  " &
                                  "GG_Opt_Min, GG_Opt_Max, GG_Opt_SafeMin, GG_Opt_SafeMax )   " &
                                  "VALUES ( " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & "," & moGlobalGen.QuotedString(FeedSourceId(iFeedIndex), False) & _
-                                   "," & moGlobalGen.QuotedString(FeedMillId(iFeedIndex), False) & "," & moGlobalGen.QuotedString(Me(iFeedIndex), False) & "," & _
+                                   "," & moGlobalGen.QuotedString(FeedMillId(iFeedIndex), False) & "," & moGlobalGen.QuotedString(FeedName(iFeedIndex), False) & "," & _
                                  moGlobalGen.QuotedString(0, False) & "," & moGlobalGen.QuotedString(0, False) & "," & _
                                  sInsertValues
             Else
@@ -320,7 +320,7 @@ Partial Public Class cFeed_UserFeedBank
                 sDefaultAmtSQL = " UPDATE Feeds_DefaultJalnenex Set  Source = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & _
                                  ", SourceID= " & moGlobalGen.QuotedString(FeedSourceId(iFeedIndex), False) & _
                                  ", Mill_ID = " & moGlobalGen.QuotedString(FeedMillId(iFeedIndex), False) & _
-                                 ", FeedName= " & moGlobalGen.QuotedString(Me(iFeedIndex), False) & _
+                                 ", FeedName= " & moGlobalGen.QuotedString(FeedName(iFeedIndex), False) & _
                                  ", MinCompAmt= " & moGlobalGen.QuotedString(0, False) & _
                                  ", MaxCompAmt= " & moGlobalGen.QuotedString(0, False) & "," & _
                                  sUpdateValues

@@ -49,7 +49,8 @@ Partial Public Class frmAddFeedsToMFB
          column1 = grdSelectedFeeds.Columns(lCol)
          With column1
             dgvButtonCell = New DataGridViewButtonCell
-            dgvButtonCell.FlatStyle = FlatStyle.Popup
+            ' Flat: Mono's button cell refuses Popup.
+            dgvButtonCell.FlatStyle = FlatStyle.Flat
             dgvButtonCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             SelectButtonfont = New Font(grdSelectedFeeds.Font, FontStyle.Bold)
             dgvButtonCell.Style.Font = SelectButtonfont
@@ -561,7 +562,7 @@ Partial Public Class frmAddFeedsToMFB
 
    ''' <summary>
    ''' Adds library feed iFeedIndex (library grid row iRowIndex) to the selected grid under the
-   ''' default mill. The Tags keep the library name, source ID and source, by which
+   ''' default mill. The Tags keep the library name, source ID and mill, by which
    ''' ValidateSelectedGrids finds the feed again; the same keys go into moFeedToGetFromFeedLibrary,
    ''' which limits the library read (Name, SourceID, Source) and which DeleteGridRow searches
    ''' (Name, Mill_ID, SourceID).
@@ -589,7 +590,7 @@ Partial Public Class frmAddFeedsToMFB
             .Cells(msCol_SourceID).Value = moFeedsFromLibrary.FeedSourceID(iFeedIndex)
             .Cells(msCol_SourceID).Tag = moFeedsFromLibrary.FeedSourceID(iFeedIndex)
             If msDefaultMill <> "" Then .Cells(msCol_MillID).Value = msDefaultMill
-            .Cells(msCol_MillID).Tag = moFeedsFromLibrary.FeedSource(iFeedIndex)
+            .Cells(msCol_MillID).Tag = moFeedsFromLibrary.FeedMillID(iFeedIndex)
             .Cells(msCol_FeedIndex).Value = iFeedIndex
             .Cells("FeedLibraryIndex").Value = iRowIndex
             .Cells(msCol_FeedSource).Value = moFeedsFromLibrary.FeedSource(iFeedIndex)

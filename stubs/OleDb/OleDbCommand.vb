@@ -140,6 +140,7 @@ Namespace Global.System.Data.OleDb
         Private moReader As SqliteDataReader
         Private moCommand As SqliteCommand
         Private muBehavior As CommandBehavior
+        Private masNames() As String
 
         Friend Sub New(ByVal oReader As SqliteDataReader, ByVal oCommand As SqliteCommand, ByVal uBehavior As CommandBehavior)
             moReader = oReader
@@ -184,7 +185,18 @@ Namespace Global.System.Data.OleDb
             oSchema.Columns("DataType").ReadOnly = False
             oSchema.Columns("IsKey").ReadOnly = False
             oSchema.Columns("IsUnique").ReadOnly = False
+            oSchema.Columns("ColumnName").ReadOnly = False
+            oSchema.Columns("AllowDBNull").ReadOnly = False
             For Each oRow As DataRow In oSchema.Rows
+                oRow("ColumnName") = GetName(CInt(oRow("ColumnOrdinal")))
+                ' As Jet, only a column declared NOT NULL refuses nulls (SQLite says so of key columns too).
+                If (muBehavior And CommandBehavior.KeyInfo) = 0 AndAlso Not CBool(oRow("AllowDBNull")) AndAlso Not oRow.IsNull("BaseTableName") Then
+                    Using oCommand As New SqliteCommand("SELECT COUNT(*) FROM pragma_table_info(@p0) WHERE name = @p1 COLLATE NOCASE AND [notnull] = 1", moCommand.Connection)
+                        oCommand.Parameters.AddWithValue("@p0", oRow("BaseTableName"))
+                        oCommand.Parameters.AddWithValue("@p1", oRow("BaseColumnName"))
+                        oRow("AllowDBNull") = CLng(oCommand.ExecuteScalar()) = 0
+                    End Using
+                End If
                 oRow("DataType") = GetFieldType(CInt(oRow("ColumnOrdinal")))
                 If (muBehavior And CommandBehavior.KeyInfo) = 0 Then oRow("IsKey") = False : oRow("IsUnique") = False
             Next
@@ -259,7 +271,23 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Overrides Function GetName(ByVal i As Integer) As String
-            Return moReader.GetName(i)
+            Return Names()(i)
+        End Function
+
+        ' As Jet names them: a name two columns of a join share is given with its table (Feeds.FeedName).
+        Private Function Names() As String()
+            If masNames Is Nothing Then
+                Dim asNames() As String = Enumerable.Range(0, moReader.FieldCount).Select(Function(i) moReader.GetName(i)).ToArray()
+                Dim oSchema As DataTable = Nothing
+                masNames = asNames.ToArray()
+                For i As Integer = 0 To asNames.Length - 1
+                    If asNames.Count(Function(s) String.Equals(s, asNames(i), StringComparison.OrdinalIgnoreCase)) > 1 Then
+                        If oSchema Is Nothing Then oSchema = moReader.GetSchemaTable()
+                        masNames(i) = oSchema.Rows(i)("BaseTableName") & "." & asNames(i)
+                    End If
+                Next
+            End If
+            Return masNames
         End Function
 
         Public Overrides Function GetOrdinal(ByVal sName As String) As Integer
