@@ -22,12 +22,6 @@ Public Class FeedbankFormsTests
         Query("UPDATE Feeds SET Price_LastUpdateDate = LastUpdateDate, JALNENEX_CreateDate = LastUpdateDate")
     End Sub
 
-    Private Shared Function Query(ByVal sSql As String) As Object
-        Assert.True(cInit.Database.OpenConnection(), cInit.Database.ErrorMsg)
-        Query = cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSql)
-        cInit.Database.CloseConnection()
-    End Function
-
     ' Ticks mill M1 and every feed type ("All"), then searches.
     Private Shared Sub Search(ByVal oForm As Form)
         Dim oMills As CheckedListBox = CType(Field(oForm, "chklistMill"), CheckedListBox), oTypes As CheckedListBox = CType(Field(oForm, "chklistFeedtype"), CheckedListBox)

@@ -52,6 +52,28 @@ Friend Module JobSetup
         aoAll.OfType(Of Button).First(Function(b) If(sButton IsNot Nothing, b.Text.Replace("&", "") = sButton, b.DialogResult = eResult OrElse String.Equals(b.Text.Replace("&", ""), eResult.ToString, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(b.Name, "btn" & eResult.ToString, StringComparison.OrdinalIgnoreCase))).PerformClick()
     End Sub
 
+    ' Clicks a grid cell's content as a user's click does: the cell made current, then its content clicked.
+    Friend Sub Click(ByVal oCell As DataGridViewCell)
+        oCell.DataGridView.CurrentCell = oCell
+        GetType(DataGridView).GetMethod("OnCellContentClick", AnyMember).Invoke(oCell.DataGridView, {New DataGridViewCellEventArgs(oCell.ColumnIndex, oCell.RowIndex)})
+    End Sub
+
+    ' Mill M1 added as the default mill; sName, if given, is its name.
+    Friend Sub AddDefaultMill(Optional ByVal sName As String = Nothing)
+        Dim oMill As New cMill, i As Integer
+        Assert.True(oMill.AddMill(i, "M1"), oMill.ErrorMessage)
+        oMill.IsMillSetAsDefault(i) = True
+        If sName IsNot Nothing Then oMill.MillName(i) = sName
+        Assert.True(oMill.SaveMills(), oMill.ErrorMessage)
+    End Sub
+
+    ' A single value read from the master.
+    Friend Function Query(ByVal sSql As String) As Object
+        Assert.True(cInit.Database.OpenConnection(), cInit.Database.ErrorMsg)
+        Query = cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSql)
+        cInit.Database.CloseConnection()
+    End Function
+
     Friend Function AllControls(ByVal oParent As Control) As IEnumerable(Of Control)
         Return oParent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function

@@ -9,10 +9,8 @@ Public Class JobsFeedbankTests
 
     Public Sub New()
         StartJobs()
-        Dim oMill As New cMill, oFeeds As New cFeed_Master, i As Integer
-        Assert.True(oMill.AddMill(i, "M1"), oMill.ErrorMessage)
-        oMill.IsMillSetAsDefault(i) = True
-        Assert.True(oMill.SaveMills(), oMill.ErrorMessage)
+        AddDefaultMill()
+        Dim oFeeds As New cFeed_Master, i As Integer
         oFeeds.AddFeed(i, "Corn", "C1", "M1")
         oFeeds.FeedType(i) = "Energy"
         oFeeds.FeedChemicalComponent(i).General_DM = 80
@@ -20,24 +18,12 @@ Public Class JobsFeedbankTests
         Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
     End Sub
 
-    Private Shared Function Query(ByVal sSql As String) As Object
-        Assert.True(cInit.Database.OpenConnection(), cInit.Database.ErrorMsg)
-        Query = cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSql)
-        cInit.Database.CloseConnection()
-    End Function
-
     ' A user feedbank sName made from the template, as the user feedbank form makes one; returns its file.
     Private Shared Function MakeFeedbank(ByVal sName As String) As String
         Dim oFeedbank As New cFeedbank, i As Integer
         Assert.True(oFeedbank.CreateFeedbank(i, sName), oFeedbank.ErrorMessage)
         Return oFeedbank.FeedbankPath(i - 1)
     End Function
-
-    ' Clicks a grid cell's content as a user's click does: the cell made current, then its content clicked.
-    Private Shared Sub Click(ByVal oGrid As DataGridView, ByVal iRow As Integer, ByVal sCol As String)
-        oGrid.CurrentCell = oGrid.Rows(iRow).Cells(sCol)
-        GetType(DataGridView).GetMethod("OnCellContentClick", AnyMember).Invoke(oGrid, {New DataGridViewCellEventArgs(oGrid.CurrentCell.ColumnIndex, iRow)})
-    End Sub
 
     ' Job 6: a library feedbank holding feed Barley is picked, Barley selected and added to the master.
     <Fact>
@@ -59,7 +45,7 @@ Public Class JobsFeedbankTests
             Assert.Empty(Answered(Sub() CType(Field(oForm, "cmbFeedType"), ComboBox).SelectedIndex = 0))
             Dim oGrid As DataGridView = CType(Field(oForm, "grdFeedLibrary"), DataGridView)
             Assert.Equal("Barley", oGrid.Rows(0).Cells("FeedName").Value)
-            Click(oGrid, 0, "Select")
+            Click(oGrid.Rows(0).Cells("Select"))
             Assert.Empty(Answered(Sub() CType(Field(oForm, "btnImport"), Button).PerformClick()))
         End Using
         Assert.Equal({"M1", "12"}, {CStr(Query("SELECT Mill_ID FROM Feeds WHERE Name='Barley'")), CStr(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Barley'"))})
@@ -74,7 +60,7 @@ Public Class JobsFeedbankTests
             CType(Field(oForm, "mnuNewFeedList"), ToolStripItem).PerformClick()
             CType(Field(oForm, "cboFeedTypes"), ComboBox).SelectedIndex = 0
             Dim oGrid As DataGridView = CType(Field(oForm, "grdMasterFeedbank"), DataGridView)
-            Click(oGrid, 0, "Select")
+            Click(oGrid.Rows(0).Cells("Select"))
             oGrid.Rows(0).Cells("Select").Value = True
             CType(Field(oForm, "btnAddFeedToFeedList"), Button).PerformClick()
             Assert.Equal({"DialogForm[]"}, Answered(Sub() CType(Field(oForm, "btnAccept"), Button).PerformClick(), Sub(f) Reply(f, DialogResult.OK, sList, "Save")))

@@ -10,11 +10,8 @@ Public Class JobsFeedsTests
 
     Public Sub New()
         StartJobs()
-        Dim oMill As New cMill, oFeeds As New cFeed_Master, i As Integer
-        Assert.True(oMill.AddMill(i, "M1"), oMill.ErrorMessage)
-        oMill.IsMillSetAsDefault(i) = True
-        oMill.MillName(i) = "Main" ' a name apart from its ID: composite files name mills by ID
-        Assert.True(oMill.SaveMills(), oMill.ErrorMessage)
+        AddDefaultMill("Main") ' a name apart from its ID: composite files name mills by ID
+        Dim oFeeds As New cFeed_Master, i As Integer
         For Each sFeed As String In {"Corn", "Soy"}
             oFeeds.AddFeed(i, sFeed, sFeed & "1", "M1")
             oFeeds.FeedType(i) = "Energy"
@@ -54,8 +51,7 @@ Public Class JobsFeedsTests
     ' Ticks each row's check box in column sCol as a user's click does: the cell made current, then its content clicked.
     Private Shared Sub Tick(ByVal oGrid As DataGridView, ByVal sCol As String)
         For Each oRow As DataGridViewRow In oGrid.Rows
-            oGrid.CurrentCell = oRow.Cells(sCol)
-            GetType(DataGridView).GetMethod("OnCellContentClick", AnyMember).Invoke(oGrid, {New DataGridViewCellEventArgs(oGrid.CurrentCell.ColumnIndex, oRow.Index)})
+            Click(oRow.Cells(sCol))
         Next
     End Sub
 

@@ -10,10 +10,8 @@ Public Class JobsImportTests
 
     Public Sub New()
         StartJobs()
-        Dim oMill As New cMill, oFeeds As New cFeed_Master, i As Integer
-        Assert.True(oMill.AddMill(i, "M1"), oMill.ErrorMessage)
-        oMill.IsMillSetAsDefault(i) = True
-        Assert.True(oMill.SaveMills(), oMill.ErrorMessage)
+        AddDefaultMill()
+        Dim oFeeds As New cFeed_Master, i As Integer
         For Each sFeed As String In {"Corn", "Soy"}
             oFeeds.AddFeed(i, sFeed, "S" & sFeed, "M1")
             oFeeds.FeedType(i) = "Energy"
@@ -30,19 +28,13 @@ Public Class JobsImportTests
         Assert.True(Master.GetFeedDetails(), Master.ErrorMessage)
     End Function
 
-    ' Ticks a grid's check box cell as a user's click does and lets the form's handler see it.
-    Private Shared Sub Tick(ByVal oGrid As DataGridView, ByVal iRow As Integer, ByVal iCol As Integer)
-        oGrid.CurrentCell = oGrid.Rows(iRow).Cells(iCol)
-        GetType(DataGridView).GetMethod("OnCellContentClick", AnyMember).Invoke(oGrid, {New DataGridViewCellEventArgs(iCol, iRow)})
-    End Sub
-
     ' Picks mill M1 in frmImportData's mill list, which adds its column (6) to the grid, and ticks the first feed there.
     Private Shared Function AddMillM1(ByVal oForm As Form) As DataGridView
         Dim oMills As CheckedListBox = Field(oForm, "chklstMills")
         oMills.SetItemChecked(oMills.Items.IndexOf("M1"), True)
         oMills.SelectedItem = "M1"
         AddMillM1 = Field(oForm, "grdFeedsImported")
-        Tick(AddMillM1, 1, 6)
+        Click(AddMillM1.Rows(1).Cells(6))
     End Function
 
     ' Job 7: an XML file of Corn (matching master Corn by its code) and Wheat (matching none) imported at mill M1
@@ -70,7 +62,7 @@ Public Class JobsImportTests
                         Invoke(f, "btnAccept_Click")
                     End If
                 End Sub))
-            Tick(oGrid, 2, 6)
+            Click(oGrid(6, 2))
             Assert.Empty(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
         End Using
         Dim oMaster As cFeed_Master = Master()
@@ -105,7 +97,7 @@ Public Class JobsImportTests
             Assert.Empty(Answered(Sub() Invoke(oForm, "btnLoad_Click")))
             Dim oGrid As DataGridView = Field(oForm, "grdFeedPriceImported")
             Assert.Equal(2, oGrid.RowCount)
-            Tick(oGrid, 1, 3)
+            Click(oGrid(3, 1))
             Assert.Empty(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
         End Using
         Dim oMaster As cFeed_Master = Master()

@@ -35,12 +35,6 @@ Public Class LanriVexTests
         cInit.Database.CloseConnection()
     End Sub
 
-    Private Function Query(ByVal sSql As String) As Object
-        Assert.True(cInit.Database.OpenConnection(), cInit.Database.ErrorMsg)
-        Query = cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSql)
-        cInit.Database.CloseConnection()
-    End Function
-
     ' Imported prices go to per 1000 kg in metric, per 2000 lb in English units.
     <Fact>
     Public Sub ConvertPrice_FollowsPricingUnitAndProgramUnit()
