@@ -1045,7 +1045,7 @@ Public Class cIngredientImportExport
         Try
             mbFirstLog = True
             For iIngIndex As Integer = 0 To miNoOfIngredients - 1
-                Call WriteDataToFile(iIngIndex)
+                Call WriteDataToFile(iIngIndex, sFileFullPath)
             Next
             bReturn = True
         Catch ex As Exception
@@ -1363,17 +1363,15 @@ Public Class cIngredientImportExport
     End Function
 
 
-    Private Function WriteDataToFile(ByVal iIngIndex As Integer) As Boolean
+    Private Function WriteDataToFile(ByVal iIngIndex As Integer, ByVal sWriteFilepath As String) As Boolean
         Dim ofsCurrFile As IO.FileStream = Nothing
         Dim oswWriteFile As IO.StreamWriter = Nothing
-        Dim sWriteFilepath As String = ""
         Dim oWriteIng As System.Text.StringBuilder = Nothing
         Dim oNutPart As System.Text.StringBuilder = Nothing
         Dim bValid As Boolean = False
         Dim iNutrientIndex As Integer
         Try
-            If msFilePath <> "" Then
-                sWriteFilepath = msFilePath
+            If sWriteFilepath <> "" Then
                 bValid = ValidateFile(True, sWriteFilepath)
                 If bValid = True Then
                     ' mbFirstLog is shared with the log, so the first ingredient truncates the

@@ -268,7 +268,7 @@ Public Class cImportFeedAnalysis
     ''' Loads the file named by FileToImport into the imported feed list and the display table. An
     ''' .xml file is read as Standard_XML_Data; any other file must be an .jalnenex_fa export with root
     ''' JALNENEX_Cattle_Feeds. Returns False and sets ErrorMessage when the name is blank, the file is
-    ''' missing, the extension is wrong, or reading fails.
+    ''' missing, the extension or root is wrong, or reading fails.
     ''' </summary>
     Public Function LoadAnalysisFile() As Boolean
         Dim bReturnValue As Boolean = False
@@ -550,6 +550,8 @@ Public Class cImportFeedAnalysis
                             ' Feed element; NoOfImportedFeeds is then 0.
                             bReturnValue = True
 
+                        Else
+                            msErrorMessage = GetLangString(180) & msFileToImport
                         End If
                     End If
                 End If
@@ -2781,6 +2783,7 @@ Public Class cImportFeedAnalysis
             End If
         Catch ex As Exception
             bReturnValue = False
+            msErrorMessage = GetLangString(180) & msFileToImport
             moException.HandleException(ex)
         Finally
             uImportedFeed = Nothing

@@ -209,7 +209,8 @@ Partial Public Class C_ExpressionSolving
                 sTempMessage = GetLangString(90)
                 RaiseEvent ShowProcessingStatus(sTempMessage)
 
-                sVariableName = muaVariableDetails(iCounter).sVariableName
+                ' A blank that AllowBlankSpaces takes into the token is not part of the name.
+                sVariableName = Trim(muaVariableDetails(iCounter).sVariableName)
                 sVariableValue = muaVariableDetails(iCounter).sValueFromUser
 
                 ' Only variables with no stored value are asked for. One filled earlier, by the

@@ -1,5 +1,5 @@
 ' Stand-in for ComponentOne C1.Win.C1Preview (the C1PrintPreviewControl of frmReport): a panel
-' with the file tool strip on top and the document's text below it, read-only.
+' with the file tool strip on top and the document's text below it, read-only; Print prints it.
 Imports System.ComponentModel
 Imports C1.C1Preview
 
@@ -85,6 +85,8 @@ Namespace C1.Win.C1Preview
             ToolBars.File.ToolStrip.Dock = DockStyle.Top
             Controls.Add(moText)
             Controls.Add(ToolBars.File.ToolStrip)
+            ' Print prints the shown document on the default printer, as the report's own print call does.
+            AddHandler ToolBars.File.Print.Click, Sub() If TypeOf moDocument Is C1PrintDocument Then CType(moDocument, C1PrintDocument).Print(New Printing.PrinterSettings)
         End Sub
 
         ' The shown document; setting it shows its text.
