@@ -598,8 +598,9 @@ Partial Class frmReportSetup
     End Sub
 
     Private Sub txtReportType_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtReportType.Validating
-        ' An empty name skips the uniqueness check, so focus can leave a blank box.
-        If Me.txtReportType.Text <> "" Then
+        ' Only a new report's type is checked; an empty name skips the uniqueness check, so focus
+        ' can leave a blank box.
+        If mbNewReport AndAlso Me.txtReportType.Text <> "" Then
             If ValidateReportType() = True Then
                 CtrlStatus_MasterTemplateGeneralTab(True)
             Else

@@ -584,9 +584,10 @@ Partial Public Class frmReportSetup
     End Sub
 
     Private Sub txtReportType_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtReportType.Validating
-        ' An empty report type skips the check. A failed ValidateReportType cancels the event,
-        ' which keeps focus in the box until the message is dismissed.
-        If Not txtReportType.Text = "" Then
+        ' Only a new report's type is checked; an empty one skips the check. A failed
+        ' ValidateReportType cancels the event, which keeps focus in the box until the message is
+        ' dismissed.
+        If mbNewReport AndAlso Not txtReportType.Text = "" Then
             If ValidateReportType() Then
                 CtrlStatus_MasterTemplateGeneralTab(True)
             Else

@@ -352,7 +352,9 @@ Partial Public Class frmReportSetup
     Private Sub txtSequenceNo_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtSequenceNo.Validating
 
         ' Cancelling keeps focus in the box until a value is entered. SaveSection rejects a zero
-        ' value separately.
+        ' value separately. Mono validates hidden controls too when the form closes; a hidden box
+        ' is never left.
+        If Not txtSequenceNo.Visible Then Exit Sub
         If Me.txtSequenceNo.Text <> "" Then
             mnSeqNo = CSng(txtSequenceNo.Text)
         Else
