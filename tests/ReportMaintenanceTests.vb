@@ -74,4 +74,14 @@ Public Class ReportMaintenanceTests
         Assert.Equal({"frmReportSetup[]", "frmReportNameLookUp[]"}, Answered(Sub() Assert.True(oReport.ShowMaintenance(), oReport.ErrorMessage), Edit("1")))
         Assert.Equal("Edited title||1|Edited section", Run(msSaved))
     End Sub
+
+    ' Start-up's check of the report database (CheckSSIReportData) on one without DBInfo: the table its transaction
+    ' makes is committed before the upgrade's own connections write the version into it.
+    <Fact>
+    Public Sub DBCheck_UpgradesDatabaseWithoutDBInfo()
+        File.Copy(Path.Combine(Application.StartupPath, "Database", "JALNENEXReportSetup.mdb"), msDb)
+        Run("DROP TABLE DBInfo")
+        Assert.False(New ElsaNix.cDBCheck With {.ClientDatabasePath = msDb, .MasterDatabasePath = msDb}.ValidReportDataVersion("1.0"))
+        Assert.Equal("9.0", Run("SELECT DBValue FROM DBInfo WHERE DBKey = 'DBVersion'"))
+    End Sub
 End Class

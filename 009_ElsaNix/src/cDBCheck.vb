@@ -728,6 +728,11 @@ ErrHandler:
 
                             End If
 
+                            ' The table made and the version read are committed before the upgrade,
+                            ' whose steps open connections of their own.
+                            .CommitTrans()
+                            .CloseConnection()
+
                             If bSuccess Then
 
                                 ' The schema upgrade runs only when the client DBVersion is below
