@@ -10,7 +10,7 @@ Public Class LanguageTests
     <Theory>
     <InlineData("GENUT", 23, "Color Settings", 194, "For Import")>
     <InlineData("AMTSAPP", 100, "All", 1080, "Country")>
-    <InlineData("AMTSDLL", 28, "General", 339, "Please provide a valid file name and path.")>
+    <InlineData("AMTSDLL", 28, "General", 345, "Error while reading or saving the user's permissions.")>
     <InlineData("DBModify", 1, "Database Modify", 140, "No")>
     <InlineData("EXSOL", 103, "Division by zero.", 126, "does not start with a valid character.")>
     <InlineData("SSIREPT", 51, "Report Setup", 430, "Tabloid")>
