@@ -8,7 +8,7 @@ Public Class SmallFaultsTests
     Private ReadOnly msDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "sf" & Guid.NewGuid().ToString("N"))).FullName
 
     ' Master Corn (source SCorn, mill M1) imported from an XF1 file with nutrient 1 at 6 and 2 at 3, its CP (1) mapped
-    ' by the formula "N1 + N2".
+    ' by the formula "N1 * 0.5 + N2" (6 * 0.5 + 3).
     <Fact>
     Public Sub FeedImport_MappingFormulaWithBlanksSolved()
         StartJobs()
@@ -19,14 +19,14 @@ Public Class SmallFaultsTests
         oFeeds.IsFeedEdited(i) = True
         Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
         File.WriteAllLines(Path.Combine(msDir, "feeds.TXT"), {"BIM1   " & "SCorn".PadLeft(8) & "Corn".PadRight(36) & "    0.5000      1.0000  2" & Space(8) & "20240115  3 ", "IN  1      6.0000", "IN  2      3.0000", "EI"})
-        File.WriteAllLines(Path.Combine(msDir, "map.FBM"), {"CP|1|%|N1 + N2|" & mGlobal.GetLangString(29), "SP|2|%|*1|" & mGlobal.GetLangString(29)})
+        File.WriteAllLines(Path.Combine(msDir, "map.FBM"), {"CP|1|%|N1 * 0.5 + N2|" & mGlobal.GetLangString(29), "SP|2|%|*1|" & mGlobal.GetLangString(29)})
         ' As frmImportData runs it: the file loaded, Corn sent to mill M1, then mapped and saved.
         Dim oImport As New cImportExportFeeds With {.FileNameToImport = "feeds.TXT", .FilePathToImport = msDir, .ImportDataSource = mGlobal.ImportExportData.XF1}
         Assert.True(oImport.ImportFeeds(), oImport.ErrorMessage)
         Assert.True(oImport.AddMillToTransferFeed(0, "M1", False))
         oImport.MappingFileName = Path.Combine(msDir, "map.FBM")
         Assert.True(oImport.MapBrillComponentsToJALNENEXAndImport(), oImport.ErrorMessage)
-        Assert.Equal({9.0, 3.0}, {CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Corn'")), CDbl(Query("SELECT SP FROM Feeds_Data_1 WHERE Name='Corn'"))})
+        Assert.Equal({6.0, 3.0}, {CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Corn'")), CDbl(Query("SELECT SP FROM Feeds_Data_1 WHERE Name='Corn'"))})
     End Sub
 
     ' An imported XF1 ingredient exported to the path given to ExportXF1, with FilePath left at the import's folder.

@@ -68,7 +68,7 @@ Public Class cUserSecurity
         Try
             Dim oRow As DataRow = GetUserRow(GetUsersTable())
             If oRow Is Nothing Then
-                msErrorMsg = GetLangString(344)
+                msErrorMsg = GetLangString(27)
             Else
                 sPermissions = "" & oRow.Item(msField_Permissions)
                 For iIndex = 0 To UBound(miPermissions)
@@ -94,7 +94,7 @@ Public Class cUserSecurity
             Dim oUsers As DataTable = GetUsersTable()
             Dim oRow As DataRow = GetUserRow(oUsers)
             If oRow Is Nothing Then
-                msErrorMsg = GetLangString(344)
+                msErrorMsg = GetLangString(27)
             Else
                 For Each iPermission As Integer In miPermissions
                     sPermissions &= CStr(iPermission)

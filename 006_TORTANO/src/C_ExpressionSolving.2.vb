@@ -326,7 +326,10 @@ Partial Public Class C_ExpressionSolving
                         AddToExpTokensArray(lsPreviousToken, ms_MATHOPERATOR)
 
                     Case Else
-                        If InStr(msCharSetVariableName, lsCharacter) > 0 Then
+                        ' A blank that AllowBlankSpaces lets through belongs to a name only after
+                        ' the name has begun: before a name or a number it starts none.
+                        If lsCharacter = " " And Not lsValueEntered Then
+                        ElseIf InStr(msCharSetVariableName, lsCharacter) > 0 Then
                             If Not lsValueEntered Then
 
                                 lbIsFunctionAtStartOfString = False
