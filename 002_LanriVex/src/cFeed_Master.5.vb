@@ -422,11 +422,14 @@ Partial Public Class cFeed_Master
                 If mbGetChemicalComponentValue = True Then 'BUG 1837
                     Dim iTotalChemicalCompCount As Integer = 16
                     If moFeed_Data3 Is Nothing = False Then
-                        ' Assumes the first three columns of Feeds_Data_3 are name, source and
-                        ' mill, in that order.
+                        ' Assumes the first three columns of Feeds_Data_3 and Default_Jalnenex
+                        ' are name, source and mill, in that order.
                         moFeed_Data3.Columns.Item(0).ColumnName = msFeedName
                         moFeed_Data3.Columns.Item(1).ColumnName = msSourceID
                         moFeed_Data3.Columns.Item(2).ColumnName = msMill_ID
+                        moFeed_DefaultJalnenex.Columns.Item(0).ColumnName = msFeedName
+                        moFeed_DefaultJalnenex.Columns.Item(1).ColumnName = msSourceID
+                        moFeed_DefaultJalnenex.Columns.Item(2).ColumnName = msMill_ID
 
                     End If
 
@@ -436,6 +439,8 @@ Partial Public Class cFeed_Master
                 bReturnStatus = AssignFeedFromFBMToStructure()
 
             End If
+            ' The steps above handle their own exceptions, so a failure there sets no message.
+            If Not bReturnStatus AndAlso msErrorMessage = "" Then msErrorMessage = GetLangString(m_ErrorGettingFeeds)
 
         Catch ex As Exception
             msErrorMessage = GetLangString(m_ErrorGettingFeeds)

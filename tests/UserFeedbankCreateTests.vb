@@ -1,0 +1,60 @@
+Imports System.IO
+Imports Xunit
+Imports LanriVex
+
+' Issue 28: a user feedbank filled from its saved feed list, through its forms on JobSetup's start-up.
+Public Class UserFeedbankCreateTests
+    Public Sub New()
+        StartJobs()
+    End Sub
+
+    ' Issue 28: a feed list of two master feeds made in frmFeeedList, set on a feedbank in its settings (from
+    ' frmUserFeedbank's settings button), then the feedbank filled from it ("Saved Feed List", Save).
+    <Fact>
+    Public Sub UserFeedbank_FilledFromSavedFeedList()
+        Dim oFeedbank As New cFeedbank, oFeeds As New cFeed_Master, i As Integer
+        Dim sList As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dat")
+        AddDefaultMill()
+        For Each sFeed As String In {"Corn", "Soy"}
+            oFeeds.AddFeed(i, sFeed, sFeed & "1", "M1")
+            oFeeds.FeedType(i) = "Energy"
+            oFeeds.FeedChemicalComponent(i).General_DM = 90
+            oFeeds.IsFeedEdited(i) = True
+        Next
+        Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+        Assert.True(oFeedbank.CreateFeedbank(i, "Farm"), oFeedbank.ErrorMessage)
+        Using oForm As New TalriLio.frmFeeedList
+            oForm.Show()
+            CType(Field(oForm, "mnuNewFeedList"), ToolStripItem).PerformClick()
+            CType(Field(oForm, "cboFeedTypes"), ComboBox).SelectedIndex = 0
+            Dim oGrid As DataGridView = CType(Field(oForm, "grdMasterFeedbank"), DataGridView)
+            For Each oRow As DataGridViewRow In oGrid.Rows
+                Click(oRow.Cells("Select"))
+                oRow.Cells("Select").Value = True
+            Next
+            CType(Field(oForm, "btnAddFeedToFeedList"), Button).PerformClick()
+            Assert.Equal({"DialogForm[]"}, Answered(Sub() CType(Field(oForm, "btnAccept"), Button).PerformClick(), Sub(f) Reply(f, DialogResult.OK, sList, "Save")))
+        End Using
+        Using oForm As New TalriLio.frmUserFeedbank
+            oForm.Show()
+            Dim oBanks As CheckedListBox = CType(Field(oForm, "chkFeedbanks"), CheckedListBox)
+            oBanks.SetItemChecked(oBanks.Items.IndexOf("Farm"), True)
+            ' In the settings the list is picked in the file dialog and accepted; the form's list is then read anew,
+            ' unchecked, and the feedbank is checked again.
+            Dim oAnswer As Action(Of Form) = Sub(f)
+                                                 If TypeOf f Is TalriLio.frmEditFeedbankSettings Then
+                                                     CType(Field(f, "btnSelectSetup"), Button).PerformClick()
+                                                     CType(Field(f, "btnAccept"), Button).PerformClick()
+                                                 Else
+                                                     Reply(f, DialogResult.OK, sList, "Open")
+                                                 End If
+                                             End Sub
+            Assert.Equal({"frmEditFeedbankSettings[]", "DialogForm[]"}, Answered(Sub() CType(Field(oForm, "btnOpenFeedbankSettings"), Button).PerformClick(), oAnswer))
+            oBanks.SetItemChecked(oBanks.Items.IndexOf("Farm"), True)
+            CType(Field(oForm, "optFeedList"), RadioButton).Checked = True
+            Assert.Equal({"MessageBoxForm[Feed list saved.]"}, Answered(Sub() CType(Field(oForm, "btnSave"), Button).PerformClick()))
+        End Using
+        cInit.Database.MDBPath = oFeedbank.FeedbankPath(i - 1)
+        Assert.Equal(2L, CLng(Query("SELECT COUNT(*) FROM Feeds WHERE FeedName IN ('Corn', 'Soy')")))
+    End Sub
+End Class
