@@ -2,10 +2,39 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issue 28: a user feedbank filled from its saved feed list, through its forms on JobSetup's start-up.
+' Issues 27 and 28: a user feedbank created from the main menu, and one filled from its saved feed list, each
+' through its forms on JobSetup's start-up.
 Public Class UserFeedbankCreateTests
     Public Sub New()
         StartJobs()
+    End Sub
+
+    ' Issue 27: "Create JALNENEX User's Feedbank" asks for a name, creates the feedbank and opens frmUserFeedbank;
+    ' a name that exists is refused with the class's message.
+    <Fact>
+    Public Sub CreateUserFeedbank_FromMainMenu()
+        Using oMain As New TalriLio.frmMainScreen
+            oMain.Show()
+            Dim oCreate As ToolStripItem = CType(CType(oMain.MainMenuStrip.Items(1), ToolStripMenuItem).DropDownItems(1), ToolStripMenuItem).DropDownItems(0)
+            Assert.Equal("Create JALNENEX User's Feedbank", oCreate.Text)
+            Dim asForms As New List(Of String), asListed As New List(Of String)
+            ' Each name typed in the input box; the user feedbank form's list is read as it opens.
+            For Each sName As String In {"North", "South", "North"}
+                Dim oAnswer As Action(Of Form) = Sub(f)
+                                                     If TypeOf f Is TalriLio.frmUserFeedbank Then
+                                                         asListed.Add(String.Join(",", CType(Field(f, "chkFeedbanks"), CheckedListBox).Items.Cast(Of String)))
+                                                     ElseIf TypeOf f Is TalriLio.frmInputBoxDialog Then
+                                                         Reply(f, DialogResult.OK, sName)
+                                                     End If
+                                                 End Sub
+                asForms.AddRange(Answered(Sub() oCreate.PerformClick(), oAnswer))
+            Next
+            Assert.Equal({"frmInputBoxDialog[]", "frmUserFeedbank[]", "frmInputBoxDialog[]", "frmUserFeedbank[]", "frmInputBoxDialog[]", "MessageBoxForm[The feedbank already exists.]"}, asForms)
+            Assert.Equal({"North", "North,South"}, asListed)
+        End Using
+        For Each sName As String In {"North", "South"}
+            Assert.True(File.Exists(CStr(Query("SELECT Feedbank_Path FROM UserFeedbankDetails WHERE Feedbank_Name='" & sName & "'"))), sName)
+        Next
     End Sub
 
     ' Issue 28: a feed list of two master feeds made in frmFeeedList, set on a feedbank in its settings (from

@@ -61,7 +61,7 @@ Public Class frmMainScreen
             AddMenuItem(oChild.DropDownItems, 232, JALNENEXUserSecurity.Menu_ImportAnalysis, AddressOf ShowImportAnalysis)
             AddMenuItem(oChild.DropDownItems, 1, JALNENEXUserSecurity.Menu_SingleMillImportPriceCSv, Sub() ShowForm(New frmSingleMillImportPriceCSV))
             oChild = AddMenuItem(oParent.DropDownItems, 233, JALNENEXUserSecurity.Menu_UserFeedbank, Nothing)
-            AddMenuItem(oChild.DropDownItems, 234, JALNENEXUserSecurity.Menu_CreateJALNENEXUserFeedbank, Sub() ShowForm(New frmUserFeedbank))
+            AddMenuItem(oChild.DropDownItems, 234, JALNENEXUserSecurity.Menu_CreateJALNENEXUserFeedbank, AddressOf CreateUserFeedbank)
             AddMenuItem(oChild.DropDownItems, 235, JALNENEXUserSecurity.Menu_CreateFeedList, Sub() ShowForm(New frmFeeedList))
             AddMenuItem(oChild.DropDownItems, 236, JALNENEXUserSecurity.Menu_UpdateJALNENEXUserFeedbank, Sub() ShowForm(New frmUserFeedbank))
             AddMenuItem(oChild.DropDownItems, 319, JALNENEXUserSecurity.Menu_EmailUserFeedbank, Sub() ShowFormWithProperties(New frmEmailFeedbank))
@@ -137,6 +137,29 @@ Public Class frmMainScreen
         RestoreFormLastStatus()
         My.Forms.frmMasterFeedbank.ShowDialog()
         My.Forms.frmMasterFeedbank = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Asks for the new feedbank's name, makes its file from the default user feedbank, then opens
+    ''' the user feedbank form to fill it. A cancelled dialog makes nothing.
+    ''' </summary>
+    Private Sub CreateUserFeedbank()
+        Dim ofrmInputBox As New frmInputBoxDialog
+        Dim oFeedbank As New LanriVex.cFeedbank
+        Dim sFeedbankName As String
+        Dim iFeedbankIndex As Integer
+        ofrmInputBox.InputBoxTitle = GetLangString(234)
+        ofrmInputBox.InputBoxCaption = GetLangString(1036)
+        ofrmInputBox.ShowDialog()
+        sFeedbankName = ofrmInputBox.ReturnValue.Trim
+        ofrmInputBox.Dispose()
+        If sFeedbankName <> "" Then
+            If oFeedbank.CreateFeedbank(iFeedbankIndex, sFeedbankName) Then
+                ShowForm(New frmUserFeedbank)
+            Else
+                MessageBox.Show(oFeedbank.ErrorMessage, gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+        End If
     End Sub
 
     Private Sub ShowImportAnalysis()
