@@ -613,6 +613,11 @@ Public Class cDBCheck
                                 End If
                             End If 'End of bReturn - It Can be proceed..
 
+                            ' The table made and the version read are committed before the upgrade,
+                            ' whose steps open connections of their own.
+                            .CommitTrans()
+                            .CloseConnection()
+
                             If bReturn Then
                                 If bDbUpdateRequired Then
                                     'Update DBVersion to Database.
