@@ -5,6 +5,16 @@ Partial Module mHandleFeedForm
 #Region "Load_form"
 
     ''' <summary>
+    ''' Puts oCell in place of the row's cell in column sColumn. Mono's grid inserts a cell set
+    ''' through the row's Cells indexer before the old one, which is then taken out.
+    ''' </summary>
+    Private Sub ReplaceCell(ByVal oRow As DataGridViewRow, ByVal sColumn As String, ByVal oCell As DataGridViewCell)
+        Dim iIndex As Integer = oRow.DataGridView.Columns(sColumn).Index
+        oRow.Cells(iIndex) = oCell
+        If oRow.Cells.Count > oRow.DataGridView.ColumnCount Then oRow.Cells.RemoveAt(iIndex + 1)
+    End Sub
+
+    ''' <summary>
     ''' set the data to the grid of the screen
     ''' </summary>
     ''' <param name="lblStatus">the status label to set info</param>
@@ -144,7 +154,7 @@ Partial Module mHandleFeedForm
                                 ' load.
                                 cbxPurchased.Value = CBool("" & oFeedDetails.FeedsDataTable.Rows(iFeedIndex)(msPurchased))
                                 cbxPurchased.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-                                .Cells(msPurchased) = cbxPurchased
+                                ReplaceCell(Row, msPurchased, cbxPurchased)
                             End If
 
                             .Cells(msDisplayNutrientSpecs).Value = msPurchasedNA
@@ -157,7 +167,7 @@ Partial Module mHandleFeedForm
                             If Not (cbxDisplayNutrientSpecs Is Nothing) Then
                                 cbxDisplayNutrientSpecs.Value = CBool("" & oFeedDetails.FeedsDataTable.Rows(iFeedIndex)(msDisplayNutrientSpecs))
                                 cbxDisplayNutrientSpecs.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-                                .Cells(msDisplayNutrientSpecs) = cbxDisplayNutrientSpecs
+                                ReplaceCell(Row, msDisplayNutrientSpecs, cbxDisplayNutrientSpecs)
                             End If
                         End If
 
