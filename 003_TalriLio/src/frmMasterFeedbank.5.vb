@@ -291,8 +291,9 @@ Partial Public Class frmMasterFeedbank
                             lnValue = moGlobalGen.CDbl1("" & grdMasterFeeds.Rows(lnRowIndex).Cells(lnColIndex).Value)
                             If grdMasterFeeds.Columns(lnColIndex).Name <> msField_uNDF_For_CHO_C And grdMasterFeeds.Columns(lnColIndex).Name <> msField_Use_UN_Ross Then
                                 ' Formats the stored value to six decimals, for example 12.5
-                                ' becomes "12.500000" and 0.25 becomes "0.250000".
-                                grdMasterFeeds.Rows(lnRowIndex).Cells(lnColIndex).Value = Format(lnValue, msNumber_Fromat)
+                                ' becomes "12.500000" and 0.25 becomes "0.250000". Only a changed
+                                ' text is set: Mono's grid raises this event also for an equal value.
+                                If Not Format(lnValue, msNumber_Fromat).Equals(grdMasterFeeds.Rows(lnRowIndex).Cells(lnColIndex).Value) Then grdMasterFeeds.Rows(lnRowIndex).Cells(lnColIndex).Value = Format(lnValue, msNumber_Fromat)
                             End If
                         End If
 
