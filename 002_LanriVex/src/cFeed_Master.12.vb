@@ -159,7 +159,8 @@ Partial Public Class cFeed_Master
             oDataRow.Item(msFeedType) = Me.FeedType(iFeedIndex)
 
             ' The SQL Server branch fills missing last-edit and price dates with Now. The other
-            ' branch copies LastEditedOn unchecked and writes DBNull for a missing price date.
+            ' branch copies LastEditedOn unchecked and writes it for a missing price date too, the
+            ' date the feed grids show for a feed with none.
             If cInit.Database.DatabaseType = DataSourceType.SQLServer Then
                 ''''''''''''''''''
                 'SQL-Server code
@@ -197,7 +198,7 @@ Partial Public Class cFeed_Master
                 If Not IsDBNull(Me.PriceLastEditedOn(iFeedIndex)) And Me.PriceLastEditedOn(iFeedIndex) <> #12:00:00 AM# Then
                     oDataRow.Item(msPriceLastUpdateDate) = Me.PriceLastEditedOn(iFeedIndex)
                 Else
-                    oDataRow.Item(msPriceLastUpdateDate) = DBNull.Value
+                    oDataRow.Item(msPriceLastUpdateDate) = Me.LastEditedOn(iFeedIndex)
                 End If
 
                 If Not IsDBNull(Me.SampleSubmissionDate(iFeedIndex)) Then
@@ -282,11 +283,13 @@ Partial Public Class cFeed_Master
                 ''''''''''''''''''''
                 If Not IsDBNull(Me.JALNENEX_CreateDate(iFeedIndex)) Then
                     ' A create date whose text matches one of these zero-date forms leaves the
-                    ' column as it was, rather than setting 1/1/1900. The comparison is on CStr
-                    ' output, so it follows the current culture's date format.
+                    ' column as it was, and a new feed's empty column gets 1/1/1900. The comparison
+                    ' is on CStr output, so it follows the current culture's date format.
                     If CStr(Me.JALNENEX_CreateDate(iFeedIndex)) <> "12:00:00 AM" And CStr(Me.JALNENEX_CreateDate(iFeedIndex)) <> "12/30/1899" And CStr(Me.JALNENEX_CreateDate(iFeedIndex)) <> "01/01/0001" And CStr(Me.JALNENEX_CreateDate(iFeedIndex)) <> "1/1/0001" And CStr(Me.JALNENEX_CreateDate(iFeedIndex)) <> "0:00:00" And CStr(Me.JALNENEX_CreateDate(iFeedIndex)) <> "00:00:00" Then
 
                         oDataRow.Item(msJALNENEX_CreateDate) = Me.JALNENEX_CreateDate(iFeedIndex)
+                    ElseIf IsDBNull(oDataRow.Item(msJALNENEX_CreateDate)) Then
+                        oDataRow.Item(msJALNENEX_CreateDate) = DateTime.Parse("1/1/1900")
                     End If
                 Else
                     oDataRow.Item(msJALNENEX_CreateDate) = DateTime.Parse("1/1/1900")
