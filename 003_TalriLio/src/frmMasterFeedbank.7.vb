@@ -227,8 +227,8 @@ Partial Public Class frmMasterFeedbank
                 If Me.grdMasterFeeds.CurrentCell.IsInEditMode = True Then
                     'Commit the current change
                     grdMasterFeeds.CommitEdit(DataGridViewDataErrorContexts.CurrentCellChange)
-                    'Refresh the input 
-                    grdMasterFeeds.RefreshEdit()
+                    'Refresh the input (a check box has no editing control, and Mono's grid throws on its refresh)
+                    If grdMasterFeeds.EditingControl IsNot Nothing Then grdMasterFeeds.RefreshEdit()
                     'Finish the editing 
                     grdMasterFeeds.EndEdit()
                 End If

@@ -24,7 +24,7 @@ Partial Public Class frmMasterFeedbank
     Private mbDataLoading As Boolean
     Private moException As New cException
     Private moSelectedGridViewRows As DataGridViewRowCollection
-    Private maiSelectedRowsIndex As ArrayList
+    Private maiSelectedRowsIndex As New ArrayList
     Private moMills As DataTable
     Private moFeedTypes As DataTable
     ''' <summary>
