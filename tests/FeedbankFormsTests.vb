@@ -18,8 +18,6 @@ Public Class FeedbankFormsTests
             oFeeds.IsFeedEdited(i) = True
         Next
         Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
-        ' New feeds are saved with no price or create date, which the forms' grid fill cannot compare.
-        Query("UPDATE Feeds SET Price_LastUpdateDate = LastUpdateDate, JALNENEX_CreateDate = LastUpdateDate")
     End Sub
 
     ' Ticks mill M1 and every feed type ("All"), then searches.
@@ -88,19 +86,9 @@ Public Class FeedbankFormsTests
         Using oForm As New TalriLio.frmMasterFeedbank
             oForm.Show()
             Dim oGrid As DataGridView = CType(Field(oForm, "grdMasterFeeds"), DataGridView)
-            ' Mono's grid puts a cell set by name (Cells(name) = cell) before the old one, which stays; it is taken out, as .NET replaces it.
-            AddHandler oGrid.RowsAdded, Sub(s, e)
-                                            For Each oAdded As DataGridViewRow In oGrid.Rows.Cast(Of DataGridViewRow).Skip(e.RowIndex).Take(e.RowCount)
-                                                AddHandler oAdded.Cells.CollectionChanged, Sub(c, a) If a.Action = ComponentModel.CollectionChangeAction.Add Then oAdded.Cells.RemoveAt(oAdded.Cells.IndexOf(a.Element) + 1)
-                                            Next
-                                        End Sub
             Search(oForm)
             Dim oRow As DataGridViewRow = oGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) "" & r.Cells("Name").Value = "Corn")
-            ' CP typed in as a user does. The form reformats the current cell's value in CellValueChanged, which Mono's
-            ' grid raises again for an equal value, without end: CP joins the columns the form leaves unformatted.
-            Dim oUnformatted As ArrayList = CType(Field(oForm, "muArrayList"), ArrayList)
-            oUnformatted.Add(cConstantsChemcalComponents.Protine_CP)
-            oUnformatted.Sort()
+            ' CP typed in as a user does.
             TypeIn(oGrid, oRow.Index, oRow.Cells(cConstantsChemcalComponents.Protine_CP).ColumnIndex, "17.25")
             Assert.Empty(Answered(Sub() CType(Field(oForm, "btnSave"), Button).PerformClick()))
         End Using
