@@ -315,9 +315,9 @@ Public Class frmAddUser
 
     Private Sub SaveDetails()
         Try
-            ' Hiding instead of disposing keeps the form alive, so the caller can still read
-            ' UserName and Password.
-            Me.Hide()
+            ' DialogResult ends the modal dialog without disposing it, so the caller can still read
+            ' UserName and Password (under Mono a dialog that only hides leaves its owner disabled).
+            Me.DialogResult = Windows.Forms.DialogResult.OK
 
             txtPassword.PasswordChar = "0"
             msUserName = txtUserName.Text
@@ -332,8 +332,9 @@ Public Class frmAddUser
 
         Try
             If ValidateControls() = True Then
-                SaveDetails()
+                ' Cleared first: under Mono FormClosing runs as SaveDetails sets DialogResult.
                 mbHasChanges = False
+                SaveDetails()
             Else
                 ' Clears the values so the caller cannot read a name or password that failed to
                 ' save.

@@ -265,12 +265,12 @@ Public Class frmDatabaseSettings
 #Region "btnAccept_Click()"
 
     Private Sub btnAccept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAccept.Click
-        ' CloseMainScreen reports True only after a successful save. Hide does not raise
-        ' FormClosing, and the form stays alive so the caller can still read that property.
+        ' CloseMainScreen reports True only after a successful save. DialogResult ends the modal
+        ' dialog without disposing it, so the caller can still read that property.
         mbAccept = SaveDataToConfig()
         If mbAccept Then
             gbExitApplication = False
-            Me.Hide()
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         End If
     End Sub
 

@@ -120,7 +120,7 @@ Public Class frmDateDialog
                     msLastUpdateddate = ""
                 End If
                 moDialogResult = MsgBoxResult.Ok
-                Me.Hide()
+                Me.DialogResult = Windows.Forms.DialogResult.OK
             End If
         Catch ex As System.Exception
             moexception.HandleException(ex)

@@ -120,7 +120,7 @@ Public Class frmFeedNotes
                 mbChangeMade = True
                 ' Cleared so a later close does not ask again about text already stored.
                 mbChangeDone = False
-                Me.Hide()
+                Me.DialogResult = Windows.Forms.DialogResult.OK
             End If
         Catch ex As Exception
             moException.HandleException(ex)

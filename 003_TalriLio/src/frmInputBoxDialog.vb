@@ -69,7 +69,7 @@ Public Class frmInputBoxDialog
 
         Try
 
-            Me.Hide()
+            Me.DialogResult = Windows.Forms.DialogResult.OK
 
         Catch ex As Exception
             moException.HandleException(ex)
@@ -128,7 +128,7 @@ Public Class frmInputBoxDialog
     End Sub
     Private Sub frmInputBoxDialog_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.Escape Then
-            Me.Hide()
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End If
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click

@@ -238,12 +238,12 @@ Public Class frmMatchingFeeds
     End Sub
 
     ''' <summary>
-    ''' KeyPreview is on, so Escape reaches the form from any control. Hide does not raise
-    ''' FormClosing, so Escape leaves without the unsaved-changes prompt.
+    ''' KeyPreview is on, so Escape reaches the form from any control. The dialog's end raises
+    ''' FormClosing, so pending changes are still asked about.
     ''' </summary>
     Private Sub frmMatchingFeeds_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.Escape Then
-            Me.Hide()
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End If
     End Sub
 
@@ -278,7 +278,7 @@ Public Class frmMatchingFeeds
             ' is not raised.
             If SaveChanges() = True Then
                 Me.IsChangesMade(False)
-                Me.Hide()
+                Me.DialogResult = Windows.Forms.DialogResult.OK
             End If
         Catch ex As Exception
             moException.HandleException(ex)

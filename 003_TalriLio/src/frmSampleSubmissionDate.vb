@@ -121,9 +121,9 @@ Public Class frmSampleSubmissionDate
                 mSubmissionDate = dtpSubmissionDate.Value.Date
                 mbChangeMade = True
                 mbChangeDone = False
-                ' The form is hidden rather than closed, so the closing cleanup does not run here
-                ' and the caller can still read SubmissionDate and ChangeMade.
-                Me.Hide()
+                ' DialogResult ends the modal dialog without disposing it, so the caller can still
+                ' read SubmissionDate and ChangeMade.
+                Me.DialogResult = Windows.Forms.DialogResult.OK
             End If
 
         Catch ex As Exception

@@ -635,9 +635,9 @@ Public Class cColorSetting
                         End If
                     Next
 
-                    ' This runs on every call, even when no key was added, and every grid Apply
-                    ' method calls here. Each apply therefore opens and saves the config file.
-                    moConfig.Save()
+                    ' Saved only when a key was added: under Mono an unchanged Save, after an earlier
+                    ' save in the process, writes the config without its appSettings.
+                    If poColorSettingsCollection.AllKeys.Length > liTempVar Then moConfig.Save()
 
                     ' The keys are reread and re-sorted because the loops above may have added
                     ' keys that the earlier sorted list does not contain.

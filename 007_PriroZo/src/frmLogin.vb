@@ -71,12 +71,12 @@ Public Class frmLogin
         If Trim(txtUserId.Text) = "" Then
             MsgBox(GetLangString(70))
         Else
-            ' The result fields are set before Hide so they are in place when a modal ShowDialog
-            ' returns.
-            mbCancelSelected = False
+            ' The result fields are set before DialogResult ends the modal dialog. The cancel flag
+            ' is cleared after it: under Mono FormClosing runs within it, as a user's close.
             msuserId = txtUserId.Text
             msPassword = txtPassword.Text
-            Me.Hide()
+            Me.DialogResult = Windows.Forms.DialogResult.OK
+            mbCancelSelected = False
         End If
     End Sub
 
@@ -116,7 +116,7 @@ Public Class frmLogin
     Private Sub frmLogin_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
         If e.KeyCode = Keys.Escape Then
             mbCancelSelected = True
-            Me.Hide()
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End If
     End Sub
 

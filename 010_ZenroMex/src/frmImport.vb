@@ -493,8 +493,10 @@ Public Class frmImport
     Private Sub frmImport_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing only hides the form. The instance and its fields survive, so the public
         ' properties can still be read after the dialog closes and the form can be shown again.
+        ' A modal dialog's close is not cancelled: it hides the dialog too, and under Mono only
+        ' a close enables the editor again.
         Me.Hide()
-        e.Cancel = True
+        e.Cancel = Not Me.Modal
     End Sub
 
     Private Sub frmImport_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
