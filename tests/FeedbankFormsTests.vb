@@ -57,18 +57,16 @@ Public Class FeedbankFormsTests
             Dim oBanks As CheckedListBox = CType(Field(oForm, "chkFeedbanks"), CheckedListBox)
             oBanks.SetItemChecked(oBanks.Items.IndexOf("Farm"), True)
             Search(oForm)
-            ' Corn's box clicked as a user's click does, then ticked (Mono's grid does not keep the click's edit).
-            Dim oGrid As DataGridView = CType(Field(oForm, "grdMasterFeeds"), DataGridView)
-            GetType(DataGridView).GetMethod("OnCellContentClick", AnyMember).Invoke(oGrid, {New DataGridViewCellEventArgs(0, 0)})
-            oGrid.Rows(0).Cells("Select").Value = True
+            ' Corn's box clicked.
+            MouseClick(CType(Field(oForm, "grdMasterFeeds"), DataGridView).Rows(0).Cells("Select"))
             CType(Field(oForm, "btnTransferToUserFB"), Button).PerformClick()
             Assert.Equal({"MessageBoxForm[Feeds saved.]"}, Answered(Sub() CType(Field(oForm, "btnSave"), Button).PerformClick()))
             Assert.Equal(1L, FeedsIn("Farm"))
-            ' The saved row deleted as a user's Delete key does; Mono's grid removes the row without raising UserDeletingRow.
-            Dim oSelected As DataGridView = CType(Field(oForm, "grdSelectedFeeds"), DataGridView), oArgs As New DataGridViewRowCancelEventArgs(oSelected.Rows(0))
+            ' The saved row selected and deleted with the Delete key: the grid gets the key's message.
+            Dim oSelected As DataGridView = CType(Field(oForm, "grdSelectedFeeds"), DataGridView)
             oSelected.Rows(0).Selected = True
-            Assert.Single(Answered(Sub() GetType(DataGridView).GetMethod("OnUserDeletingRow", AnyMember).Invoke(oSelected, {oArgs}), Sub(f) Reply(f, DialogResult.Yes)))
-            Assert.False(oArgs.Cancel)
+            Assert.Single(Answered(Sub() GetType(Control).GetMethod("WndProc", AnyMember).Invoke(oSelected, {Message.Create(oSelected.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero)}), Sub(f) Reply(f, DialogResult.Yes)))
+            Assert.Equal(0, oSelected.RowCount)
         End Using
         Assert.Equal(0L, FeedsIn("Farm"))
     End Sub

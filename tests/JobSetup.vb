@@ -58,6 +58,14 @@ Friend Module JobSetup
         GetType(DataGridView).GetMethod("OnCellContentClick", AnyMember).Invoke(oCell.DataGridView, {New DataGridViewCellEventArgs(oCell.ColumnIndex, oCell.RowIndex)})
     End Sub
 
+    ' Clicks a grid cell with the mouse: the grid gets the button's down and up messages at the cell's middle.
+    Friend Sub MouseClick(ByVal oCell As DataGridViewCell)
+        Dim oGrid As DataGridView = oCell.DataGridView, oRect As Rectangle = oGrid.GetCellDisplayRectangle(oCell.ColumnIndex, oCell.RowIndex, False)
+        For Each iMessage As Integer In {&H201, &H202}
+            GetType(Control).GetMethod("WndProc", AnyMember).Invoke(oGrid, {Message.Create(oGrid.Handle, iMessage, New IntPtr(If(iMessage = &H201, 1, 0)), New IntPtr((oRect.Y + oRect.Height \ 2) << 16 Or (oRect.X + oRect.Width \ 2)))})
+        Next
+    End Sub
+
     ' Mill M1 added as the default mill; sName, if given, is its name.
     Friend Sub AddDefaultMill(Optional ByVal sName As String = Nothing)
         Dim oMill As New cMill, i As Integer

@@ -127,17 +127,15 @@ Public Class JobsSettingsTests
         Dim oSecurity As New TalriLio.frmUserSecurity
         Answered(Sub() oSecurity.Show(), Sub(f)
                                              Dim oLookup As DataGridView = Field(f, "grdLookup")
-                                             oLookup(Field(f, "miSelect"), oLookup.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) "clerk".Equals(c.Value))).Index).Value = True
-                                             Invoke(f, "btnAccept_Click")
+                                             MouseClick(oLookup(Field(f, "miSelect"), oLookup.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) "clerk".Equals(c.Value))).Index))
+                                             CType(Field(f, "btnAccept"), Button).PerformClick()
                                          End Sub)
+        ' The access cell clicked twice, which opens its combo, and No Access chosen there.
         oGrid = Field(oSecurity, "grdUserSecurity")
-        oGrid.CurrentCell = oGrid.Rows(2).Cells(3)
-        ' The access combo as the grid shows it (Mono's BeginEdit fails on this combo cell), set to No Access.
-        Dim oCell As DataGridViewComboBoxCell = oGrid.CurrentCell
-        Dim oCombo As New DataGridViewComboBoxEditingControl With {.BindingContext = New BindingContext, .DataSource = oCell.DataSource, .ValueMember = oCell.ValueMember, .DisplayMember = oCell.DisplayMember}
-        oCombo.SelectedValue = "1"
-        Invoke(oSecurity, "GridCellComboBox_SelectedIndexChanged", oCombo, EventArgs.Empty)
-        Assert.Empty(Answered(Sub() Invoke(oSecurity, "btnSave_Click")))
+        MouseClick(oGrid(3, 2))
+        MouseClick(oGrid(3, 2))
+        CType(oGrid.EditingControl, ComboBox).SelectedValue = "1"
+        Assert.Empty(Answered(Sub() CType(Field(oSecurity, "btnSave"), Button).PerformClick()))
         cInit.CurrentLoggedInUser = "clerk"
         Invoke(Nothing, "GetUserPermissions")
         Using oMain As New TalriLio.frmMainScreen

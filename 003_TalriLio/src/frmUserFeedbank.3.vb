@@ -285,7 +285,8 @@ Partial Public Class frmUserFeedbank
                 .AllowUserToResizeColumns = False
                 .AllowUserToResizeRows = False
                 .RowHeadersWidth = 20     ''By default the width is 40: Newsletter 20061214 
-                .AllowUserToDeleteRows = mbAllowToDelete
+                ' The grid deletes no rows itself: grdSelectedFeeds_KeyDown takes the Delete key.
+                .AllowUserToDeleteRows = False
                 .SelectionMode = DataGridViewSelectionMode.RowHeaderSelect
             End With
         Catch ex As Exception

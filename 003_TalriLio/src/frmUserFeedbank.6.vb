@@ -928,6 +928,24 @@ Partial Public Class frmUserFeedbank
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The Delete key hands each selected row to grdSelectedFeeds_UserDeletingRow and takes out the
+    ''' rows it lets go, as the grid does on .NET; Mono's grid removes them without raising the event.
+    ''' </summary>
+    Private Sub grdSelectedFeeds_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdSelectedFeeds.KeyDown
+        Try
+            If e.KeyCode = Keys.Delete And mbAllowToDelete Then
+                For Each oRow As DataGridViewRow In grdSelectedFeeds.SelectedRows.Cast(Of DataGridViewRow).ToList
+                    Dim oArgs As New DataGridViewRowCancelEventArgs(oRow)
+                    grdSelectedFeeds_UserDeletingRow(sender, oArgs)
+                    If Not oArgs.Cancel Then grdSelectedFeeds.Rows.Remove(oRow)
+                Next
+            End If
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
     Private Sub moUserFeedbankFeeds_DisplayMessage(ByVal sMessage As String) Handles moUserFeedbankFeeds.DisplayMessage
         lblStatus.Text = GetLangString(546) & sMessage
         oStatusStrip.Refresh()

@@ -586,6 +586,9 @@ Public Class frmUserSecurity
       Me.Icon = frmMainScreen.Icon
       'Initialize variables
       InitCommonObjects()
+      ' The binding context is made before the first combo edit asks for it: Mono's grid rebinds
+      ' when it appears, which ends that edit and moves the current cell.
+      Me.BindingContext = New BindingContext
       'Create List Datatable
       CreateMenuDatatable()
       AcceptChanges(Me)
@@ -804,6 +807,8 @@ Public Class frmUserSecurity
         ' removed before it is added. Without the removal, each edit would attach it again and it
         ' would run several times per selection.
         RemoveHandler oComboBox.SelectedIndexChanged, AddressOf GridCellComboBox_SelectedIndexChanged
+        ' Mono's editing combo opens on its first item; it shows the cell's level, as on .NET.
+        oComboBox.SelectedValue = grdUserSecurity.CurrentCell.Value
         AddHandler oComboBox.SelectedIndexChanged, AddressOf GridCellComboBox_SelectedIndexChanged
       End If
     Catch ex As Exception

@@ -1581,8 +1581,9 @@ Public Class frmLookup
 
                     For I As Integer = 0 To grdLookup.Rows.Count - 1 Step 1
                         ' EditedFormattedValue includes a checkbox change that has not yet been
-                        ' committed to the cell value.
-                        If grdLookup(miSelect, I).EditedFormattedValue = True Then
+                        ' committed to the cell value. Under Mono an unticked cell gives DBNull, which
+                        ' only Equals compares with True.
+                        If grdLookup(miSelect, I).EditedFormattedValue.Equals(True) Then
                             bFound = True
                             Exit For
                         End If
@@ -1657,7 +1658,7 @@ Public Class frmLookup
                 bFound = False
 
                 For K = 0 To grdLookup.Rows.Count - 1 Step 1
-                    If grdLookup(miSelect, K).EditedFormattedValue = True Then
+                    If grdLookup(miSelect, K).EditedFormattedValue.Equals(True) Then
                         bFound = True
                         Exit For
                     End If
@@ -1697,7 +1698,7 @@ Public Class frmLookup
             ' can become marked.
             If Not mbAllowMultiSelect Then
                 For iCounter As Integer = 0 To grdLookup.Rows.Count - 1 Step 1
-                    If grdLookup(miSelect, iCounter).EditedFormattedValue = True Then
+                    If grdLookup(miSelect, iCounter).EditedFormattedValue.Equals(True) Then
                         grdLookup(miSelect, iCounter).Value = False
                     End If
                 Next
@@ -2058,7 +2059,7 @@ Public Class frmLookup
                         bFound = False
 
                         For J As Integer = 0 To grdLookup.Rows.Count - 1 Step 1
-                            If grdLookup(miSelect, J).EditedFormattedValue = True Then
+                            If grdLookup(miSelect, J).EditedFormattedValue.Equals(True) Then
                                 bFound = True
                                 Exit For
                             End If
