@@ -34,6 +34,8 @@ Friend Class cException
             ' and Substring(7) gives "X".
             Dim start As Integer = InStr(ex.ToString, ex.Message)
             My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(start + Len(ex.Message) + 1))
+            ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
+            My.Application.Log.DefaultFileLogWriter.Close()
         End If
     End Sub
 

@@ -136,6 +136,8 @@ Public Class cLangInitialize
             Return mobjLang.GetLanguageString(sStr)
         Else
             My.Application.Log.WriteEntry(("Unable to load language file" & " for " & My.Application.Info.AssemblyName))
+            ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
+            My.Application.Log.DefaultFileLogWriter.Close()
             ' Without a language file, numeric keys come back empty and any other text is passed
             ' through unchanged. A log entry is written on every such call.
             If (IsNumeric(sStr)) Then

@@ -173,6 +173,8 @@ Friend Class cLangInitialize
         Else
             'Log errors in the applications event log
             My.Application.Log.WriteEntry("Unable to load language file for " & My.Application.Info.AssemblyName)
+            ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
+            My.Application.Log.DefaultFileLogWriter.Close()
             'return a string empty form for SSIUT because SSIUT code expects empty string
             If IsNumeric(sStr) Then
                 ' Example: "15" returns "" and "Save" returns "Save". Numeric ids give an empty

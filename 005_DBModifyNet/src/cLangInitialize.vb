@@ -114,6 +114,8 @@ Friend Class cLangInitialize
             Return mobjLang.GetLanguageString(sStr)
         Else
             My.Application.Log.WriteEntry("Unable to load language file for " & My.Application.Info.AssemblyName)
+            ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
+            My.Application.Log.DefaultFileLogWriter.Close()
             ' Without a language, numeric keys give an empty string and any other text is returned
             ' as passed.
             If IsNumeric(sStr) Then

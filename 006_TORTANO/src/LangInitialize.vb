@@ -25,6 +25,8 @@ Friend Class cException
             ' at "   at X".
             iIndex = InStr(ex.ToString, ex.Message)
             My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(iIndex + Len(ex.Message) + 1))
+            ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
+            My.Application.Log.DefaultFileLogWriter.Close()
         End If
     End Sub
     Public Sub New()
@@ -198,6 +200,8 @@ Friend Class cLangInitialize
             Return mobjLang.GetLanguageString(sStr)
         Else
             My.Application.Log.WriteEntry("Unable to load language file for " & My.Application.Info.AssemblyName)
+            ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
+            My.Application.Log.DefaultFileLogWriter.Close()
             If IsNumeric(sStr) Then
                 Return ""
             Else

@@ -30,6 +30,8 @@ Public Class cException
             ' and Substring(26) skips indices 24 and 25.
             iPos = InStr(ex.ToString, ex.Message)
             My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(iPos + Len(ex.Message) + 1))
+            ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
+            My.Application.Log.DefaultFileLogWriter.Close()
             WriteLog(ex.ToString.Substring(iPos + Len(ex.Message) + 1), "", ex.Message)
         End If
 

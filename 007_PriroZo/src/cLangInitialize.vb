@@ -155,6 +155,8 @@ Public Class cLangInitialize
             Return mobjLang.GetLanguageString(sStr)
         Else
             My.Application.Log.WriteEntry("Unable to load language file for " & My.Application.Info.AssemblyName)
+            ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
+            My.Application.Log.DefaultFileLogWriter.Close()
             ' Numeric keys give an empty string; other keys fall back to the key itself.
             If IsNumeric(sStr) Then
                 Return ""

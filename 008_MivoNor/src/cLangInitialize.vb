@@ -144,6 +144,8 @@ Public Class cLangInitialize
         Else
             ' Really only get here if the language file location is invalid...
             My.Application.Log.WriteEntry("Unable to load language file for " & My.Application.Info.AssemblyName)
+            ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
+            My.Application.Log.DefaultFileLogWriter.Close()
             ' Callers pass numeric ids such as 299, which become "299", so a failed load yields
             ' empty error messages rather than bare ids.
             If IsNumeric(sStr) Then

@@ -124,6 +124,8 @@ Public Class cLangInitialize
             GetLangString = mobjLang.GetLanguageString(sStr)
         Else
             My.Application.Log.WriteEntry("Unable to load language file for " & My.Application.Info.AssemblyName)
+            ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
+            My.Application.Log.DefaultFileLogWriter.Close()
             If IsNumeric(sStr) Then
                 GetLangString = ""
             Else
