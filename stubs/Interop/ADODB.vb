@@ -1,6 +1,7 @@
 ' Stand-in for ADODB (Microsoft ActiveX Data Objects), of which only Connection is called.
 ' An Access file is a SQLite file here, opened through Mono.Data.Sqlite; a SQLOLEDB string
-' goes to SqlClient.
+' goes to PriroZo's stand-in for SqlClient (stubs/SqlClient), found by its name: referenced, it
+' would be ambiguous with System.Data's SqlConnection (BC30560).
 Imports System.Data.Common
 
 Namespace ADODB
@@ -14,7 +15,8 @@ Namespace ADODB
             ConnectionString = sConnectionString
             oBuilder.Remove("Provider")
             If sProvider.ToUpper.StartsWith("SQLOLEDB") Then
-                moConnection = New SqlClient.SqlConnection(oBuilder.ConnectionString)
+                moConnection = CType(Activator.CreateInstance(Type.GetType("System.Data.SqlClient.SqlConnection, PriroZo", True)), DbConnection)
+                moConnection.ConnectionString = oBuilder.ConnectionString
             Else
                 ' In WAL, as the OleDb stand-in opens it: another journal mode locks while that one is open.
                 moConnection = New Mono.Data.Sqlite.SqliteConnection("Data Source=" & CStr(oBuilder("Data Source")).Replace("\", "/") & ";FailIfMissing=True;Journal Mode=WAL")

@@ -3,7 +3,9 @@
 ' False, SELECT @@IDENTITY, DELETE * FROM, LEFT(), UPDATE ... INNER JOIN ... SET, DROP INDEX ... ON,
 ' INSERT INTO ... SELECT without a column list, and the Jet DDL (WITH COMPRESSION, Counter/
 ' AutoIncrement, Memo, ALTER TABLE ... ALTER COLUMN, ADD and DROP CONSTRAINT). Jet type names stay
-' as declared; OleDbDataReader reads them back.
+' as declared; OleDbDataReader reads them back. The SqlClient stand-in (stubs/SqlClient) has the
+' SQL Server SQL the program writes turned here too (bTSql): the same, less what is Jet's own, with
+' DROP INDEX table.index and, as in both, UPDATE t SET t.x.
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
@@ -13,14 +15,14 @@ Namespace Global.System.Data.OleDb
     Friend Module JetSql
 
         Private Const miOptions As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
-        Private Const msTextTypes As String = "(TEXT|LONGTEXT|CHAR|VARCHAR|NVARCHAR|NCHAR|STRING)\b(\s*\(\s*\d+\s*\))?"
+        Private Const msTextTypes As String = "(TEXT|LONGTEXT|CHAR|VARCHAR|NVARCHAR|NCHAR|STRING|NTEXT)\b(\s*\(\s*\d+\s*\))?"
 
         ' Dates are stored as text in this form, which sorts and compares in date order.
         Friend Function DateText(ByVal dtValue As Date) As String
             Return dtValue.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
         End Function
 
-        Friend Function ToSqlite(ByVal sJetSql As String, ByVal oConnection As SqliteConnection) As String
+        Friend Function ToSqlite(ByVal sJetSql As String, ByVal oConnection As SqliteConnection, ByVal bTSql As Boolean) As String
             Dim oLiterals As New List(Of String)
             Dim oMatch As Match
             ' String literals are set aside so that nothing below changes their text.
@@ -28,22 +30,26 @@ Namespace Global.System.Data.OleDb
                                                                              oLiterals.Add(m.Value)
                                                                              Return ChrW(1) & (oLiterals.Count - 1) & ChrW(1)
                                                                          End Function)
-            ' Jet date literals are month/day/year.
-            sSql = Regex.Replace(sSql, "#([^#]+)#", Function(m As Match) "'" & DateText(Date.Parse(m.Groups(1).Value, CultureInfo.InvariantCulture)) & "'")
-            sSql = Regex.Replace(sSql, "\bTrue\b", "-1", miOptions)
-            sSql = Regex.Replace(sSql, "\bFalse\b", "0", miOptions)
+            If bTSql Then
+                sSql = Regex.Replace(sSql, "^\s*DROP\s+INDEX\s+[^\s.]+\.(\S+)\s*$", "DROP INDEX $1", miOptions)
+            Else
+                ' Jet date literals are month/day/year.
+                sSql = Regex.Replace(sSql, "#([^#]+)#", Function(m As Match) "'" & DateText(Date.Parse(m.Groups(1).Value, CultureInfo.InvariantCulture)) & "'")
+                sSql = Regex.Replace(sSql, "\bTrue\b", "-1", miOptions)
+                sSql = Regex.Replace(sSql, "\bFalse\b", "0", miOptions)
+                sSql = Regex.Replace(sSql, "^\s*DELETE\s+\*\s+FROM\b", "DELETE FROM", miOptions)
+            End If
             sSql = Regex.Replace(sSql, "@@IDENTITY", "last_insert_rowid()", miOptions)
-            sSql = Regex.Replace(sSql, "^\s*DELETE\s+\*\s+FROM\b", "DELETE FROM", miOptions)
             sSql = Regex.Replace(sSql, "\bLEFT\s*\(([^,()]+),", "substr($1, 1,", miOptions)
             sSql = Regex.Replace(sSql, "^\s*DROP\s+INDEX\s+(\S+)\s+ON\s+\S+\s*$", "DROP INDEX $1", miOptions)
             If Regex.IsMatch(sSql, "^\s*(CREATE|ALTER)\s+TABLE\b", miOptions) Then
                 ' Memo gets a name with text affinity, so SQLite keeps digits in it as text.
                 sSql = Regex.Replace(sSql, "\s+WITH\s+COMPRESSION\b", "", miOptions)
                 sSql = Regex.Replace(sSql, "([\w\]]\s+)MEMO\b", "$1LONGTEXT", miOptions)
-                ' Jet compares text without regard to case.
+                ' Jet, and SQL Server as installed, compare text without regard to case.
                 sSql = Regex.Replace(sSql, "([\w\]]\s+)" & msTextTypes, "$0 COLLATE NOCASE", miOptions)
-                ' A Jet Yes/No field is No until it is set.
-                sSql = Regex.Replace(sSql, "([\w\]]\s+)(BIT|YESNO|LOGICAL|BOOLEAN)\b", "$0 DEFAULT 0", miOptions)
+                ' A Jet Yes/No field is No until it is set (a SQL Server bit is null).
+                If Not bTSql Then sSql = Regex.Replace(sSql, "([\w\]]\s+)(BIT|YESNO|LOGICAL|BOOLEAN)\b", "$0 DEFAULT 0", miOptions)
                 sSql = Regex.Replace(sSql, "([\w\]]\s+)(COUNTER|AUTOINCREMENT)(\s*\(\s*\d+\s*,\s*\d+\s*\))?(\s+PRIMARY\s+KEY)?", "$1INTEGER PRIMARY KEY AUTOINCREMENT", miOptions)
             End If
 
@@ -51,9 +57,13 @@ Namespace Global.System.Data.OleDb
             If oMatch.Success Then
                 sSql = UpdateJoin(oConnection, oMatch.Groups(1).Value, oMatch.Groups(2).Value, oMatch.Groups(3).Value, oMatch.Groups(4).Value, oMatch.Groups(6).Value)
             End If
-            ' Jet fills INSERT INTO t SELECT ... by the names the SELECT gives its columns.
+            ' UPDATE t SET t.x = ...: SQLite names the columns it sets without their table.
+            oMatch = Regex.Match(sSql, "^\s*UPDATE\s+(\[?\w+\]?)\s+SET\s", miOptions)
+            If oMatch.Success Then sSql = Regex.Replace(sSql, "(\bSET\s+|,\s*)" & Regex.Escape(oMatch.Groups(1).Value) & "\.(\[?\w+\]?\s*=)", "$1$2", miOptions)
+            ' Jet fills INSERT INTO t SELECT ... by the names the SELECT gives its columns (SQL Server
+            ' by their order).
             oMatch = Regex.Match(sSql, "^\s*INSERT\s+INTO\s+(\[[^\]]+\]|[^\s(]+)\s+SELECT\s+(.+?)(\s+FROM\b|$)", miOptions)
-            Dim sNames As String = If(oMatch.Success, SelectNames(oMatch.Groups(2).Value), Nothing)
+            Dim sNames As String = If(oMatch.Success AndAlso Not bTSql, SelectNames(oMatch.Groups(2).Value), Nothing)
             If sNames IsNot Nothing Then sSql = sSql.Insert(oMatch.Groups(1).Index + oMatch.Groups(1).Length, " (" & sNames & ")")
             oMatch = Regex.Match(sSql, "^\s*ALTER\s+TABLE\s+(\[[^\]]+\]|\S+)\s+(.*?)\s*$", miOptions)
             If oMatch.Success Then

@@ -2,27 +2,28 @@
 ' Mono does not implement. The Jet SQL is turned into SQLite SQL (JetSql) and run through
 ' Mono.Data.Sqlite; values come back with Jet's types (Yes/No as Boolean, Long as Integer, dates
 ' as Date). Written from PriroZo.cDatabase and its callers, with only the members they use.
+' Their bases, SqliteBackedCommand and SqliteBackedDataReader, are shared with the SqlClient
+' stand-in (stubs/SqlClient), which turns SQL Server's SQL into SQLite's the same way.
 Imports System.Data.Common
 Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
-    Public NotInheritable Class OleDbCommand
+    Public MustInherit Class SqliteBackedCommand
         Inherits DbCommand
 
         Private msCommandText As String = ""
-        Private moConnection As OleDbConnection
-        Private moTransaction As OleDbTransaction
+        Private moConnection As SqliteBackedConnection
+        Private moTransaction As SqliteBackedTransaction
         Private moCommand As New SqliteCommand
         Private muUpdatedRowSource As UpdateRowSource = UpdateRowSource.Both
 
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal sCommandText As String, ByVal oConnection As OleDbConnection)
+        Protected Sub New(ByVal sCommandText As String, ByVal oConnection As SqliteBackedConnection)
             msCommandText = sCommandText
             moConnection = oConnection
         End Sub
+
+        Friend MustOverride Function NewReader(ByVal oReader As SqliteDataReader, ByVal oCommand As SqliteCommand, ByVal uBehavior As CommandBehavior) As DbDataReader
 
         Public Overrides Property CommandText As String
             Get
@@ -59,7 +60,7 @@ Namespace Global.System.Data.OleDb
                 Return moConnection
             End Get
             Set(ByVal Value As DbConnection)
-                moConnection = CType(Value, OleDbConnection)
+                moConnection = CType(Value, SqliteBackedConnection)
             End Set
         End Property
 
@@ -68,7 +69,7 @@ Namespace Global.System.Data.OleDb
                 Return moTransaction
             End Get
             Set(ByVal Value As DbTransaction)
-                moTransaction = CType(Value, OleDbTransaction)
+                moTransaction = CType(Value, SqliteBackedTransaction)
             End Set
         End Property
 
@@ -89,18 +90,19 @@ Namespace Global.System.Data.OleDb
         Public Overrides Sub Prepare()
         End Sub
 
-        ' Readies the SQLite command: Jet SQL turned into SQLite SQL, and parameter values stored as
-        ' Jet SQL writes them (True as -1, dates as text that sorts and compares in order).
+        ' Readies the SQLite command: Jet or SQL Server SQL turned into SQLite SQL, and parameter
+        ' values stored as that SQL writes them (True as -1 in Jet, 1 in SQL Server; dates as text
+        ' that sorts and compares in order).
         Private Function SqliteCommand() As SqliteCommand
             moCommand.Connection = moConnection.moConnection
             ' As the provider does, a transaction already committed or rolled back, or whose connection was closed, is let go.
             moCommand.Transaction = If(moTransaction Is Nothing OrElse moTransaction.moTransaction.Connection Is Nothing OrElse moTransaction.moTransaction.Connection.State <> ConnectionState.Open, Nothing, moTransaction.moTransaction)
-            moCommand.CommandText = JetSql.ToSqlite(msCommandText, moConnection.moConnection)
+            moCommand.CommandText = JetSql.ToSqlite(msCommandText, moConnection.moConnection, moConnection.mbTSql)
             For Each oParameter As SqliteParameter In moCommand.Parameters
                 oParameter.ResetDbType() ' an adapter's command builder reuses a parameter for another column
                 If TypeOf oParameter.Value Is Boolean Then
                     oParameter.DbType = DbType.Int32
-                    oParameter.Value = If(CBool(oParameter.Value), -1, 0)
+                    oParameter.Value = If(CBool(oParameter.Value), If(moConnection.mbTSql, 1, -1), 0)
                 ElseIf TypeOf oParameter.Value Is Date Then
                     oParameter.DbType = DbType.String
                     oParameter.Value = JetSql.DateText(CDate(oParameter.Value))
@@ -110,7 +112,7 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Protected Overrides Function ExecuteDbDataReader(ByVal uBehavior As CommandBehavior) As DbDataReader
-            Return New OleDbDataReader(SqliteCommand().ExecuteReader(uBehavior), moCommand, uBehavior)
+            Return NewReader(SqliteCommand().ExecuteReader(uBehavior), moCommand, uBehavior)
         End Function
 
         ' The statements are let go after each run (here, or when the reader closes): SQLite keeps a
@@ -123,7 +125,7 @@ Namespace Global.System.Data.OleDb
             End Try
         End Function
 
-        ' Read through OleDbDataReader so the value has the column's Jet type.
+        ' Read through the stand-in's reader so the value has the column's type.
         Public Overrides Function ExecuteScalar() As Object
             Using oReader As DbDataReader = ExecuteDbDataReader(CommandBehavior.Default)
                 If oReader.Read() AndAlso oReader.FieldCount > 0 Then Return oReader.GetValue(0)
@@ -134,22 +136,44 @@ Namespace Global.System.Data.OleDb
     End Class
 
 
-    Public NotInheritable Class OleDbDataReader
+    Public NotInheritable Class OleDbCommand
+        Inherits SqliteBackedCommand
+
+        Public Sub New()
+            MyBase.New("", Nothing)
+        End Sub
+
+        Public Sub New(ByVal sCommandText As String, ByVal oConnection As OleDbConnection)
+            MyBase.New(sCommandText, oConnection)
+        End Sub
+
+        Friend Overrides Function NewReader(ByVal oReader As SqliteDataReader, ByVal oCommand As SqliteCommand, ByVal uBehavior As CommandBehavior) As DbDataReader
+            Return New OleDbDataReader(oReader, oCommand, uBehavior)
+        End Function
+
+    End Class
+
+
+    ' Reads a column back with the type it was declared with; as Jet names them (Names), unless
+    ' the reader is SQL Server's (mbTSql).
+    Public MustInherit Class SqliteBackedDataReader
         Inherits DbDataReader
 
         Private moReader As SqliteDataReader
         Private moCommand As SqliteCommand
         Private muBehavior As CommandBehavior
         Private masNames() As String
+        Private mbTSql As Boolean
 
-        Friend Sub New(ByVal oReader As SqliteDataReader, ByVal oCommand As SqliteCommand, ByVal uBehavior As CommandBehavior)
+        Protected Sub New(ByVal oReader As SqliteDataReader, ByVal oCommand As SqliteCommand, ByVal uBehavior As CommandBehavior, ByVal bTSql As Boolean)
             moReader = oReader
             moCommand = oCommand
             muBehavior = uBehavior
+            mbTSql = bTSql
         End Sub
 
-        ' The Jet type of a column, from the type name it was declared with; a computed column keeps
-        ' the type SQLite gives it.
+        ' The Jet or SQL Server type of a column, from the type name it was declared with; a
+        ' computed column keeps the type SQLite gives it.
         Public Overrides Function GetFieldType(ByVal i As Integer) As Type
             Dim sType As String = moReader.GetDataTypeName(i).ToUpperInvariant()
             If sType.Contains("(") Then sType = sType.Substring(0, sType.IndexOf("("))
@@ -162,7 +186,7 @@ Namespace Global.System.Data.OleDb
                 Case "DOUBLE", "FLOAT", "FLOAT8", "NUMBER", "IEEEDOUBLE" : Return GetType(Double)
                 Case "CURRENCY", "MONEY", "DECIMAL", "NUMERIC" : Return GetType(Decimal)
                 Case "DATE", "DATETIME", "TIME", "TIMESTAMP" : Return GetType(Date)
-                Case "TEXT", "MEMO", "CHAR", "VARCHAR", "NVARCHAR", "NCHAR", "LONGTEXT", "STRING" : Return GetType(String)
+                Case "TEXT", "MEMO", "CHAR", "VARCHAR", "NVARCHAR", "NCHAR", "LONGTEXT", "STRING", "NTEXT" : Return GetType(String)
                 Case "OLEOBJECT", "LONGBINARY", "BINARY", "VARBINARY", "IMAGE" : Return GetType(Byte())
             End Select
             Return moReader.GetFieldType(i)
@@ -178,8 +202,8 @@ Namespace Global.System.Data.OleDb
             Return Convert.ChangeType(oValue, oType)
         End Function
 
-        ' SQLite's schema with the Jet types put in, for DataAdapter.Fill and the command builder.
-        ' As Jet, it marks key and unique columns only when asked for key info (so DataTable.Load sets no key).
+        ' SQLite's schema with the declared types put in, for DataAdapter.Fill and the command builder.
+        ' As Jet and SQL Server, it marks key and unique columns only when asked for key info (so DataTable.Load sets no key).
         Public Overrides Function GetSchemaTable() As DataTable
             Dim oSchema As DataTable = moReader.GetSchemaTable()
             oSchema.Columns("DataType").ReadOnly = False
@@ -271,7 +295,7 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Overrides Function GetName(ByVal i As Integer) As String
-            Return Names()(i)
+            Return If(mbTSql, moReader.GetName(i), Names()(i))
         End Function
 
         ' As Jet names them: a name two columns of a join share is given with its table (Feeds.FeedName).
@@ -357,6 +381,16 @@ Namespace Global.System.Data.OleDb
         Public Overrides Function GetString(ByVal i As Integer) As String
             Return CStr(GetValue(i))
         End Function
+
+    End Class
+
+
+    Public NotInheritable Class OleDbDataReader
+        Inherits SqliteBackedDataReader
+
+        Friend Sub New(ByVal oReader As SqliteDataReader, ByVal oCommand As SqliteCommand, ByVal uBehavior As CommandBehavior)
+            MyBase.New(oReader, oCommand, uBehavior, False)
+        End Sub
 
     End Class
 

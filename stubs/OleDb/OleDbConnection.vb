@@ -2,35 +2,43 @@
 ' (Microsoft.Jet.OLEDB.4.0), which Mono does not implement. An Access file of the program is a
 ' SQLite file under the same name and path, opened through Mono.Data.Sqlite. Written from
 ' PriroZo.cDatabase and the parts that use its AccessConnection, with only the members they use.
+' Their bases, SqliteBackedConnection and SqliteBackedTransaction, are shared with the SqlClient
+' stand-in (stubs/SqlClient).
 Imports System.Data.Common
 Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
-    Public NotInheritable Class OleDbConnection
+    ' A connection to one SQLite file, which the provider's keys name (FileName). mbTSql tells the
+    ' commands which SQL the program writes to it: Jet's or SQL Server's.
+    Public MustInherit Class SqliteBackedConnection
         Inherits DbConnection
 
         Private msConnectionString As String = ""
         Private msDataSource As String = ""
+        Protected msFile As String = ""
         Friend moConnection As New SqliteConnection
+        Friend ReadOnly mbTSql As Boolean
 
-        Public Sub New()
+        Protected Sub New(ByVal bTSql As Boolean)
+            mbTSql = bTSql
         End Sub
 
-        ' Keeps the Jet string as given (callers hand it on to ADODB). Of its keys only Data Source
-        ' is used: a SQLite file carries no database password, so Jet OLEDB:Database Password is
-        ' not checked.
+        Protected MustOverride Function FileName(ByVal oKeys As DbConnectionStringBuilder) As String
+
+        ' Keeps the provider's string as given (callers hand it on to ADODB).
         Public Overrides Property ConnectionString As String
             Get
                 Return msConnectionString
             End Get
             Set(ByVal Value As String)
-                Dim oJetKeys As New DbConnectionStringBuilder With {.ConnectionString = Value}
+                Dim oKeys As New DbConnectionStringBuilder With {.ConnectionString = Value}
                 Dim oSqliteKeys As New SqliteConnectionStringBuilder
                 msConnectionString = Value
-                msDataSource = CStr(oJetKeys("Data Source"))
+                msDataSource = CStr(oKeys("Data Source"))
+                msFile = FileName(oKeys)
                 ' The native library sees no MONO_IOMAP, so Windows separators are turned here.
-                oSqliteKeys.DataSource = msDataSource.Replace("\", "/")
+                oSqliteKeys.DataSource = msFile.Replace("\", "/")
                 oSqliteKeys.FailIfMissing = True
                 ' Jet lets one connection hold a transaction open while others write: in SQLite that
                 ' takes WAL, where readers do not block writers, and a BEGIN that locks nothing
@@ -75,7 +83,7 @@ Namespace Global.System.Data.OleDb
         Public Overrides Sub Close()
             Dim bOpen As Boolean = moConnection.State = ConnectionState.Open
             moConnection.Close()
-            If bOpen AndAlso IO.File.Exists(msDataSource & "-wal") Then
+            If bOpen AndAlso IO.File.Exists(msFile & "-wal") Then
                 Using oConnection As New SqliteConnection(moConnection.ConnectionString)
                     oConnection.Open()
                     Using oCommand As New SqliteCommand("PRAGMA wal_checkpoint", oConnection)
@@ -89,29 +97,20 @@ Namespace Global.System.Data.OleDb
             moConnection.ChangeDatabase(sDatabaseName)
         End Sub
 
-        Public Shadows Function BeginTransaction() As OleDbTransaction
-            Return New OleDbTransaction(Me, moConnection.BeginTransaction())
-        End Function
-
-        Protected Overrides Function BeginDbTransaction(ByVal uIsolationLevel As IsolationLevel) As DbTransaction
-            Return New OleDbTransaction(Me, moConnection.BeginTransaction(uIsolationLevel))
-        End Function
-
-        Protected Overrides Function CreateDbCommand() As DbCommand
-            Return New OleDbCommand("", Me)
-        End Function
-
-        ' "Indexes" gives one row per index column, as Jet does, with TABLE_NAME, INDEX_NAME and
-        ' COLUMN_NAME. A primary key keeps the name its CONSTRAINT gave it (Jet's own name for an
-        ' unnamed one is PrimaryKey). Other collections come from SQLite as they are.
+        ' "Indexes" (Jet) and "IndexColumns" (SQL Server) give one row per index column, with
+        ' TABLE_NAME, INDEX_NAME, CONSTRAINT_NAME and COLUMN_NAME. A primary key keeps the name its
+        ' CONSTRAINT gave it (Jet's own name for an unnamed one is PrimaryKey). SQL Server's
+        ' restrictions (catalog, schema, table) are in SQLite's order, Jet's are not. Other
+        ' collections come from SQLite as they are.
         Public Overrides Function GetSchema(ByVal sCollectionName As String, ByVal sRestrictions() As String) As DataTable
-            If String.Compare(sCollectionName, "Indexes", True) <> 0 Then
+            If String.Compare(sCollectionName, "Indexes", True) <> 0 AndAlso String.Compare(sCollectionName, "IndexColumns", True) <> 0 Then
                 Return moConnection.GetSchema(sCollectionName, sRestrictions)
             End If
-            Dim oIndexes As DataTable = moConnection.GetSchema("IndexColumns")
+            Dim oIndexes As DataTable = moConnection.GetSchema("IndexColumns", If(mbTSql, sRestrictions, Nothing))
             For Each oRow As DataRow In oIndexes.Rows
                 If CStr(oRow("INDEX_NAME")).StartsWith("sqlite_") Then
                     oRow("INDEX_NAME") = JetSql.PrimaryKeyName(moConnection, CStr(oRow("TABLE_NAME")))
+                    oRow("CONSTRAINT_NAME") = oRow("INDEX_NAME")
                 End If
             Next
             Return oIndexes
@@ -128,13 +127,41 @@ Namespace Global.System.Data.OleDb
     End Class
 
 
-    Public NotInheritable Class OleDbTransaction
+    Public NotInheritable Class OleDbConnection
+        Inherits SqliteBackedConnection
+
+        Public Sub New()
+            MyBase.New(False)
+        End Sub
+
+        ' Of the Jet keys only Data Source is used: a SQLite file carries no database password, so
+        ' Jet OLEDB:Database Password is not checked.
+        Protected Overrides Function FileName(ByVal oKeys As DbConnectionStringBuilder) As String
+            Return CStr(oKeys("Data Source"))
+        End Function
+
+        Public Shadows Function BeginTransaction() As OleDbTransaction
+            Return New OleDbTransaction(Me, moConnection.BeginTransaction())
+        End Function
+
+        Protected Overrides Function BeginDbTransaction(ByVal uIsolationLevel As IsolationLevel) As DbTransaction
+            Return New OleDbTransaction(Me, moConnection.BeginTransaction(uIsolationLevel))
+        End Function
+
+        Protected Overrides Function CreateDbCommand() As DbCommand
+            Return New OleDbCommand("", Me)
+        End Function
+
+    End Class
+
+
+    Public MustInherit Class SqliteBackedTransaction
         Inherits DbTransaction
 
-        Private moConnection As OleDbConnection
+        Private moConnection As SqliteBackedConnection
         Friend moTransaction As SqliteTransaction
 
-        Friend Sub New(ByVal oConnection As OleDbConnection, ByVal oTransaction As SqliteTransaction)
+        Protected Sub New(ByVal oConnection As SqliteBackedConnection, ByVal oTransaction As SqliteTransaction)
             moConnection = oConnection
             moTransaction = oTransaction
         End Sub
@@ -157,6 +184,16 @@ Namespace Global.System.Data.OleDb
 
         Public Overrides Sub Rollback()
             moTransaction.Rollback()
+        End Sub
+
+    End Class
+
+
+    Public NotInheritable Class OleDbTransaction
+        Inherits SqliteBackedTransaction
+
+        Friend Sub New(ByVal oConnection As OleDbConnection, ByVal oTransaction As SqliteTransaction)
+            MyBase.New(oConnection, oTransaction)
         End Sub
 
     End Class

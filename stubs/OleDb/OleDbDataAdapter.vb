@@ -1,7 +1,8 @@
 ' Stands in for System.Data.OleDb's OleDbDataAdapter, OleDbCommandBuilder, OleDbRowUpdatedEventArgs
 ' and OleDbRowUpdatedEventHandler with the Jet provider, which Mono does not implement. Fill, FillSchema
 ' and Update are ADO.NET's own (DbDataAdapter, DbCommandBuilder) over the OleDbCommand stand-in.
-' Written from PriroZo.cDatabase, with only the members it uses.
+' Written from PriroZo.cDatabase, with only the members it uses. Their bases, SqliteBackedDataAdapter
+' and SqliteBackedCommandBuilder, are shared with the SqlClient stand-in (stubs/SqlClient).
 Imports System.Data.Common
 
 Namespace Global.System.Data.OleDb
@@ -19,12 +20,23 @@ Namespace Global.System.Data.OleDb
     End Class
 
 
-    Public NotInheritable Class OleDbDataAdapter
+    Public MustInherit Class SqliteBackedDataAdapter
         Inherits DbDataAdapter
 
-        Public Event RowUpdated As OleDbRowUpdatedEventHandler
         ' The command builder hands its generated command to Update through this event.
         Friend Event RowUpdating(ByVal sender As Object, ByVal e As RowUpdatingEventArgs)
+
+        Protected Overrides Sub OnRowUpdating(ByVal e As RowUpdatingEventArgs)
+            RaiseEvent RowUpdating(Me, e)
+        End Sub
+
+    End Class
+
+
+    Public NotInheritable Class OleDbDataAdapter
+        Inherits SqliteBackedDataAdapter
+
+        Public Event RowUpdated As OleDbRowUpdatedEventHandler
 
         Public Sub New()
         End Sub
@@ -41,26 +53,18 @@ Namespace Global.System.Data.OleDb
             RaiseEvent RowUpdated(Me, CType(e, OleDbRowUpdatedEventArgs))
         End Sub
 
-        Protected Overrides Sub OnRowUpdating(ByVal e As RowUpdatingEventArgs)
-            RaiseEvent RowUpdating(Me, e)
-        End Sub
-
     End Class
 
 
-    Public NotInheritable Class OleDbCommandBuilder
+    Public MustInherit Class SqliteBackedCommandBuilder
         Inherits DbCommandBuilder
 
         ' Rows are found by their key alone: values SQLite stores as text (dates) need not compare
         ' equal to what was read.
-        Public Sub New(ByVal oAdapter As OleDbDataAdapter)
+        Protected Sub New(ByVal oAdapter As SqliteBackedDataAdapter)
             ConflictOption = ConflictOption.OverwriteChanges
             DataAdapter = oAdapter
         End Sub
-
-        Public Shadows Function GetUpdateCommand() As OleDbCommand
-            Return CType(MyBase.GetUpdateCommand(), OleDbCommand)
-        End Function
 
         Protected Overrides Sub ApplyParameterInfo(ByVal oParameter As DbParameter, ByVal oRow As DataRow, ByVal uStatementType As StatementType, ByVal bWhereClause As Boolean)
         End Sub
@@ -81,15 +85,29 @@ Namespace Global.System.Data.OleDb
         ' replaced.
         Protected Overrides Sub SetRowUpdatingHandler(ByVal oAdapter As DbDataAdapter)
             If oAdapter Is DataAdapter Then
-                RemoveHandler CType(oAdapter, OleDbDataAdapter).RowUpdating, AddressOf OnRowUpdating
+                RemoveHandler CType(oAdapter, SqliteBackedDataAdapter).RowUpdating, AddressOf OnRowUpdating
             Else
-                AddHandler CType(oAdapter, OleDbDataAdapter).RowUpdating, AddressOf OnRowUpdating
+                AddHandler CType(oAdapter, SqliteBackedDataAdapter).RowUpdating, AddressOf OnRowUpdating
             End If
         End Sub
 
         Private Sub OnRowUpdating(ByVal sender As Object, ByVal e As RowUpdatingEventArgs)
             RowUpdatingHandler(e)
         End Sub
+
+    End Class
+
+
+    Public NotInheritable Class OleDbCommandBuilder
+        Inherits SqliteBackedCommandBuilder
+
+        Public Sub New(ByVal oAdapter As OleDbDataAdapter)
+            MyBase.New(oAdapter)
+        End Sub
+
+        Public Shadows Function GetUpdateCommand() As OleDbCommand
+            Return CType(MyBase.GetUpdateCommand(), OleDbCommand)
+        End Function
 
     End Class
 
