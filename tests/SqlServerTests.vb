@@ -1,0 +1,100 @@
+Imports System.IO
+Imports Mono.Data.Sqlite
+Imports Xunit
+Imports LanriVex
+
+' Issue 33: SQL Server as the master's store, on the SqlClient stand-in (stubs/SqlClient), which keeps each
+' database as a SQLite file in one folder, whatever the server.
+Public Class SqlServerTests
+    Private Shared ReadOnly msFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "SqlServer")
+    Private ReadOnly msDatabase As String = "FB" & Guid.NewGuid().ToString("N").Substring(0, 8)
+
+    ' Sub main's steps after the licence check, in its order, each taking ByRef sMsg.
+    Private Const Steps As String = "SetDatabaseProperties CheckSSIReportData ValidateAllDatbases UpdateMasterFeedbank_Biotin_Choline_Values UpdateDefaultValuesToPurchasedFlag AddNewFeedType " &
+        "AlterFeedsTableMFFeed_JALNENEX_ID AlterFeedsTableMFDisplay_Nutrient_Specs AlterCompositeFeedsDataTableMFFeed_JALNENEX_ID " &
+        "AlterCompositeFeedsDataJALNENEX_Source_IDToJALNENEX_SourceID UpdateDefaultJALNENEXSourceIDAndName UpdateTAGToBlank " &
+        "UpdateDefaultTAGAndProductType UpdateNewNutrientValues UpdateDefaultProductTypeInFeeds UpdateDefaultLangIDInFeedbankReportFormat " &
+        "UpdateJALNENEXSourceIDNameAndCreateDate InsertDefaultProductTypesForSQL UpdateDHAAndEPAValuesToPerTFA UpdateDHAAndEPAValuesToPerTFA0 " &
+        "UpdateMasterFeedbank_IDFAs_Values UpdateDefaultValuesToNewNutrient UpdateOtherLipidValues UpdateStringColumnsAllowZeroLength " &
+        "UpdatePlantCodeWithMillID UpdateStringColumnsDisAllowNullSQL UpdateDisplayFormulaInCompositeFeedsData Update0ToLeucineIsoValine UpdateDefaultAmountsForFeeds"
+
+    ' SQL Server chosen in Database Settings with a named instance, this test's new database and a SQL login, then
+    ' accepted; returns the forms and message boxes that opened.
+    Private Function ChooseSqlServer() As List(Of String)
+        Dim aArgs() As Object = {""}
+        Assert.True(CBool(Invoke(Nothing, "InitMyLanguage")))
+        Invoke(Nothing, "SetComponentLanguage", aArgs)
+        TalriLio.mGlobal.gsMessageBox_Title = TalriLio.mGlobal.GetLangString(TalriLio.mGlobal.GetLangString(35))
+        cInit.Database.CloseConnection()
+        Using oForm As New TalriLio.frmDatabaseSettings
+            oForm.Show()
+            Field(oForm, "rdbSQLServer").Checked = True
+            Field(oForm, "txtSQLServerName").Text = "OFFICE\SQLEXPRESS"
+            Field(oForm, "txtSQLDatabaseName").Text = msDatabase
+            Field(oForm, "txtSQLUserName").Text = "sa"
+            Field(oForm, "txtSQLUserPassword").Text = "pw"
+            Return Answered(Sub() Invoke(oForm, "btnAccept_Click"))
+        End Using
+    End Function
+
+    ' Job: a new SQL Server master is chosen; main's start-up builds it from AMTSMODIFY_SQL.dat on the user's Yes and
+    ' runs the SQL Server steps; a mill and a feed are added and read back from the database's file.
+    <Fact>
+    Public Sub SqlServer_ChosenStartedAndKeepsMillAndFeed()
+        Try
+            Assert.Empty(ChooseSqlServer())
+            Dim aArgs() As Object = {""}, asForms As New List(Of String), aoForms As New List(Of Form)
+            For Each sStep As String In Steps.Split(" "c)
+                asForms.AddRange(Answered(Sub() Assert.True(CBool(Invoke(Nothing, sStep, aArgs)), sStep & ": " & CStr(aArgs(0))),
+                                          Sub(f)
+                                              aoForms.Add(f)
+                                              If f.GetType().Name = "frmModifyDatabase" Then CType(Field(f, "btnAccept"), Button).PerformClick() Else Reply(f, DialogResult.Yes)
+                                          End Sub))
+                If sStep = "CheckSSIReportData" Then
+                    ElsaNix.cReport.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
+                    ElsaNix.cReport.Database.MDBPath = Application.StartupPath & "\Database\JALNENEXReportSetup.mdb"
+                    cInit.ApplicationPath = Application.StartupPath
+                    cInit.DefaultUserFeedbankPath = Application.StartupPath & "\Database\SAMPLE Feedbank.jalnenex_feedbank"
+                End If
+            Next
+            Assert.Contains("frmModifyDatabase[]", asForms)
+            aoForms.ForEach(Sub(f) f.Dispose()) ' Mono's finalizer of an undisposed dialog can crash the run's exit
+            cInit.UserLog = New cUserLog
+            cCompany.GetCompanyDetails()
+            cProgramSettings.GetProgramSettings()
+            AddDefaultMill("Main")
+            Dim oFeeds As New cFeed_Master, i As Integer
+            oFeeds.AddFeed(i, "Corn", "Corn1", "M1")
+            oFeeds.FeedType(i) = "Energy"
+            oFeeds.FeedPrice(i) = 100
+            oFeeds.IsFeedEdited(i) = True
+            Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+            Using oFile As New SqliteConnection("Data Source=" & Path.Combine(msFolder, msDatabase & ".sqlite"))
+                oFile.Open()
+                Using oCommand As New SqliteCommand("SELECT Mills.Mill, Feeds.Name, Feeds.Price, (SELECT COUNT(*) FROM DBInfo WHERE DBKey IN ('ProductTypesSQL', 'NoNullColumns')) " &
+                                                    "FROM Mills INNER JOIN Feeds ON Feeds.Mill_ID = Mills.Mill_ID", oFile), oRow As SqliteDataReader = oCommand.ExecuteReader()
+                    Assert.True(oRow.Read())
+                    Assert.Equal({"Main", "Corn", 100.0F, 2L}, {oRow(0), oRow(1), oRow(2), oRow(3)})
+                End Using
+            End Using
+        Finally
+            Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
+            cInit.Database.CloseConnection()
+        End Try
+    End Sub
+
+    ' The server's folder cannot be made (a file holds its name): Accept shows the program's own message.
+    <Fact>
+    Public Sub SqlServer_UnreachableFolder_GivesProgramsMessage()
+        Dim bAside As Boolean = Directory.Exists(msFolder)
+        If bAside Then Directory.Move(msFolder, msFolder & ".aside")
+        Directory.CreateDirectory(Path.GetDirectoryName(msFolder))
+        File.WriteAllText(msFolder, "")
+        Try
+            Assert.Contains("Error while preparing the database connection.", Assert.Single(ChooseSqlServer()))
+        Finally
+            File.Delete(msFolder)
+            If bAside Then Directory.Move(msFolder & ".aside", msFolder)
+        End Try
+    End Sub
+End Class
