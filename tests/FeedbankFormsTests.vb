@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issue 19: the three feedbank jobs through their forms on JobSetup's start-up, with a mill M1
+' Issue 19: the analysis import and the user feedbank through their forms (the master feed's edit is in MasterFeedbankFormTests), on JobSetup's start-up, with a mill M1
 ' and two feeds (DM 90, CP 10) added through cMill and cFeed_Master.
 Public Class FeedbankFormsTests
     Public Sub New()
@@ -78,18 +78,4 @@ Public Class FeedbankFormsTests
         Assert.True(oUserFeeds.GetFeedDetails())
         Return oUserFeeds.NoOfFeedsInUserFeedBank
     End Function
-
-    <Fact>
-    Public Sub MasterFeedbank_EditedNutrientSaved()
-        Using oForm As New TalriLio.frmMasterFeedbank
-            oForm.Show()
-            Dim oGrid As DataGridView = CType(Field(oForm, "grdMasterFeeds"), DataGridView)
-            Search(oForm)
-            Dim oRow As DataGridViewRow = oGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) "" & r.Cells("Name").Value = "Corn")
-            ' CP typed in as a user does.
-            TypeIn(oGrid, oRow.Index, oRow.Cells(cConstantsChemcalComponents.Protine_CP).ColumnIndex, "17.25")
-            Assert.Empty(Answered(Sub() CType(Field(oForm, "btnSave"), Button).PerformClick()))
-        End Using
-        Assert.Equal(17.25, CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Corn'")), 3)
-    End Sub
 End Class

@@ -156,7 +156,8 @@ Partial Module mHandleFeedForm
 					' cell value matches what the user sees.
 					If dgvFeeds.CurrentCell.IsInEditMode Then
 						dgvFeeds.CommitEdit(DataGridViewDataErrorContexts.Display)
-						dgvFeeds.RefreshEdit()
+						' A check box has no editing control to refresh, and Mono's grid throws on its refresh.
+						If dgvFeeds.EditingControl IsNot Nothing Then dgvFeeds.RefreshEdit()
 					End If
 				End If
 			End If
