@@ -193,9 +193,7 @@ Public Class JobsFeedsTests
             Assert.True(CType(Field(oImport, "lnkMatchinFeed"), LinkLabel).Visible)
             Assert.Equal({"frmMatchingFeeds[]"}, Answered(Sub() Invoke(oImport, "lnkMatchinFeed_LinkClicked", Nothing, Nothing), Sub(f)
                 Dim oGrid As DataGridView = CType(Field(f, "grdSelectedFeeds"), DataGridView)
-                For Each i In {1, 2} ' Mono's grid keeps its first current cell on the first move
-                    oGrid.CurrentCell = oGrid.Rows(0).Cells("MillID") ' which opens the row's combo of mills (EditOnEnter)
-                Next
+                oGrid.CurrentCell = oGrid.Rows(0).Cells("MillID") ' which opens the row's combo of mills (EditOnEnter)
                 CType(oGrid.EditingControl, ComboBox).SelectedIndex = 1
                 Invoke(f, "btnAccept_Click")
             End Sub))

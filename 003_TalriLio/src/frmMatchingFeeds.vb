@@ -254,6 +254,9 @@ Public Class frmMatchingFeeds
             ' first.
             Me.InitializeCommonObjects()
             Me.LoadFromLanguageFile()
+            ' The binding context is made before the first combo edit asks for it: Mono's grid rebinds
+            ' when it appears, which ends that edit and moves the current cell.
+            Me.BindingContext = New BindingContext
 
             ' Accept stays disabled until every row has a mill chosen.
             Me.IsChangesMade(False)
