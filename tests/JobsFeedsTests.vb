@@ -55,17 +55,6 @@ Public Class JobsFeedsTests
         Next
     End Sub
 
-    ' Types sText into a grid cell as a user does: a key pressed in the cell's editor, then the cell's value changed.
-    ' (Mono's grid keeps its current cell on a row the form's rebuild removed: the grid is kept from opening edits itself.)
-    Private Shared Sub Type(ByVal oGrid As DataGridView, ByVal iRow As Integer, ByVal sCol As String, ByVal sText As String)
-        If oGrid.CurrentCellAddress <> New Point(oGrid.Columns(sCol).Index, iRow) Then oGrid.CurrentCell = oGrid.Rows(iRow).Cells(sCol)
-        oGrid.BeginEdit(True)
-        GetType(Control).GetMethod("OnKeyPress", AnyMember).Invoke(oGrid.EditingControl, {New KeyPressEventArgs(sText.Last)})
-        oGrid.CancelEdit()
-        oGrid.EndEdit()
-        oGrid.CurrentCell.Value = sText
-    End Sub
-
     Private Shared Function Composites() As cComposite_Master
         Composites = New cComposite_Master With {.MillIDToGetComposites = "M1"}
         Dim oTable As DataTable = Composites.GetCompositeLookupDataset().Tables(0)
@@ -87,10 +76,11 @@ Public Class JobsFeedsTests
     ' Sets feed rows 0 and 1's as-fed amounts in frmComposites' grid as a user does in set-amount mode.
     Private Shared Sub SetAmounts(ByVal oForm As TalriLio.frmComposites, ByVal sFirst As String, ByVal sSecond As String)
         Dim oGrid As DataGridView = CType(Field(oForm, "grdFeedDetails"), DataGridView)
-        oGrid.EditMode = DataGridViewEditMode.EditProgrammatically
         CType(Field(oForm, "chkSetAmount"), CheckBox).Checked = True
-        Type(oGrid, 1, "FED_FeedAmout", sSecond)
-        Type(oGrid, 0, "FED_FeedAmout", sFirst)
+        TypeIn(oGrid, 1, oGrid.Columns("FED_FeedAmout").Index, sSecond)
+        Application.DoEvents() ' the form's redraw, which waits until the grid has moved, as the message loop runs it
+        TypeIn(oGrid, 0, oGrid.Columns("FED_FeedAmout").Index, sFirst)
+        Application.DoEvents()
     End Sub
 
     ' Exports all composites through frmExportComposite as sType to sFile; returns sFile.

@@ -814,8 +814,7 @@ Partial Public Class frmComposites
                         ' "" & turns a Nothing cell into an empty string before conversion.
                         lsFormatedNo = moGlobalGen.CSng1("" & grdFeedDetails.Rows(liRow).Cells(liCol).Value)
                         ' This is set before the formatted value is written back, so that write
-                        ' and the redraw below do not re-enter this handler. It is cleared again
-                        ' at the end.
+                        ' does not re-enter this handler. It is cleared again before the redraw.
                         mbDataloading = True
 
                         grdFeedDetails.Rows(liRow).Cells(liCol).Value = Format(lsFormatedNo, msNumber_Fromat)
@@ -828,18 +827,26 @@ Partial Public Class frmComposites
                         ' Only existing composites are flagged as edited.
                         If mbNewComposite = False Then moMasterComposites.IsCompositeEdited(miCompIndex) = True
 
+                        mbDataloading = False
+
                         ' Order matters. The batch total is recalculated first, then the grid is
                         ' pushed into the composite object in the current DM or as-fed view, and
-                        ' only then is the grid redrawn from the object.
-                        Call CalculateTotalBatchWeight()
-                        Call AssignDataToObject(optAsDM.Checked, True)
-                        Call AssignFeedDataToScreen(miCompIndex)
-
-
-                        ' The redraw can move the current cell, so it is put back on the edited
-                        ' cell.
-                        grdFeedDetails.CurrentCell = grdFeedDetails.Rows(e.RowIndex).Cells(e.ColumnIndex)
-                        mbDataloading = False
+                        ' only then is the grid redrawn from the object. The grid raises this
+                        ' event within the cell move that ends the edit, so the redraw waits until
+                        ' that move is over: Mono's grid would move onto a row the redraw removed.
+                        Me.BeginInvoke(New MethodInvoker(Sub()
+                                                             Dim oCell As Point = grdFeedDetails.CurrentCellAddress
+                                                             mbDataloading = True
+                                                             Call CalculateTotalBatchWeight()
+                                                             Call AssignDataToObject(optAsDM.Checked, True)
+                                                             Call AssignFeedDataToScreen(miCompIndex)
+                                                             ' The redraw moves the current cell and clears mbDataloading, so
+                                                             ' the cell is put back where the user is with the flag held again:
+                                                             ' Mono's grid raises this event also for an edit left unchanged.
+                                                             mbDataloading = True
+                                                             grdFeedDetails.CurrentCell = grdFeedDetails.Rows(oCell.Y).Cells(oCell.X)
+                                                             mbDataloading = False
+                                                         End Sub))
 
                     End If
 
