@@ -8,6 +8,16 @@ Imports LanriVex
 Friend Module JobSetup
     Friend Const AnyMember As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
 
+    ' Sub main's steps after the licence check, in its order, each taking ByRef sMsg.
+    Friend Const MainSteps As String = "SetDatabaseProperties CheckSSIReportData ValidateAllDatbases UpdateMasterFeedbank_Biotin_Choline_Values UpdateDefaultValuesToPurchasedFlag AddNewFeedType " &
+        "AlterFeedsTableMFFeed_JALNENEX_ID AlterFeedsTableMFDisplay_Nutrient_Specs AlterCompositeFeedsDataTableMFFeed_JALNENEX_ID " &
+        "AlterCompositeFeedsDataJALNENEX_Source_IDToJALNENEX_SourceID UpdateDefaultJALNENEXSourceIDAndName UpdateTAGToBlank " &
+        "UpdateDefaultTAGAndProductType UpdateNewNutrientValues UpdateDefaultProductTypeInFeeds UpdateDefaultLangIDInFeedbankReportFormat " &
+        "UpdateJALNENEXSourceIDNameAndCreateDate InsertDefaultProductTypesForSQL UpdateDHAAndEPAValuesToPerTFA UpdateDHAAndEPAValuesToPerTFA0 " &
+        "UpdateMasterFeedbank_IDFAs_Values UpdateDefaultValuesToNewNutrient UpdateOtherLipidValues UpdateStringColumnsAllowZeroLength " &
+        "UpdatePlantCodeWithMillID UpdateStringColumnsDisAllowNullSQL UpdateDisplayFormulaInCompositeFeedsData " &
+        "Update0ToLeucineIsoValine UpdateDefaultAmountsForFeeds"
+
     ' Calls a member of main's module (oOn Nothing) or of a form; a form's member with no arguments gets (sender, e).
     Friend Function Invoke(ByVal oOn As Object, ByVal sName As String, ParamArray aoArgs() As Object) As Object
         Dim oType As Type = If(oOn Is Nothing, GetType(TalriLio.mGlobal), oOn.GetType())
@@ -110,15 +120,7 @@ Friend Module JobSetup
         ' A connection an earlier test left open would keep cInit.Database on that test's file.
         cInit.Database.CloseConnection()
         TalriLio.mGlobal.guUserSelectedDatabase = PriroZo.mCommonGlobals.DataSourceType.Access
-        Dim sSteps As String = "SetDatabaseProperties CheckSSIReportData ValidateAllDatbases UpdateMasterFeedbank_Biotin_Choline_Values UpdateDefaultValuesToPurchasedFlag AddNewFeedType " &
-            "AlterFeedsTableMFFeed_JALNENEX_ID AlterFeedsTableMFDisplay_Nutrient_Specs AlterCompositeFeedsDataTableMFFeed_JALNENEX_ID " &
-            "AlterCompositeFeedsDataJALNENEX_Source_IDToJALNENEX_SourceID UpdateDefaultJALNENEXSourceIDAndName UpdateTAGToBlank " &
-            "UpdateDefaultTAGAndProductType UpdateNewNutrientValues UpdateDefaultProductTypeInFeeds UpdateDefaultLangIDInFeedbankReportFormat " &
-            "UpdateJALNENEXSourceIDNameAndCreateDate InsertDefaultProductTypesForSQL UpdateDHAAndEPAValuesToPerTFA UpdateDHAAndEPAValuesToPerTFA0 " &
-            "UpdateMasterFeedbank_IDFAs_Values UpdateDefaultValuesToNewNutrient UpdateOtherLipidValues UpdateStringColumnsAllowZeroLength " &
-            "UpdatePlantCodeWithMillID UpdateStringColumnsDisAllowNullSQL UpdateDisplayFormulaInCompositeFeedsData " &
-            "Update0ToLeucineIsoValine UpdateDefaultAmountsForFeeds"
-        For Each sStep As String In sSteps.Split(" "c)
+        For Each sStep As String In MainSteps.Split(" "c)
             Assert.True(CBool(Invoke(Nothing, sStep, aArgs)), sStep & ": " & CStr(aArgs(0)))
             If sStep = "CheckSSIReportData" Then
                 ElsaNix.cReport.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access

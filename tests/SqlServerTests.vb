@@ -9,15 +9,6 @@ Public Class SqlServerTests
     Private Shared ReadOnly msFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "SqlServer")
     Private ReadOnly msDatabase As String = "FB" & Guid.NewGuid().ToString("N").Substring(0, 8)
 
-    ' Sub main's steps after the licence check, in its order, each taking ByRef sMsg.
-    Private Const Steps As String = "SetDatabaseProperties CheckSSIReportData ValidateAllDatbases UpdateMasterFeedbank_Biotin_Choline_Values UpdateDefaultValuesToPurchasedFlag AddNewFeedType " &
-        "AlterFeedsTableMFFeed_JALNENEX_ID AlterFeedsTableMFDisplay_Nutrient_Specs AlterCompositeFeedsDataTableMFFeed_JALNENEX_ID " &
-        "AlterCompositeFeedsDataJALNENEX_Source_IDToJALNENEX_SourceID UpdateDefaultJALNENEXSourceIDAndName UpdateTAGToBlank " &
-        "UpdateDefaultTAGAndProductType UpdateNewNutrientValues UpdateDefaultProductTypeInFeeds UpdateDefaultLangIDInFeedbankReportFormat " &
-        "UpdateJALNENEXSourceIDNameAndCreateDate InsertDefaultProductTypesForSQL UpdateDHAAndEPAValuesToPerTFA UpdateDHAAndEPAValuesToPerTFA0 " &
-        "UpdateMasterFeedbank_IDFAs_Values UpdateDefaultValuesToNewNutrient UpdateOtherLipidValues UpdateStringColumnsAllowZeroLength " &
-        "UpdatePlantCodeWithMillID UpdateStringColumnsDisAllowNullSQL UpdateDisplayFormulaInCompositeFeedsData Update0ToLeucineIsoValine UpdateDefaultAmountsForFeeds"
-
     ' SQL Server chosen in Database Settings with a named instance, this test's new database and a SQL login, then
     ' accepted; returns the forms and message boxes that opened.
     Private Function ChooseSqlServer() As List(Of String)
@@ -44,7 +35,7 @@ Public Class SqlServerTests
         Try
             Assert.Empty(ChooseSqlServer())
             Dim aArgs() As Object = {""}, asForms As New List(Of String), aoForms As New List(Of Form)
-            For Each sStep As String In Steps.Split(" "c)
+            For Each sStep As String In MainSteps.Split(" "c)
                 asForms.AddRange(Answered(Sub() Assert.True(CBool(Invoke(Nothing, sStep, aArgs)), sStep & ": " & CStr(aArgs(0))),
                                           Sub(f)
                                               aoForms.Add(f)

@@ -11,15 +11,6 @@ Public Class StartupTests
     Private Const Flags As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
     Private Shared ReadOnly moMain As Type = GetType(TalriLio.mGlobal)
 
-    ' Sub main's steps after the licence check, in its order, each taking ByRef sMsg.
-    Private Const Steps As String = "ValidateAllDatbases UpdateMasterFeedbank_Biotin_Choline_Values UpdateDefaultValuesToPurchasedFlag AddNewFeedType " &
-        "AlterFeedsTableMFFeed_JALNENEX_ID AlterFeedsTableMFDisplay_Nutrient_Specs AlterCompositeFeedsDataTableMFFeed_JALNENEX_ID " &
-        "AlterCompositeFeedsDataJALNENEX_Source_IDToJALNENEX_SourceID UpdateDefaultJALNENEXSourceIDAndName UpdateTAGToBlank " &
-        "UpdateDefaultTAGAndProductType UpdateNewNutrientValues UpdateDefaultProductTypeInFeeds UpdateDefaultLangIDInFeedbankReportFormat " &
-        "UpdateJALNENEXSourceIDNameAndCreateDate InsertDefaultProductTypesForSQL UpdateDHAAndEPAValuesToPerTFA UpdateDHAAndEPAValuesToPerTFA0 " &
-        "UpdateMasterFeedbank_IDFAs_Values UpdateDefaultValuesToNewNutrient UpdateOtherLipidValues UpdateStringColumnsAllowZeroLength " &
-        "UpdatePlantCodeWithMillID UpdateStringColumnsDisAllowNullSQL UpdateDisplayFormulaInCompositeFeedsData Update0ToLeucineIsoValine UpdateDefaultAmountsForFeeds"
-
     ' Calls a member of main's module (oOn Nothing) or a form's handler (no arguments: sender and e).
     Private Shared Function Run(ByVal oOn As Object, ByVal sName As String, ParamArray aoArgs() As Object) As Object
         Dim oType As Type = If(oOn Is Nothing, moMain, oOn.GetType())
@@ -94,7 +85,7 @@ Public Class StartupTests
         PriroZo.cColorSetting.GetColorSettings()
         Run(Nothing, "GetTotalBatchWeight")
         TalriLio.mGlobal.CheckNutrientMaxValueDatFile()
-        For Each sStep As String In Steps.Split(" "c)
+        For Each sStep As String In MainSteps.Split(" "c).Skip(2) ' the steps after CheckSSIReportData
             Assert.True(CBool(Run(Nothing, sStep, aArgs)), sStep & ": " & CStr(aArgs(0)))
         Next
         cInit.UserLog = New cUserLog
