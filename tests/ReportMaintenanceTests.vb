@@ -49,6 +49,7 @@ Public Class ReportMaintenanceTests
     Public Sub ElsaNix_PickedTemplateSavedAndClosed()
         StartJobs()
         File.Copy(ElsaNix.cReport.Database.MDBPath, msDb)
+        ElsaNix.cReport.Database.CloseConnection()
         ElsaNix.cReport.Database.MDBPath = msDb
         Dim oCopy As New ElsaNix.cReport With {.ApplicationName = "JALNENEX", .ReportType = "UserFeedbankRpt"}
         Assert.True(ElsaNix.cReport.Database.OpenConnection() AndAlso oCopy.CopyReport("UserFeedbankRpt", "Mine"), oCopy.ErrorMessage)
