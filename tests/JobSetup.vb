@@ -31,22 +31,24 @@ Friend Module JobSetup
     End Function
 
     ' Runs oAction while a timer answers each form it opens (message boxes too), innermost first: oAnswer, if given,
-    ' on first sight (e.g. Reply), else and then Close, then Dispose; returns their type names with a message box's text in [].
+    ' on first sight (e.g. Reply), else and then (once its answer has run) Close, then Dispose; returns their type names with a message box's text in [].
     Friend Function Answered(ByVal oAction As Action, Optional ByVal oAnswer As Action(Of Form) = Nothing) As List(Of String)
         Dim aoBefore As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList
-        Dim asNames As New List(Of String), aoSeen As New Dictionary(Of Form, Integer)
+        Dim asNames As New List(Of String), aoSeen As New Dictionary(Of Form, Integer), aoAnswering As New HashSet(Of Form)
         Using oTimer As New Timer With {.Interval = 300, .Enabled = True}
             AddHandler oTimer.Tick, Sub()
                                         Dim oForm As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) Not aoBefore.Contains(f) AndAlso f.Visible)
-                                        If oForm Is Nothing Then Return
+                                        If oForm Is Nothing OrElse aoAnswering.Contains(oForm) Then Return
                                         If Not aoSeen.ContainsKey(oForm) Then asNames.Add(oForm.GetType().Name & "[" & CStr(oForm.GetType().GetField("msgbox_text", AnyMember)?.GetValue(oForm)) & "]")
                                         Dim iSeen As Integer = If(aoSeen.ContainsKey(oForm), aoSeen(oForm), 0) + If(oAnswer Is Nothing, 2, 1)
                                         aoSeen(oForm) = iSeen
                                         oForm.BeginInvoke(If(iSeen = 1, New Action(Sub()
+                                                                                          aoAnswering.Add(oForm)
                                                                                           Try
                                                                                               oAnswer(oForm)
                                                                                           Catch
                                                                                           End Try
+                                                                                          aoAnswering.Remove(oForm)
                                                                                       End Sub), If(iSeen = 2, New Action(AddressOf oForm.Close), New Action(AddressOf oForm.Dispose))))
                                     End Sub
             oAction()
