@@ -77,6 +77,7 @@ Public Class DatabaseTests
     <InlineData("ImportAnalysisRpt", "ReportHeader PageHeader ImpFeed MstFeed AnalysisDetails ReportFooter")>
     Public Sub ReportSetupDatabase_HoldsDefaultTemplate(ByVal sType As String, ByVal sSections As String)
         ElsaNix.cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
+        ElsaNix.cReport.Database.CloseConnection()
         ElsaNix.cReport.Database.MDBPath = Path.Combine(msDbDir, "JALNENEXReportSetup.mdb")
         Dim oReport As New ElsaNix.cReport With {.ApplicationName = "JALNENEX", .ReportType = sType}
         Assert.True(oReport.ReadReport(), oReport.ErrorMessage)

@@ -126,6 +126,7 @@ Friend Module JobSetup
             Assert.True(CBool(Invoke(Nothing, sStep, aArgs)), sStep & ": " & CStr(aArgs(0)))
             If sStep = "CheckSSIReportData" Then
                 ElsaNix.cReport.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
+                ElsaNix.cReport.Database.CloseConnection()
                 ElsaNix.cReport.Database.MDBPath = Application.StartupPath & "\Database\JALNENEXReportSetup.mdb"
                 cInit.ApplicationPath = Application.StartupPath
                 cInit.DefaultUserFeedbankPath = Application.StartupPath & "\Database\SAMPLE Feedbank.jalnenex_feedbank"

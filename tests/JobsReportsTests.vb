@@ -138,6 +138,7 @@ Public Class JobsReportsTests
         StartJobs()
         Dim sDb As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".mdb"), sShipped As String = ElsaNix.cReport.Database.MDBPath
         File.Copy(sShipped, sDb)
+        ElsaNix.cReport.Database.CloseConnection()
         ElsaNix.cReport.Database.MDBPath = sDb
         Try
             Using oMain As New TalriLio.frmMainScreen
@@ -162,6 +163,7 @@ Public Class JobsReportsTests
             Assert.True(oReport.ReadReport(), oReport.ErrorMessage)
             Assert.Equal("Mine:Edited title", oReport.ReportName & ":" & oReport.ReportHeader.Text)
         Finally
+            ElsaNix.cReport.Database.CloseConnection()
             ElsaNix.cReport.Database.MDBPath = sShipped
         End Try
     End Sub

@@ -43,6 +43,7 @@ Public Class SqlServerTests
                                           End Sub))
                 If sStep = "CheckSSIReportData" Then
                     ElsaNix.cReport.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
+                    ElsaNix.cReport.Database.CloseConnection()
                     ElsaNix.cReport.Database.MDBPath = Application.StartupPath & "\Database\JALNENEXReportSetup.mdb"
                     cInit.ApplicationPath = Application.StartupPath
                     cInit.DefaultUserFeedbankPath = Application.StartupPath & "\Database\SAMPLE Feedbank.jalnenex_feedbank"
