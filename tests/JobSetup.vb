@@ -108,6 +108,16 @@ Friend Module JobSetup
         oGrid.EndEdit()
     End Sub
 
+    ' Points the report library at the shipped report database (closing a connection an earlier test left on another
+    ' file) and the program at its folder, as main's start-up does after CheckSSIReportData.
+    Friend Sub UseShippedReportDatabase()
+        ElsaNix.cReport.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
+        ElsaNix.cReport.Database.CloseConnection()
+        ElsaNix.cReport.Database.MDBPath = Application.StartupPath & "\Database\JALNENEXReportSetup.mdb"
+        cInit.ApplicationPath = Application.StartupPath
+        cInit.DefaultUserFeedbankPath = Application.StartupPath & "\Database\SAMPLE Feedbank.jalnenex_feedbank"
+    End Sub
+
     ' Main's start-up after the licence check on a new copy of the sample master, then a company and the user
     ' sUser (password "pw", every permission 4) added and logged in as frmLogin does; returns the copy's path.
     Friend Function StartJobs(Optional ByVal sUser As String = "tester") As String
@@ -125,11 +135,7 @@ Friend Module JobSetup
         For Each sStep As String In MainSteps.Split(" "c)
             Assert.True(CBool(Invoke(Nothing, sStep, aArgs)), sStep & ": " & CStr(aArgs(0)))
             If sStep = "CheckSSIReportData" Then
-                ElsaNix.cReport.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
-                ElsaNix.cReport.Database.CloseConnection()
-                ElsaNix.cReport.Database.MDBPath = Application.StartupPath & "\Database\JALNENEXReportSetup.mdb"
-                cInit.ApplicationPath = Application.StartupPath
-                cInit.DefaultUserFeedbankPath = Application.StartupPath & "\Database\SAMPLE Feedbank.jalnenex_feedbank"
+                UseShippedReportDatabase()
                 PriroZo.cColorSetting.GetColorSettings()
                 Invoke(Nothing, "GetTotalBatchWeight")
                 TalriLio.mGlobal.CheckNutrientMaxValueDatFile()

@@ -42,11 +42,7 @@ Public Class SqlServerTests
                                               If f.GetType().Name = "frmModifyDatabase" Then CType(Field(f, "btnAccept"), Button).PerformClick() Else Reply(f, DialogResult.Yes)
                                           End Sub))
                 If sStep = "CheckSSIReportData" Then
-                    ElsaNix.cReport.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
-                    ElsaNix.cReport.Database.CloseConnection()
-                    ElsaNix.cReport.Database.MDBPath = Application.StartupPath & "\Database\JALNENEXReportSetup.mdb"
-                    cInit.ApplicationPath = Application.StartupPath
-                    cInit.DefaultUserFeedbankPath = Application.StartupPath & "\Database\SAMPLE Feedbank.jalnenex_feedbank"
+                    UseShippedReportDatabase()
                 End If
             Next
             Assert.Contains("frmModifyDatabase[]", asForms)

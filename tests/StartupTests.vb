@@ -78,11 +78,7 @@ Public Class StartupTests
         For Each sStep As String In {"ValidateConnection", "CheckSSIReportData"}
             Assert.True(CBool(Run(Nothing, sStep, aArgs)), sStep & ": " & CStr(aArgs(0)))
         Next
-        ElsaNix.cReport.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access
-        ElsaNix.cReport.Database.CloseConnection()
-        ElsaNix.cReport.Database.MDBPath = Application.StartupPath & "\Database\JALNENEXReportSetup.mdb"
-        cInit.ApplicationPath = Application.StartupPath
-        cInit.DefaultUserFeedbankPath = Application.StartupPath & "\Database\SAMPLE Feedbank.jalnenex_feedbank"
+        UseShippedReportDatabase()
         PriroZo.cColorSetting.GetColorSettings()
         Run(Nothing, "GetTotalBatchWeight")
         TalriLio.mGlobal.CheckNutrientMaxValueDatFile()
