@@ -141,6 +141,11 @@ Friend Module JobSetup
                 TalriLio.mGlobal.CheckNutrientMaxValueDatFile()
             End If
         Next
+        LogIn(sUser)
+    End Function
+
+    ' A company "TST" and the user sUser (password "pw", every permission 4) added and logged in as frmLogin does.
+    Friend Sub LogIn(ByVal sUser As String)
         Dim oUser As New cUser, oSecurity As New cUserSecurity(100)
         cCompany.GetCompanyDetails()
         Assert.True(oUser.GetUsers(True) AndAlso cCompany.AddCompany("TST", "Test company") AndAlso cCompany.SaveCompanyDetails() AndAlso oUser.AddUser(0, sUser))
@@ -157,5 +162,5 @@ Friend Module JobSetup
         cProgramSettings.GetProgramSettings()
         cInit.CurrentLoggedInUser = sUser
         Invoke(Nothing, "GetUserPermissions")
-    End Function
+    End Sub
 End Module

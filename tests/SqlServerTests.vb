@@ -28,28 +28,32 @@ Public Class SqlServerTests
         End Using
     End Function
 
+    ' Main's start-up on this test's new SQL Server master: built from AMTSMODIFY_SQL.dat on the user's Yes, then the
+    ' SQL Server steps; then the company and user of JobSetup.LogIn.
+    Private Sub StartSqlServer()
+        Assert.Empty(ChooseSqlServer())
+        Dim aArgs() As Object = {""}, asForms As New List(Of String), aoForms As New List(Of Form)
+        For Each sStep As String In MainSteps.Split(" "c)
+            asForms.AddRange(Answered(Sub() Assert.True(CBool(Invoke(Nothing, sStep, aArgs)), sStep & ": " & CStr(aArgs(0))),
+                                      Sub(f)
+                                          aoForms.Add(f)
+                                          If f.GetType().Name = "frmModifyDatabase" Then CType(Field(f, "btnAccept"), Button).PerformClick() Else Reply(f, DialogResult.Yes)
+                                      End Sub))
+            If sStep = "CheckSSIReportData" Then
+                UseShippedReportDatabase()
+            End If
+        Next
+        Assert.Contains("frmModifyDatabase[]", asForms)
+        aoForms.ForEach(Sub(f) f.Dispose()) ' Mono's finalizer of an undisposed dialog can crash the run's exit
+        LogIn("tester")
+    End Sub
+
     ' Job: a new SQL Server master is chosen; main's start-up builds it from AMTSMODIFY_SQL.dat on the user's Yes and
     ' runs the SQL Server steps; a mill and a feed are added and read back from the database's file.
     <Fact>
     Public Sub SqlServer_ChosenStartedAndKeepsMillAndFeed()
         Try
-            Assert.Empty(ChooseSqlServer())
-            Dim aArgs() As Object = {""}, asForms As New List(Of String), aoForms As New List(Of Form)
-            For Each sStep As String In MainSteps.Split(" "c)
-                asForms.AddRange(Answered(Sub() Assert.True(CBool(Invoke(Nothing, sStep, aArgs)), sStep & ": " & CStr(aArgs(0))),
-                                          Sub(f)
-                                              aoForms.Add(f)
-                                              If f.GetType().Name = "frmModifyDatabase" Then CType(Field(f, "btnAccept"), Button).PerformClick() Else Reply(f, DialogResult.Yes)
-                                          End Sub))
-                If sStep = "CheckSSIReportData" Then
-                    UseShippedReportDatabase()
-                End If
-            Next
-            Assert.Contains("frmModifyDatabase[]", asForms)
-            aoForms.ForEach(Sub(f) f.Dispose()) ' Mono's finalizer of an undisposed dialog can crash the run's exit
-            cInit.UserLog = New cUserLog
-            cCompany.GetCompanyDetails()
-            cProgramSettings.GetProgramSettings()
+            StartSqlServer()
             AddDefaultMill("Main")
             Dim oFeeds As New cFeed_Master, i As Integer
             oFeeds.AddFeed(i, "Corn", "Corn1", "M1")
