@@ -39,15 +39,23 @@ Public Class JobsReportsTests
         oClear.Dispose()
     End Sub
 
-    ' Job 11: the user log report is shown and saved from its preview as PDF (the stand-in writes text).
+    ' Job 11: the user log report is shown and saved from its preview as PDF (the stand-in writes text), with the
+    ' company's name as header and the date as footer chosen in Report Settings (issue 36).
     <Fact>
     Public Sub UserLogReport_Exported()
         StartJobs()
         Assert.True(cInit.UserLog.SaveToLog())
-        Dim oForm As New TalriLio.frmUserLogReport
+        Dim oForm As New TalriLio.frmUserLogReport, oSettings As New TalriLio.frmReportSettings
+        oSettings.Show()
+        Field(oSettings, "cboHeaderSettings").SelectedIndex = 0
+        Field(oSettings, "cboFooterSettings").SelectedIndex = 2
+        Invoke(oSettings, "btnSave_Click")
+        oSettings.Dispose()
         oForm.Show()
         Assert.Single(Answer(Sub() Invoke(oForm, "mnuShowReport_Click"), AddressOf Export))
         Assert.Contains("tester", File.ReadAllText(msFile))
+        Assert.Contains("Test company", File.ReadAllText(msFile))
+        Assert.Contains(FormatDateTime(Now, DateFormat.ShortDate), File.ReadAllText(msFile))
         oForm.Dispose()
     End Sub
 

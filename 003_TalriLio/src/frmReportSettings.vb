@@ -166,6 +166,11 @@ Public Class frmReportSettings
             grpReportControl.Text = GetLangString(225)
             lblHeader.Text = GetLangString(1068)
             lblFooter.Text = GetLangString(1069)
+            ' The reports compare the stored choice with these texts (392 company name, 393 date).
+            cboHeaderSettings.Items(0) = GetLangString(392)
+            cboHeaderSettings.Items(1) = GetLangString(393)
+            cboFooterSettings.Items(1) = GetLangString(392)
+            cboFooterSettings.Items(2) = GetLangString(393)
         Catch ex As Exception
             moException.HandleException(ex)
         End Try
