@@ -89,4 +89,35 @@ Public Class SqlServerTests
             If bAside Then Directory.Move(msFolder & ".aside", msFolder)
         End Try
     End Sub
+
+    ' Issue 37, fault 1: on a new SQL Server master the master feedbank's type list offers the Access templates' 18
+    ' feed types between All and Other, and an Energy feed at mill M1 is found by its search.
+    <Fact>
+    Public Sub SqlServer_MasterFeedbankOffersTemplatesFeedTypes()
+        Try
+            StartSqlServer()
+            AddDefaultMill()
+            Dim oFeeds As New cFeed_Master, i As Integer
+            oFeeds.AddFeed(i, "Corn", "Corn1", "M1")
+            oFeeds.FeedType(i) = "Energy"
+            oFeeds.IsFeedEdited(i) = True
+            Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+            Using oForm As New TalriLio.frmMasterFeedbank
+                oForm.Show()
+                Dim oMills As CheckedListBox = CType(Field(oForm, "chklistMill"), CheckedListBox), oTypes As CheckedListBox = CType(Field(oForm, "chklistFeedtype"), CheckedListBox)
+                Assert.Equal(20, oTypes.Items.Count)
+                Assert.Contains(TalriLio.mGlobal.GetLangString(876), oTypes.Items.Cast(Of String))
+                oMills.SetItemChecked(oMills.Items.IndexOf("M1"), True)
+                oTypes.SetItemChecked(0, True)
+                oTypes.SelectedIndex = 0
+                CType(Field(oForm, "cmbSearchIn"), ComboBox).SelectedIndex = 0
+                CType(Field(oForm, "txtSearchFor"), TextBox).Text = "Corn"
+                Assert.Empty(Answered(Sub() CType(Field(oForm, "btnSearch"), Button).PerformClick()))
+                Assert.Equal("Corn", CStr(Assert.Single(CType(Field(oForm, "grdMasterFeeds"), DataGridView).Rows.Cast(Of DataGridViewRow)).Cells("Name").Value))
+            End Using
+        Finally
+            Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
+            cInit.Database.CloseConnection()
+        End Try
+    End Sub
 End Class

@@ -334,7 +334,8 @@ Partial Public Module mGlobal
     End Function
 
     ''' <summary>
-    ''' One-time step guarded by the DBInfo key AddFDTypeCalf. It adds the calf liquid feed type.
+    ''' One-time step guarded by the DBInfo key AddFDTypeCalf. It adds the calf liquid feed type; a master on
+    ''' SQL Server gets the shipped startup template's feed types that it lacks, the calf type among them.
     ''' </summary>
     Private Function AddNewFeedType(ByRef sErrorMsg As String) As Boolean
 
@@ -362,7 +363,20 @@ Partial Public Module mGlobal
                     ' per row. Unlike the other steps, a repeat is not harmless: if the flag save
                     ' fails, the next run inserts the same type again.
                     sCommand = "INSERT INTO FEEDTYPE VALUES('Calf Liquid Feed')"
-                    odbInfo.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sCommand)
+                    If odbInfo.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
+                        ' A master built from AMTSMODIFY_SQL.dat has no types: the Access templates' types are read
+                        ' from the startup template, and only those the master lacks are added.
+                        Dim oTemplate As New PriroZo.cDatabase With {.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access, .MDBPath = Application.StartupPath & "\Database\Master Feedbank_StartupData.jalnenex_mfb", .DatabasePassword = gsMasterFeedbankPassword}
+                        oTemplate.OpenConnection()
+                        odt = odbInfo.GetDataTableUsingDataReader("SELECT * FROM FeedType", "FeedType")
+                        For Each oTypeRow As DataRow In oTemplate.GetDataTableUsingDataReader("SELECT * FROM FeedType", "FeedType").Rows
+                            If odt.Select("FeedType=" & moGlobalGen.QuotedString(oTypeRow(0), False)).Length = 0 Then odt.Rows.Add(oTypeRow(0))
+                        Next
+                        oTemplate.CloseConnection()
+                        odbInfo.Save_To_Database(odt, "SELECT * FROM FeedType")
+                    Else
+                        odbInfo.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sCommand)
+                    End If
                     If odbInfo.ErrorMsg = "" Then
                         bReturnCode = True
                     Else
