@@ -89,4 +89,42 @@ Public Class SqlServerTests
             If bAside Then Directory.Move(msFolder & ".aside", msFolder)
         End Try
     End Sub
+
+    ' Issue 37, fault 3: on a new SQL Server master, Feedbank Reports > New with a name makes the format (no "already in
+    ' use"); it is saved with its .RFT path and used for the feedbank report of a user feedbank's feed, saved from the preview.
+    <Fact>
+    Public Sub SqlServer_NewReportFormatSavedAndUsed()
+        Dim sFile As String = Path.Combine(Path.GetTempPath(), msDatabase & ".pdf"), sRft As String = Path.Combine(Application.StartupPath, msDatabase & ".RFT")
+        Dim i As Integer, oBanks As New DataTable
+        Try
+            StartSqlServer()
+            LanriVex.mGlobal.gnFeedbankVersion = 18 ' as main sets it before the licence check
+            Assert.True(New cFeedbank().CreateFeedbank(i, msDatabase))
+            oBanks.Columns.Add("Feedbank")
+            oBanks.Rows.Add(msDatabase)
+            Dim oFeeds As New cFeed_UserFeedBank With {.FeedbanksToGetFeeds = oBanks}
+            Assert.True(oFeeds.AddFeed(i, "Corn", "Corn1", "M1", cCompany.CompanyId))
+            oFeeds.IsFeedEdited(i) = True
+            Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+            Using oForm As New TalriLio.frmFeedbankReport
+                oForm.Show()
+                Assert.Single(Answered(Sub() Invoke(oForm, "mnuNew_Click"), Sub(f) Reply(f, DialogResult.OK, msDatabase)))
+                For i = 0 To 3
+                    Field(oForm, "grdComponentdetails").Rows(i).Cells("ColumnNo").Value = CStr(i + 1)
+                Next
+                Assert.Empty(Answered(Sub() Invoke(oForm, "mnuSaveReport_Click")))
+                Assert.Equal(Application.StartupPath & "\" & msDatabase & ".RFT", Query("SELECT Report_path FROM FeedbankReportFormat WHERE Report_Name = '" & msDatabase & "'"))
+                Field(oForm, "grdFeedTypes").Rows(0).Cells("Include").Value = True
+                Dim oBankList As CheckedListBox = Field(oForm, "chklstFeedbanks")
+                oBankList.SetItemChecked(oBankList.Items.IndexOf(msDatabase), True)
+                oBankList.SelectedItem = msDatabase
+                Answered(Sub() Invoke(oForm, "btnPreview_Click"), Sub(f) Field(f, "C1PrintPreview").Document.Export(sFile))
+            End Using
+            Assert.Contains("Corn", File.ReadAllText(sFile))
+        Finally
+            Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
+            cInit.Database.CloseConnection()
+            File.Delete(sRft)
+        End Try
+    End Sub
 End Class

@@ -217,6 +217,8 @@ Public Class cReportFormat
                 ' With an empty LANG_ID, the new row does not match the language filter in
                 ' GetReportFormats until ReportLangId is set.
                 oDataRow(msConst_LANG_ID) = ""
+                ' Empty, not null (a SQL Server master allows none), until the form sets the .RFT path.
+                oDataRow(msConst_Report_Path) = ""
                 moRptFormatDataTable.Rows.Add(oDataRow)
                 uReportDetail = New ReportDetails
                 uReportDetail.iReportID = muColReportFormatDetail.Count
