@@ -45,6 +45,7 @@ Public Class SqlServerTests
         Next
         Assert.Contains("frmModifyDatabase[]", asForms)
         aoForms.ForEach(Sub(f) f.Dispose()) ' Mono's finalizer of an undisposed dialog can crash the run's exit
+        LanriVex.mGlobal.gnFeedbankVersion = 18 ' as main sets it before the licence check
         LogIn("tester")
     End Sub
 
@@ -118,6 +119,28 @@ Public Class SqlServerTests
         Finally
             Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
             cInit.Database.CloseConnection()
+        End Try
+    End Sub
+
+    ' Issue 37, fault 3: on a new SQL Server master, Feedbank Reports > New with a name makes the format (no "already in
+    ' use"), and it is saved with its .RFT path.
+    <Fact>
+    Public Sub SqlServer_NewReportFormatSaved()
+        Try
+            StartSqlServer()
+            Using oForm As New TalriLio.frmFeedbankReport
+                oForm.Show()
+                Assert.Single(Answered(Sub() Invoke(oForm, "mnuNew_Click"), Sub(f) Reply(f, DialogResult.OK, msDatabase)))
+                For i As Integer = 0 To 3
+                    Field(oForm, "grdComponentdetails").Rows(i).Cells("ColumnNo").Value = CStr(i + 1)
+                Next
+                Assert.Empty(Answered(Sub() Invoke(oForm, "mnuSaveReport_Click")))
+            End Using
+            Assert.Equal(Application.StartupPath & "\" & msDatabase & ".RFT", Query("SELECT Report_path FROM FeedbankReportFormat WHERE Report_Name = '" & msDatabase & "'"))
+        Finally
+            Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
+            cInit.Database.CloseConnection()
+            File.Delete(Path.Combine(Application.StartupPath, msDatabase & ".RFT"))
         End Try
     End Sub
 End Class
