@@ -89,4 +89,43 @@ Public Class SqlServerTests
             If bAside Then Directory.Move(msFolder & ".aside", msFolder)
         End Try
     End Sub
+
+    ' Issue 37, fault 2: on a new SQL Server master, Log Handling archives and Clear Log clears a date range's log
+    ' rows (the session's) and leaves the 2020 rows of both tables.
+    <Fact>
+    Public Sub SqlServer_UserLogDateRangeArchivedAndCleared()
+        Try
+            StartSqlServer()
+            Assert.True(cInit.UserLog.SaveToLog())
+            Using oFile As New SqliteConnection("Data Source=" & Path.Combine(msFolder, msDatabase & ".sqlite"))
+                oFile.Open()
+                Using oCommand As New SqliteCommand("INSERT INTO UserLog VALUES (100, 'old', '2020-01-01 10:00:00', '2020-01-01 11:00:00', ''); " &
+                                                    "INSERT INTO UserLogArchived VALUES (100, 'old', '2020-01-01 10:00:00', '2020-01-01 11:00:00', '')", oFile)
+                    oCommand.ExecuteNonQuery()
+                End Using
+            End Using
+            Dim aoForms As New List(Of Form) From {New TalriLio.frmLogHandling, New TalriLio.frmClearLog}
+            For Each oForm As Form In aoForms.ToList
+                oForm.Show()
+                Field(oForm, "chkFromDate").Checked = True
+                Field(oForm, "chkToDate").Checked = True
+                Field(oForm, "dtpToDate").Value = Today.AddDays(1)
+                Answered(Sub() Invoke(oForm, "btnAccept_Click"), Sub(f)
+                                                                    aoForms.Add(f)
+                                                                    Reply(f, DialogResult.OK)
+                                                                End Sub)
+            Next
+            aoForms.ForEach(Sub(f) f.Dispose()) ' Mono's finalizer of an undisposed dialog can crash the run's exit
+            Using oFile As New SqliteConnection("Data Source=" & Path.Combine(msFolder, msDatabase & ".sqlite"))
+                oFile.Open()
+                Using oCommand As New SqliteCommand("SELECT (SELECT group_concat(user_id) FROM UserLog), (SELECT group_concat(user_id) FROM UserLogArchived)", oFile), oRow As SqliteDataReader = oCommand.ExecuteReader()
+                    Assert.True(oRow.Read())
+                    Assert.Equal({"old", "old"}, {oRow(0), oRow(1)})
+                End Using
+            End Using
+        Finally
+            Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
+            cInit.Database.CloseConnection()
+        End Try
+    End Sub
 End Class

@@ -604,9 +604,14 @@ Public Class cUserLog
             ' The always-true start lets every later condition be appended with " AND".
             sWhereClause = " WHERE 1=1"
 
-            ' The #...# date literals take the MM/dd/yyyy order written here.
+            ' Access takes #...# date literals in the MM/dd/yyyy order written here; SQL Server takes
+            ' the ISO 8601 'yyyy-MM-ddThh:mm:ss' form, which it reads alike in every language.
             Dim sFromDate As String = "#" & Format(mdtFromDate, "MM/dd/yyyy") & " 00:00:00#"
             Dim sToDate As String = " #" & Format(mdtToDate, "MM/dd/yyyy") & " 23:00:00#"
+            If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
+                sFromDate = "'" & Format(mdtFromDate, "yyyy-MM-dd") & "T00:00:00'"
+                sToDate = " '" & Format(mdtToDate, "yyyy-MM-dd") & "T23:00:00'"
+            End If
             ' A default Date value means no bound was set. With neither date set, the clause has
             ' no date condition.
             If mdtFromDate <> dDefaultTime And mdtToDate <> dDefaultTime Then

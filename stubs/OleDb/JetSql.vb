@@ -5,7 +5,7 @@
 ' AutoIncrement, Memo, ALTER TABLE ... ALTER COLUMN, ADD and DROP CONSTRAINT). Jet type names stay
 ' as declared; OleDbDataReader reads them back. The SqlClient stand-in (stubs/SqlClient) has the
 ' SQL Server SQL the program writes turned here too (bTSql): the same, less what is Jet's own, with
-' DROP INDEX table.index and, as in both, UPDATE t SET t.x.
+' DROP INDEX table.index and ISO 8601 date literals and, as in both, UPDATE t SET t.x.
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
@@ -32,6 +32,8 @@ Namespace Global.System.Data.OleDb
                                                                          End Function)
             If bTSql Then
                 sSql = Regex.Replace(sSql, "^\s*DROP\s+INDEX\s+[^\s.]+\.(\S+)\s*$", "DROP INDEX $1", miOptions)
+                ' SQL Server reads an ISO 8601 'yyyy-MM-ddThh:mm:ss' literal as that date; here it is the date's text.
+                oLiterals = oLiterals.ConvertAll(Function(s) Regex.Replace(s, "^'(\d{4}-\d\d-\d\d)T(\d\d:\d\d:\d\d)'$", "'$1 $2'"))
             Else
                 ' Jet date literals are month/day/year.
                 sSql = Regex.Replace(sSql, "#([^#]+)#", Function(m As Match) "'" & DateText(Date.Parse(m.Groups(1).Value, CultureInfo.InvariantCulture)) & "'")
