@@ -28,6 +28,17 @@ Public Class SqlServerTests
         End Using
     End Function
 
+    ' The first row of sSql, read straight from this test's database file.
+    Private Function ReadFile(ByVal sSql As String) As Object()
+        Using oFile As New SqliteConnection("Data Source=" & Path.Combine(msFolder, msDatabase & ".sqlite"))
+            oFile.Open()
+            Using oCommand As New SqliteCommand(sSql, oFile), oRow As SqliteDataReader = oCommand.ExecuteReader()
+                Assert.True(oRow.Read())
+                Return Enumerable.Range(0, oRow.FieldCount).Select(Function(i) oRow(i)).ToArray
+            End Using
+        End Using
+    End Function
+
     ' Main's start-up on this test's new SQL Server master: built from AMTSMODIFY_SQL.dat on the user's Yes, then the
     ' SQL Server steps; then the company and user of JobSetup.LogIn.
     Private Sub StartSqlServer()
@@ -62,14 +73,8 @@ Public Class SqlServerTests
             oFeeds.FeedPrice(i) = 100
             oFeeds.IsFeedEdited(i) = True
             Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
-            Using oFile As New SqliteConnection("Data Source=" & Path.Combine(msFolder, msDatabase & ".sqlite"))
-                oFile.Open()
-                Using oCommand As New SqliteCommand("SELECT Mills.Mill, Feeds.Name, Feeds.Price, (SELECT COUNT(*) FROM DBInfo WHERE DBKey IN ('ProductTypesSQL', 'NoNullColumns')) " &
-                                                    "FROM Mills INNER JOIN Feeds ON Feeds.Mill_ID = Mills.Mill_ID", oFile), oRow As SqliteDataReader = oCommand.ExecuteReader()
-                    Assert.True(oRow.Read())
-                    Assert.Equal({"Main", "Corn", 100.0F, 2L}, {oRow(0), oRow(1), oRow(2), oRow(3)})
-                End Using
-            End Using
+            Assert.Equal({"Main", "Corn", 100.0F, 2L}, ReadFile("SELECT Mills.Mill, Feeds.Name, Feeds.Price, (SELECT COUNT(*) FROM DBInfo WHERE DBKey IN ('ProductTypesSQL', 'NoNullColumns')) " &
+                                                             "FROM Mills INNER JOIN Feeds ON Feeds.Mill_ID = Mills.Mill_ID"))
         Finally
             Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
             cInit.Database.CloseConnection()
@@ -148,13 +153,7 @@ Public Class SqlServerTests
                                                                 End Sub)
             Next
             aoForms.ForEach(Sub(f) f.Dispose()) ' Mono's finalizer of an undisposed dialog can crash the run's exit
-            Using oFile As New SqliteConnection("Data Source=" & Path.Combine(msFolder, msDatabase & ".sqlite"))
-                oFile.Open()
-                Using oCommand As New SqliteCommand("SELECT (SELECT group_concat(user_id) FROM UserLog), (SELECT group_concat(user_id) FROM UserLogArchived)", oFile), oRow As SqliteDataReader = oCommand.ExecuteReader()
-                    Assert.True(oRow.Read())
-                    Assert.Equal({"old", "old"}, {oRow(0), oRow(1)})
-                End Using
-            End Using
+            Assert.Equal({"old", "old"}, ReadFile("SELECT (SELECT group_concat(user_id) FROM UserLog), (SELECT group_concat(user_id) FROM UserLogArchived)"))
         Finally
             Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
             cInit.Database.CloseConnection()
