@@ -33,7 +33,7 @@ Friend Class cException
             ' break after it are skipped. With message "ab" in "E: ab" & vbCrLf & "X", start is 4
             ' and Substring(7) gives "X".
             Dim start As Integer = InStr(ex.ToString, ex.Message)
-            My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(start + Len(ex.Message) + 1))
+            My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(Math.Min(start + Len(ex.Message) + 1, ex.ToString.Length)))
             ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
             My.Application.Log.DefaultFileLogWriter.Close()
         End If
