@@ -623,6 +623,7 @@ Public Class cFormulaImportExport
 
             mbFrmHdrProcessing = False
             mlformulaIndex = 0
+            miNoOfFormulas = 0
             mbFirstLog = True
             WriteLog("----------------------------------------------------------", mlFormulaLineNo)
             WriteLog(mGlobal.GetLangString("Imported Started on ") & Now.Date & mGlobal.GetLangString(" at ") & Now.ToLongTimeString, mlFormulaLineNo)
@@ -773,13 +774,12 @@ Public Class cFormulaImportExport
                 If bFileValidationStatus Then
                     Select Case muFileFormat
                         Case FileFormatType.XF1
-                            ExportXF1(sFilePath)
+                            bReturn = ExportXF1(sFilePath)
                         Case FileFormatType.XML
-                            ExportXML(sFilePath)
+                            bReturn = ExportXML(sFilePath)
                     End Select
                 End If
             End If
-            bReturn = True
         Catch ex As Exception
             bReturn = False
             moException.HandleException(ex)
@@ -816,7 +816,7 @@ Public Class cFormulaImportExport
     ''' value.
     ''' </summary>
     Public Function ExportXML(ByVal sFileFullPath As String) As Boolean
-        Dim oXmlWtr As XmlWriter
+        Dim oXmlWtr As XmlWriter = Nothing
         Dim bReturn As Boolean
 
         bReturn = False
@@ -911,6 +911,13 @@ Public Class cFormulaImportExport
             bReturn = False
             moException.HandleException(ex)
         Finally
+            If Not oXmlWtr Is Nothing Then
+                Try
+                    oXmlWtr.Close()
+                Catch exClose As Exception
+                    moException.HandleException(exClose)
+                End Try
+            End If
             ExportXML = bReturn
         End Try
     End Function
@@ -1068,6 +1075,7 @@ Public Class cFormulaImportExport
                             End If
 
                         Else
+                            mbValidIngredient = False
                             WriteLog(mGlobal.GetLangString("Formula Header not Valid at Column #") & lNotValidCol, mlFormulaLineNo)
                         End If
                         ' Recorded after the checks, so messages written above still name the
@@ -1143,7 +1151,7 @@ Public Class cFormulaImportExport
                             ' A formula that ends with fewer ingredients than declared is dropped.
                             ' Example: declared 3 with two FI lines gives a length of 2, which is
                             ' less than 3, so it is rolled back.
-                            If muFormulas(mlformulaIndex - 1).sNumOfIngs > muFormulas(mlformulaIndex - 1).uIngredient.Length Then
+                            If (muFormulas(mlformulaIndex - 1).uIngredient Is Nothing AndAlso muFormulas(mlformulaIndex - 1).sNumOfIngs > 0) OrElse (Not muFormulas(mlformulaIndex - 1).uIngredient Is Nothing AndAlso muFormulas(mlformulaIndex - 1).sNumOfIngs > muFormulas(mlformulaIndex - 1).uIngredient.Length) Then
                                 mlformulaIndex -= 1
                                 miNoOfFormulas -= 1
                                 WriteLog(mGlobal.GetLangString("Formula Header at ") & mlFormulaLineNo & mGlobal.GetLangString(" is not imported as No of Ingredients are less then provided IngredientCount"), lLinenumber)
@@ -1455,7 +1463,7 @@ Public Class cFormulaImportExport
                 Case ","
                     ' Under a comma-decimal culture a dot from the file becomes a comma, so the
                     ' stored text uses the current separator.
-                    If muTempFormulaHeader.sSFCost.Contains(".") Then
+                    If Not muTempFormulaHeader.sSFCost Is Nothing AndAlso muTempFormulaHeader.sSFCost.Contains(".") Then
                         muTempFormulaHeader.sSFCost = muTempFormulaHeader.sSFCost.Replace(".", ",")
                     End If
                     muFormulas(mlformulaIndex - 1).sSFCost = muTempFormulaHeader.sSFCost
@@ -1513,6 +1521,8 @@ Public Class cFormulaImportExport
                     End If
                     muFormulas(iFormulaIndex).uIngredient(mlIngIndex - 1).sAmountValues = muTempIngredient.sAmountValues
             End Select
+
+            bReturn = True
 
         Catch ex As Exception
             bReturn = False
