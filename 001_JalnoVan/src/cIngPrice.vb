@@ -206,6 +206,8 @@ Public Class cIngPrice
 
         Try
 
+            miNoOfIngredients = 0
+            muaIngPrices = Nothing
             ' A missing or locked file throws here; the catch returns False and ErrorMessage is
             ' not set for that case.
             oIngFs = File.Open(msPriceFileToImport, FileMode.Open, FileAccess.Read)
