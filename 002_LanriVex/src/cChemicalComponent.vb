@@ -496,7 +496,7 @@ Partial Public Class cChemicalComponent
             uChemComp.ComponentEnglishUnit = "(Mcal/lb)"
             uChemComp.GroupID = sGroupID
             uChemComp.ComponentNameFormDB = "NELMcallb"
-            cChemicalCompEnum.General_Density = uChemCompDetails.Count
+            cChemicalCompEnum.General_NEl_3X = uChemCompDetails.Count
             uChemComp.IncludeInReport = False
             uChemComp.ShowOnInterface = True
             uChemComp.MaxLimit = cNutrientsMaxLimits.GetMaxLimit(uChemComp.ComponentNameFormDB)
@@ -680,7 +680,7 @@ Partial Public Class cChemicalComponent
             uChemComp.ComponentEnglishUnit = "(%aNDFom)"
             uChemComp.GroupID = sGroupID
             uChemComp.ComponentNameFormDB = "dNDF_In_Vitro_Hours"
-            cChemicalCompEnum.General_DNDF_X = uChemCompDetails.Count
+            cChemicalCompEnum.General_dNDF_In_Vitro_Hours = uChemCompDetails.Count
             uChemComp.IncludeInReport = False
             uChemComp.ShowOnInterface = True
             uChemComp.MaxLimit = cNutrientsMaxLimits.GetMaxLimit(uChemComp.ComponentNameFormDB)
