@@ -417,7 +417,7 @@ Partial Public Class cChemicalComponent
                 AddRowIntoDatatable(cConstantsChemcalComponents.IDS_CHO_A4_ID, "Y")
 
                 .ComponentName = cConstantsChemcalComponents.IDS_CHO_B1_ID
-                .ComponentMetricUnit = "(%DM))"
+                .ComponentMetricUnit = "(%DM)"
                 .ComponentEnglishUnit = "(%DM)"
                 .GroupID = GroupName
                 .IncludeInReport = False
