@@ -295,6 +295,7 @@ Public Class cCompany
         Dim bSuccess As Boolean = True
         Dim sSQLQuery As String = ""
         Dim tblChanges As DataTable = Nothing
+        Dim bConnectionOpen As Boolean = False
         Try
             sSQLQuery = " SELECT * FROM CompanyDetails"
             ' Only added or modified rows are sent; if the table was never loaded or added
@@ -304,6 +305,7 @@ Public Class cCompany
                 If tblChanges.Rows.Count > 0 Then
                     With cInit.Database
                         If .OpenConnection = True Then
+                            bConnectionOpen = True
                             bSuccess = .Save_To_Database(tblChanges, sSQLQuery)
                             If bSuccess Then
                                 ' Marks the rows unchanged so the next save finds no pending
@@ -318,6 +320,10 @@ Public Class cCompany
                                 msErrorMessage = GetLangString(12)
                             End If
                             .CloseConnection()
+                            bConnectionOpen = False
+                        Else
+                            bSuccess = False
+                            msErrorMessage = .ErrorMsg
                         End If
                     End With
 
@@ -328,6 +334,7 @@ Public Class cCompany
             bSuccess = False
             moException.HandleException(ex)
         Finally
+            If bConnectionOpen Then cInit.Database.CloseConnection()
             SaveCompanyDetails = bSuccess
         End Try
     End Function
