@@ -262,16 +262,18 @@ Public Class cComponentMapping
 
                         ' Lines without a pipe, blank lines included, are skipped.
                         If aComponentInfo.Length > 1 Then
-
+                            If aComponentInfo.Length < 5 Then
+                                ReDim Preserve aComponentInfo(4)
+                            End If
 
                             moLoadTable.Rows.Add()
                             ' The table was just cleared, so the running counter equals the
                             ' position of the row just added.
                             moLoadTable.Rows.Item(iRowindex).Item(Const_DTableCol_JALNENEXComponent) = aComponentInfo(0).Trim()
                             moLoadTable.Rows.Item(iRowindex).Item(Const_DTableCol_ImportedComponent) = aComponentInfo(1).Trim()
-                            moLoadTable.Rows.Item(iRowindex).Item(Const_DTableCol_ImportedUnits) = aComponentInfo(2).Trim()
-                            moLoadTable.Rows.Item(iRowindex).Item(Const_DTableCol_conversionEqn) = aComponentInfo(3).Trim()
-                            moLoadTable.Rows.Item(iRowindex).Item(Const_DTableCol_GrpName) = aComponentInfo(4).Trim()
+                            moLoadTable.Rows.Item(iRowindex).Item(Const_DTableCol_ImportedUnits) = ("" & aComponentInfo(2)).Trim()
+                            moLoadTable.Rows.Item(iRowindex).Item(Const_DTableCol_conversionEqn) = ("" & aComponentInfo(3)).Trim()
+                            moLoadTable.Rows.Item(iRowindex).Item(Const_DTableCol_GrpName) = ("" & aComponentInfo(4)).Trim()
                             ' Index is the zero-based row position; the third row loaded gets
                             ' 2.
                             moLoadTable.Rows.Item(iRowindex).Item(Const_DTableCol_Index) = moLoadTable.Rows.Count() - 1
@@ -292,6 +294,9 @@ Public Class cComponentMapping
         Catch ex As Exception
             moException.HandleException(ex)
         Finally
+            If Not oStreamReader Is Nothing Then
+                oStreamReader.Close()
+            End If
             oStreamReader = Nothing
             ExtractDataFromFile = bSuccess
         End Try
