@@ -791,12 +791,11 @@ Public MustInherit Class cComposite
                 For iMillComp = 0 To muaCompositeDetails.Count - 1
                     ' This is the same rule as the three-field search, plus the source. Entries
                     ' added through the overload without a source keep sCompSource as Nothing.
-                    ' When the loop reaches one of them, this line throws before any later entry
-                    ' is checked.
+                    ' Such a stored source is compared as an empty string.
                     If sCompositeName.Trim.ToUpper = muaCompositeDetails(iMillComp).sCompositeName.Trim.ToUpper And
                         sSourceId.Trim.ToUpper = muaCompositeDetails(iMillComp).sCompositeSourceID.Trim.ToUpper And
                         sMillName.Trim.ToUpper = muaCompositeDetails(iMillComp).sCompositeMillID.Trim.ToUpper And
-                        sSource.Trim.ToUpper = muaCompositeDetails(iMillComp).sCompSource.Trim.ToUpper Then
+                        sSource.Trim.ToUpper = If(muaCompositeDetails(iMillComp).sCompSource, "").Trim.ToUpper Then
                         bRetValue = True
                         iCompIndex = iMillComp
                         Exit For
