@@ -262,10 +262,10 @@ Partial Public Class cCompositeFeed
             ' The detail record is removed only when the indexed delete succeeds, keeping the two
             ' lists in step.
             If DeleteFeed(iFeedIndex) Then
-                ' Remove matches by value using field-by-field structure equality, so the first
-                ' record whose fields all match is removed. It returns False when no record
-                ' matches.
-                bAllOk = muCompositeFeedDtails.Remove(uCompositeFeedRecord)
+                ' The record at the same index as the deleted feed is removed, so records with
+                ' equal values elsewhere in the list are left untouched.
+                muCompositeFeedDtails.RemoveAt(iFeedIndex)
+                bAllOk = True
             End If
 
         Catch ex As System.Exception
