@@ -206,6 +206,9 @@ Partial Public Class cComposite_Master
                 Else
                     bIsFeedExists = True
                 End If
+            Else
+                sCompAsFeedName = CompositeName(iCompIndex)
+                bIsFeedExists = True
             End If
 
             oFeedNutrientDetail = New DataTable
@@ -326,7 +329,7 @@ Partial Public Class cComposite_Master
                 bToReturn = True
             End If
 
-            If bToReturn Then
+            If bToReturn AndAlso moCompositeAsFeed IsNot Nothing Then
                 If bIsDataPasted Then
                     oDataRow = moCompositeAsFeed.NewRow
                 Else
