@@ -257,11 +257,13 @@ Partial Public Class cComposite_Master
                                         oCompositeDetails.oCompFeedDetails.FeedPercentageValue_DM(nFeedIndex) = Me.FeedPercentageValue_DM(nCompositeIndex, nFeedIndex)
                                         oCompositeDetails.oCompFeedDetails.FeedAmount_DM(nFeedIndex) = Me.FeedAmount_DM(nCompositeIndex, nFeedIndex)
 
+                                        If oMasterFeeds.IsFeedExits("" & dr.Item(msField_FeedName), "" & dr.Item(msField_FeedMillID), "" & dr.Item(msField_FeedSourceID), nMasterFeedCount) Then
                                         oCompositeDetails.oCompFeedDetails.TAG_ID(nFeedIndex) = oMasterFeeds.TAG_ID(nMasterFeedCount)
                                         oCompositeDetails.oCompFeedDetails.ALT_ID_1(nFeedIndex) = oMasterFeeds.ALT_ID_1(nMasterFeedCount)
                                         oCompositeDetails.oCompFeedDetails.ALT_ID_2(nFeedIndex) = oMasterFeeds.ALT_ID_2(nMasterFeedCount)
                                         oCompositeDetails.oCompFeedDetails.ALT_ID_3(nFeedIndex) = oMasterFeeds.ALT_ID_3(nMasterFeedCount)
                                         oCompositeDetails.oCompFeedDetails.ALT_ID_4(nFeedIndex) = oMasterFeeds.ALT_ID_4(nMasterFeedCount)
+                                        End If
 
                                         oCompositeDetails.oCompFeedDetails.IWPCompositeFeed(nFeedIndex) = moGlobalGen.cBool1("" & dr.Item(msIWP))
                                         oCompositeDetails.oCompFeedDetails.Density(nFeedIndex) = moGlobalGen.CSng1("" & dr.Item(msDensity))
@@ -324,7 +326,7 @@ Partial Public Class cComposite_Master
                                                     Me.IsWorkingPriceSet(nCompositeIndex) = .IsWorkingPriceofFeed(nFeedIndex)
                                                     Me.CompositePasswordLable(nCompositeIndex) = .FeedPassword(nFeedIndex)
                                                     Me.CompositePrice(nCompositeIndex) = .FeedPrice(nFeedIndex)
-                                                    Me.IsCompositeLocked(nCompositeIndex) = Not .IsFeedLockedForEditing(nFeedIndex)
+                                                    Me.IsCompositeLocked(nCompositeIndex) = .IsFeedLockedForEditing(nFeedIndex)
                                                     oCompositeDetails.dtCompositeStoredDate = .UpdatedDate(nFeedIndex)
                                                     ' A null or midnight-only date counts as unset, and
                                                     ' today is used instead.
