@@ -302,8 +302,7 @@ Partial Public Class cComposite_Master
                     If Not (oFeedTable.Columns.Contains("CompMillID")) Then
                         oFeedTable.Columns.Add("CompMillID")
                     End If
-                    Dim otempTable2 As DataTable = oFeedTable.GetChanges
-                    For Each oFeedRow As DataRow In otempTable2.Rows
+                    For Each oFeedRow As DataRow In oFeedTable.Rows
                         oFeedRow("CompMillID") = Me.CompositeMillID(moGlobalGen.CInt1("" & oFeedRow(msField_CompositeIndex)))
                     Next
                     oFeedTable.AcceptChanges()
@@ -323,8 +322,8 @@ Partial Public Class cComposite_Master
                     Dim sTempMillID As String = ""
                     Dim oFullFeedData As System.Data.DataTable = Nothing
                     Dim sColumnNames() As String = Nothing
-                    ' With a mill ID field, the composite index is kept as a column, so a feed
-                    ' used in two composites stays as two rows after the distinct step. Example:
+                    ' With or without a mill ID field, the composite index is kept as a column, so a
+                    ' feed used in two composites stays as two rows after the distinct step. Example:
                     ' feed A in composites 0 and 1 gives two rows.
                     If mbMillIDFieldIsPresentInLibrary = True Then
                         ReDim sColumnNames(4)
@@ -334,10 +333,11 @@ Partial Public Class cComposite_Master
                         sColumnNames(3) = msField_MillID
                         sColumnNames(4) = msField_CompositeIndex
                     Else
-                        ReDim sColumnNames(2)
+                        ReDim sColumnNames(3)
                         sColumnNames(0) = msField_CompName
                         sColumnNames(1) = msField_MillID
                         sColumnNames(2) = msField_SourceID
+                        sColumnNames(3) = msField_CompositeIndex
                     End If
                     Dim oDataView As DataView = oFeedTable.DefaultView
                     ' ToTable(True, ...) keeps one row per distinct combination of the listed
@@ -451,7 +451,6 @@ Partial Public Class cComposite_Master
                                             oExisting_CompositeData_Row = oExisting_CompositeData_FromCompositeTable(0)
                                         End If
                                     End If
-                                    oExisting_CompositeData_FromCompositeTable = oChemicalDetails2.Select(sSQL)
                                     oTempFeeds.AssignChemicalComponents(oExisting_CompositeData(0), oExisting_CompositeData_Row, lCompFeedCounter)
                                     ' oDefaultValue must hold a row for the same feed. With no
                                     ' match, indexing (0) throws and the Catch returns False.
