@@ -184,7 +184,7 @@ Partial Public Class cComposite_Master
                 ' The composite index is checked first, so Item(iCompIdx) is only reached for an
                 ' existing composite. A composite whose oCompFeedDetails is Nothing raises here
                 ' and is reported as invalid with message 70.
-                If (iFeedIdx < 0) Or (iFeedIdx > mColMasterComposites.Item(iCompIdx).oCompFeedDetails.NoOfFeedsInComposites) Then
+                If (iFeedIdx < 0) Or (iFeedIdx >= mColMasterComposites.Item(iCompIdx).oCompFeedDetails.NoOfFeedsInComposites) Then
                     bOk = False
                 End If
             Else
