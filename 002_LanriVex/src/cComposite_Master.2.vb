@@ -203,15 +203,17 @@ Partial Public Class cComposite_Master
                         If moCompositeDataToGet.Rows.Count > 0 Then
                             'Diary Id- 5647 - This will allow to get only those Composites, which will meets given specifications 
                             '----Started----
-                            moCompositeDataToGet.Columns.Add("IsFetched")
+                            If Not moCompositeDataToGet.Columns.Contains("IsFetched") Then
+                                moCompositeDataToGet.Columns.Add("IsFetched")
+                            End If
                             If GetCompositeWithSelectedCritera(moCompositeDataToGet) Then
                                 Dim oCompSortDv As DataView = Nothing
 
                                 If Not moCompositeData Is Nothing Then
                                     oCompSortDv = moCompositeData.DefaultView
-                                    ' Sorting needs the CompLevel column, which is added only
-                                    ' where GetCompositeWithSelectedCritera creates
-                                    ' moCompositeData itself.
+                                    ' Sorting needs the CompLevel column, which
+                                    ' GetCompositeWithSelectedCritera adds to
+                                    ' moCompositeData.
                                     oCompSortDv.Sort = "CompLevel ASC"
                                     moCompositeData = oCompSortDv.ToTable()
                                 End If
@@ -224,9 +226,9 @@ Partial Public Class cComposite_Master
                     'Check for error.
                     If .ErrorMsg = "" Then
                         bOKSoFar = True
-                        ' There is no Nothing check here, unlike GetComposites. moCompositeData
-                        ' must already hold a table at this point.
-                        If Not moCompositeData.Columns.Contains(msField_CompositeIndex) Then
+                        ' As in GetComposites, the column is added only when moCompositeData
+                        ' holds a table at this point.
+                        If Not moCompositeData Is Nothing AndAlso Not moCompositeData.Columns.Contains(msField_CompositeIndex) Then
                             moCompositeData.Columns.Add(msField_CompositeIndex, Type.GetType("System.Int32"))
                         End If
 
@@ -271,16 +273,20 @@ Partial Public Class cComposite_Master
                 'Diary Id- 5647 - Added this when Composite need to be Added. 
                 '------Started--------
                 If moCompositeData Is Nothing Then
-                    ' CompLevel exists only on a table created here. The sort on CompLevel relies
-                    ' on this column.
+                    ' CompLevel is added here to a new or existing table. The sort on CompLevel
+                    ' relies on this column.
                     moCompositeData = cInit.GetBlankDataTable(msTable_composite, cInit.Database, "")
                     moCompositeData.Columns.Add("CompLevel", Type.GetType("System.Int32"))
                 Else
+                    If Not moCompositeData.Columns.Contains("CompLevel") Then
+                        moCompositeData.Columns.Add("CompLevel", Type.GetType("System.Int32"))
+                    End If
                 End If
 
                 Dim sCommandN As String = sCommand
                 'Diary Id- 5647 - This will Add those Composites, which will meets given specifications( CompFeedtype=Composite or Feed , Source=JALNENEX , ICP Dates).
                 For Each oRow As DataRow In oCompositeToGet.Rows
+                    oCompositeDt = Nothing
 
                     sFeedWhereClause = " AND " & msField_CompName & " = " & moGlobalGen.QuotedString("" & oRow.Item(msField_CompName), False) & _
                                                             " AND " & msField_MillID & " = " & moGlobalGen.QuotedString("" & oRow.Item(msField_MillID), False) & _
@@ -336,9 +342,9 @@ Partial Public Class cComposite_Master
                     'Diary Id-6651 - To avoid an infinte loop in recursive call.
                     '---------Started---------------------'
                     If mbIncludeCompositewithinComposites Then
-                        ' oCompositeDt is set only when rows were fetched in this call, or in an
-                        ' earlier pass of the loop. When the key was already loaded, the nested
-                        ' check runs on whatever this variable last held.
+                        ' oCompositeDt is reset for each request row and set only when rows were
+                        ' fetched for it. When the key was already loaded, the nested check is
+                        ' skipped.
                         If Not oCompositeDt Is Nothing Then
                             ' This builds the filter text "IsComposite=True", which picks
                             ' ingredient rows that are themselves composites.
@@ -597,7 +603,9 @@ Partial Public Class cComposite_Master
                     'Check for error.
                     If .ErrorMsg = "" Then
                         bOKSoFar = True
-                        moCompositeData.Columns.Add(msField_CompositeIndex, Type.GetType("System.Int32"))
+                        If Not moCompositeData Is Nothing AndAlso Not moCompositeData.Columns.Contains(msField_CompositeIndex) Then
+                            moCompositeData.Columns.Add(msField_CompositeIndex, Type.GetType("System.Int32"))
+                        End If
                     Else
                         bOKSoFar = False
                     End If
@@ -622,7 +630,7 @@ Partial Public Class cComposite_Master
             oDBCompositeFeed = Nothing
             If bOKSoFar Then
                 ' This records whether the library's CompositeFeeds schema includes Mill_ID.
-                If moCompositeData.Columns.Contains(msField_MillID) Then
+                If Not moCompositeData Is Nothing AndAlso moCompositeData.Columns.Contains(msField_MillID) Then
                     mbMillIDFieldIsPresentInLibrary = True
                 Else
                     mbMillIDFieldIsPresentInLibrary = False
