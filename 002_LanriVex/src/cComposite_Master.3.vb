@@ -111,6 +111,7 @@ Partial Public Class cComposite_Master
 
 
                                         .Item(msField_DMPercentage) = mColMasterComposites(iCompIndex).oCompFeedDetails.FeedPercentageValue_DM(0)
+                                        .Item(msField_FdIndex) = iFeedIndex
                                         If mColMasterComposites(iCompIndex).oCompFeedDetails.IsFeedAsComposite(iFeedIndex) Then
                                             .Item(msField_IsComposite) = True
                                             ' A composite used as an ingredient is never marked
@@ -271,7 +272,7 @@ Partial Public Class cComposite_Master
 
                                                 End If
                                             End If
-                                        Else
+                                        ElseIf dRow.Item(msField_CompositeIndex) = iCompIndex + 1 Then
                                             ' A zero or negative percentage removes the feed from
                                             ' the composite: from the detail object, from the feed
                                             ' table and from the saved rows.
@@ -396,7 +397,7 @@ Partial Public Class cComposite_Master
                                 ' bCompSaved after a commit.
                                 If Not tCurrentMasterComposites.bCompositeAsFeedsaved And tCurrentMasterComposites.bCompSaved Then
                                     RaiseEvent ShowMessage(GetLangString(210) & CompositeName(iCompIndex))
-                                    bReturnValue = SaveCompositeAsFeed(iCompIndex)
+                                    bReturnValue = SaveCompositeAsFeed(iCompIndex) AndAlso bReturnValue
 
                                     mColMasterComposites(iCompIndex) = tCurrentMasterComposites
                                 End If
@@ -413,7 +414,7 @@ Partial Public Class cComposite_Master
                     Next
                     If bReturnValue Then
                         If cInit.Database.OpenConnection Then
-                            If Not moCompositeAsFeed.GetChanges() Is Nothing Then
+                            If Not moCompositeAsFeed Is Nothing AndAlso Not moCompositeAsFeed.GetChanges() Is Nothing Then
                                 cInit.Database.Save_To_Database(moCompositeAsFeed.GetChanges, "SELECT * FROM Composite_Feeds")
 
                                 If cInit.Database.ErrorMsg = "" Then
@@ -421,9 +422,9 @@ Partial Public Class cComposite_Master
                                 Else
                                     bReturnValue = False
                                 End If
-                                cInit.Database.CloseConnection()
                                 moCompositeAsFeed.AcceptChanges()
                             End If
+                            cInit.Database.CloseConnection()
                         End If
                     End If
                 End If
