@@ -308,6 +308,7 @@ Partial Public Class cComposite_Master
                 Call Me.CalculateFeedPercentForEachFeed(uMasterCompositeDetails)
             End If
             Me.mColMasterComposites.Item(iCompIndex) = uMasterCompositeDetails
+            bFunctionReturnValue = True
         Catch ex As Exception
             bFunctionReturnValue = False
             msErrorMessage = ""
@@ -338,6 +339,7 @@ Partial Public Class cComposite_Master
                 End If
                 mColMasterComposites.Item(iCompIndex) = uMasterCompositeDetails
             Next
+            bFunctionReturnValue = True
         Catch ex As Exception
             bFunctionReturnValue = False
             msErrorMessage = ""
@@ -370,6 +372,7 @@ Partial Public Class cComposite_Master
                 Call CalculateFeedAmountForEachFeed(uMasterCompositeDetails)
             End If
             mColMasterComposites.Item(iCompIndex) = uMasterCompositeDetails
+            bFunctionReturnValue = True
         Catch ex As Exception
             bFunctionReturnValue = False
             msErrorMessage = ""
@@ -402,6 +405,7 @@ Partial Public Class cComposite_Master
                 End If
                 mColMasterComposites.Item(iCount) = uMasterCompositeDetails
             Next
+            bFunctionReturnValue = True
         Catch ex As Exception
             bFunctionReturnValue = False
             msErrorMessage = ""
@@ -434,6 +438,7 @@ Partial Public Class cComposite_Master
                 End If
                 mColMasterComposites.Item(iCompCount) = uMasterCompositeDetails
             Next
+            bFunctionReturnValue = True
         Catch ex As Exception
             bFunctionReturnValue = False
             msErrorMessage = ""
@@ -461,6 +466,7 @@ Partial Public Class cComposite_Master
             ' No feed reload happens here. The price uses the feed data already held in the item.
             Call CalculateCompositePriceForEachComposite(uMasterCompositeDetails)
             mColMasterComposites.Item(iCompIndex) = uMasterCompositeDetails
+            bFunctionReturnValue = True
 
         Catch ex As Exception
             bFunctionReturnValue = False
@@ -483,6 +489,7 @@ Partial Public Class cComposite_Master
         Dim iCount As Integer = 0
         Dim sSelectQuery As String = ""
         Dim bFunctionReturnValue As Boolean = False
+        Dim bConnectionOpen As Boolean = False
 
         Try
             ' A match needs the name, mill and source to be equal. sMillName is compared against
@@ -492,6 +499,7 @@ Partial Public Class cComposite_Master
                 ' If the connection does not open, the result stays False. False therefore also
                 ' covers a failed lookup, not only an absent composite.
                 If .OpenConnection Then
+                    bConnectionOpen = True
                     ' Concatenating with "" turns a Nothing or DBNull result into a string before
                     ' conversion.
                     iCount = Me.moGlobalGen.CInt1("" & .ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sSelectQuery))
@@ -499,12 +507,16 @@ Partial Public Class cComposite_Master
                         bFunctionReturnValue = True
                     End If
                     .CloseConnection()
+                    bConnectionOpen = False
                 End If
             End With
         Catch ex As Exception
             bFunctionReturnValue = False
             moException.HandleException(ex)
         Finally
+            If bConnectionOpen Then
+                cInit.Database.CloseConnection()
+            End If
             IsCompositeExits = bFunctionReturnValue
         End Try
 
@@ -516,6 +528,7 @@ Partial Public Class cComposite_Master
     ''' <param name="sSourceID"></param>
     ''' <remarks></remarks>
     Private Sub WriteNotFoundCompositesToLog(ByVal sCompositeName As String, ByVal sSourceID As String)
+        Dim bLogOpen As Boolean = False
         Try
             moLogDetls = New cLogDetails
             ' Appending keeps the entries from earlier runs in the same log file.
@@ -525,14 +538,19 @@ Partial Public Class cComposite_Master
             moLogDetls.AppProcessType = cLogDetails.ProcessType.Other
 
             Call moLogDetls.OpenLogFile()
+            bLogOpen = True
 
             Call moLogDetls.WriteLineIntoLogfile(mGlobal.GetLangString(245) & " " & mGlobal.GetLangString(246) & " " & sCompositeName & " " & mGlobal.GetLangString(247) & " " & sSourceID, False)
 
             moLogDetls.CloseLogFile()
+            bLogOpen = False
         Catch ex As Exception
             moException.HandleException(ex)
 
         Finally
+            If bLogOpen Then
+                moLogDetls.CloseLogFile()
+            End If
             ' The log object is cleared whether or not writing succeeded.
             moLogDetls = Nothing
         End Try
@@ -704,7 +722,7 @@ Partial Public Class cComposite_Master
 
             ' ByRef lets the updated amounts reach the caller's variable, which the caller then
             ' stores back in the collection.
-            For iFeedCount = 0 To uMasterComposite.oCompFeedDetails.NoOfFeedsInComposites
+            For iFeedCount = 0 To uMasterComposite.oCompFeedDetails.NoOfFeedsInComposites - 1
                 ' The DM amount is derived from the DM share and the composite's own batch weight.
                 ' The as-fed amount is derived from the as-fed share alone.
                 uMasterComposite.oCompFeedDetails.FeedAmount_DM(iFeedCount) = GetActualAsDMFeedAmount(uMasterComposite.oCompFeedDetails.FeedPercentageValue_DM(iFeedCount), uMasterComposite.nBatchWeight)
