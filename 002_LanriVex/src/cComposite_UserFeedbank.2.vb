@@ -62,11 +62,11 @@ Partial Public Class cComposite_UserFeedbank
                         oFeed.IsFeedHasIndependentWkgPrice(intIdx) = False
                     End If
 
-                    ' IsFeedLockedForEditing is set to the opposite of IsCompositeLocked.
+                    ' IsFeedLockedForEditing follows IsCompositeLocked.
                     If IsCompositeLocked(iIndex) Then
-                        oFeed.IsFeedLockedForEditing(intIdx) = False
-                    Else
                         oFeed.IsFeedLockedForEditing(intIdx) = True
+                    Else
+                        oFeed.IsFeedLockedForEditing(intIdx) = False
                     End If
                     oFeed.FeedLab(intIdx) = CompositeLab(iIndex)
                     oFeed.FeedLabSampleID(intIdx) = CompositeLabSampleID(iIndex)
@@ -82,9 +82,9 @@ Partial Public Class cComposite_UserFeedbank
                     oFeed.JALNENEX_Name(intIdx) = CompositeJALNENEXName(iIndex)
                     oFeed.JALNENEX_CreateDate(intIdx) = CompositeJALNENEXCreatedDate(iIndex)
 
-					' This overwrites the result on every pass, so the method reports only the
-					' last composite's save. With no composites it returns False.
-					blnAddFeedDetail = oFeed.SaveFeedDetails()
+					' Every composite is saved, and the result is False if any save fails.
+					' With no composites it returns False.
+					blnAddFeedDetail = oFeed.SaveFeedDetails() AndAlso (iIndex = 0 OrElse blnAddFeedDetail)
 
 				Else
 					blnAddFeedDetail = True
@@ -172,8 +172,8 @@ Partial Public Class cComposite_UserFeedbank
 				For iIndex = 0 To oFeedbank.NoOfFeedbanks - 1
 					objDb = oFeedbank.UserFeedbankConnectionObject(iIndex)
 					With objDb
-						' A connection that fails to open is skipped without an error, and the
-						' method still returns True.
+						' A connection that fails to open ends the method, which then returns
+						' False.
 						If .OpenConnection() Then
 							' bDbOpened stays True only while a connection is open, so Finally
 							' closes it only if an exception hit in the middle of the reads.
@@ -221,6 +221,8 @@ Partial Public Class cComposite_UserFeedbank
 							' connection a second time.
 							bDbOpened = False
 							.CloseConnection()
+						Else
+							Exit Try
 						End If
 					End With
 				Next
@@ -259,6 +261,7 @@ Partial Public Class cComposite_UserFeedbank
 					GetUserFeedbankPath = ofeedbanks
 				Else
 					msErrorMessage = .ErrorMessage
+					ofeedbanks = Nothing
 				End If
 			End With
 		Catch ex As Exception
@@ -266,9 +269,8 @@ Partial Public Class cComposite_UserFeedbank
 			ofeedbanks = Nothing
 			moException.HandleException(ex)
 		Finally
-			' Finally always returns ofeedbanks. A False from GetFeedBanksDetails still hands back
-			' the object, with only msErrorMessage set. Nothing comes back only after an
-			' exception.
+			' Finally always returns ofeedbanks. A False from GetFeedBanksDetails or an exception
+			' hands back Nothing, with msErrorMessage set.
 			GetUserFeedbankPath = ofeedbanks
 		End Try
 	End Function
@@ -294,7 +296,7 @@ Partial Public Class cComposite_UserFeedbank
 			'Add to composite feeds
 			For iCompositeIdx As Integer = 0 To mColUserFeedbankComposites.Count - 1
 				'Add to Composite 
-				sFilterCriteria = "Name = " & moGlobalGen.QuotedString(Me.CompositeName(iCompositeIdx), False) & " AND Mill_ID = " & _
+				sFilterCriteria = "CompositeName = " & moGlobalGen.QuotedString(Me.CompositeName(iCompositeIdx), False) & " AND Mill_ID = " & _
 								 moGlobalGen.QuotedString(Me.CompositeMillID(iCompositeIdx), False) & " AND SourceID = " & moGlobalGen.QuotedString(Me.CompositeSourceID(iCompositeIdx), False)
 				' Name, mill and source ID together identify a composite row. Only the first match
 				' is updated.
@@ -332,7 +334,7 @@ Partial Public Class cComposite_UserFeedbank
 				'Add all the Feeds of the composite
 				For iFeedIdx As Integer = inAdded To Me.mColUserFeedbankComposites(iCompositeIdx).oFeeds.NoOfFeedsInComposites - 1
 					With Me.mColUserFeedbankComposites(iCompositeIdx).oFeeds
-						sFilterCriteria = "Name = " & moGlobalGen.QuotedString(Me.CompositeName(iCompositeIdx), False) & " AND Mill_ID = " & _
+						sFilterCriteria = "CompositeName = " & moGlobalGen.QuotedString(Me.CompositeName(iCompositeIdx), False) & " AND Mill_ID = " & _
 						moGlobalGen.QuotedString(Me.CompositeMillID(iCompositeIdx), False) & " AND SourceID = " & moGlobalGen.QuotedString(Me.CompositeSourceID(iCompositeIdx), False) & _
 						" AND FeedName = " & moGlobalGen.QuotedString(.FeedName(iFeedIdx), False) & " And FeedMill_ID = " & moGlobalGen.QuotedString(.FeedMillID(iFeedIdx), False) & _
 						" AND FeedSourceID = " & moGlobalGen.QuotedString(.FeedSourceID(iFeedIdx), False)
@@ -528,9 +530,11 @@ Partial Public Class cComposite_UserFeedbank
 		Try
 			bReturnVal = True
 			If ValidateCompositeIndex(iCompIdx) Then
-				If iFeedIdx < 0 Or iFeedIdx > mColUserFeedbankComposites.Item(iCompIdx).oFeeds.NoOfFeedsInComposites Then
+				If iFeedIdx < 0 Or iFeedIdx >= mColUserFeedbankComposites.Item(iCompIdx).oFeeds.NoOfFeedsInComposites Then
 					bReturnVal = False
 				End If
+			Else
+				bReturnVal = False
 			End If
 
 		Catch ex As Exception
