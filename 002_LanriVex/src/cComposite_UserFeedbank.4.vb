@@ -156,7 +156,7 @@ Partial Public Class cComposite_UserFeedbank
             " WHERE Source = " & Me.moGlobalGen.QuotedString(cCompany.CompanyId, False) & _
             " AND  SourceID = " & Me.moGlobalGen.QuotedString(Me.CompositeSourceID(iCompIndex), False) & _
             " AND  CompositeName = " & Me.moGlobalGen.QuotedString(Me.CompositeName(iCompIndex), False) & _
-            " AND  Mill_ID = " & Me.moGlobalGen.QuotedString(Me.CompositeSource(iCompIndex), False) & _
+            " AND  Mill_ID = " & Me.moGlobalGen.QuotedString(Me.CompositeMillID(iCompIndex), False) & _
             " AND  FeedSource = " & Me.moGlobalGen.QuotedString(cCompany.CompanyId, False) & _
             " And  FeedSourceID = " & Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.FeedSourceID(iFeedIndex), False) & _
             " AND  FeedName = " & Me.moGlobalGen.QuotedString(Me.mColUserFeedbankComposites(iCompIndex).oFeeds.FeedName(iFeedIndex), False) & _
