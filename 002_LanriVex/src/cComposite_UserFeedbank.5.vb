@@ -22,9 +22,8 @@ Partial Public Class cComposite_UserFeedbank
         Dim sJALNENEX_CreateDate As String = ""
 
         Try
-            ' The metric price, the composite flag and the formatted date strings are set only
-            ' inside this branch.
-            If bAdd Then
+            ' The metric price, the composite flag and the formatted date strings are set here
+            ' for both the insert and the update.
                 ' Prices are written in metric units. A price is taken as stored when the current
                 ' unit is metric. Otherwise it is converted with ConvertValueToMetricUnit for
                 ' price before it is used for both BasePrice and WorkingPrice.
@@ -91,6 +90,7 @@ Partial Public Class cComposite_UserFeedbank
                         sJALNENEX_CreateDate = CStr(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.JALNENEX_CreateDate(iFeedIndex))
                 End Select
 
+                If bAdd Then
                 ' A feed bank version below 12 gets the shorter column set. Version 12 and above
                 ' adds the lab, identifier and product columns. Any change to one branch's column
                 ' order must be matched in its own VALUES list.
@@ -183,8 +183,8 @@ Partial Public Class cComposite_UserFeedbank
                 If Me.mnFeedBankVersion < 12 Then
                     ' The row is matched on eight values: Source, SourceID, Mill_ID,
                     ' CompositeName, FeedSource, FeedSourceID, FeedName and FeedMill_ID. In the
-                    ' WHERE clause, Mill_ID is compared with CompositeSource, while the SET list
-                    ' assigns CompositeMillID. IsComposite is always written as False and
+                    ' WHERE clause, Mill_ID is compared with CompositeMillID, which the SET list
+                    ' also assigns. IsComposite is always written as False and
                     ' AvailableInMill as True, whatever the feed holds.
                     sHeaderSQL = " UPDATE CompositeFeeds SET " & _
                                     " Source = " & moGlobalGen.QuotedString(cCompany.CompanyId) & "," & _
@@ -209,7 +209,7 @@ Partial Public Class cComposite_UserFeedbank
                                     " PWD = " & moGlobalGen.QuotedString(CStr(Me.CompositePasswordLable(iCompIndex))) & ", Notes =" & moGlobalGen.QuotedString(Me.CompositeNotes(iCompIndex) & vbNullString) & _
                                    " WHERE Source = " & moGlobalGen.QuotedString(cCompany.CompanyId) & _
                                     " AND  SourceID = " & moGlobalGen.QuotedString(Me.CompositeSourceID(iCompIndex)) & _
-                                    " AND  Mill_ID = " & moGlobalGen.QuotedString(Me.CompositeSource(iCompIndex)) & _
+                                    " AND  Mill_ID = " & moGlobalGen.QuotedString(Me.CompositeMillID(iCompIndex)) & _
                                     " AND  CompositeName = " & moGlobalGen.QuotedString(Me.CompositeName(iCompIndex)) & _
                                     " AND  FeedSource = " & moGlobalGen.QuotedString(cCompany.CompanyId) & _
                                     " And  FeedSourceID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedSourceID(iFeedIndex)) & _
@@ -237,7 +237,6 @@ Partial Public Class cComposite_UserFeedbank
                                   " WorkingPrice = " & moGlobalGen.QuotedString(CStr(nBasePrice)) & "," & _
                                   " DMPer = " & moGlobalGen.QuotedString(CStr(mColUserFeedbankComposites.Item(iCompIndex).daFeedPercentageValue(iFeedIndex))) & ", FIndex =" & moGlobalGen.QuotedString(CStr(0)) & ", IsComposite=" & CStr(False) & "," & _
                                   " AvailableInMill = " & CStr(True) & "," & _
-                                  " Density= " & moGlobalGen.QuotedString(CStr(0)) & "," & _
                                   " FeedDataSource = " & moGlobalGen.QuotedString(cCompany.CompanyId) & "," & _
                                   " Purchased=" & CStr(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.IsFeedPurchased(iFeedIndex)) & "," & _
                                   " Unlockable= " & CStr(Not Me.IsCompositeLocked(iCompIndex)) & ", " & _
@@ -259,7 +258,7 @@ Partial Public Class cComposite_UserFeedbank
                                   "Density=" & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.Density(iFeedIndex) & vbNullString) & _
                                   " WHERE Source = " & moGlobalGen.QuotedString(cCompany.CompanyId) & _
                                   " AND  SourceID = " & moGlobalGen.QuotedString(Me.CompositeSourceID(iCompIndex)) & _
-                                  " AND  Mill_ID = " & moGlobalGen.QuotedString(Me.CompositeSource(iCompIndex)) & _
+                                  " AND  Mill_ID = " & moGlobalGen.QuotedString(Me.CompositeMillID(iCompIndex)) & _
                                   " AND  CompositeName = " & moGlobalGen.QuotedString(Me.CompositeName(iCompIndex)) & _
                                   " AND  FeedSource = " & moGlobalGen.QuotedString(cCompany.CompanyId) & _
                                   " And  FeedSourceID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedSourceID(iFeedIndex)) & _
