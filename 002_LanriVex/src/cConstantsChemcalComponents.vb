@@ -508,7 +508,7 @@ Public Class cConstantsChemcalComponents
     Private Shared msOptimize_LG_Safe_Min As String = "LG Safe Min"
     Private Shared msOptimize_DS_Safe_Min As String = "DS Safe Min"
     Private Shared msOptimize_DG_Safe_Min As String = "DG Safe Min"
-    Private Shared msOptimize_GS_Safe_Min As String = "GG Safe Min"
+    Private Shared msOptimize_GS_Safe_Min As String = "GS Safe Min"
     Private Shared msOptimize_GG_Safe_Min As String = "GG Safe Min"
     Private Shared msOptimize_LS_Safe_Max As String = "LS Safe Max"
     Private Shared msOptimize_LG_Safe_Max As String = "LG Safe Max"
