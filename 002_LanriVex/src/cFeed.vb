@@ -819,7 +819,7 @@ Public MustInherit Class cFeed
 
     ''' <summary>
     ''' Also requires the feed source to match. Stored feeds whose source was never set hold
-    ''' Nothing, which raises on Trim and ends the search as not found.
+    ''' Nothing, which is compared as an empty source.
     ''' </summary>
     Friend Function IsFeedExits(ByVal sFeedName As String, ByVal sMillName As String,
                                ByVal sSourceId As String, ByVal sSource As String, Optional ByRef iFeedIndex As Integer = -1) As Boolean
@@ -829,7 +829,7 @@ Public MustInherit Class cFeed
             For iK = 0 To muFeedDetails.Count - 1
                 If sFeedName.Trim.ToUpper = muFeedDetails(iK).sFeedName.Trim.ToUpper() And
                     sSourceId.Trim.ToUpper = muFeedDetails(iK).sFeedSourceID.Trim.ToUpper() And
-                    sSource.Trim.ToUpper = muFeedDetails(iK).sFeedSource.Trim.ToUpper() And
+                    sSource.Trim.ToUpper = If(muFeedDetails(iK).sFeedSource, "").Trim.ToUpper() And
                     sMillName.Trim.ToUpper = muFeedDetails(iK).sFeedMillID.Trim.ToUpper() Then
                     bFuncRetn = True
                     iFeedIndex = iK
