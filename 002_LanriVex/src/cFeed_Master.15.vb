@@ -173,6 +173,12 @@ Partial Public Class cFeed_Master
             ' Set in Finally, so the caller always gets a value: 0 if a failure comes before kd is
             ' read, never an exception.
             Compute_CHO_B3_kd_Vensim = kd
+            Try
+                If Not (oWriter Is Nothing) Then oWriter.Close()
+                If Not (oFile Is Nothing) Then oFile.Close()
+            Catch exClose As Exception
+                moException.HandleException(exClose)
+            End Try
         End Try
     End Function
 
