@@ -579,8 +579,8 @@ Partial Public Class cFeed_Master
                 End If
 
                 ' Only the count from the last table queried is kept. The counts from earlier
-                ' tables are not summed.
-                iCount = iFeedCount
+                ' tables are not summed. A failed count query leaves iCount unchanged.
+                If odb.ErrorMsg = "" Then iCount = iFeedCount
 
                 odb.CloseConnection()
                 bIsConnectionOnHere = False
@@ -710,7 +710,11 @@ Partial Public Class cFeed_Master
                 ' A feed counts as already present only when every one of Feeds, Feeds_Data_1,
                 ' Feeds_Data_2, Feeds_Data_3 and Default_Jalnenex has a matching row. If a match
                 ' is missing from any one of them, the feed is treated as new and added again.
-                bIsFirstFeed = Not (IsFeedsAvailableAllTables(ssql))
+                Dim iExistCount As Integer = -1
+                bIsFirstFeed = Not (IsFeedsAvailableAllTables(ssql, iExistCount))
+                If iExistCount < 0 Then
+                    Exit Function
+                End If
                 If Not (bIsFirstFeed) Then
                     ' When the feed is present, iFeedIndex is passed on by reference. AddFeed then
                     ' returns False and sets msErrorMessage from language string 198.
