@@ -525,15 +525,15 @@ Partial Public Class cFeed_Master
                                 .CompositeMillID(iNewCompositeIndex) = oDT_CompositesToAdd.Rows(iCount)(1).ToString.Trim
                             End If
                             .CalculationMode = cComposite_Master.CalculationAsPer.AsFed
-                            ' Price, lock, working price flag and ids come from the moFeed_Header
-                            ' row chosen by FeedIndex, not from the source composite.
+                            ' Price, lock, working price flag and ids of a top level composite come
+                            ' from the moFeed_Header row chosen by FeedIndex.
                             .CompositePrice(iNewCompositeIndex) = moGlobalGen.CSng1("" & moFeed_Header.Rows(iFeedIndex)(msFeedPrice))
                             .IsCompositeLocked(iNewCompositeIndex) = moGlobalGen.cBool1("" & moFeed_Header.Rows(iFeedIndex)(msFeedUnlockable))
                             .IsWorkingPriceSet(iNewCompositeIndex) = moGlobalGen.cBool1("" & moFeed_Header.Rows(iFeedIndex)(msFeedIWP))
                             ' Top level composites take their notes from the header row. Nested
                             ' ones keep the notes of the composite they were copied from.
                             If bInsideComp = False Then
-                                .CompositeNotes(iNewCompositeIndex) = CStr(moFeed_Header.Rows(iFeedIndex)(msFeedNote))
+                                .CompositeNotes(iNewCompositeIndex) = CStr("" & moFeed_Header.Rows(iFeedIndex)(msFeedNote))
 
                             Else
                                 .CompositeNotes(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositeNotes(iCompositeIndex)
@@ -548,6 +548,23 @@ Partial Public Class cFeed_Master
                             .CompositeJALNENEXSourceID(iNewCompositeIndex) = CStr("" & moFeed_Header.Rows(iFeedIndex)(msFeedJALNENEX_ID))
                             .CompositeJALNENEXCreatedDate(iNewCompositeIndex) = moGlobalGen.cDate1("" & moFeed_Header.Rows(iFeedIndex)(msJALNENEX_CreateDate))
                             .CompositeDisplayNutrientSpecs(iNewCompositeIndex) = moGlobalGen.cBool1("" & moFeed_Header.Rows(iFeedIndex)(msDisplayNutrientSpecs))
+                            ' A nested composite has no header row of its own; it keeps the values
+                            ' of the composite it was copied from, as its notes do.
+                            If bInsideComp = True Then
+                                .CompositePrice(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositePrice(iCompositeIndex)
+                                .IsCompositeLocked(iNewCompositeIndex) = oNewComposite_Master_toGet.IsCompositeLocked(iCompositeIndex)
+                                .IsWorkingPriceSet(iNewCompositeIndex) = oNewComposite_Master_toGet.IsWorkingPriceSet(iCompositeIndex)
+                                .CompositeTAG_ID(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositeTAG_ID(iCompositeIndex)
+                                .CompositeALT_ID_1(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositeALT_ID_1(iCompositeIndex)
+                                .CompositeALT_ID_2(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositeALT_ID_2(iCompositeIndex)
+                                .CompositeALT_ID_3(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositeALT_ID_3(iCompositeIndex)
+                                .CompositeALT_ID_4(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositeALT_ID_4(iCompositeIndex)
+                                .CompositeProductType(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositeProductType(iCompositeIndex)
+                                .CompositeJALNENEXName(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositeJALNENEXName(iCompositeIndex)
+                                .CompositeJALNENEXSourceID(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositeJALNENEXSourceID(iCompositeIndex)
+                                .CompositeJALNENEXCreatedDate(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositeJALNENEXCreatedDate(iCompositeIndex)
+                                .CompositeDisplayNutrientSpecs(iNewCompositeIndex) = oNewComposite_Master_toGet.CompositeDisplayNutrientSpecs(iCompositeIndex)
+                            End If
                             oMasterFeed = New cFeed_Master
                             AddHandler oMasterFeed.DisplayMessage, AddressOf UpdateStatus
                             oMasterFeed.SourceToGetFeeds = SourceForFeed.FromMasterFeedbank
@@ -580,6 +597,7 @@ Partial Public Class cFeed_Master
                                             .Item(msFeedName) = oNewComposite_Master_toGet.FeedDetails(iCompositeIndex)(iFeedCount).Trim
                                             .Item(msSourceID) = oNewComposite_Master_toGet.FeedDetails(iCompositeIndex).FeedSourceID(iFeedCount).Trim
                                             .Item(msMill_ID) = oNewComposite_Master_toSave.CompositeMillID(iNewCompositeIndex).Trim
+                                            .Item("FeedIndex") = iFeedIndex
                                             .Item("AddComposite") = "T"
                                         End With
                                         oDT_Composites_ToAdd.Rows.Add(drNewRowToAdd)
