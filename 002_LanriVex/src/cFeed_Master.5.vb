@@ -95,12 +95,12 @@ Partial Public Class cFeed_Master
                         oFeedToAdd.LastEditedBy(iFeedIndex) = cInit.CurrentLoggedInUser
                         oFeedToAdd.FeedPassword(iFeedIndex) = oFeedsFromComposite.FeedPassword(iFeedNotAvailIndex)
                         oFeedToAdd.FeedNote(iFeedIndex) = oFeedsFromComposite.FeedNote(iFeedNotAvailIndex)
-                        oFeedToAdd.TAG_ID(iFeedIndex) = oFeedsFromComposite.TAG_ID(iCompIndex)
-                        oFeedToAdd.ALT_ID_1(iFeedIndex) = oFeedsFromComposite.ALT_ID_1(iCompIndex)
-                        oFeedToAdd.ALT_ID_2(iFeedIndex) = oFeedsFromComposite.ALT_ID_2(iCompIndex)
-                        oFeedToAdd.ALT_ID_3(iFeedIndex) = oFeedsFromComposite.ALT_ID_3(iCompIndex)
-                        oFeedToAdd.ALT_ID_4(iFeedIndex) = oFeedsFromComposite.ALT_ID_4(iCompIndex)
-                        oFeedToAdd.ProductType(iFeedIndex) = oFeedsFromComposite.ProductType(iCompIndex)
+                        oFeedToAdd.TAG_ID(iFeedIndex) = oFeedsFromComposite.TAG_ID(iFeedNotAvailIndex)
+                        oFeedToAdd.ALT_ID_1(iFeedIndex) = oFeedsFromComposite.ALT_ID_1(iFeedNotAvailIndex)
+                        oFeedToAdd.ALT_ID_2(iFeedIndex) = oFeedsFromComposite.ALT_ID_2(iFeedNotAvailIndex)
+                        oFeedToAdd.ALT_ID_3(iFeedIndex) = oFeedsFromComposite.ALT_ID_3(iFeedNotAvailIndex)
+                        oFeedToAdd.ALT_ID_4(iFeedIndex) = oFeedsFromComposite.ALT_ID_4(iFeedNotAvailIndex)
+                        oFeedToAdd.ProductType(iFeedIndex) = oFeedsFromComposite.ProductType(iFeedNotAvailIndex)
                         ' Feedbank settings are reloaded for each added feed so the lock flag
                         ' follows the current settings.
                         cFeedbankSettings.GetDefaultSettings()
@@ -324,7 +324,7 @@ Partial Public Class cFeed_Master
             'readfeed ids from file
             If msFeedListToGetFeeds.Trim <> "" Then
                 If File.Exists(msFeedListToGetFeeds) Then
-                    oFileStream = New FileStream(msFeedListToGetFeeds, FileMode.Open)
+                    oFileStream = New FileStream(msFeedListToGetFeeds, FileMode.Open, FileAccess.Read)
                     If oFileStream Is Nothing = False Then
                         oStreamReader = New StreamReader(oFileStream)
                         If oStreamReader Is Nothing = False Then
@@ -391,7 +391,9 @@ Partial Public Class cFeed_Master
                             sFilterCriteria = " WHERE Feeds.Name = " + moGlobalGen.QuotedString(uFeedBankFeed.uFeed.sFeedName, False) + " AND Feeds.SourceID = " + _
                                                 moGlobalGen.QuotedString(uFeedBankFeed.uFeed.sFeedSourceID, False) + " AND Feeds.Mill_ID = " + moGlobalGen.QuotedString(uFeedBankFeed.uFeed.sFeedMillID, False)
 
-                            bReturnStatus = GetFeedsWithSelectionCriteria(sFilterCriteria, False)
+                            If GetFeedsWithSelectionCriteria(sFilterCriteria, False) = False Then
+                                bReturnStatus = False
+                            End If
                         Next
                         cInit.Database.CloseConnection()
                     End If
@@ -447,6 +449,14 @@ Partial Public Class cFeed_Master
             bReturnStatus = False
             moException.HandleException(ex)
         Finally
+            If oStreamReader Is Nothing = False Then
+                oStreamReader.Close()
+                oStreamReader = Nothing
+            End If
+            If oFileStream Is Nothing = False Then
+                oFileStream.Close()
+                oFileStream = Nothing
+            End If
             GetFeedsFromFeedList = bReturnStatus
         End Try
     End Function
@@ -741,7 +751,7 @@ Partial Public Class cFeed_Master
                 End If
 
                 'feed header
-                If moFeed_Header Is Nothing = False Then
+                If moFeed_Header Is Nothing = False AndAlso bIsFeedExists = True Then
                     ' Header rows are matched by FeedIndex, not by name, source and mill.
                     sFilterCriteria = "FeedIndex=" + CStr(uDeletedFeed.iFeedIndex)
                     uaFeedToDelete = moFeed_Header.Select(sFilterCriteria)
@@ -758,7 +768,7 @@ Partial Public Class cFeed_Master
                 ' FeedType must be read before the entry at iFeedIndex is removed further down.
                 ' Deleted composites are remembered so DeleteCompositeAsFeed can later remove
                 ' their composite definitions.
-                If FeedType(iFeedIndex) = "Composite" Then
+                If bIsFeedExists = True AndAlso FeedType(iFeedIndex) = "Composite" Then
                     'ONLY COMPOSITES CAN BE DELETED FROM ARRAY
                     If mColDeletedFeeds Is Nothing = True Then
                         mColDeletedFeeds = New Collection(Of MasterFeeds)
@@ -828,12 +838,16 @@ Partial Public Class cFeed_Master
                         cInit.Database.CloseConnection()
                     End If 'DATABASE OPEN
                     'NOW DELTING FROM COMPOSITE MASTER
+                    bReturnStatus = True
                     For iCompIndex = 0 To mColDeletedFeeds.Count - 1
 
                         ' A new composite object is used for each deletion.
                         oComposite = New cComposite_Master
-                        bReturnStatus = oComposite.DeleteComposite(mColDeletedFeeds(iCompIndex).uFeed.sFeedName, mColDeletedFeeds(iCompIndex).uFeed.sFeedMillID, mColDeletedFeeds(iCompIndex).uFeed.sFeedSourceID)
+                        If oComposite.DeleteComposite(mColDeletedFeeds(iCompIndex).uFeed.sFeedName, mColDeletedFeeds(iCompIndex).uFeed.sFeedMillID, mColDeletedFeeds(iCompIndex).uFeed.sFeedSourceID) = False Then
+                            bReturnStatus = False
+                        End If
                     Next
+                    mColDeletedFeeds.Clear()
 
                 Else
                     bReturnStatus = True
