@@ -67,7 +67,11 @@ Partial Public Class cFeed_Master
                                 Else
                                     bIsLastIteration = False
                                 End If
-                                blnFound = GetFeedsWithSelectionCriteria(sWhereClause, bIsLastIteration)
+                                If GetFeedsWithSelectionCriteria(sWhereClause, bIsLastIteration) = False Then
+                                    blnFound = False
+                                ElseIf nFeedsIndex = 0 Then
+                                    blnFound = True
+                                End If
                             Next
                         Else
                             blnFound = GetFeedsWithSelectionCriteria(sWhereClause, True)
@@ -236,8 +240,8 @@ Partial Public Class cFeed_Master
                             'Changes for Issue Id : 57611
                             Dim sFeedCount As String = "SELECT count(Name) FROM Feeds " & sWhere
                             ' Only when the join gave nothing but exactly one Feeds row matches is
-                            ' a bare Default_Jalnenex row created. The inserted values are the ones
-                            ' stored by the listed-feeds loop for the current feed.
+                            ' a bare Default_Jalnenex row created. The inserted values are read
+                            ' from that one Feeds row.
                             nCount = CInt(oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sFeedCount))
                             If nCount = 1 Then
                                 ' The alias Feeds on Default_Jalnenex lets the same "Feeds."-qualified
@@ -245,6 +249,10 @@ Partial Public Class cFeed_Master
                                 Dim sFeedDefCount As String = "SELECT count(Name) FROM Default_Jalnenex Feeds" & sWhere
                                 nInsertDefAmtChildCount = CInt(oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sFeedDefCount))
                                 If nInsertDefAmtChildCount = 0 Then
+                                    Dim oFeedRow As DataRow = oDatabase.GetDataTableUsingDataReader("SELECT Name, SourceID, Mill_ID FROM Feeds " & sWhere, msTable_Feeds).Rows(0)
+                                    msFeedName_DefaultJalnenex = moGlobalGen.QuotedString(CStr(oFeedRow("Name")), False)
+                                    msFeedSourceID_DefaultJalnenex = moGlobalGen.QuotedString(CStr(oFeedRow("SourceID")), False)
+                                    msFeedMill_ID_DefaultJalnenex = moGlobalGen.QuotedString(CStr(oFeedRow("Mill_ID")), False)
                                     sDefaultAmtInsertQuery = "Insert into Default_Jalnenex(Name,SourceID,Mill_ID) values(" & msFeedName_DefaultJalnenex & "," & msFeedSourceID_DefaultJalnenex & "," & msFeedMill_ID_DefaultJalnenex & ")"
                                     ' A non-zero result from the non-query counts as inserted and
                                     ' triggers a second pass.
@@ -389,7 +397,7 @@ Partial Public Class cFeed_Master
                     End If
                     ' Listed feeds are matched on FeedName, SourceID and Source, not Mill_ID, with
                     ' one header query and one Chemical_II query per feed.
-                    If moFeedsToGet IsNot Nothing Then
+                    If moFeedsToGet IsNot Nothing AndAlso moFeedsToGet.Rows.Count > 0 Then
                         Dim iFeedsIndex As Integer
                         For iFeedsIndex = 0 To moFeedsToGet.Rows.Count - 1
 
@@ -514,13 +522,13 @@ Partial Public Class cFeed_Master
                     If moFeed_Header.Columns.Contains(msSource) = False Then
                         moFeed_Header.Columns("Feeds.Source").ColumnName = msSource
                     End If
-                    If moFeed_Data3.Columns.Contains(msFeedName) = False Then
+                    If moFeed_Data3 IsNot Nothing AndAlso moFeed_Data3.Columns.Contains(msFeedName) = False Then
                         moFeed_Data3.Columns("Feeds.FeedName").ColumnName = msFeedName
                     End If
-                    If moFeed_Data3.Columns.Contains(msSourceID) = False Then
+                    If moFeed_Data3 IsNot Nothing AndAlso moFeed_Data3.Columns.Contains(msSourceID) = False Then
                         moFeed_Data3.Columns("Feeds.SourceID").ColumnName = msSourceID
                     End If
-                    If moFeed_Data3.Columns.Contains(msSource) = False Then
+                    If moFeed_Data3 IsNot Nothing AndAlso moFeed_Data3.Columns.Contains(msSource) = False Then
                         moFeed_Data3.Columns("Feeds.Source").ColumnName = msSource
                     End If
                     'Mill_ID is also a part of the feeds table from 1.0sp3 branch
@@ -528,7 +536,7 @@ Partial Public Class cFeed_Master
                         If moFeed_Header.Columns.Contains(msMill_ID) = False Then
                             moFeed_Header.Columns("Feeds.Mill_ID").ColumnName = msMill_ID
                         End If
-                        If moFeed_Data3.Columns.Contains(msMill_ID) = False Then
+                        If moFeed_Data3 IsNot Nothing AndAlso moFeed_Data3.Columns.Contains(msMill_ID) = False Then
                             moFeed_Data3.Columns("Feeds.Mill_ID").ColumnName = msMill_ID
                         End If
                     End If
