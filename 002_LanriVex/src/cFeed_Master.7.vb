@@ -126,6 +126,7 @@ Partial Public Class cFeed_Master
                     ' used below.
                     rowHeader = moFeed_Header.Select(sSelect)
 
+                    drData = Nothing
                     If moFeed_Data3 IsNot Nothing Then
                         rowData3 = moFeed_Data3.Select(sSelect)
                         If rowData3 IsNot Nothing Then
@@ -143,7 +144,7 @@ Partial Public Class cFeed_Master
                         If rowHeader.Length > 0 Then
                             nRtn = AssignChemicalComponents(rowHeader(0), drData, nTempCount)
                         End If
-                        If nRtn Then
+                        If nRtn AndAlso rowHeader.Length > 0 Then
                             nRtn = AssignChemicalComponents_Optimizers(rowHeader(0), nTempCount)
                         End If
 
