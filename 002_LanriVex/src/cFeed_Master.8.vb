@@ -326,8 +326,8 @@ Partial Public Class cFeed_Master
                             End If
                         End If
 
-                        ' A new Default_Jalnenex row is added to the table, but oFeed_DefaultJalnenex_Row
-                        ' is not reassigned in this branch.
+                        ' A new Default_Jalnenex row is added to the table, and oFeed_DefaultJalnenex_Row
+                        ' is set to that new row in this branch.
                         If Not DataRows2 Is Nothing Then
                             If DataRows2.Length > 0 Then
                                 oFeed_DefaultJalnenex_Row = DataRows2(0)
@@ -336,6 +336,7 @@ Partial Public Class cFeed_Master
                                 newRow = moFeed_DefaultJalnenex.NewRow
                                 AssignDataTo_DefaultJalnenex(newRow, iFeeds)
                                 moFeed_DefaultJalnenex.Rows.Add(newRow)
+                                oFeed_DefaultJalnenex_Row = newRow
                                 DataRows2 = moFeed_DefaultJalnenex.Select(sWhereClause)
                             End If
                         End If
