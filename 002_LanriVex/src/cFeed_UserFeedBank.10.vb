@@ -63,7 +63,7 @@ Partial Public Class cFeed_UserFeedBank
                 Dim oFeedChemicalComponent As cFeedChemicalComponent = FeedChemicalComponent(iIndex)
 
                 oFeedChemicalComponent.IDFA_C12_0 = moGlobalGen.CSng1("" & oDataRow(msIDFAT_C12_0))
-                oFeedChemicalComponent.IDFA_C14_0 = moGlobalGen.CSng1("" & oDataRow(msIDFAT_C12_0))
+                oFeedChemicalComponent.IDFA_C14_0 = moGlobalGen.CSng1("" & oDataRow(msIDFAT_C14_0))
                 oFeedChemicalComponent.IDFA_C16_0 = moGlobalGen.CSng1("" & oDataRow(msIDFAT_C16_0))
                 oFeedChemicalComponent.IDFA_C16_1 = moGlobalGen.CSng1("" & oDataRow(msIDFAT_C16_1))
 
@@ -170,6 +170,7 @@ Partial Public Class cFeed_UserFeedBank
                     ' The error text from cFeedbank is kept so the caller can report why the
                     ' lookup failed.
                     msErrorMessage = .ErrorMessage
+                    oFeedbank = Nothing
                 End If
             End With
 
