@@ -108,9 +108,9 @@ Partial Public Class cFeed_UserFeedBank
                                             ' today's date is used.
                                             If IsDBNull(loMasterFeedBank.PriceLastEditedOn(nFeedID)) Or loMasterFeedBank.PriceLastEditedOn(nFeedID) = CDate("#12:00:00 AM#") Or loMasterFeedBank.PriceLastEditedOn(nFeedID) = #1/1/1900# Then
                                                 If Not IsDBNull(loMasterFeedBank.LastEditedOn(nFeedID)) And loMasterFeedBank.LastEditedOn(nFeedID) <> CDate("#12:00:00 AM#") And loMasterFeedBank.LastEditedOn(nFeedID) <> #1/1/1900# Then
-                                                    PriceLastEditedOn(nFeedID) = loMasterFeedBank.LastEditedOn(nFeedID)
+                                                    PriceLastEditedOn(mnCompFeedId) = loMasterFeedBank.LastEditedOn(nFeedID)
                                                 Else
-                                                    PriceLastEditedOn(nFeedID) = Now.Date()
+                                                    PriceLastEditedOn(mnCompFeedId) = Now.Date()
                                                 End If
                                             Else
                                                 PriceLastEditedOn(mnCompFeedId) = loMasterFeedBank.PriceLastEditedOn(nFeedID)
@@ -324,8 +324,8 @@ Partial Public Class cFeed_UserFeedBank
 
 
                                         ' The changed file is recorded as the first column of the
-                                        ' first feed bank row.
-                                        cInit.UserLog.AddChangedFileToLog(moFeedBanksToGetFeeds.Rows(0)(0))
+                                        ' current feed bank row.
+                                        cInit.UserLog.AddChangedFileToLog(moFeedBanksToGetFeeds.Rows(nFeedBnkID)(0))
                                     End If
                                 Else
                                     blRetainSolve = False
@@ -381,7 +381,7 @@ Partial Public Class cFeed_UserFeedBank
                             End If
                         End If
 
-                        If DeleteFeed(nFeedID) Then
+                        If IsFeedExits(sFeedName, sMillID, sSourceID, nFeedID) AndAlso DeleteFeed(nFeedID) Then
                             muaUserFeedbanksFeeds.Remove(oUserFbnkFeed)
                         End If
                     End If
@@ -463,6 +463,7 @@ Partial Public Class cFeed_UserFeedBank
         Dim sSQLFeedCharactristics As String = ""
         Dim sSQLFeedList As String = ""
         Dim blIsDBOpened As Boolean = False
+        Dim blIsTransOpen As Boolean = False
         Dim sDBTableName As String = ""
         Dim blIsFeedExits As Boolean = False
 
@@ -503,6 +504,7 @@ Partial Public Class cFeed_UserFeedBank
                         ' Each feed gets its own transaction, so a failed feed is rolled back
                         ' without undoing feeds already committed.
                         .BeginTrans()
+                        blIsTransOpen = True
                         blIsFeedExits = True
 
                         'Query to find Feed in Feed table of Feedbank 
@@ -584,7 +586,7 @@ Partial Public Class cFeed_UserFeedBank
                                                 .ExecuteQuery(CommandType.ExecuteNonQuery, sDBTableName)
                                             End If
 
-                                            If sSQLFeedCharactristics.Trim <> "" Then
+                                            If .ErrorMsg = "" AndAlso sSQLFeedCharactristics.Trim <> "" Then
                                                 .ExecuteQuery(CommandType.ExecuteNonQuery, sSQLFeedCharactristics)
                                             End If
                                             ' This ErrorMsg check sees the result of whichever of
@@ -627,11 +629,13 @@ Partial Public Class cFeed_UserFeedBank
                                         oSbFeedNames.Append(vbCrLf & vbTab & "-" & Me.FeedName(nCompFeedId) & "," & Me.FeedSourceID(nCompFeedId) & "," & Me.FeedMillID(nCompFeedId))
                                     End If
                                     .CommitTrans()
+                                    blIsTransOpen = False
                                     ' The bank is recorded as changed once for each committed
                                     ' feed.
                                     cInit.UserLog.AddChangedFileToLog(oUserFeedbank.FeedbankName(0))
                                 Else
                                     .RollbackTrans()
+                                    blIsTransOpen = False
                                 End If
                             Else
                             End If
@@ -659,6 +663,7 @@ Partial Public Class cFeed_UserFeedBank
                             ' In this path the commit happens only after all six statements
                             ' succeed, and a failed Feeds statement rolls back.
                             If mbSaveFeedAsComposite = True Then
+                                blRetainSolve = False
                                 If GenerateSQLFor_Header(sSQLFeedString, nCompFeedId, blIsInsert) Then
                                     If GenerateSQLFor_FeedChemicalComponents(sSQLFeedChemical, sDBTableName, nCompFeedId, blIsInsert) Then
                                         If GenerateSQLFor_FeedChemicalComponentsII(sSQLFeedCharactristics, nCompFeedId, bFeeds_Chemic2_RowExists) Then
@@ -669,8 +674,8 @@ Partial Public Class cFeed_UserFeedBank
                                             End If
                                         End If
                                     End If
-                                    .ExecuteQuery(CommandType.ExecuteNonQuery, sSQLFeedString)
-                                    If .ErrorMsg = "" Then
+                                    If blRetainSolve Then .ExecuteQuery(CommandType.ExecuteNonQuery, sSQLFeedString)
+                                    If blRetainSolve AndAlso .ErrorMsg = "" Then
                                         .ExecuteQuery(CommandType.ExecuteNonQuery, sSQLFeedChemical)
                                         If .ErrorMsg = "" Then
                                             If sDBTableName.Trim <> "" Then
@@ -686,6 +691,7 @@ Partial Public Class cFeed_UserFeedBank
                                                         .ExecuteQuery(CommandType.ExecuteNonQuery, sSQLFeedChemicalII)
                                                         If .ErrorMsg = "" Then
                                                             .CommitTrans()
+                                                            blIsTransOpen = False
                                                             blRetainSolve = True
                                                         Else
                                                             msErrorMessage = mGlobal.GetLangString(155)
@@ -704,9 +710,18 @@ Partial Public Class cFeed_UserFeedBank
                                         End If
                                     Else
                                         .RollbackTrans()
+                                        blIsTransOpen = False
                                         blRetainSolve = False
                                     End If
                                 End If
+                                If blIsTransOpen Then
+                                    .RollbackTrans()
+                                    blIsTransOpen = False
+                                    blRetainSolve = False
+                                End If
+                            Else
+                                .RollbackTrans()
+                                blIsTransOpen = False
                             End If
                         End If
                     Next
@@ -722,6 +737,7 @@ Partial Public Class cFeed_UserFeedBank
                         End If
                     End If
                     moUserFeedbankDatabase.CloseConnection()
+                    blIsDBOpened = False
                     If mbSaveFromFeedList Then
                         ' One summary block is produced per feed bank: text 201, the bank name,
                         ' then the tab-indented list of committed feeds.
@@ -732,6 +748,8 @@ Partial Public Class cFeed_UserFeedBank
             End With
         Catch ex As Exception
             blRetainSolve = False
+            If blIsTransOpen Then moUserFeedbankDatabase.RollbackTrans()
+            If blIsDBOpened Then moUserFeedbankDatabase.CloseConnection()
             msErrorMessage = mGlobal.GetLangString(155)
             moException.HandleException(ex)
         Finally
