@@ -320,12 +320,14 @@ Partial Public Class cFeed_UserFeedBank
             'If Any Feedbank name is supplied then get feeds from all those feedbanks 
             'Other wise, get feeds from the user's default feedbank 
             If moFeedBanksToGetFeeds.Rows.Count > 0 Then
-                ' Each feedbank's result is assigned in turn. A feedbank that cannot be resolved
+                ' Each feedbank's result is combined in turn, so any failure leaves the load failed.
+                ' A feedbank that cannot be resolved
                 ' sets msErrorMessage, and the loop still goes on to the remaining rows.
+                GetFeedsFromUserFeedbank = True
                 For nListIndex = 0 To moFeedBanksToGetFeeds.Rows.Count - 1
                     oUserFeedbank = GetUserFeedbankPath(CStr(moFeedBanksToGetFeeds.Rows(nListIndex).Item("Feedbank")))
                     If Not oUserFeedbank Is Nothing Then
-                        GetFeedsFromUserFeedbank = GetFeedsWithFeedTypeCriteria(oUserFeedbank)
+                        GetFeedsFromUserFeedbank = GetFeedsWithFeedTypeCriteria(oUserFeedbank) And GetFeedsFromUserFeedbank
                     Else
                         ' call a db error
                         GetFeedsFromUserFeedbank = False 'end the process due to the db error
