@@ -65,6 +65,9 @@ Partial Public Class cFeed_UserFeedBank
                     ' filter is added. It is reset for each feedbank so filters do not pile up
                     ' across connections.
                     sWhere = " WHERE 1=1 "
+                    oFeed_ChemicalComponents = Nothing
+                    oFeed_ChemicalComponents_II = Nothing
+                    oFeed_DefaultJalnenex = Nothing
 
                     With moUserFeedbankDatabase
                         If .OpenConnection Then
@@ -203,10 +206,10 @@ Partial Public Class cFeed_UserFeedBank
                                     moFeed_DefaultJalnenex.Merge(oFeed_DefaultJalnenex)
                                 End If
 
-                                'Reset start connection
-                                bConnStarted = False
-                                .CloseConnection()
                             End If
+                            'Reset start connection
+                            bConnStarted = False
+                            .CloseConnection()
                         End If
                     End With
                 Next iCounter_II
@@ -355,6 +358,7 @@ Partial Public Class cFeed_UserFeedBank
                     'Select correct chemical category row
                     sSearchCriteria = "FeedName=" & moGlobalGen.QuotedString(Me.FeedName(iFeedCtr), False) & " AND Source = " & moGlobalGen.QuotedString(FeedSource(iFeedCtr), False) & " AND Mill_ID = " & moGlobalGen.QuotedString(FeedMillID(iFeedCtr), False) & " AND SourceID = " & moGlobalGen.QuotedString(FeedSourceID(iFeedCtr), False)
 
+                    bValue = False
                     dataRowsFeedChemical = moFeed_ChemicalComponents.Select(sSearchCriteria)
                     odrFeedChemical_II = moFeed_ChemicalComponents_II.Select(sSearchCriteria)
                     If dataRowsFeedChemical Is Nothing = False And odrFeedChemical_II Is Nothing = False Then
