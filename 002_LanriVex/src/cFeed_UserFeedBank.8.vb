@@ -216,9 +216,9 @@ Partial Public Class cFeed_UserFeedBank : Inherits cFeed
                     .Rates_CHO_B1_kd = moGlobalGen.CSng1("" & oDataRow(msRates_CHO_B1_kd))
                     .Rates_CHO_B2_kd = moGlobalGen.CSng1("" & oDataRow(msRates_CHO_B2_kd))
                     .Rates_CHO_B3_kd = moGlobalGen.CSng1("" & oDataRow(msRates_CHO_B3_kd))
-                    .Rates_CHO_C_kd = moGlobalGen.CSng1("" & oDataRow(msRates_CHO_A1_kd))
+                    .Rates_CHO_C_kd = moGlobalGen.CSng1("" & oDataRow(msRates_CHO_C_kd))
 
-                    .Rates_PRT_A_kd = moGlobalGen.CSng1("" & oDataRow(msRates_CHO_C_kd))
+                    .Rates_PRT_A_kd = moGlobalGen.CSng1("" & oDataRow(msRates_PROT_A_kd))
                     .Rates_PRT_B1_kd = moGlobalGen.CSng1("" & oDataRow(msRates_PROT_B1_kd))
                     .Rates_PRT_B2_kd = moGlobalGen.CSng1("" & oDataRow(msRates_PROT_B2_kd))
                     .Rates_PRT_B3_kd = moGlobalGen.CSng1("" & oDataRow(msRates_PROT_B3_kd))
