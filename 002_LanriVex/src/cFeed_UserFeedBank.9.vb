@@ -95,7 +95,7 @@ Partial Public Class cFeed_UserFeedBank
     ''' </summary>
     Private Function AssignChemicalComponents_Optimizers(ByVal oDataRow As System.Data.DataRow, ByVal iIndex As Integer) As Boolean
         Dim bRetrunValue As Boolean = False
-        Dim sngTemp As String = 0
+        Dim sngTemp As Single = 0
         Try
 
             If Not oDataRow Is Nothing Then
