@@ -331,22 +331,22 @@ Partial Public Class cFeed_UserFeedBank
     Private Const msOptimize_MinCompAmt As String = "MinCompAmt"
 
     Private Const msOptimize_LDC_Opt_SafeMin As String = "LDC_Opt_SafeMin"
-    Private Const msOptimize_LDC_Opt_SafeMax As String = "LDC_Opt_SafeMin"
+    Private Const msOptimize_LDC_Opt_SafeMax As String = "LDC_Opt_SafeMax"
 
     Private Const msOptimize_LBC_Opt_SafeMin As String = "LBC_Opt_SafeMin"
-    Private Const msOptimize_LBC_Opt_SafeMax As String = "LBC_Opt_SafeMin"
+    Private Const msOptimize_LBC_Opt_SafeMax As String = "LBC_Opt_SafeMax"
 
     Private Const msOptimize_DC_Opt_SafeMin As String = "DC_Opt_SafeMin"
-    Private Const msOptimize_DC_Opt_SafeMax As String = "DC_Opt_SafeMin"
+    Private Const msOptimize_DC_Opt_SafeMax As String = "DC_Opt_SafeMax"
 
     Private Const msOptimize_RH_Opt_SafeMin As String = "RH_Opt_SafeMin"
-    Private Const msOptimize_RH_Opt_SafeMax As String = "RH_Opt_SafeMin"
+    Private Const msOptimize_RH_Opt_SafeMax As String = "RH_Opt_SafeMax"
 
     Private Const msOptimize_GF_Opt_SafeMin As String = "GF_Opt_SafeMin"
-    Private Const msOptimize_GF_Opt_SafeMax As String = "GF_Opt_SafeMin"
+    Private Const msOptimize_GF_Opt_SafeMax As String = "GF_Opt_SafeMax"
 
     Private Const msOptimize_DP_Opt_SafeMin As String = "DP_Opt_SafeMin"
-    Private Const msOptimize_DP_Opt_SafeMax As String = "DP_Opt_SafeMin"
+    Private Const msOptimize_DP_Opt_SafeMax As String = "DP_Opt_SafeMax"
 
     ''' <summary>
     ''' These are the feed header column names for name, source, mill, type, audit and price
