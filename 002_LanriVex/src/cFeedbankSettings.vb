@@ -173,6 +173,7 @@ Public Class cFeedbankSettings
         Dim bSuccess As Boolean = True
         Dim sSQL As String = ""
         Dim oChangedDt As DataTable = Nothing
+        Dim bConnectionOpened As Boolean = False
 
         Try
 
@@ -185,23 +186,27 @@ Public Class cFeedbankSettings
                 If oChangedDt.Rows.Count > 0 Then
                     With cInit.Database
                         If .OpenConnection() Then
+                            bConnectionOpened = True
                             ' Success is decided by ErrorMsg below, which replaces the value
                             ' returned here.
                             bSuccess = .Save_To_Database(oChangedDt, sSQL)
                             If .ErrorMsg = "" Then
                                 bSuccess = True
+                                ' AcceptChanges runs only after a save without error, so after a
+                                ' failed save the edited values stay pending and a later
+                                ' SaveDefaultSettings sends them again.
+                                moSettings.AcceptChanges()
                                 'log the commit of data
                                 cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
                             Else 'BR14230
                                 bSuccess = False
                                 msErrorMessage = GetLangString(Numbers.CMT44)
                             End If
-                            ' AcceptChanges runs whether or not the save reported an error, so
-                            ' after a failed save the edited values stay in memory but no longer
-                            ' count as pending, and a later SaveDefaultSettings will not send them
-                            ' again.
-                            moSettings.AcceptChanges()
                             .CloseConnection()
+                            bConnectionOpened = False
+                        Else
+                            bSuccess = False
+                            msErrorMessage = .ErrorMsg
                         End If
                     End With
                 End If
@@ -212,6 +217,9 @@ Public Class cFeedbankSettings
             'Send this error up the stream
             moException.HandleException(ex)
         Finally
+            If bConnectionOpened Then
+                cInit.Database.CloseConnection()
+            End If
             oChangedDt = Nothing
             SaveDefaultSettings = bSuccess
         End Try
@@ -250,7 +258,7 @@ Public Class cFeedbankSettings
             'Set error condition as default
             Read_Only = False
 
-            If ValidateData() Then
+            If ValidateData() AndAlso Not IsDBNull(moSettings.Rows(0).Item(cFeedbankSettings.msConst_Read_Only)) Then
                 ' The field is joined to text and converted back to Boolean, so both
                 ' "True"/"False" and numeric text such as "1" or "0" convert.
                 Read_Only = "" & moSettings.Rows(0).Item(cFeedbankSettings.msConst_Read_Only)
@@ -272,7 +280,7 @@ Public Class cFeedbankSettings
         Get
             'Set value to be returned when property is not successfully set
             Company_Specific = False
-            If ValidateData() Then
+            If ValidateData() AndAlso Not IsDBNull(moSettings.Rows(0).Item(cFeedbankSettings.msConst_Company_Specific)) Then
                 Company_Specific = "" & moSettings.Rows(0).Item(cFeedbankSettings.msConst_Company_Specific)
             End If
         End Get
@@ -292,7 +300,7 @@ Public Class cFeedbankSettings
         Get
             'Set value to be returned when property is not successfully set
             NoOfDaysToExpire = 0
-            If ValidateData() Then
+            If ValidateData() AndAlso Not IsDBNull(moSettings.Rows(0).Item(cFeedbankSettings.msConst_NoOfDaysToExpire)) Then
                 ' The field passes through text before becoming an Integer, for example "30"
                 ' becomes 30.
                 NoOfDaysToExpire = "" & moSettings.Rows(0).Item(cFeedbankSettings.msConst_NoOfDaysToExpire)
@@ -315,7 +323,7 @@ Public Class cFeedbankSettings
             'Set value to be returned when property is not successfully set
             LockedFor_Editing = False
             If ValidateData() Then
-                LockedFor_Editing = "" & moSettings.Rows(0).Item(cFeedbankSettings.msConst_LockedFor_Editing)
+                LockedFor_Editing = Not IsDBNull(moSettings.Rows(0).Item(cFeedbankSettings.msConst_LockedFor_Editing)) AndAlso CBool("" & moSettings.Rows(0).Item(cFeedbankSettings.msConst_LockedFor_Editing))
             Else
                 ' With no settings row loaded, editing is reported as locked, unlike the other
                 ' flags, which fall back to False.
