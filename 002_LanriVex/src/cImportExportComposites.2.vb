@@ -51,6 +51,7 @@ Partial Public Class cImportExportComposites
         Dim bIsCompositePresentInNewXML As Boolean = True
         Dim aRows() As DataRow = Nothing
         Dim sExpression As String = ""
+        Dim bIsFeedComposite As Boolean = False
 
         Try
             If Not xCompNode Is Nothing Then
@@ -190,7 +191,7 @@ Partial Public Class cImportExportComposites
                         If bIsCompositeSolvable = True Then
 
                             'Process composite feeds
-                            If xCompNode.ChildNodes(2).Name = msComposite_CompositeFeedsBM Then
+                            If xCompNode.ChildNodes(2) Is Nothing OrElse xCompNode.ChildNodes(2).Name = msComposite_CompositeFeedsBM Then
                                 xBOMNode = xCompNode.ChildNodes(2) 'Point to BOM node
                                 If Not xBOMNode Is Nothing Then
                                     If xBOMNode.HasChildNodes Then
@@ -201,9 +202,7 @@ Partial Public Class cImportExportComposites
                                                 ' blank-mill branch below is therefore taken only
                                                 ' when the composite mill is still blank or
                                                 ' whitespace after defaulting.
-                                                If sSelectedFeedMillId = "" Then
-                                                    sSelectedFeedMillId = sMillID
-                                                End If
+                                                sSelectedFeedMillId = sMillID
                                                 ' Each feed field is read only when the previous
                                                 ' read found its node. The first check carries over
                                                 ' the flag from the header's total weight read, or
@@ -298,6 +297,7 @@ Partial Public Class cImportExportComposites
                                                     ' the composite's mill or the default mill, so a
                                                     ' feed kept only under the default mill is still
                                                     ' found.
+                                                    bIsFeedComposite = False
                                                     sExpression = "Mill_Id" & " in (" & moGlobalGen.QuotedString(sMillID.Trim, False) & "," & moGlobalGen.QuotedString(msDefaultMill.Trim, False) & ") AND " & "SourceID" & "=" & moGlobalGen.QuotedString(sFeedSouceID.Trim, False)
                                                     aRows = moFeedDetails.Select(sExpression)
 
@@ -337,14 +337,17 @@ Partial Public Class cImportExportComposites
                                                                     miMasterFeedIndex(ImportEnd) = -1
                                                                 Else
                                                                     'Added to Set the Composite as a feed as Exp export fails to import this composite
-                                                                    moMasterComposites.FeedDetails(iCompIndex).IsFeedAsComposite(iCompFeedIndex) = True
-                                                                    moMasterComposites.FeedDetails(iCompIndex).FeedType(iCompFeedIndex) = "Composite"
+                                                                    bIsFeedComposite = True
                                                                 End If
                                                             End If
                                                         End If
                                                     End If
 
                                                     moMasterComposites.AddFeedInComposite(iCompIndex, iCompFeedIndex, sFeedName, sSelectedFeedMillId, sFeedSouceID)
+                                                    If bIsFeedComposite Then
+                                                        moMasterComposites.FeedDetails(iCompIndex).IsFeedAsComposite(iCompFeedIndex) = True
+                                                        moMasterComposites.FeedDetails(iCompIndex).FeedType(iCompFeedIndex) = "Composite"
+                                                    End If
                                                     'Adding the % and Weight values in the FeedArray
                                                     moMasterComposites.FeedDetails(iCompIndex).FeedAmount_AsFed(iCompFeedIndex) = moMasterComposites.FeedDetails(iCompIndex).FeedAmount_AsFed(iCompFeedIndex) + nCompositeFeedWeight_Read
                                                 End If
@@ -504,7 +507,7 @@ ExitSub:
                             'Fix for case no 31 - remove the composite feeds that are not in the imported composite from the array
                             iFinalCompositeFeedIndex = oCompToSave.FeedDetails(iNewCompIndex).NoOfFeedsInComposites - 1
                             For index As Integer = 0 To oCompToSave.FeedDetails(iNewCompIndex).NoOfFeedsInComposites - 1 'Also delete the feed that was added before
-                                If bProceedToReadNext = False Then
+                                If bProceedToReadNext = False AndAlso index <= iFinalCompositeFeedIndex Then
                                     sFinalCompositeName = .FeedDetails(iNewCompIndex)(index)
                                     sFinalCompMillID = .FeedDetails(iNewCompIndex).FeedMillID(index)
                                     sFinalCompSourceID = .FeedDetails(iNewCompIndex).FeedSourceID(index)
@@ -538,11 +541,14 @@ ExitSub:
                                     ' parent, and only when a non-negative index is found. The
                                     ' saved flag keeps it from being written twice.
                                     If moMasterComposites.FeedDetails(iCompIndex).FeedType(index) = "Composite" Then
-                                        .FeedDetails(iNewCompIndex).IsFeedAsComposite(index) = True
+                                        .FeedDetails(iNewCompIndex).IsFeedAsComposite(iNewCompFeedIndex) = True
 
                                         If CheckCompositepresentInImportFile(sCompFeedName, sCompFeedMillID, sCompFeedSourceID, iCompIndexOf_MasterComposites) Then
                                             If iCompIndexOf_MasterComposites >= 0 Then
                                                 SaveComposites(iCompIndexOf_MasterComposites, True)
+                                                If Not mbIsCompositeSaved(iCompIndexOf_MasterComposites) Then
+                                                    Exit Function
+                                                End If
                                             End If
                                         Else
                                         End If
@@ -617,6 +623,11 @@ ExitSub:
                             bIsOperationSuccess = False
                         Else
                         End If
+                    End If
+                Else
+                    If muValidateFileFor <> cImportExportComposites.ValidateFileFor.ForExport Then
+                        bIsOperationSuccess = False
+                        msErrorMessage = mGlobal.GetLangString(126) ' file validation failed
                     End If
                 End If
             Else
