@@ -128,9 +128,9 @@ Partial Public Class cImportExportComposites
                 If sLogMessage.Trim <> "" Then
                     If bOpenLogFile Then
                         moLogDtls.WriteLineIntoLogfile(sLogMessage, False)
-                        bIsComposite = False
                     End If
                 End If
+                bIsComposite = False
                 sLogMessage = ""
             Next nComp
 
@@ -217,6 +217,7 @@ Partial Public Class cImportExportComposites
             ' conversions run.
             If oMasterComposites IsNot Nothing Then
                 If oMasterComposites.NoOfCompositesInMasterFeedbank > 0 Then
+                    RemoveHandler oMasterComposites.ShowMessage, AddressOf UpdateStatus
                     AddHandler oMasterComposites.ShowMessage, AddressOf UpdateStatus
                     oMasterComposites.TotalCompositeAmount_FED = cProgramSettings.DefaultBatchWeight
                     oMasterComposites.CalculationMode = cComposite_Master.CalculationAsPer.AsFed
@@ -243,7 +244,6 @@ Partial Public Class cImportExportComposites
                     End If
                 End If
             End If
-            If bOpenLogFile Then moLogDtls.CloseLogFile()
         Catch e As Exception
             bReturnValue = False
             moException.HandleException(e)
@@ -257,6 +257,7 @@ Partial Public Class cImportExportComposites
                 RaiseEvent DisplayStatus(mGlobal.GetLangString(133))
             End If
             oTempFeedMaster = Nothing
+            If bOpenLogFile Then moLogDtls.CloseLogFile()
 
             ImportDataFromXF1 = bReturnValue
         End Try
@@ -473,9 +474,9 @@ Partial Public Class cImportExportComposites
                             aFile.WriteEndElement()
                         Next nCompCount
                         aFile.WriteEndElement()
+                        aFile.Flush()
+                        aFile.Close()
                     End If
-                    aFile.Flush()
-                    aFile.Close()
                     RaiseEvent DisplayStatus("")
                 End With
             Else
