@@ -758,8 +758,10 @@ Partial Public Class cImportExportComposites
 
                     ' The writer is flushed and closed here on the normal path. The Finally block
                     ' closes it again only if it is still assigned.
-                    goWriterObj.Flush()
-                    goWriterObj.Close()
+                    If Not goWriterObj Is Nothing Then
+                        goWriterObj.Flush()
+                        goWriterObj.Close()
+                    End If
                     RaiseEvent DisplayStatus("")
                 End With
             Else
