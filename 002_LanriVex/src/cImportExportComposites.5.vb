@@ -143,25 +143,25 @@ Partial Public Class cImportExportComposites
                                                     For iFeedIndex = 0 To xFeedsSubNode.ChildNodes.Count - 1
                                                         Select Case xFeedsSubNode.ChildNodes(iFeedIndex).Name
                                                             Case "Name"
-                                                                sFeedName = .ChildNodes(iNodeCnt).FirstChild.Value
+                                                                sFeedName = xFeedsSubNode.ChildNodes(iFeedIndex).InnerText
                                                                 If sFeedName Is Nothing Then
                                                                     sFeedName = ""
                                                                 End If
                                                             Case "Mill_ID"
-                                                                sFeedMillID = .ChildNodes(iNodeCnt).FirstChild.Value
+                                                                sFeedMillID = xFeedsSubNode.ChildNodes(iFeedIndex).InnerText
                                                                 If sFeedMillID Is Nothing Then
                                                                     sFeedMillID = ""
                                                                 End If
                                                             Case "Source"
-                                                                sFeedSource = .ChildNodes(iNodeCnt).FirstChild.Value
+                                                                sFeedSource = xFeedsSubNode.ChildNodes(iFeedIndex).InnerText
 
                                                             Case "Source_ID"
-                                                                sFeedSourceId = .ChildNodes(iNodeCnt).FirstChild.Value
+                                                                sFeedSourceId = xFeedsSubNode.ChildNodes(iFeedIndex).InnerText
                                                                 If sFeedSourceId Is Nothing Then
                                                                     sFeedSourceId = ""
                                                                 End If
                                                             Case "DM_Per"
-                                                                fCompDMPer = moGlobalGen.CSng1(.ChildNodes(iNodeCnt).FirstChild.Value & "")
+                                                                fCompDMPer = moGlobalGen.CSng1(xFeedsSubNode.ChildNodes(iFeedIndex).InnerText & "")
                                                         End Select
                                                     Next
                                                 Else
@@ -186,12 +186,13 @@ Partial Public Class cImportExportComposites
                 ' not changed here.
                 If moMasterComposites Is Nothing Then
                     moMasterComposites = New cComposite_Master
-                    moMasterComposites.AddComposite(iFeedIndex, sCompName, sCompMillId, sCompSourceId)
+                    moMasterComposites.AddComposite(0, sCompName, sCompMillId, sCompSourceId)
 
-                    moMasterComposites.CompositeName(iFeedIndex) = sCompName
-                    moMasterComposites.CompositeMillID(iFeedIndex) = sCompMillId
-                    moMasterComposites.CompositeTAG_ID(iFeedIndex) = sCompTagID
+                    moMasterComposites.CompositeName(0) = sCompName
+                    moMasterComposites.CompositeMillID(0) = sCompMillId
+                    moMasterComposites.CompositeTAG_ID(0) = sCompTagID
                 End If
+                bValidFile = True
             End If
         Catch ex As Exception
             bValidFile = False
@@ -296,8 +297,8 @@ Partial Public Class cImportExportComposites
                                         sMsg = GetLangString(147) & moMasterComposites.CompositeName(iCompCnt) & " " & moMasterComposites.CompositeSourceID(iCompCnt).Trim & " " & moMasterComposites.CompositeMillID(iCompCnt).Trim
                                         sMsg += vbNewLine & vbTab & GetLangString(189) & " " & GetLangString(275)
                                         bShowMissingMills = True
-                                        ' Blocks queuing below. It is cleared again only after a
-                                        ' message has been written to the log.
+                                        ' Blocks queuing below. It is cleared again before the
+                                        ' next composite.
                                         bIsComponentExists = True
                                     End If
                                 End If
@@ -338,6 +339,7 @@ Partial Public Class cImportExportComposites
                     End If
                 End If
                 sMsg = ""
+                bIsComponentExists = False
 
 
             Next
@@ -359,12 +361,16 @@ Partial Public Class cImportExportComposites
 
             'Close the log file
             If bLogfileOpen Then
+                bLogfileOpen = False
                 moLogDtls.CloseLogFile()
             End If
         Catch Ex As Exception
             bRetStatus = False
             msErrorMessage = GetLangString(132)
             moException.HandleException(Ex)
+            If bLogfileOpen Then
+                moLogDtls.CloseLogFile()
+            End If
         Finally
             ImportDataFromXML = bRetStatus
             ' The final status is raised in Finally, so it is also sent after an exception.
@@ -401,6 +407,7 @@ Partial Public Class cImportExportComposites
             ' source ID. A blank mill ID is filled from the master feeds when exactly one mill
             ' matches. Any missing or ambiguous feed makes the result False.
             For iFeedCnt = 0 To moMasterComposites.FeedDetails(iCompIndex).NoOfFeedsInComposites - 1
+                Dim iPrevAsteriks As Integer = iNoOfAsteriks
                 sFeedCodeInCOMP = moMasterComposites.FeedDetails(iCompIndex).FeedName(iFeedCnt)
                 sMillID = moMasterComposites.FeedDetails(iCompIndex).FeedMillID(iFeedCnt)
                 sFeedSourceID = moMasterComposites.FeedDetails(iCompIndex).FeedSourceID(iFeedCnt)
@@ -423,11 +430,13 @@ Partial Public Class cImportExportComposites
                                     sMsg = vbNewLine & vbTab & GetLangString(189) & sFeedSourceID & "/" & sFeedCodeInCOMP & "/" & sMillID & Space(1) & GetLangString(190)
                                     iNoOfAsteriks = iNoOfAsteriks + 1
                                     moLogDtls.WriteLineIntoLogfile(sMsg, False)
+                                    bReturn = False
 
                                 End If
                             End If
                         End If
-                        If moMasterFeeds.IsFeedExits(sFeedCodeInCOMP.Trim, sMillID.Trim, sFeedSourceID.Trim, iFeedInFBMIndex) = True Then
+                    End If
+                        If iNoOfAsteriks > iPrevAsteriks OrElse moMasterFeeds.IsFeedExits(sFeedCodeInCOMP.Trim, sMillID.Trim, sFeedSourceID.Trim, iFeedInFBMIndex) = True Then
 
                         Else
                             ' A feed that is itself a composite passes only if the same composite
@@ -448,7 +457,7 @@ Partial Public Class cImportExportComposites
                             Else
                                 iNoOfAsteriks = iNoOfAsteriks + 1
                             End If
-                            If iNoOfAsteriks >= 0 Then
+                            If iNoOfAsteriks > iPrevAsteriks Then
                                 bReturn = False
                                 If iNoOfAsteriks = 0 Then
                                     sMsg = GetLangString(147) & moMasterComposites.CompositeName(iCompIndex)
@@ -458,7 +467,6 @@ Partial Public Class cImportExportComposites
                                 moLogDtls.WriteLineIntoLogfile(sMsg, False)
                             End If
                         End If
-                    End If
                 Else
                     mbShowMissingMills = True
                     mbBlnakMillPresnet = True
@@ -471,7 +479,7 @@ Partial Public Class cImportExportComposites
                     Else
                         muComposites(iCompIndex) = ErrorType.BlankMillID
                         bReturn = False
-                        If iNoOfAsteriks = 0 Then
+                        If iNoOfAsteriks = -1 Then
                             sMsg = GetLangString(147) & moMasterComposites.CompositeName(iCompIndex)
                             moLogDtls.WriteLineIntoLogfile(sMsg, False)
                         End If
@@ -517,6 +525,7 @@ Partial Public Class cImportExportComposites
 
                         RaiseEvent DisplayStatus(GetLangString(211) & moMasterComposites.CompositeName(iCompIndex))
                         If mbImportComposites(iCompIndex) = True Then
+                            iNoOfAsteriks = 0
 
                             For iFeedCnt = 0 To moMisMatchFeedsInComposites.NoOfFeedsInMasterFeedBank
 
