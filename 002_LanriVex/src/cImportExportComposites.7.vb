@@ -290,7 +290,7 @@ Partial Public Class cImportExportComposites
                                     If mColCompositeToFetch.Item(jIndex).oFeed.IsFeedExits(.FeedName(iIndex), .FeedMillID(iIndex), .FeedSourceID(iIndex), NewFeedIndex) Then
                                         mColCompositeToFetch.Item(jIndex).oFeed.DeleteFeed(NewFeedIndex)
                                     Else
-                                        moMisMatchFeedsInComposites.AddFeed(NewFeedIndex, .FeedName(iIndex), .FeedMillID(iIndex), .FeedSourceID(iIndex))
+                                        moMisMatchFeedsInComposites.AddFeed(NewFeedIndex, .FeedName(iIndex), .FeedSourceID(iIndex), .FeedMillID(iIndex))
                                         ReDim Preserve miMasterFeedIndex(NewFeedIndex)
                                         miMasterFeedIndex(NewFeedIndex) = -1
                                     End If
