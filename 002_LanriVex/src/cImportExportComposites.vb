@@ -577,9 +577,9 @@ Partial Public Class cImportExportComposites
                                     End If
                                 Next
 
-                                ' bReturn becomes True whenever Transaction has any child at all,
-                                ' whether or not one of them was named ProductCommunications.
-                                bReturn = True
+                                ' bReturn becomes True only when one of Transaction's children was
+                                ' named ProductCommunications.
+                                bReturn = moxCompositeList IsNot Nothing
                             Else
                                 bReturn = False
                             End If
@@ -658,6 +658,7 @@ Partial Public Class cImportExportComposites
                             moDT_CompositeData.Columns.Add("ParentCompIndex", System.Type.GetType("System.Int32"))
                         End If
                         If cInit.Database.OpenConnection = True Then
+                            Try
                             moFeedDetails = moMasterFeeds.FeedsDataTable
                             For icnt = 0 To moxCompositeList.Count - 1
                                 If ValidateAndAddBestMixComposite(moxCompositeList(icnt)) = True Then
@@ -676,7 +677,9 @@ Partial Public Class cImportExportComposites
                                     Exit For
                                 End If
                             Next
-                            cInit.Database.CloseConnection()
+                            Finally
+                                cInit.Database.CloseConnection()
+                            End Try
                         End If
                     End If
                     ' An empty status message clears the per-formula progress text raised inside
