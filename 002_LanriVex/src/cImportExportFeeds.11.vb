@@ -19,9 +19,8 @@ Partial Public Class cImportExportFeeds
   ''' which one is reported. The parameter is only read.
   ''' </summary>
   Private Function CheckMycotoxinComponentValue(ByRef oFeedChemicalComponent As cFeedChemicalComponent) As Boolean
-    ' Starts True, so the function passes when no check fails. If an exception is raised, Finally
-    ' returns whatever bRetVal held at that moment. That value is True unless a check had already
-    ' failed.
+    ' Starts True, so the function passes when no check fails. If an exception is raised, the Catch
+    ' block sets bRetVal to False, so Finally returns False.
     Dim bRetVal As Boolean = True
 
     Try
@@ -218,6 +217,7 @@ Partial Public Class cImportExportFeeds
       ' The exception is passed to moException and not rethrown here, so the caller sees only the
       ' returned Boolean.
       moException.HandleException(ex)
+      bRetVal = False
     Finally
       ' Assigning to the function name in Finally sets the return value on every path, including
       ' after a caught exception.
