@@ -78,9 +78,9 @@ Partial Public Class cImportExportFeeds
 					' source.
 					moMasterFeeds.SourceToGetFeeds = mGlobal.SourceForFeed.FromMasterFeedbank
 					bRetValue = moMasterFeeds.GetFeedDetails()
-					' This flag is set whether or not GetFeedDetails succeeded, so later calls
+					' This flag is set only when GetFeedDetails succeeded, so later calls
 					' return True without fetching again unless mbFetchMasterAlways is set.
-					mbAlreadyFetched = True
+					mbAlreadyFetched = bRetValue
 				End If
 			End If
 		Catch oExp As Exception
@@ -122,6 +122,7 @@ Partial Public Class cImportExportFeeds
 			End If
 		Catch oExp As Exception
 			sMill = ""
+			moException.HandleException(oExp)
 		Finally
 			GetDefaultMill = sMill
 		End Try
