@@ -91,12 +91,14 @@ Partial Public Class cImportExportFeeds
             sQuery = "ImportedComponent = " & moGlobalGen.QuotedString(sValue, False)
         End If
         ' Column 1 holds the key compared against the imported nutrient code or number, and column
-        ' 5 holds the group. When no row matches, both fields keep the values set for the previous
-        ' variable.
+        ' 5 holds the group. When no row matches, both fields are cleared.
         rDataRow = moMappingComponents.Select(sQuery)
         If rDataRow.Length > 0 Then
             msJALNENEXCompName = rDataRow(0)(1)
             msGrpName = rDataRow(0)(5)
+        Else
+            msJALNENEXCompName = ""
+            msGrpName = ""
         End If
         ' A component in the "Price" group makes ReturnComponentValue return the ingredient price
         ' instead of a nutrient value.
