@@ -349,6 +349,7 @@ Public Class cImportFeedAnalysis
                                     ' sDesc_1 is never set in this path, so a later Feed whose
                                     ' FarmName has already been read is skipped as a whole.
                                     If Not IsFeedPresent(sFeedName, sDesc_1) Then
+                                        ResetCapturedValues()
                                         uImportedFeed = Nothing
                                         With uImportedFeed
                                             .sFeedName = sFeedName
@@ -373,7 +374,7 @@ Public Class cImportFeedAnalysis
 
                                                 ' SP, SP_CP and NDF_OM are captured under their file
                                                 ' names before any renaming; they are read later
-                                                ' when NH3 and dNDF elements of the same file are
+                                                ' when NH3 and dNDF elements of the same feed are
                                                 ' converted. The dNDF divisor, mnCompValue_aNDFom,
                                                 ' is filled only from an element literally named
                                                 ' NDF_OM, never from the aNDFom, aNDF or NDF
@@ -471,7 +472,7 @@ Public Class cImportFeedAnalysis
                                                     dr = Nothing
                                                     ' Sometime problem cause because same chemical componets data present two time in
                                                     ' amt_xml file.
-                                                    drs = moChemicalComponents.Select("ChemicalComp=" + moGlobalGen.QuotedString(sChemComponentCode.Trim, False))
+                                                    drs = moChemicalComponents.Select("ChemicalComp=" + moGlobalGen.QuotedString(sChemicalComp & Space(1) & sUnit, False))
                                                     If drs.Length = 0 Then
                                                         dr = moChemicalComponents.NewRow
                                                         dr.Item(0) = sChemicalComp & Space(1) & sUnit
@@ -2132,6 +2133,26 @@ Public Class cImportFeedAnalysis
         moException = New cException
         moGlobalGen = New cGlobalGen
     End Sub
+    ''' <summary>
+    ''' Clears the readings captured from one feed, so that the next feed starts from none.
+    ''' </summary>
+    Private Sub ResetCapturedValues()
+        mnCompValue_SP = 0
+        mnCompValue_SP_CP = 0
+        mnCompValue_aNDFom = 0
+        mnCompValue_NDF = 0
+        mnCompValue_FAT_EE = 0
+        mnCompValue_FAT_AH = 0
+        mnCompValue_TFA_DM = 0
+        mnCompValue_Lignin_DM = 0
+        mnCompValue_Lignin_NDF = 0
+        mnCompValue_dStarch2 = 0
+        mnCompValue_dStarch7 = 0
+        mnCompValue_Sugar_ESC = 0
+        mnCP_Value = 0
+        miIndexdStarch2 = 0
+        miIndexdStarch7 = 0
+    End Sub
     Private Sub DestroyCommonObjects()
         moException = Nothing
         moGlobalGen = Nothing
@@ -2260,10 +2281,11 @@ Public Class cImportFeedAnalysis
                         If oMainNode.ChildNodes.Count > 0 Then
                             For iImportedFeedCnt = 0 To (oMainNode.ChildNodes.Count - 1)
                                 If oMainNode.ChildNodes(iImportedFeedCnt).Name = "Sample_Data" Then
-                                    ReDim Preserve iFeedEntitiesCntArray(iImportedFeedCnt - 1)
+                                    ReDim Preserve iFeedEntitiesCntArray(iArrayLength)
                                     ' This child count is the number of elements the streaming
                                     ' pass has to see before it closes a feed.
-                                    iFeedEntitiesCntArray(iImportedFeedCnt - 1) = oMainNode.ChildNodes(iImportedFeedCnt).ChildNodes.Count
+                                    iFeedEntitiesCntArray(iArrayLength) = oMainNode.ChildNodes(iImportedFeedCnt).ChildNodes.Count
+                                    iArrayLength = iArrayLength + 1
                                 End If
                             Next
                         End If
@@ -2287,8 +2309,8 @@ Public Class cImportFeedAnalysis
                 moXMLTextReader = New Xml.XmlTextReader(msFileToImport)
                 If moXMLTextReader IsNot Nothing Then
                     moXMLTextReader.XmlResolver = Nothing
-                    ' Earlier feeds and the captured readings are cleared once per file here,
-                    ' after the root element was found, not once per feed.
+                    ' Earlier feeds and the captured readings are cleared here, after the root
+                    ' element was found; the readings are cleared again at each Sample_Data.
                     muColImpoterdFeeds.Clear()
                     moChemicalComponents.Rows.Clear()
                     mnCompValue_aNDFom = 0
@@ -2330,6 +2352,7 @@ Public Class cImportFeedAnalysis
                                 ' Start Reading Feeds
                                 Case "Standard_XML_Data" ' Do nothing since this is the START node
                                 Case "Sample_Data"
+                                    ResetCapturedValues()
 
                                 ' Report header elements are not stored; they only count toward
                                 ' the feed's element total.
@@ -2747,6 +2770,22 @@ Public Class cImportFeedAnalysis
                                         If iEntityCnt < iFeedEntitiesCntArray(iFeedCnt) Then
                                             iEntityCnt = iEntityCnt + 1
                                         Else
+                                            ' A feed with a positive TFA reading and a fat value gets
+                                            ' one TFA_DM entry in "(%DM)" holding that TFA value.
+                                            If mnCompValue_TFA_DM > 0 Then
+                                                uChemComp = Nothing
+                                                With uChemComp
+                                                    .bTransferValue = False
+                                                    .sUnit = "(%DM)"
+                                                    .sGroupName = sTFAGroupName
+                                                    .sChemicalComponentName = "TFA_DM"
+                                                    .sChemicalComponentDBName = "TFA_DM"
+                                                    .iIndex = uImportedFeed.ColChemComponents.Count
+                                                    nCompImportedValue = mnCompValue_TFA_DM
+                                                    .nChemicalComponentValue = nCompImportedValue
+                                                End With
+                                                uImportedFeed.ColChemComponents.Add(uChemComp)
+                                            End If
                                             muColImpoterdFeeds.Add(uImportedFeed)
                                             ' End of Reading Feeds
                                             iEntityCnt = 0
@@ -2757,24 +2796,6 @@ Public Class cImportFeedAnalysis
                             End Select
                         End If
                     Loop
-                    ' Runs once per file after all feeds are read. It adds one TFA_DM entry in
-                    ' "(%DM)" holding the TFA value recorded last, to the collection of the feed
-                    ' read last.
-                    If mnCompValue_FAT_EE > 0 Or mnCompValue_FAT_AH > 0 Then
-                        uChemComp = Nothing
-                        With uChemComp
-                            .bTransferValue = False
-                            .sUnit = "(%DM)"
-                            .sGroupName = sTFAGroupName
-                            .sChemicalComponentName = "TFA_DM"
-                            .sChemicalComponentDBName = "TFA_DM"
-                            .iIndex = uImportedFeed.ColChemComponents.Count
-
-                            nCompImportedValue = mnCompValue_TFA_DM
-                            .nChemicalComponentValue = nCompImportedValue
-                        End With
-                        uImportedFeed.ColChemComponents.Add(uChemComp)
-                    End If
                     ' Lignin and NDF derivations need every component of a feed, so they run only
                     ' after the whole file has been read.
                     CalculateCompValues_NDF_Lignin()
@@ -2828,6 +2849,8 @@ Public Class cImportFeedAnalysis
         Dim nCompValue_Lignin_DM As Single = 0
         Try
             For iFeed = 0 To (muColImpoterdFeeds.Count - 1)
+                nCompValue_aNDFom = 0
+                nCompValue_Lignin_NDF = 0
                 For iCompLoop = 0 To (muColImpoterdFeeds(iFeed).ColChemComponents.Count - 1)
                     uChemComp = muColImpoterdFeeds(iFeed).ColChemComponents(iCompLoop)
 
