@@ -131,6 +131,7 @@ Public Class cProductTypes
             Else
                 If msProductTypeToGet.ToString.Trim = "" And msProductTypeIDToGet.ToString.Trim = "" Then
                     msErrorMessage = GetLangString(284)
+                Else
                     bResult = True
                 End If
 
@@ -304,6 +305,7 @@ Public Class cProductTypes
                 oNewRow.Item(msIndex) = iProductTypeIndex + 1
                 'Add the new row to the table
                 moProductTypes.Rows.Add(oNewRow)
+                iProductTypeIndex = moProductTypes.Rows.Count - 1
             End If
         Catch ex As Exception
             bResult = False
@@ -340,7 +342,7 @@ Public Class cProductTypes
                         .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                         sFindRow = "ProductTypeID=" & moGlobalGen.QuotedString(sProductTypeIDtoDelete, False)
                         If .ErrorMsg.Trim = "" Then
-                            oFoundRows = moProductTypes.Select(sFindRow)
+                            If moProductTypes IsNot Nothing Then oFoundRows = moProductTypes.Select(sFindRow)
                             If oFoundRows IsNot Nothing Then
                                 If oFoundRows.Length > 0 Then
                                     ' Marks the in-memory row Deleted so the loaded list matches
