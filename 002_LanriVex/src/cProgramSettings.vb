@@ -109,7 +109,7 @@ Public Class cProgramSettings
                     lbConnectionOpen = True                  'MT019
 
                     lsSQL = "SELECT * " &
-                           "FROM ProgramSettings"
+                           "FROM ProgramSettings ORDER BY " & msField_ProgramSettingId
                     moProgramSetting = .GetDataTableUsingDataReader(lsSQL, msTableName)
 
                     If .ErrorMsg = "" Then
@@ -214,6 +214,7 @@ Public Class cProgramSettings
                     If loTableChange IsNot Nothing Then
                         If loTableChange.Rows.Count > 0 Then
                             SaveProgramSettings = .Save_To_Database(loTableChange, lsSQL)
+                            If SaveProgramSettings Then moProgramSetting.AcceptChanges()
                         End If
                     End If
 
