@@ -404,14 +404,18 @@ Public Class cReportFormat
                                 Else
                                 End If
 
-                                For iArrayIndex = 0 To muColReportFormatDetail.Count - 1
-                                    ' This compares the position-style iReportID with the
-                                    ' row's Report_Index, not with the database Report_Id.
-                                    If muColReportFormatDetail(iArrayIndex).iReportID = iReportIndex Then
-                                        muColReportFormatDetail.RemoveAt(iArrayIndex)
-                                        Exit For
-                                    End If
-                                Next
+                                ' A new, unsaved row is gone at Delete and does not come back on
+                                ' RejectChanges, so its entry goes too.
+                                If bDeleteReportFormat = True Or oRightsDataRow(0).RowState = DataRowState.Detached Then
+                                    For iArrayIndex = 0 To muColReportFormatDetail.Count - 1
+                                        ' This compares the position-style iReportID with the
+                                        ' row's Report_Index, not with the database Report_Id.
+                                        If muColReportFormatDetail(iArrayIndex).iReportID = iReportIndex Then
+                                            muColReportFormatDetail.RemoveAt(iArrayIndex)
+                                            Exit For
+                                        End If
+                                    Next
+                                End If
                             End If
                         End If
                     End If
@@ -419,6 +423,13 @@ Public Class cReportFormat
                     If bDeleteReportFormat = True Then
                         If bTransBegin = True Then
                             .CommitTrans()
+                            moRptFormatDataTable.AcceptChanges()
+                            For iArrayIndex = 0 To muColReportFormatDetail.Count - 1
+                                uReportDetail = muColReportFormatDetail(iArrayIndex)
+                                uReportDetail.iReportID = iArrayIndex
+                                muColReportFormatDetail(iArrayIndex) = uReportDetail
+                                moRptFormatDataTable.Rows(iArrayIndex).Item(msConst_Report_Index) = iArrayIndex
+                            Next
                             moRptFormatDataTable.AcceptChanges()
                         Else
                             .RollbackTrans()
@@ -488,6 +499,7 @@ Public Class cReportFormat
                     iRptFromatDtlsIndex = muColReportFormatDetail(iRptIndex).uColColumnDetail.Count
                     muColReportFormatDetail(iRptIndex).uColColumnDetail.Add(uColumnDetails)
                 End If
+                bAddRptFormatDetails = True
             End If
 
         Catch ex As Exception
@@ -546,6 +558,7 @@ Public Class cReportFormat
         Try
             sSQL = "SELECT MAX(Report_Id) FROM FeedbankReportFormat "
             If cInit.Database.OpenConnection = True Then
+                bDbOpen = True
                 ' Prefixing "" turns a Nothing or DBNull scalar into an empty string before
                 ' conversion.
                 iMaxRptFormatId = moGlobalGen.CInt1("" & cInit.Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL))
@@ -556,6 +569,10 @@ Public Class cReportFormat
             iMaxRptFormatId = 0
             moException.HandleException(ex)
         Finally
+            If bDbOpen = True Then
+                cInit.Database.CloseConnection()
+                bDbOpen = False
+            End If
             GetMaxID = iMaxRptFormatId
         End Try
     End Function
