@@ -102,6 +102,7 @@ Public Class cReportSettings
                 If Not oSaveTable Is Nothing Then
                     If oSaveTable.Rows.Count > 0 Then
                         bOK = oDb.Save_To_Database(oSaveTable, sSQL)
+                        If bOK Then moReportSettings.AcceptChanges()
                     End If
                 End If
 
