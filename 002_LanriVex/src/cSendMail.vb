@@ -59,13 +59,13 @@ Public Class cSendMail
         End Set
     End Property
 
-    Public WriteOnly Property Subject() As Boolean
-        Set(ByVal value As Boolean)
+    Public WriteOnly Property Subject() As String
+        Set(ByVal value As String)
             msSubject = value
         End Set
     End Property
-    Public WriteOnly Property Message() As Boolean
-        Set(ByVal value As Boolean)
+    Public WriteOnly Property Message() As String
+        Set(ByVal value As String)
             msMessage = value
         End Set
     End Property
@@ -136,10 +136,10 @@ Public Class cSendMail
         InitCommonObjects()
     End Sub
     ''' <summary>
-    ''' The body runs once per instance, because moNameSpace is set on the first call. Logon shows
-    ''' the profile dialog and opens a new session, and the mail item is created in the Outbox. Only
-    ''' the address and attachment setters call this, so the mail item exists only after one of them
-    ''' has been assigned.
+    ''' The body runs once per mail, because moNameSpace is set on the first call and cleared only
+    ''' when SendMail logs off. Logon shows the profile dialog and opens a new session, and the mail
+    ''' item is created in the Outbox. Only the address and attachment setters call this, so the mail
+    ''' item exists only after one of them has been assigned.
     ''' </summary>
     Private Sub SetDefaultSettings()
         Try
@@ -256,7 +256,7 @@ Public Class cSendMail
                     If msMessage <> "" Then
                         .Body = msMessage
                     End If
-                    .SaveSentMessageFolder = moFolder
+                    .SaveSentMessageFolder = moNameSpace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderSentMail)
                     ' Any Priority value other than High or Low is sent as normal importance.
                     If muImportance = Priority.High Then
                         .Importance = Outlook.OlImportance.olImportanceHigh
@@ -280,6 +280,12 @@ Public Class cSendMail
             msErrorMessage = GetLangString(58)
             moException.HandleException(ex)
         Finally
+            ' The session opened in SetDefaultSettings is closed whether or not the send succeeded.
+            If moNameSpace IsNot Nothing Then
+                moNameSpace.Logoff()
+                moNameSpace = Nothing
+                moFolder = Nothing
+            End If
             SendMail = bOk
         End Try
     End Function

@@ -6,6 +6,7 @@ Imports System.Net.Mail
 Namespace Microsoft.Office.Interop.Outlook
     Public Enum OlDefaultFolders
         olFolderOutbox = 4
+        olFolderSentMail = 5
     End Enum
 
     Public Enum OlItemType
@@ -27,6 +28,9 @@ Namespace Microsoft.Office.Interop.Outlook
     Public Class [NameSpace]
         ' There are no profiles here, so there is nothing to log on to.
         Public Sub Logon(ByVal Profile As Object, ByVal Password As Object, ByVal ShowDialog As Object, ByVal NewSession As Object)
+        End Sub
+
+        Public Sub Logoff()
         End Sub
 
         Public Function GetDefaultFolder(ByVal eFolder As OlDefaultFolders) As Folder
