@@ -159,6 +159,7 @@ Public Class cUserLog
         Dim sSQL As String = ""
         Dim oChanges As DataTable = Nothing
         Dim iCurID As Integer = 0
+        Dim bConOpen As Boolean = False
 
         Try
 
@@ -173,6 +174,7 @@ Public Class cUserLog
                     mbFirstRowAdded = True
                 End If
                 If cInit.Database.OpenConnection() = True Then
+                    bConOpen = True
                     ' Ids are assigned in sequence from MAX(user_log_id)+1, replacing the ones
                     ' given in AddChangedFileToLog. For example, if MAX is 40, GetMaxID returns
                     ' 41, iCurID starts at 40, and three rows get 41, 42 and 43.
@@ -197,9 +199,10 @@ Public Class cUserLog
                             bRetVal = False
                         End If
                     End If
-                    ' AcceptChanges runs whether or not the save succeeded.
-                    moLogFileDetail.AcceptChanges()
+                    ' AcceptChanges runs only when the save succeeded.
+                    If bRetVal Then moLogFileDetail.AcceptChanges()
                     cInit.Database.CloseConnection()
+                    bConOpen = False
 
                 End If
 
@@ -210,6 +213,10 @@ Public Class cUserLog
             msErrorMessage = GetLangString(162)
             moException.HandleException(ex)
         Finally
+            If bConOpen = True Then
+                cInit.Database.CloseConnection()
+                bConOpen = False
+            End If
             SaveToLog = bRetVal
 
 
@@ -231,11 +238,13 @@ Public Class cUserLog
             ' AssignDataToStructure.
             sSQL = sSQL & " ORDER BY user_login_time DESC"
             If cInit.Database.OpenConnection() = True Then
+                bConOpen = True
                 moLogFileDetail = cInit.Database.GetDataTableUsingDataReader(sSQL, ms_Table_UserLog)
                 If moLogFileDetail IsNot Nothing Then
                     bRetVal = AssignDataToStructure()
                 End If
                 cInit.Database.CloseConnection()
+                bConOpen = False
             End If
 
         Catch ex As Exception
@@ -263,11 +272,13 @@ Public Class cUserLog
             sSQL = sSQL & sWhereClause
             sSQL = sSQL & " ORDER BY user_login_time DESC"
             If cInit.Database.OpenConnection() = True Then
+                bConOpen = True
                 moLogFileDetail = cInit.Database.GetDataTableUsingDataReader(sSQL, ms_Table_UserLog)
                 If moLogFileDetail IsNot Nothing Then
                     bRetVal = AssignDataToStructure()
                 End If
                 cInit.Database.CloseConnection()
+                bConOpen = False
             End If
 
         Catch ex As Exception
@@ -341,6 +352,7 @@ Public Class cUserLog
         Dim sSQL As String = ""
         Dim bConOpen As Boolean = False
         Dim bTransOpen As Boolean = False
+        Dim bRowFailed As Boolean = False
         Dim oLogArchDT As DataTable = Nothing
         Dim oNewLogArchDR As DataRow = Nothing
         Dim oChanges As DataTable = Nothing
@@ -374,6 +386,7 @@ Public Class cUserLog
                             ' from UserLog are committed or rolled back together.
                             .BeginTrans()
                             bTransOpen = True
+                            bRetVal = False
                             oChanges = oLogArchDT.GetChanges
                             If oChanges IsNot Nothing Then
                                 .Save_To_Database(oChanges, "SELECT * FROM UserLogArchived")
@@ -396,7 +409,7 @@ Public Class cUserLog
                                 .CommitTrans()
                             Else
                                 .RollbackTrans()
-
+                                bRowFailed = True
                             End If
                             bTransOpen = False
 
@@ -406,6 +419,8 @@ Public Class cUserLog
                             oLogArchDT.AcceptChanges()
 
                         Next oDR
+                        ' A row that failed makes the whole archive report failure.
+                        If bRowFailed Then bRetVal = False
 
                         .CloseConnection()
                         bConOpen = False
@@ -487,6 +502,7 @@ Public Class cUserLog
                 moLogFileDetail.Rows.Add(moFirstRow)
                 mbFirstRowAdded = True
             End If
+            bRetVal = True
 
 
         Catch ex As Exception
@@ -607,10 +623,10 @@ Public Class cUserLog
             ' Access takes #...# date literals in the MM/dd/yyyy order written here; SQL Server takes
             ' the ISO 8601 'yyyy-MM-ddThh:mm:ss' form, which it reads alike in every language.
             Dim sFromDate As String = "#" & Format(mdtFromDate, "MM/dd/yyyy") & " 00:00:00#"
-            Dim sToDate As String = " #" & Format(mdtToDate, "MM/dd/yyyy") & " 23:00:00#"
+            Dim sToDate As String = " #" & Format(mdtToDate, "MM/dd/yyyy") & " 23:59:59#"
             If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
                 sFromDate = "'" & Format(mdtFromDate, "yyyy-MM-dd") & "T00:00:00'"
-                sToDate = " '" & Format(mdtToDate, "yyyy-MM-dd") & "T23:00:00'"
+                sToDate = " '" & Format(mdtToDate, "yyyy-MM-dd") & "T23:59:59'"
             End If
             ' A default Date value means no bound was set. With neither date set, the clause has
             ' no date condition.
