@@ -33,7 +33,7 @@ Partial Public Class frmAddFeedsToMFB
          '-------------------------------------------------------------------------------------------
          'first column
          '-------------------------------------------------------------------------------------------
-         column1 = New DataGridViewColumn
+         column1 = New DataGridViewColumn(New DataGridViewButtonCell)
          With column1
             .Name = msCol_Remove
             .HeaderText = GetLangString(259)
@@ -455,12 +455,14 @@ Partial Public Class frmAddFeedsToMFB
                    grdFeedLibrary.Rows(iCount).Cells(msCol_SourceID).Value = .Cells(msCol_SourceID).Value Then
                   grdFeedLibrary.Rows(iCount).Tag = ""
                   grdFeedLibrary.Rows(iCount).Cells(msCol_Select).Value = "+"
+                  bIsFeedLibraryRow = True
                   Exit For
                End If
             Next iCount
          End With
 
          'Remove the selected row from the data 
+         If bIsFeedLibraryRow Then
          sWhrClause = " Name =" & moGlobalGen.QuotedString(grdFeedLibrary.Rows(iCount).Cells(msCol_FeedName).Value, False) & _
             " AND Mill_ID = " & moGlobalGen.QuotedString(grdFeedLibrary.Rows(iCount).Cells(msCol_FeedSource).Value, False) & _
             " AND SourceID = " & moGlobalGen.QuotedString(grdFeedLibrary.Rows(iCount).Cells(msCol_SourceID).Tag, False)
@@ -469,6 +471,7 @@ Partial Public Class frmAddFeedsToMFB
             If drFeed.Length > 0 Then
                drFeed(0).Delete()
             End If
+         End If
          End If
 
          ' The data row is deleted before the grid row is removed because CurrentRow is needed for
