@@ -268,6 +268,7 @@ Partial Public Class frmAddFeedsToMFB
         Catch ex As Exception
             moException.HandleException(ex)
         Finally
+            dlgOpen.Dispose()
             dlgOpen = Nothing
         End Try
 
@@ -626,6 +627,7 @@ Partial Public Class frmAddFeedsToMFB
             End If
 
         Catch ex As Exception
+            bIsValidValue = False
             moException.HandleException(ex)
         Finally
             CheckGeneralComponentValue = bIsValidValue
@@ -754,6 +756,7 @@ Partial Public Class frmAddFeedsToMFB
                 End If
             End If
         Catch ex As Exception
+            bIsValidValue = False
             moException.HandleException(ex)
         Finally
 
