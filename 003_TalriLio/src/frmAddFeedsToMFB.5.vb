@@ -14,8 +14,8 @@ Partial Public Class frmAddFeedsToMFB
     ''' </summary>
     Private Function CheckAAComponentValue(ByRef oFeedChemicalComponent As LanriVex.cFeedChemicalComponent) As Boolean
         ' blnReturn starts True and every comparison after the first runs only while it is still
-        ' True, so an exception can only arise while blnReturn is True. The Finally block then
-        ' returns True, and a feed whose check threw is reported as within limits.
+        ' True, so an exception can only arise while blnReturn is True. The Catch block then
+        ' sets it False, and a feed whose check threw is reported as not within limits.
         Dim blnReturn As Boolean = True
         ' Each property is paired with the table entry for the enum member of the same name. A new
         ' component needs its own line here with both halves matching, because a property compared
@@ -39,6 +39,7 @@ Partial Public Class frmAddFeedsToMFB
             ' moException must be assigned before any check runs. If it is Nothing, this call
             ' throws, the Finally block still sets the result, and the new exception leaves the
             ' method.
+            blnReturn = False
             moException.HandleException(ex)
         Finally
             ' Assigning the function name in Finally sets the result on every path, including
@@ -76,6 +77,7 @@ Partial Public Class frmAddFeedsToMFB
             If blnReturn Then blnReturn = oFeedChemicalComponent.ADDITIVES_Poloxalene <= LanriVex.cChemicalComponent.Additives_ChemicalComponents(LanriVex.cChemicalCompEnum.ADDITIVES_Poloxalene).MaxLimit
             If blnReturn Then blnReturn = oFeedChemicalComponent.ADDITIVES_Ractopamine <= LanriVex.cChemicalComponent.Additives_ChemicalComponents(LanriVex.cChemicalCompEnum.ADDITIVES_Ractopamine).MaxLimit
         Catch ex As Exception
+            blnReturn = False
             moException.HandleException(ex)
         Finally
             CheckAdditiveComponentValue = blnReturn
@@ -116,6 +118,7 @@ Partial Public Class frmAddFeedsToMFB
             If blnReturn Then blnReturn = oFeedChemicalComponent.Vit_FolicAcid <= LanriVex.cChemicalComponent.VITAMINES_ChemicalComponents(LanriVex.cChemicalCompEnum.Vit_FolicAcid).MaxLimit
             If blnReturn Then blnReturn = oFeedChemicalComponent.Vit_Menadione <= LanriVex.cChemicalComponent.VITAMINES_ChemicalComponents(LanriVex.cChemicalCompEnum.Vit_Menadione).MaxLimit
         Catch ex As Exception
+            blnReturn = False
             moException.HandleException(ex)
         Finally
             CheckVitaminComponentValue = blnReturn
@@ -144,6 +147,7 @@ Partial Public Class frmAddFeedsToMFB
             If blnReturn Then blnReturn = oFeedChemicalComponent.Rates_PRT_B3_kd <= LanriVex.cChemicalComponent.Rates_ChemicalComponents(LanriVex.cChemicalCompEnum.Rates_PRT_B3_kd).MaxLimit
             If blnReturn Then blnReturn = oFeedChemicalComponent.Rates_PRT_C_kd <= LanriVex.cChemicalComponent.Rates_ChemicalComponents(LanriVex.cChemicalCompEnum.Rates_PRT_C_kd).MaxLimit
         Catch ex As Exception
+            blnReturn = False
             moException.HandleException(ex)
         Finally
             CheckRatesComponentValue = blnReturn
@@ -165,6 +169,7 @@ Partial Public Class frmAddFeedsToMFB
             If blnReturn Then blnReturn = oFeedChemicalComponent.Protine_SP <= LanriVex.cChemicalComponent.PROTINE_ChemicalComponents(LanriVex.cChemicalCompEnum.Protine_SP).MaxLimit
             If blnReturn Then blnReturn = oFeedChemicalComponent.Protine_ADIP <= LanriVex.cChemicalComponent.PROTINE_ChemicalComponents(LanriVex.cChemicalCompEnum.Protine_ADIP).MaxLimit
         Catch ex As Exception
+            blnReturn = False
             moException.HandleException(ex)
         Finally
             CheckProteinComponentValue = blnReturn
