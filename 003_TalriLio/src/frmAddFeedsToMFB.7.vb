@@ -158,11 +158,11 @@ Partial Public Class frmAddFeedsToMFB
             End If
 
         Catch ex As Exception
+            bUnderMycotoxinLimit = False
             moException.HandleException(ex)
         Finally
             ' Set in Finally so a result is returned even after an exception. If a limit lookup
-            ' throws, the result is whatever the flag held then, which is True unless an earlier
-            ' check had already failed.
+            ' throws, the Catch has set the flag False, so the feed is not within limits.
             CheckMycotoxinComponentValue = bUnderMycotoxinLimit
         End Try
 
@@ -323,10 +323,12 @@ Partial Public Class frmAddFeedsToMFB
             End If
 
         Catch ex As Exception
+            bIsUnder100 = False
             moException.HandleException(ex)
         Finally
-            ' Returned from Finally as well, so a handled exception still yields a result, and any
-            ' values zeroed before the exception stay zeroed on the component.
+            ' Returned from Finally as well, so a handled exception yields False (the values after
+            ' the throw were not checked), and any values zeroed before it stay zeroed on the
+            ' component.
             CheckBioAvailComponentValue = bIsUnder100
         End Try
     End Function
@@ -428,7 +430,7 @@ Partial Public Class frmAddFeedsToMFB
         Try
 
             If grdFeedLibrary.CurrentCell.IsInEditMode = True Then
-                grdSelectedFeeds.CommitEdit(DataGridViewDataErrorContexts.Commit)
+                grdFeedLibrary.CommitEdit(DataGridViewDataErrorContexts.Commit)
             End If
 
             ' Read again on every click so the feeds added here use the current default mill.
@@ -652,6 +654,7 @@ Partial Public Class frmAddFeedsToMFB
 
             If TypeOf e.Control Is TextBox Then
                 txt = CType(e.Control, TextBox)
+                RemoveHandler txt.TextChanged, AddressOf SetRowStatus
                 AddHandler txt.TextChanged, AddressOf SetRowStatus
             End If
 
@@ -699,6 +702,7 @@ Partial Public Class frmAddFeedsToMFB
 
         If TypeOf e.Control Is TextBox Then
             txt = CType(e.Control, TextBox)
+            RemoveHandler txt.KeyDown, AddressOf CheckKeyISAllowd
             AddHandler txt.KeyDown, AddressOf CheckKeyISAllowd
         End If
 
