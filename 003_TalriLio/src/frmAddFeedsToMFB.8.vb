@@ -73,6 +73,7 @@ Partial Public Class frmAddFeedsToMFB
                     bReplaceExistingFeeds = True
                 End If
             Else
+                bReplaceExistingFeeds = True
                 bCompositegeneralVerified = True
             End If
 
@@ -139,6 +140,7 @@ Partial Public Class frmAddFeedsToMFB
                                             sSQL = "Name=" & moGlobalGen.QuotedString(moFeedsFromLibrary.FeedName(lIndexNo), False) & " AND " & "SourceID" & " = " & moGlobalGen.QuotedString(moFeedsFromLibrary.FeedSourceID(lIndexNo), False) & " AND " & "Mill_ID" & " = " & moGlobalGen.QuotedString(msDefaultMill, False)
                                         End If
 
+                                        bCompositegeneralVerified = False
                                         oDR_FeedsToSelect = moFeedFromMaster.FeedsDataTable.Select(sSQL)
                                         If oDR_FeedsToSelect.Length > 0 Then
                                             ' Later writes target the row whose FeedIndex is
@@ -146,8 +148,8 @@ Partial Public Class frmAddFeedsToMFB
                                             ' match is used.
                                             lIndexNoToModify = oDR_FeedsToSelect(0).Item(msCol_FeedIndex)
                                             ' An existing match is only rewritten once this flag
-                                            ' is set. The flag is not reset between feeds, and it
-                                            ' starts True when the master bank was empty.
+                                            ' is set. The flag is cleared before each feed's
+                                            ' lookup.
                                             If bReplaceExistingFeeds Then bCompositegeneralVerified = True
                                         Else
                                             ' A new master row is added under the library mill, or
