@@ -204,6 +204,7 @@ Partial Public Class frmAddFeedsToMFB
                                 ' It is False only when its export row index is on the skip list.
                                 If bIsDupComp = True Then
                                     'change to deal with the possibility of the same function being called multiple times and calling for the addition of the same duplicate composite
+                                    bIsDuplicateExitComp = False
                                     For nComp = 0 To .NoOfCompositesInMasterFeedbank - 1  'GenFe #5524
                                         If .CompositeName(nComp) = drCompositeToGetAddToFBM.Item("Name") And .CompositeSourceID(nComp) = drCompositeToGetAddToFBM.Item(msCol_SourceID) Then
                                             nDupCompIdx = nComp
@@ -220,8 +221,10 @@ Partial Public Class frmAddFeedsToMFB
                                         oNewComposite.CompositePrice(nCompIdxToSave) = .CompositePrice(nComp)
                                         oNewComposite.CompositeLastEditedBy(nCompIdxToSave) = cInit.CurrentLoggedInUser
                                         oNewComposite.IsCompositeEdited(nCompIdxToSave) = True
-                                        ' Copied inverted: a composite locked in the library is
-                                        ' written unlocked, and an unlocked one is written locked.
+                                        ' Copied inverted: the master and a library feedbank keep this
+                                        ' flag in opposite senses (cFeed_Master reads the Unlockable
+                                        ' column into it as it is, cComposite_UserFeedbank writes its
+                                        ' inverse), and cFeed_UserFeedbank inverts the copy the other way.
                                         oNewComposite.IsCompositeLocked(nCompIdxToSave) = Not .IsCompositeLocked(nComp) 'GenFe #5513
                                         oNewComposite.IsWorkingPriceSet(nCompIdxToSave) = .IsWorkingPriceSet(nComp)
 
