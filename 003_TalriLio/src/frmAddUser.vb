@@ -255,6 +255,8 @@ Public Class frmAddUser
                                         ' The save result alone decides what this function
                                         ' returns.
                                         SetUserSecurity()
+                                    Else
+                                        msErrorMsg = GetLangString("Unable to save the user list")
                                     End If
 
                                 Else
@@ -262,6 +264,9 @@ Public Class frmAddUser
                                     msErrorMsg = GetLangString(137)
                                     txtUserName.Focus()
                                 End If
+                            Else
+                                lbValidationFlag = False
+                                msErrorMsg = GetLangString("Unable to load the user list")
                             End If
                         Else
                             lbValidationFlag = False
@@ -280,6 +285,9 @@ Public Class frmAddUser
                                 End If
                             Next
                             lbValidationFlag = moUser.SaveUsers()
+                        Else
+                            lbValidationFlag = False
+                            msErrorMsg = GetLangString("Unable to load the user list")
                         End If
                     End If
                 End If
