@@ -547,6 +547,9 @@ Public Class frmCompany
                         If bSave Then
                             mbHasChanges = False
                             e.Cancel = False
+                        Else
+                            MsgBox(msErrorMsg, MsgBoxStyle.Critical, mGlobal.gsMessageBox_Title)
+                            e.Cancel = True
                         End If
                     Else
                         MsgBox(msErrorMsg, MsgBoxStyle.Critical, mGlobal.gsMessageBox_Title)
@@ -578,7 +581,9 @@ Public Class frmCompany
         Catch ex As Exception
             moexception.HandleException(ex)
         End Try
-        DestroyCommonObjects()
+        If Not e.Cancel Then
+            DestroyCommonObjects()
+        End If
     End Sub
 
 
