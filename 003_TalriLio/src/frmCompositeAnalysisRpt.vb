@@ -196,8 +196,8 @@ Public Class frmCompositeAnalysisRpt
                 moReport.ReportType = "CompAnalysisRpt"
                 moReport.ShowRTFReport = True
                 moReport.ShowExcelReport = True
-                ' Show and Print both reach this line. ViewReport follows mbShowReport, which only
-                ' the Show Report button sets.
+                ' Show and Print both reach this line. ViewReport follows mbShowReport, which the
+                ' Show Report button sets and the Print button clears.
                 moReport.ViewReport = mbShowReport
 
 
@@ -1111,6 +1111,7 @@ Public Class frmCompositeAnalysisRpt
     Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrint.Click
         Dim bFunctionReturnValue As Boolean = False
         Try
+            mbShowReport = False
             moReport.ViewReport = False
             If Not moMasterComposite Is Nothing Then
                 ' From composite maintenance, the composite passed in is printed as already
