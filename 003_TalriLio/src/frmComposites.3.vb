@@ -185,13 +185,14 @@ Partial Public Class frmComposites
             ' Runs after the grid is rebuilt, so the hiding applies to the fresh rows. It also
             ' runs when the grid is empty, where its loops do nothing.
             Call MakeCompositeAsFeedInVisible()
+            bRetValue = True
 
         Catch ex As Exception
             bRetValue = False
             moException.HandleException(ex)
 
         Finally
-            LoadMasterFeeds = True
+            LoadMasterFeeds = bRetValue
         End Try
 
     End Function
@@ -320,7 +321,7 @@ Partial Public Class frmComposites
 
 
         Catch ex As Exception
-            bRetValue = True
+            bRetValue = False
             moException.HandleException(ex)
         Finally
             FillMills = bRetValue
@@ -367,7 +368,7 @@ Partial Public Class frmComposites
             End If
 
         Catch ex As Exception
-            bRetValue = True
+            bRetValue = False
             moException.HandleException(ex)
 
         Finally
