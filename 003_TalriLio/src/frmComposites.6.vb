@@ -117,6 +117,7 @@ Partial Public Class frmComposites
             ' Set after ApplyColorSettings, so this is the last color applied to column 3.
             grdOutput.Columns(msOutPut_Col3).DefaultCellStyle.BackColor = Color.Black
         Catch ex As Exception
+            moException.HandleException(ex)
         End Try
     End Sub
     ''' <summary>
@@ -155,7 +156,7 @@ Partial Public Class frmComposites
             Else
             End If
         Catch ex As Exception
-            bOK = True
+            bOK = False
             moException.HandleException(ex)
         Finally
             oLabel = Nothing
@@ -398,9 +399,8 @@ Partial Public Class frmComposites
                     DestroyCommonObjects()
                     e.Cancel = False
                 Else
-                    ' Cancel does not set e.Cancel here, so the form still closes after the
-                    ' objects are destroyed.
-                    DestroyCommonObjects()
+                    ' Cancel keeps the form open with its objects and unsaved changes intact.
+                    e.Cancel = True
                 End If
             Else
                 e.Cancel = False
