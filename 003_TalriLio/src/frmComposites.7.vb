@@ -67,6 +67,7 @@ Partial Public Class frmComposites
 
             Call ShowFormWithProperties(ofrmCompositeAnalysisRpt, True)
         Catch ex As Exception
+            moException.HandleException(ex)
 
         End Try
 
@@ -330,6 +331,7 @@ Partial Public Class frmComposites
 
 
         Catch ex As Exception
+            mbDataloading = False
             moException.HandleException(ex)
         End Try
 
@@ -367,7 +369,7 @@ Partial Public Class frmComposites
         If mbDataloading = False Then
 
             SetColumnsName()
-            If optDisplayAsFed.Checked = True Then
+            If optDisplayAsFed.Checked = True AndAlso moMasterComposites Is Nothing = False Then
                 moMasterComposites.CalculationMode = cComposite_Master.CalculationAsPer.AsFed
                 AssignFeedDataToScreen(miCompIndex)
 
@@ -871,6 +873,9 @@ Partial Public Class frmComposites
             If TypeOf e.Control Is TextBox Then
 
                 txb = DirectCast(e.Control, TextBox)
+                RemoveHandler txb.KeyPress, AddressOf ChangesDone
+                RemoveHandler txb.KeyPress, AddressOf CheckNumericInput
+                RemoveHandler txb.KeyDown, AddressOf CheckKeyISAllowd
                 'set the key press handeler
                 AddHandler txb.KeyPress, AddressOf ChangesDone
                 'set the numeric check
