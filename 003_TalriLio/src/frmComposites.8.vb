@@ -153,10 +153,10 @@ Partial Public Class frmComposites
             frmCompositeAnalysisRpt.ShowDialog()
             ' Clearing the default form instance makes the next report open a fresh form.
             frmCompositeAnalysisRpt = Nothing
-
-            moMasterComposites.DocalculationForReport = False
         Catch ex As Exception
             moException.HandleException(ex)
+        Finally
+            If moMasterComposites Is Nothing = False Then moMasterComposites.DocalculationForReport = False
         End Try
     End Sub
 
