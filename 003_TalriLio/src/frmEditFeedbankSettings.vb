@@ -231,6 +231,9 @@ Public Class frmEditFeedbankSettings
                         If SaveFeedbanks() Then
                             mbHasChanges = False
                             e.Cancel = False
+                        Else
+                            MsgBox(msErrorMsg, MsgBoxStyle.Critical, gsMessageBox_Title)
+                            e.Cancel = True
                         End If
                     Else
                         MsgBox(msErrorMsg, MsgBoxStyle.Critical, gsMessageBox_Title)
@@ -329,6 +332,7 @@ Public Class frmEditFeedbankSettings
         Catch ex As Exception
             moexception.HandleException(ex)
         Finally
+            dialog.Dispose()
         End Try
     End Sub
 
