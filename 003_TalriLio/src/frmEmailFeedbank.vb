@@ -85,7 +85,7 @@ Public Class frmEmailFeedbank
             eResponse = DialogResult.OK
             If mbHasChanges Then
                 eResponse = MessageBox.Show(mGlobal.GetLangString(322), _
-                                            mGlobal.gsMessageBox_Title, MessageBoxButtons.YesNo)
+                                            mGlobal.gsMessageBox_Title, MessageBoxButtons.YesNoCancel)
                 If eResponse = DialogResult.Cancel Then
                     e.Cancel = True
                 ElseIf eResponse = DialogResult.No Then
