@@ -219,6 +219,7 @@ Public Class frmExportComposite
         Catch ex As Exception
             moException.HandleException(ex)
         Finally
+            oExportFileDlg.Dispose()
             oExportFileDlg = Nothing
         End Try
     End Sub
@@ -267,7 +268,7 @@ Public Class frmExportComposite
                     Next
                 End If
             Else
-                moCompDataToGet = oDataset.Tables(0)
+                moCompDataToGet = Nothing
             End If
 
         Catch ex As Exception
@@ -647,10 +648,11 @@ Public Class frmExportComposite
 
                             oCompData2.Rows.Add(oRow2)
 
-                            ' The counter is only ever incremented, never reset inside this
-                            ' method.
+                            ' The counter is incremented before descending and decremented on
+                            ' return.
                             Me.miCurrentLevel += 1
                             GetNestedComposite(oCompData2)
+                            Me.miCurrentLevel -= 1
                         Else
                             'Nothing
                         End If
