@@ -101,12 +101,12 @@ Public Class frmFeedPasswords
                 With DTC_IsChanged
                     .MinimumWidth = 10
                     .HeaderText = "IsChanged"
-                    Me.Visible = False
+                    .Visible = False
                 End With
                 With DTC_Index
                     .MinimumWidth = 10
                     .HeaderText = "Index"
-                    Me.Visible = False
+                    .Visible = False
                 End With
                 .Columns.Add(DTC_PasswordLabel)
                 .Columns.Add(DTC_Password)
@@ -310,11 +310,11 @@ Public Class frmFeedPasswords
             If (Not mbRowValidate) Then
                 iRow = grdFeedPassword.CurrentRow.Index
                 If (grdFeedPassword.Rows(iRow).Cells(miConst_grdColIsChanged).EditedFormattedValue = "1") Then
-                    ' The Index column value is reused for both the mocFeedPassword position and
-                    ' the grid row, so grid position and Index must agree. Sorting by a column
-                    ' header reorders rows without updating Index.
-                    iRow = moGlobalGen.CInt1(grdFeedPassword.Rows(iRow).Cells(miConst_grdColIndex).Value)
-                    mocFeedPassword.PasswordLabel(iRow) = grdFeedPassword.Rows(iRow).Cells(miConst_grdColPwdLabel).Value
+                    ' The Index column value gives the mocFeedPassword position; the grid row stays
+                    ' iRow, since sorting by a column header reorders rows without updating
+                    ' Index.
+                    iIndex = moGlobalGen.CInt1(grdFeedPassword.Rows(iRow).Cells(miConst_grdColIndex).Value)
+                    mocFeedPassword.PasswordLabel(iIndex) = grdFeedPassword.Rows(iRow).Cells(miConst_grdColPwdLabel).Value
                     grdFeedPassword.CurrentCell = grdFeedPassword.Rows(iRow).Cells(miConst_grdColPassword)
                     grdFeedPassword.CurrentCell.Selected = True
                     grdFeedPassword.BeginEdit(False)
@@ -322,7 +322,7 @@ Public Class frmFeedPasswords
                     tb_Edit = DirectCast(oEditingControl, TextBox)
                     tb_Edit.PasswordChar = "0"
                     tb_Edit.Text = grdFeedPassword.Rows(iRow).Cells(miConst_grdColPassword).Value
-                    mocFeedPassword.Password(iRow) = tb_Edit.Text
+                    mocFeedPassword.Password(iIndex) = tb_Edit.Text
                     grdFeedPassword.EndEdit()
                 End If
                 tb_Edit = Nothing
@@ -619,9 +619,9 @@ Public Class frmFeedPasswords
 
                             ' CheckPasswordExists also overwrites this row's password cell with
                             ' its hash.
-                            If CheckPasswordExists(index, tb.Text) = False Then
+                            If CheckPasswordExists(iRowIndex, tb.Text) = False Then
                                 If mbHasChanges Then
-                                    grdFeedPassword.Rows(index).Cells(miConst_grdColIsChanged).Value = "1"
+                                    grdFeedPassword.Rows(iRowIndex).Cells(miConst_grdColIsChanged).Value = "1"
                                     bIsValidated = True
                                 Else
                                     bIsValidated = True
@@ -629,7 +629,7 @@ Public Class frmFeedPasswords
                             Else
                                 bIsValidated = False
                                 msErrorMsg = mGlobal.GetLangString(294)
-                                grdFeedPassword.CurrentCell = grdFeedPassword.Rows(index).Cells(miConst_grdColPassword)
+                                grdFeedPassword.CurrentCell = grdFeedPassword.Rows(iRowIndex).Cells(miConst_grdColPassword)
                                 grdFeedPassword.CurrentCell.Value = ""
                                 grdFeedPassword.BeginEdit(False)
                                 Exit Function
@@ -643,6 +643,7 @@ Public Class frmFeedPasswords
                                 oEditingControl_Pass.Text = ""
                             End If
                             grdFeedPassword.CurrentRow.Cells(miConst_grdColPassword).Value = ""
+                            Exit Function
                         End If
                         tb = Nothing
                     End If
@@ -669,6 +670,9 @@ Public Class frmFeedPasswords
                         If bIsLostSave Then
                             mbHasChanges = False
                             e.Cancel = False
+                        Else
+                            MsgBox(msErrorMsg, MsgBoxStyle.Critical, mGlobal.gsMessageBox_Title)
+                            e.Cancel = True
                         End If
                     Else
                         MsgBox(msErrorMsg, MsgBoxStyle.Critical, mGlobal.gsMessageBox_Title)
@@ -694,7 +698,7 @@ Public Class frmFeedPasswords
     End Sub
 
     ''' <summary>
-    ''' Hashes sPassword and walks every row, opening each password cell in edit to read its value.
+    ''' Hashes sPassword and walks every row, reading each password cell's stored value.
     ''' A row other than iRowIndex whose value equals the hash counts as a duplicate, so this relies
     ''' on those cells already holding hashed values. The return type is undeclared (Object);
     ''' callers compare the result to False.
@@ -711,17 +715,9 @@ Public Class frmFeedPasswords
         Try
             sHashVal = mocFeedPassword.GetHashPassword(sPassword)
             For iRow = 0 To grdFeedPassword.RowCount - 1
-                ' Side effect: CurrentCell moves through every row and ends on the last row
-                ' visited, not the row the user was on.
-                grdFeedPassword.CurrentCell = grdFeedPassword.Rows(iRow).Cells(miConst_grdColPassword)
-                grdFeedPassword.CurrentCell.Selected = True
-                grdFeedPassword.BeginEdit(False)
-                oEditingControl = grdFeedPassword.EditingControl
-                tb = DirectCast(oEditingControl, TextBox)
-                tb.PasswordChar = "0"
-                tb.Text = grdFeedPassword.Rows(iRow).Cells(miConst_grdColPassword).Value
-                msg = tb.Text
-                grdFeedPassword.EndEdit()
+                ' The value is read directly, so CurrentCell stays where it was; this also works
+                ' from RowValidating, where moving the current cell is not allowed.
+                msg = grdFeedPassword.Rows(iRow).Cells(miConst_grdColPassword).Value
 
                 If (grdFeedPassword.Rows(iRow).Index <> iRowIndex) Then
                     If (sHashVal = msg) Then
@@ -769,7 +765,7 @@ Public Class frmFeedPasswords
                         If sEditingTextBoxValue <> "" Then
                             ' Stored before the duplicate check, so a rejected value stays in
                             ' mocFeedPassword until overwritten.
-                            mocFeedPassword.Password(iCurrentRowIndex) = sEditingTextBoxValue
+                            mocFeedPassword.Password(moGlobalGen.CInt1(grdFeedPassword.CurrentRow.Cells(miConst_grdColIndex).Value)) = sEditingTextBoxValue
                             If CheckPasswordExists(iCurrentRowIndex, sEditingTextBoxValue) = False Then
                                 bIsSuccessful = True
                                 If (mbHasChanges) Then
@@ -843,7 +839,7 @@ Public Class frmFeedPasswords
                     tsbDelete.Enabled = True
                 End If
             Else
-                If (grdFeedPassword.Rows(iRow).Selected) Then
+                If (grdFeedPassword.CurrentRow IsNot Nothing AndAlso grdFeedPassword.CurrentRow.Selected) Then
                     tsbDelete.Enabled = False
                 End If
             End If
