@@ -110,11 +110,11 @@ Partial Public Class frmFeedbankReport
             ' As above, the target section must already be current when this runs.
             With moReport.CurrentSection
                 Select Case sChemicalComp
-                    Case Optimize_LDC_Default
+                    Case Optimize_DC_Default
                         .CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Optimize_DC_Default, msNumberFormat)
-                    Case Optimize_LDC_Max
+                    Case Optimize_DC_Max
                         .CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Optimize_DC_Max, msNumberFormat)
-                    Case Optimize_LDC_Min
+                    Case Optimize_DC_Min
                         .CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Optimize_DC_Min, msNumberFormat)
                     Case Optimize_DP_Default
                         .CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Optimize_DP_Default, msNumberFormat)
