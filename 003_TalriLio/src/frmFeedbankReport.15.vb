@@ -380,8 +380,8 @@ Partial Public Class frmFeedbankReport
 
             grdRptOutput.AllowUserToResizeColumns = True
             grdRptOutput.AllowUserToDeleteRows = False
-            ' A blank new-row line stays at the bottom of the output grid.
-            grdRptOutput.AllowUserToAddRows = True
+            ' No blank new-row line is kept at the bottom of the output grid.
+            grdRptOutput.AllowUserToAddRows = False
             grdRptOutput.AllowUserToResizeRows = False
 
         Catch ex As Exception
@@ -501,7 +501,7 @@ Partial Public Class frmFeedbankReport
                     If Not sColLetter.Trim = "" Then
                         bResult = True
                     Else
-                        Exit Function
+                        bResult = False
                     End If
                 Else
                     bResult = False
