@@ -472,6 +472,9 @@ Partial Public Class frmFeedbankReport
                 txt = DirectCast(e.Control, TextBox)
                 ' Edits in the component grid mark the form changed, filter the keypresses to
                 ' numbers and block certain keys.
+                RemoveHandler txt.KeyPress, AddressOf ChangesDone
+                RemoveHandler txt.KeyPress, AddressOf CheckNumericInput
+                RemoveHandler txt.KeyDown, AddressOf CheckKeyISAllowd
                 AddHandler txt.KeyPress, AddressOf ChangesDone
                 AddHandler txt.KeyPress, AddressOf CheckNumericInput
                 AddHandler txt.KeyDown, AddressOf CheckKeyISAllowd
