@@ -170,6 +170,7 @@ Partial Public Class frmFeedbankReport
             SetGridRows(grdFeedTypes, True)
             ' Preview and print keep their current state, and save is disabled.
             SetButtonStatus(True, False, True, True, btnPreview.Enabled, btnPrint.Enabled, True)
+            bReturnValue = True
         Catch ex As Exception
             bReturnValue = False
             moException.HandleException(ex)
@@ -214,6 +215,7 @@ Partial Public Class frmFeedbankReport
 
     Private Function FillChemicalComponent(ByVal iGrdRowIndex As Integer) As Boolean
         Dim bReturnValue As Boolean = False
+        Dim bRowOk As Boolean = True
         Dim iColumnIndex As Integer = 0
         Dim iFormatDetailIndex As Integer = 0
         Dim iReportFormatIndex As Integer = 0
@@ -222,6 +224,7 @@ Partial Public Class frmFeedbankReport
 
         Try
             iReportFormatIndex = cboReportFormats.SelectedIndex
+            bReturnValue = True
             For iFormatDetailIndex = 0 To moReportFormat.NoOfDetailsInFormat(iReportFormatIndex) - 1
                 ' The grid column list is read at the same position as the format details, so it
                 ' must be in the same order and hold at least NoOfDetailsInFormat entries. A
@@ -294,8 +297,8 @@ Partial Public Class frmFeedbankReport
                             End If
                         Case Else
                             ' Each nutrient group runs only while the previous one returned True.
-                            ' The first False skips the remaining groups for this column and stays
-                            ' as the result unless a later nutrient column sets it again.
+                            ' The first False skips the remaining groups for this column and makes
+                            ' the whole row report failure.
                             bReturnValue = FillChemicalComponent_General(iGrdRowIndex, sCompName, iColumnIndex)
                             If bReturnValue Then bReturnValue = FillChemicalComponent_PRT(iGrdRowIndex, sCompName, iColumnIndex)
                             If bReturnValue Then bReturnValue = FillChemicalComponent_CHO(iGrdRowIndex, sCompName, iColumnIndex)
@@ -310,6 +313,7 @@ Partial Public Class frmFeedbankReport
                             If bReturnValue Then bReturnValue = FillChemicalComponent_BioAvails(iGrdRowIndex, sCompName, iColumnIndex)
                             If bReturnValue Then bReturnValue = FillChemicalComponent_Optimeze(iGrdRowIndex, sCompName, iColumnIndex)
                             If bReturnValue Then bReturnValue = FillChemicalComponent_MyCotoxin(iGrdRowIndex, sCompName, iColumnIndex)
+                            If Not bReturnValue Then bRowOk = False
                     End Select
                 End With
             Next iFormatDetailIndex
@@ -317,7 +321,7 @@ Partial Public Class frmFeedbankReport
             bReturnValue = False
             moException.HandleException(ex)
         Finally
-            FillChemicalComponent = bReturnValue
+            FillChemicalComponent = bReturnValue AndAlso bRowOk
         End Try
     End Function
 
