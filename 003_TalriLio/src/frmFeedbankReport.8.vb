@@ -28,11 +28,11 @@ Partial Public Class frmFeedbankReport
                 ' cConstantsChemcalComponents. Only the component names listed below write a
                 ' value.
                 Select Case sChemicalComp
-                    Case cConstantsChemcalComponents.Optimize_LDC_Default
+                    Case cConstantsChemcalComponents.Optimize_DC_Default
                         .Cells(iColumnIndex).Value = moUserFeedbank.FeedChemicalComponent(iGrdRowIndex).Optimize_DC_Default
-                    Case cConstantsChemcalComponents.Optimize_LDC_Max
+                    Case cConstantsChemcalComponents.Optimize_DC_Max
                         .Cells(iColumnIndex).Value = moUserFeedbank.FeedChemicalComponent(iGrdRowIndex).Optimize_DC_Max
-                    Case cConstantsChemcalComponents.Optimize_LDC_Min
+                    Case cConstantsChemcalComponents.Optimize_DC_Min
                         .Cells(iColumnIndex).Value = moUserFeedbank.FeedChemicalComponent(iGrdRowIndex).Optimize_DC_Min
                     Case cConstantsChemcalComponents.Optimize_DP_Default
                         .Cells(iColumnIndex).Value = moUserFeedbank.FeedChemicalComponent(iGrdRowIndex).Optimize_DP_Default
