@@ -17,7 +17,8 @@ Partial Public Class frmFeedbankReport
     ''' </summary>
     Private Function FillChemicalComponent_InReport(ByVal iFeedIndex As Integer, ByVal iReportRowIndex As Integer) As Boolean
 
-        Dim FillChemicalComponent_InReportRet As Boolean = False
+        Dim FillChemicalComponent_InReportRet As Boolean = True
+        Dim bRowOk As Boolean = True
         FillChemicalComponent_InReport = False
 
         Dim iFeedbankRowIndex As Integer = 0
@@ -177,6 +178,7 @@ Partial Public Class frmFeedbankReport
                         If FillChemicalComponent_InReportRet = True Then
                             FillChemicalComponent_InReportRet = FillChemicalComponent_MyCotoxin_InReport(iFeedIndex, sChemicalComponent, iRptColumnIndex, iReportRowIndex)
                         End If
+                        If FillChemicalComponent_InReportRet = False Then bRowOk = False
                 End Select
             Next iFeedbankRowIndex
 
@@ -187,7 +189,7 @@ Partial Public Class frmFeedbankReport
         Finally
             ' The result is assigned in Finally so the caller gets the value from either the
             ' normal or the exception path.
-            FillChemicalComponent_InReport = FillChemicalComponent_InReportRet
+            FillChemicalComponent_InReport = FillChemicalComponent_InReportRet AndAlso bRowOk
         End Try
 
     End Function
