@@ -111,7 +111,7 @@ Public Class frmFeedbankSettings
             If cFeedbankSettings.GetDefaultSettings Then
                 FillSettings()
             Else
-                msErrorMsg = cCompany.ErrorMessage
+                msErrorMsg = cFeedbankSettings.ErrorMessage
                 MsgBox(msErrorMsg, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), gsMessageBox_Title)
             End If
         Catch ex As Exception
@@ -267,6 +267,9 @@ Public Class frmFeedbankSettings
                         If SaveSettings() Then
                             mbHasChanges = False
                             e.Cancel = False
+                        Else
+                            MsgBox(msErrorMsg, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), gsMessageBox_Title)
+                            e.Cancel = True
                         End If
                     Else
                         MsgBox(msErrorMsg, CType(MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, MsgBoxStyle), gsMessageBox_Title)
