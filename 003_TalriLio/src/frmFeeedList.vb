@@ -516,13 +516,13 @@ Public Class frmFeeedList
 
             MakeCompositeAsFeedInVisible()
 
+            bResult = True
             Exit Function
 
         Catch ex As Exception
             bResult = False
             moException.HandleException(ex)
         Finally
-            bResult = True
             LoadMasterFeeds = bResult
         End Try
 
@@ -672,7 +672,7 @@ Public Class frmFeeedList
             End With
 
         Catch ex As Exception
-            bResult = True
+            bResult = False
             moException.HandleException(ex)
         Finally
             FillMills = bResult
@@ -1155,6 +1155,7 @@ Public Class frmFeeedList
         Dim bFeedlistisSelected As Boolean = False
         Dim sFilter As String
         Dim oFeedPathData() As System.Data.DataRow = Nothing
+        Dim bValidLineFound As Boolean = False
 
         Try
 
@@ -1221,6 +1222,7 @@ Public Class frmFeeedList
 
 
                                 moDT_FeedListData.Rows.Add(oFeedListPathRow)
+                                bValidLineFound = True
 
                             End If
 
@@ -1236,7 +1238,7 @@ Public Class frmFeeedList
             ' The reader is closed even when a read fails part way through. Rows already added
             ' stay in the tables.
             If Not oRead Is Nothing Then oRead.Close()
-            ValidateSelectedFeedList = bFlag
+            ValidateSelectedFeedList = bValidLineFound
         End Try
 
     End Function
@@ -1474,7 +1476,8 @@ Public Class frmFeeedList
                             Call SetFeedListPathDataTable()
                             Call SetFeedListDataTable()
 
-                            miTotalNoOfSelectedFeedlist = miTotalNoOfSelectedFeedlist + 1
+                            miTotalNoOfSelectedFeedlist = 1
+                            miFeedListCount = 0
                             oFeedListRow = moDT_FeedList.NewRow()
                             oFeedListRow(msDTCol_FeedListNo) = miTotalNoOfSelectedFeedlist
                             oFeedListRow(msDTCol_FeedListName) = System.IO.Path.GetFileName("" & sSelectedFeedListPath)
@@ -1652,7 +1655,7 @@ Public Class frmFeeedList
                     Call DestroyCommonObjects()
                     e.Cancel = False
                 Else
-                    DestroyCommonObjects()
+                    e.Cancel = True
                 End If
             Else
                 e.Cancel = False
