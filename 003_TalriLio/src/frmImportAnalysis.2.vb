@@ -307,11 +307,11 @@ Partial Public Class frmImportAnalysis
             ' 1 is DialogResult.OK; on Cancel, or on an exception, an empty string is returned.
             If iDialogOpen = 1 Then
                 sFilePathName = IO.Path.GetFullPath(ofdAnalysisFile.FileName)
-                ofdAnalysisFile.Dispose()
             End If
         Catch ex As Exception
             moException.HandleException(ex)
         Finally
+            ofdAnalysisFile.Dispose()
             SelectAnalysisFile = sFilePathName
         End Try
     End Function
