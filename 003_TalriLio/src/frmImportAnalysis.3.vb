@@ -36,11 +36,10 @@ Partial Public Class frmImportAnalysis
                 Dim oRow As DataGridViewRow = Me.grdFeedsImported.Rows(iRow)
 
 
-                ' The tag must be "group|name". Within the General, protein and carbohydrate
-                ' groups a tag without "|" makes element 1 throw, and the error handler then stops
-                ' the loop for every row below it.
+                ' The tag is "group|name". A tag without "|" (such as a summary or header row)
+                ' gives an empty name, which matches no component, so that row is left as it is.
                 sText = oRow.Tag
-                aSplitUnParsed = Split(sText, "|")
+                aSplitUnParsed = Split(sText & "|", "|")
 
                 'General:
                 Select Case aSplitUnParsed(0)
@@ -83,6 +82,7 @@ Partial Public Class frmImportAnalysis
 
                         ElseIf sText = cConstantsChemcalComponents.General_DNDF_X.Trim.ToUpper Then
                             oRow.Cells(iColumnIndex).Value = oChemicalComp.General_DNDF_X
+                            CalculateDifferenceInPercent(iRow)
 
                         ElseIf sText = cConstantsChemcalComponents.General_dNDF_In_Vitro_Hours.Trim.ToUpper Then
                             oRow.Cells(iColumnIndex).Value = oChemicalComp.General_dNDF_In_Vitro_Hours
@@ -314,7 +314,7 @@ Partial Public Class frmImportAnalysis
         Dim oProperty As Reflection.PropertyInfo
         Try
             For iRow As Integer = 0 To grdFeedsImported.RowCount - 1
-                sText = Split(CStr(grdFeedsImported.Rows(iRow).Tag), "|")(1).Trim.ToUpper
+                sText = Split(CStr(grdFeedsImported.Rows(iRow).Tag) & "|", "|")(1).Trim.ToUpper
                 For Each oKey As Reflection.PropertyInfo In GetType(cConstantsChemcalComponents).GetProperties()
                     If oKey.Name.StartsWith(sGroupPrefix & "_") AndAlso CStr(oKey.GetValue(Nothing, Nothing)).Trim.ToUpper = sText Then
                         oProperty = GetType(LanriVex.cFeedChemicalComponent).GetProperty(oKey.Name)
