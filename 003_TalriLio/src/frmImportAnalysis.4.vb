@@ -32,10 +32,9 @@ Partial Public Class frmImportAnalysis
                 ' the second part of the row tag is the component name
                 With grdFeedsImported.Rows(RowIndex)
                     sTag = CStr(.Tag)
-                    ' Every row visited needs a tag with at least one "|". A tag without one makes
-                    ' arrTagVals(1) throw, which ends the loop early and makes the function return
-                    ' False, so later rows are not filled.
-                    arrTagVals = Split(sTag, "|")
+                    ' A tag without "|" (such as a summary or header row) gives an empty name,
+                    ' which matches no case below, so that row is left as it is.
+                    arrTagVals = Split(sTag & "|", "|")
                     ', but we uppercase and trime the string to make sure we don't miss getting the correct value. 
                     Select Case arrTagVals(1).Trim.ToUpper
                         ' Both sides are trimmed and uppercased, so the match ignores case and
@@ -186,9 +185,9 @@ Partial Public Class frmImportAnalysis
                 ' the second part of the row tag is the component name
                 With grdFeedsImported.Rows(RowIndex)
                     sTag = CStr(.Tag)
-                    ' Same tag rule as the additives pass: a tag without "|" stops this pass and
-                    ' makes it return False.
-                    arrTagVals = Split(sTag, "|")
+                    ' Same tag rule as the additives pass: a tag without "|" matches no case and
+                    ' the row is left as it is.
+                    arrTagVals = Split(sTag & "|", "|")
                     ', but we uppercase and trime the string to make sure we don't miss getting the correct value. 
                     Select Case arrTagVals(1).Trim.ToUpper
                         Case cConstantsChemcalComponents.Mycotoxin_Aflatoxin_B1.Trim.ToUpper
