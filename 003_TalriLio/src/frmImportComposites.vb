@@ -214,12 +214,12 @@ Public Class frmImportComposites
                     If Me.grdFeedsImported.Rows(iRowIndex).Cells(0).EditedFormattedValue = True Then
                         Me.btnUnSelectAll.Enabled = True
                         Me.btnImport.Enabled = True
-                        Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(iRowIndex).Cells(4).Value))
+                        Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(iRowIndex).Cells(4).Value), iRowIndex)
                     Else
                         bAtLeastOneIsChecked = Me.CheckIsAnyOtherRowChecked()
                         Me.btnImport.Enabled = bAtLeastOneIsChecked
                         Me.btnUnSelectAll.Enabled = bAtLeastOneIsChecked
-                        Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(iRowIndex).Cells(4).Value))
+                        Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(iRowIndex).Cells(4).Value), iRowIndex)
                     End If
 
                 End If
@@ -241,7 +241,7 @@ Public Class frmImportComposites
         End Try
     End Sub
 
-    Private Function CheckCompositeContainsMissingFeed(ByVal iCompIndex As Integer) As Boolean
+    Private Function CheckCompositeContainsMissingFeed(ByVal iCompIndex As Integer, ByVal iRowIndex As Integer) As Boolean
 
         Dim bCompositeContainsMissingFeed As Boolean = False
         Dim msFeedDescription As String
@@ -278,9 +278,7 @@ Public Class frmImportComposites
                 Else
                     Me.lnkMissingFeeds.Visible = False
                 End If
-                ' iCompIndex is used here as a grid row index, so this assumes a composite's index
-                ' equals its row position.
-                If CStr(Me.grdFeedsImported.Rows(iCompIndex).Cells(0).EditedFormattedValue) = "True" Then
+                If CStr(Me.grdFeedsImported.Rows(iRowIndex).Cells(0).EditedFormattedValue) = "True" Then
                     If msIndex.Length > 1 Then
                         Me.msMisMatchFeedIndex = Me.msMisMatchFeedIndex & msIndex
                         Me.miLinkAlreadyTrue += 1
@@ -384,6 +382,7 @@ Public Class frmImportComposites
         Catch ex As Exception
             Call moException.HandleException(ex)
         Finally
+            OpenFileDialog1.Dispose()
             OpenFileDialog1 = Nothing
         End Try
     End Sub
@@ -394,6 +393,9 @@ Public Class frmImportComposites
         Try
 
             Me.grdFeedsImported.Rows.Clear()
+            Me.msMisMatchFeedIndex = ","
+            Me.miLinkAlreadyTrue = 0
+            Me.lnkMissingFeeds.Visible = False
 
             If moImportComposites IsNot Nothing Then
                 If moImportComposites.MasterComposites IsNot Nothing Then
@@ -477,6 +479,8 @@ Public Class frmImportComposites
                 .ImportSource = LanriVex.mGlobal.ImportExportData.XML
             ElseIf Me.optBMXML.Checked = True Then
                 .ImportSource = LanriVex.mGlobal.ImportExportData.BMXML
+            ElseIf Me.optXMLAsFed.Checked = True Then
+                .ImportSource = LanriVex.mGlobal.ImportExportData.XMLAsFed
             End If
             Call mGlobal.ShowFormWithProperties(My.Forms.frmMissingFeedsIncomposites, _
                                                 False)
@@ -557,7 +561,7 @@ Public Class frmImportComposites
                 grdFeedsImported.Rows(lRowIndex).Cells(miGridCol_Select).Value = True
                 ' Each newly checked row that contains missing feeds adds its block and increments
                 ' the counter. Running Select All twice would add the blocks twice.
-                Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(lRowIndex).Cells(4).Value))
+                Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(lRowIndex).Cells(4).Value), lRowIndex)
             Next
         Catch ex As Exception
             Call moException.HandleException(ex)
@@ -572,12 +576,13 @@ Public Class frmImportComposites
             Me.btnImport.Enabled = False
             For lRowIndex = 0 To grdFeedsImported.RowCount - 1
                 grdFeedsImported.Rows(lRowIndex).Cells(miGridCol_Select).Value = False
-                Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(lRowIndex).Cells(4).Value))
+                Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(lRowIndex).Cells(4).Value), lRowIndex)
             Next
             ' Resets the list explicitly. Rows with no mismatches never decrement the counter, so
             ' the list cannot rely on it alone.
             Me.lnkMissingFeeds.Visible = False
             Me.msMisMatchFeedIndex = ","
+            Me.miLinkAlreadyTrue = 0
         Catch ex As Exception
             Call moException.HandleException(ex)
         End Try
@@ -638,7 +643,9 @@ Public Class frmImportComposites
     ''' <remarks></remarks>
     Private Sub grdFeedsImported_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdFeedsImported.CellContentClick
         Try
-            Call SetImportButtonStatus(e.RowIndex)
+            If e.ColumnIndex = miGridCol_Select Then
+                Call SetImportButtonStatus(e.RowIndex)
+            End If
         Catch ex As Exception
             Call moException.HandleException(ex)
 
@@ -692,11 +699,11 @@ Public Class frmImportComposites
 
                 If Me.grdFeedsImported.Rows(lRwCtr).Cells(miGridCol_Select).EditedFormattedValue = True Then
                     ' For selected rows, the edited mill, source ID and name are written back to
-                    ' MasterComposites at the row position before ImportComposites runs.
-                    moImportComposites.ImportComposite(lRwCtr) = True
-                    moImportComposites.MasterComposites.CompositeMillID(lRwCtr) = Me.grdFeedsImported.Rows(lRwCtr).Cells(miGridCol_CompMillID).EditedFormattedValue
-                    moImportComposites.MasterComposites.CompositeSourceID(lRwCtr) = Me.grdFeedsImported.Rows(lRwCtr).Cells(miGridCol_CompSourceID).EditedFormattedValue
-                    moImportComposites.MasterComposites.CompositeName(lRwCtr) = Me.grdFeedsImported.Rows(lRwCtr).Cells(miGridCol_CompName).EditedFormattedValue
+                    ' MasterComposites at the row's composite index before ImportComposites runs.
+                    moImportComposites.ImportComposite(lCompID) = True
+                    moImportComposites.MasterComposites.CompositeMillID(lCompID) = Me.grdFeedsImported.Rows(lRwCtr).Cells(miGridCol_CompMillID).EditedFormattedValue
+                    moImportComposites.MasterComposites.CompositeSourceID(lCompID) = Me.grdFeedsImported.Rows(lRwCtr).Cells(miGridCol_CompSourceID).EditedFormattedValue
+                    moImportComposites.MasterComposites.CompositeName(lCompID) = Me.grdFeedsImported.Rows(lRwCtr).Cells(miGridCol_CompName).EditedFormattedValue
 
                 Else
                     moImportComposites.ImportComposite(lCompID) = False
@@ -882,6 +889,7 @@ Public Class frmImportComposites
 
             If TypeOf e.Control Is TextBox Then
                 objTxtBx = DirectCast(e.Control, TextBox)
+                RemoveHandler objTxtBx.KeyDown, AddressOf CheckKeyISAllowd
                 AddHandler objTxtBx.KeyDown, AddressOf CheckKeyISAllowd
 
             End If
