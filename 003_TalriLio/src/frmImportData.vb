@@ -1026,14 +1026,14 @@ Public Class frmImportData
                         msDefaultXF1ImportFile = Me.lblSelectedFile.Text
 
                         SaveKeyToConfig("DefaultXF1PriceFile", Me.lblSelectedPricefile.Text)
-                        msDefaultXF1ImportFile = Me.lblSelectedPricefile.Text
+                        msDefaultXF1PriceFile = Me.lblSelectedPricefile.Text
 
                         SaveKeyToConfig("DefaultPriceUnit", cboPriceUnit.Text)
                         msDefaultPriceUnit = Me.cboPriceUnit.Text
 
                     Else
                         SaveKeyToConfig("DefaultXMLImportFile", Me.lblSelectedFile.Text)
-                        msDefaultXF1ImportFile = Me.lblSelectedFile.Text
+                        msDefaultXMLImportFile = Me.lblSelectedFile.Text
                     End If
 
                     ' This commits a checkbox that is still being edited, so the scan below sees
@@ -1134,7 +1134,7 @@ Public Class frmImportData
                         End If
                     End If
 
-                    If bRowHasNoMatch = True Then
+                    If nRowCount > 0 Then
                         For nColCount = miCol4_All To grdFeedsImported.ColumnCount - 1
                             If grdFeedsImported.Rows(0).Cells(nColCount).Value = True Then
                                 grdFeedsImported.Rows(0).Cells(nColCount).Value = False
@@ -1878,7 +1878,7 @@ Public Class frmImportData
                     moDT_CSVData.Columns.Add(msCol_Plant, Type.GetType("System.String"))
                     moDT_CSVData.Columns.Add(msCol_SourceID, Type.GetType("System.String"))
                     moDT_CSVData.Columns.Add(msCol_ImportPriceCSV, Type.GetType("System.String"))
-                    ' A file that cannot be opened for read and write is reported as in use; see
+                    ' A file that cannot be opened for reading is reported as in use; see
                     ' IsFileLocked.
                     If IsFileLocked(sFilePath) = False Then
                         sPath = New StreamReader(sFilePath)
@@ -1939,6 +1939,8 @@ Public Class frmImportData
             End If
 
         Catch ex As Exception
+            bIsProperCSVFile = False
+            msErrorMsg = GetLangString(692) & ":-" & sFilePath
             moException.HandleException(ex)
         Finally
             If Not sPath Is Nothing Then
@@ -1961,10 +1963,9 @@ Public Class frmImportData
         Dim oInput As FileStream = Nothing
         Try
             If File.Exists(sFile) Then
-                ' FileMode.Open with no access argument opens the file for reading and writing. A
-                ' read-only file and a file held open by another process both count as locked. A
-                ' missing file counts as not locked.
-                oInput = New FileStream(sFile, FileMode.Open)
+                ' The file is opened for reading only, sharing reads. A file held open for writing
+                ' by another process counts as locked. A missing file counts as not locked.
+                oInput = New FileStream(sFile, FileMode.Open, FileAccess.Read, FileShare.Read)
                 oInput.Dispose()
             Else
                 bFileIsLoked = False
@@ -2503,7 +2504,7 @@ Public Class frmImportData
             sFilename = Application.StartupPath & msFileName_BMPriceImport
             'Process if it is able to find the file
             If File.Exists(sFilename) Then
-                oFile = New FileStream(sFilename, FileMode.Open)
+                oFile = New FileStream(sFilename, FileMode.Open, FileAccess.Read)
                 If Not oFile Is Nothing Then
                     oTextFile = New StreamReader(oFile)
                     If Not oTextFile Is Nothing Then
@@ -2687,6 +2688,8 @@ Public Class frmImportData
             End If
 
         Catch ex As Exception
+            bIsProperCSVFile = False
+            msErrorMsg = GetLangString(692) & ":-" & sFilePath
             moException.HandleException(ex)
         Finally
             If Not sPath Is Nothing Then
