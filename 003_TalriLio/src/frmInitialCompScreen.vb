@@ -101,7 +101,7 @@ Public Class frmInitialCompScreen
                             Next
                         End If
                         '' Add New Admin user.
-                        bRetValue = mocUser.AddUser(0, sAdminName)
+                        bRetValue = mocUser.AddUser(0, sAdminName.Trim)
                         If (bRetValue = True) Then
                             mocUser.UserPassword(0) = sPassword
                             mocUser.UserType(0) = "A" 'Admin User
@@ -201,12 +201,13 @@ Public Class frmInitialCompScreen
             If (bRetValue = True) Then
                 ' The logged-in user is set only after the security rows are saved, so the
                 ' following GetUserPermissions call runs for the new administrator.
-                LanriVex.cInit.CurrentLoggedInUser = txtAdminName.Text
+                LanriVex.cInit.CurrentLoggedInUser = txtAdminName.Text.Trim
                 Call GetUserPermissions()
             End If
 
         Catch ex As Exception
             bRetValue = False
+            moexception.HandleException(ex)
         Finally
             SetAdminSecurity = bRetValue
         End Try
