@@ -107,6 +107,7 @@ Public Class frmInputbox
                         oLocaltxtBox.Text = sPass
                         oLocaltxtBox.PasswordChar = Convert.ToChar(0)
                         sDBPassword = oLocaltxtBox.Text
+                        If msPassword = sDBPassword Then Exit For
                     End If
                 Next i
                 If msPassword = sDBPassword Then
