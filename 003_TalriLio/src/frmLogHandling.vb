@@ -54,7 +54,7 @@ Public Class frmLogHandling
 
             chkToDate.Enabled = True
             dtpToDate.Value = Today
-            dtpFromDate.Enabled = False
+            dtpToDate.Enabled = False
 
             lblStatus.Text = ""
         Catch ex As Exception
@@ -137,7 +137,7 @@ Public Class frmLogHandling
 
         Try
             ' Only OK goes on to validate and archive.
-            loResult = MessageBox.Show(mGlobal.GetLangString(582), gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            loResult = MessageBox.Show(mGlobal.GetLangString(582), gsMessageBox_Title, MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation)
             If loResult = Windows.Forms.DialogResult.OK Then
                 If ValidateSelectionCritera() = True Then
                     ' A new cUserLog is made on every run; assigning it to the WithEvents field
