@@ -221,6 +221,9 @@ Partial Public Class frmMasterFeedbank
 
         Catch ex As Exception
             bSucceeded = False
+            mbDataGetting = False
+            mbDataLoading = False
+            moException.HandleException(ex)
         Finally
 
             GetMasterFeedsData = bSucceeded
@@ -300,6 +303,7 @@ Partial Public Class frmMasterFeedbank
 
 
         Catch ex As Exception
+            moException.HandleException(ex)
         End Try
 
     End Sub
