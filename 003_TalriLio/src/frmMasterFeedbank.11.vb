@@ -211,6 +211,7 @@ Partial Public Class frmMasterFeedbank
         Catch ex As Exception
             ' Exceptions are reported through moException and turn into a False result.
             lbFeedSaved = False
+            mbDataLoading = False
             moException.HandleException(ex)
 
         Finally
