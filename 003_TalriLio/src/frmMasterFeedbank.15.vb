@@ -93,6 +93,8 @@ Partial Public Class frmMasterFeedbank
 
         Catch ex As Exception
             moException.HandleException(ex)
+        Finally
+            frmDateDialogBox.Dispose()
         End Try
     End Sub
 #End Region
