@@ -41,7 +41,7 @@ Partial Public Class frmMasterFeedbank
             If Not mbChangesMade Then
                 ' Column 0 is the row selection check box. If it is ticked, the buttons and Copy
                 ' are enabled; otherwise they stay enabled only if another row is still selected.
-                If e.ColumnIndex = 0 Then
+                If e.ColumnIndex = 0 AndAlso e.RowIndex >= 0 Then
                     bAddMobileNotes = IsAnotherRowSelected()
 
                     ' EditedFormattedValue is read because the check box's Value is not committed
@@ -155,10 +155,10 @@ Partial Public Class frmMasterFeedbank
 
                     frmSampleSubmissionDate.ShowDialog()
 
-                    ' Only the date part is stored, so any time of day is dropped.
-                    moMasterFeeds.SampleSubmissionDate(lnIndex) = frmSampleSubmissionDate.SubmissionDate.Date
-
                     If frmSampleSubmissionDate.ChangeMade Then
+                        ' Only the date part is stored, so any time of day is dropped.
+                        moMasterFeeds.SampleSubmissionDate(lnIndex) = frmSampleSubmissionDate.SubmissionDate.Date
+
                         ChangesDone(sender, e)
                         ' The short date string is shown in the display column and copied onto the
                         ' button below.
