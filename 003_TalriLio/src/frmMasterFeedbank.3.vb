@@ -352,11 +352,12 @@ Partial Public Class frmMasterFeedbank
             'Read value
             nValue = moGlobalGen.CDbl1("" & grdMasterFeeds.Rows(e.RowIndex).Cells(e.ColumnIndex).EditedFormattedValue)
 
-            ' Zero skips the range check and leaves the flag and the Save button as the last check
-            ' left them. After a rejected value, entering 0 still returns False until another
-            ' nonzero value passes.
+            ' Zero skips the range check and, like any accepted value, enables Save again.
             If (nValue = 0) Then
                 'Allow to save zero
+                btnSave.Enabled = True
+
+                mbDontSaveNutrientValue = False
             Else
 
                 If (nValue > dMaxValue) Then
