@@ -197,10 +197,9 @@ Partial Public Class frmMasterFeedbank
                                 ' Cells holding "NA" are not range-checked. Value.ToString() on an
                                 ' empty cell throws, which leads to the Catch below.
                                 If Not grdRow.Cells(iCol).Value.ToString().Equals("NA") Then
-                                    ' Cells holding True or False are not range-checked. Because
-                                    ' And is used rather than AndAlso, both comparisons always
-                                    ' run.
-                                    If grdRow.Cells(iCol).Value <> True And grdRow.Cells(iCol).Value <> False Then
+                                    ' Cells holding True or False are not range-checked. A
+                                    ' Boolean value or the text True or False counts as such.
+                                    If Not (TypeOf grdRow.Cells(iCol).Value Is Boolean OrElse Boolean.TryParse(grdRow.Cells(iCol).Value.ToString(), Nothing)) Then
                                         blnNutdataOkay = Validate_NutrientValueBeforePaste(grdRow.Cells(iCol).EditedFormattedValue, Rates_ChemicalComponents(iI).MaxLimit)
                                         If Not blnNutdataOkay Then
                                             sNutrient = grdRow.Cells(iCol).OwningColumn.Name
@@ -286,10 +285,10 @@ Partial Public Class frmMasterFeedbank
             ' Errors are reported here and not rethrown, so the caller only sees the returned
             ' flag.
             moException.HandleException(ex)
+            blnNutdataOkay = False
         Finally
             ' Assigning the function name in Finally sets the return value on both the normal path
-            ' and the exception path. After an exception, the flag is returned as it stood when
-            ' the error occurred.
+            ' and the exception path. After an exception, False is returned.
             Validated_NutValuesBeforePaste = blnNutdataOkay
         End Try
 
