@@ -31,6 +31,12 @@ Partial Public Class frmMasterFeedbank
     'Indicates weather text box value has changed for dHCHO_B1_kd if dStarch2 or dStarch7 or starch changed user want to update rates
     Private mbCHO_B1_kdValueChanged As Boolean
 
+    'Editing controls that already have the edit handlers attached
+    Private moWiredEditControls As New System.Collections.Generic.List(Of System.Windows.Forms.Control)
+
+    'True while the edited row's dependent cells are recalculated, so that CellValueChanged formats them
+    Private mbRecalculatingRow As Boolean
+
 
     'KV 6533
     Private Sub grdMasterFeeds_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles grdMasterFeeds.CellValidating
@@ -229,7 +235,9 @@ Partial Public Class frmMasterFeedbank
             ' Recalculation runs after the limit checks whether or not one of them cancelled the
             ' edit.
             If Me.mbChangesMade Then
+                mbRecalculatingRow = True
                 CalculateFeedComponentValues(e.RowIndex, e.ColumnIndex)
+                mbRecalculatingRow = False
             End If
 
             ' Range checks below apply only to rows whose ChangedRow marker is "1" or "12". Rows
@@ -283,6 +291,12 @@ Partial Public Class frmMasterFeedbank
 
                     lnRowIndex = grdMasterFeeds.CurrentCell.RowIndex
                     lnColIndex = grdMasterFeeds.CurrentCell.ColumnIndex
+                    ' A cell recalculated from the edited one is formatted itself; grid fills and
+                    ' other writes leave the changed cell as it is.
+                    If mbRecalculatingRow Then
+                        lnRowIndex = e.RowIndex
+                        lnColIndex = e.ColumnIndex
+                    End If
 
 
                     'PR 2145
@@ -434,18 +448,24 @@ Partial Public Class frmMasterFeedbank
 
                 txtControl = CType(e.Control, TextBox)
 
-                AddHandler txtControl.KeyPress, AddressOf ChangesDone
-                AddHandler txtControl.KeyPress, AddressOf ChangeStatus
-                AddHandler txtControl.KeyPress, AddressOf CheckNumericInput
-                AddHandler txtControl.KeyDown, AddressOf CheckKeyISAllowd
+                If Not moWiredEditControls.Contains(txtControl) Then
+                    AddHandler txtControl.KeyPress, AddressOf ChangesDone
+                    AddHandler txtControl.KeyPress, AddressOf ChangeStatus
+                    AddHandler txtControl.KeyPress, AddressOf CheckNumericInput
+                    AddHandler txtControl.KeyDown, AddressOf CheckKeyISAllowd
+                    moWiredEditControls.Add(txtControl)
+                End If
 
             ElseIf TypeOf (e.Control) Is ComboBox Then
 
                 cbControl = CType(e.Control, ComboBox)
 
-                AddHandler cbControl.SelectedIndexChanged, AddressOf Check_uNDF_For_CHO_C_TRUE
-                AddHandler cbControl.SelectedIndexChanged, AddressOf ChangesDone
-                AddHandler cbControl.SelectedIndexChanged, AddressOf ChangeStatus
+                If Not moWiredEditControls.Contains(cbControl) Then
+                    AddHandler cbControl.SelectedIndexChanged, AddressOf Check_uNDF_For_CHO_C_TRUE
+                    AddHandler cbControl.SelectedIndexChanged, AddressOf ChangesDone
+                    AddHandler cbControl.SelectedIndexChanged, AddressOf ChangeStatus
+                    moWiredEditControls.Add(cbControl)
+                End If
 
             End If
 
