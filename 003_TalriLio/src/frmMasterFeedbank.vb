@@ -165,6 +165,8 @@ Partial Public Class frmMasterFeedbank
                             MessageBox.Show(GetLangString(89) + ControlChars.NewLine + GetLangString(90), gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Me.Close()
                         End If
+                    Else
+                        Me.Close()
                     End If
                 Else
                     MessageBox.Show(GetLangString(91) + ControlChars.NewLine + GetLangString(90), gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -296,6 +298,10 @@ Partial Public Class frmMasterFeedbank
             mbDataGetting = False
         Catch ex As Exception
             moException.HandleException(ex)
+            SetControlStatus(True)
+            Me.Cursor = Cursors.Arrow
+            mbDataLoading = False
+            mbDataGetting = False
         End Try
     End Sub
     ''' <summary>
@@ -373,6 +379,7 @@ Partial Public Class frmMasterFeedbank
         Dim sIsEdited() As String = Nothing
         Dim count As Integer
         Dim i As Integer
+        Dim iOldIndex As Integer
         Try
             If grdMasterFeeds.RowCount > 0 Then
                 iCurrentRowIndex = grdMasterFeeds.CurrentRow.Index
@@ -439,8 +446,8 @@ Partial Public Class frmMasterFeedbank
                         ' more than there are rows; for 5 rows, indices 0 to 5.
                         ReDim Preserve msIsPriceEdited(grdMasterFeeds.Rows.Count)
                         ' The added-row list is scanned for each slot, so a pasted row gets "T";
-                        ' any other slot keeps its old flag at the same index, and slots past the
-                        ' old length get "F".
+                        ' any other slot keeps the old flag of its row, shifted past the pasted
+                        ' rows, and slots past the old length get "F".
                         For count = 0 To msIsPriceEdited.Length - 1
 
                             For i = 0 To iAddedRowsIndex.Length - 1
@@ -456,8 +463,10 @@ Partial Public Class frmMasterFeedbank
                                 msIsPriceEdited(count) = "T"
                                 bIsMillMatch = False
                             Else
-                                If count <= sIsEdited.Length - 1 Then
-                                    msIsPriceEdited(count) = sIsEdited(count)
+                                iOldIndex = count
+                                If count > iAddedRowsIndex(0) Then iOldIndex = count - iAddedRowsIndex.Length
+                                If iOldIndex <= sIsEdited.Length - 1 Then
+                                    msIsPriceEdited(count) = sIsEdited(iOldIndex)
                                 Else
                                     msIsPriceEdited(count) = "F"
                                 End If
@@ -483,14 +492,17 @@ Partial Public Class frmMasterFeedbank
                                 msIsDetailsExceptPriceEdited(count) = "T"
                                 bIsMillMatch = False
                             Else
-                                If count <= sIsEdited.Length - 1 Then
-                                    msIsDetailsExceptPriceEdited(count) = sIsEdited(count)
+                                iOldIndex = count
+                                If count > iAddedRowsIndex(0) Then iOldIndex = count - iAddedRowsIndex.Length
+                                If iOldIndex <= sIsEdited.Length - 1 Then
+                                    msIsDetailsExceptPriceEdited(count) = sIsEdited(iOldIndex)
                                 Else
                                     msIsDetailsExceptPriceEdited(count) = "F"
                                 End If
                             End If
 
                         Next
+                        bResult = True
 
                     End If
 
@@ -580,15 +592,15 @@ Partial Public Class frmMasterFeedbank
 
                                         If grdMasterFeeds.Rows.Count > 0 Then
 
-                                            ' The flag arrays are only rebuilt when they are
-                                            ' longer than the reloaded grid; every row is then
+                                            ' The flag arrays are rebuilt when their size does
+                                            ' not match the reloaded grid; every row is then
                                             ' reset to "F".
-                                            If msIsDetailsExceptPriceEdited.Length > grdMasterFeeds.Rows.Count Then
+                                            If msIsDetailsExceptPriceEdited.Length <> grdMasterFeeds.Rows.Count + 1 Then
                                                 Erase msIsDetailsExceptPriceEdited
                                                 ReDim Preserve msIsDetailsExceptPriceEdited(grdMasterFeeds.Rows.Count)
                                             End If
 
-                                            If msIsPriceEdited.Length > grdMasterFeeds.Rows.Count Then
+                                            If msIsPriceEdited.Length <> grdMasterFeeds.Rows.Count + 1 Then
                                                 Erase msIsPriceEdited
                                                 ReDim Preserve msIsPriceEdited(grdMasterFeeds.Rows.Count)
                                             End If
