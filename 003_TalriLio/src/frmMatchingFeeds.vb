@@ -193,6 +193,7 @@ Public Class frmMatchingFeeds
                 ' Runs after the rows are added, so the colours cover them.
                 Me.ApplyColorSettings()
             End If
+            SetGrid = True
 
         Catch ex As Exception
             SetGrid = False
@@ -319,6 +320,7 @@ Public Class frmMatchingFeeds
                 ' SelectedIndexChanged fires as soon as the combo opens, before the user picks.
                 ' Hooking it here ties change tracking to the editing combo only.
                 Dim cmb As ComboBox = DirectCast(e.Control, ComboBox)
+                RemoveHandler cmb.SelectedIndexChanged, AddressOf ChangesMade
                 AddHandler cmb.SelectedIndexChanged, AddressOf ChangesMade
             End If
 
