@@ -29,7 +29,7 @@ Public Class frmMillSettings
                     DestroyCommonObjects()
                     e.Cancel = False
                 Else
-                    DestroyCommonObjects()
+                    e.Cancel = True
                 End If
             Else
                 e.Cancel = False
@@ -130,7 +130,7 @@ Public Class frmMillSettings
                 cboMills.Enabled = False
             End If
         Catch ex As Exception
-            FillMills = True
+            FillMills = False
             moException.HandleException(ex)
         Finally
         End Try
