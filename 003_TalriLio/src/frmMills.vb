@@ -245,8 +245,9 @@ Public Class frmMills
                     If Trim(grdMills.CurrentRow.Cells(miConst_grdColPlantCode).EditedFormattedValue) = "" Then
                         bReturn = False
                         msErrorMsg = GetLangString(859)
-                        grdMills.CurrentCell.Value = ""
-                        grdMills.CurrentCell.Selected = True
+                        grdMills.CurrentRow.Cells(miConst_grdColPlantCode).Value = ""
+                        grdMills.CurrentRow.Cells(miConst_grdColPlantCode).Selected = True
+                        grdMills.CurrentCell = grdMills.CurrentRow.Cells(miConst_grdColPlantCode)
                         grdMills.BeginEdit(False)
                     Else
                         If mbHasChanges = True Then
@@ -307,6 +308,9 @@ Public Class frmMills
                         If bSaveSuccess Then
                             e.Cancel = False
                             mbHasChanges = False
+                        Else
+                            MsgBox(msErrorMsg, MsgBoxStyle.Critical, gsMessageBox_Title)
+                            e.Cancel = True
                         End If
                     Else
                         MsgBox(msErrorMsg, MsgBoxStyle.Critical, gsMessageBox_Title)
@@ -873,7 +877,7 @@ Public Class frmMills
                 If grdMills.Rows(iRowIndex).Selected Then tsbDelete.Enabled = True
             Else
                 'Allow delete only after saving are done
-                If grdMills.Rows(iRowIndex).Selected Then tsbDelete.Enabled = False
+                If grdMills.CurrentRow IsNot Nothing AndAlso grdMills.CurrentRow.Selected Then tsbDelete.Enabled = False
             End If
 
         Catch ex As Exception
