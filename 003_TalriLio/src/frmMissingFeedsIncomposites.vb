@@ -289,10 +289,10 @@ Public Class frmMissingFeedsIncomposites
                     With moImportData
                         ' The loop includes NoOfFeedsInMasterFeedBank itself as the last index.
                         For iFeedIndex = 0 To .MisMatchFeedsInComposites.NoOfFeedsInMasterFeedBank
-                            ' A feed is listed when "index," occurs in msMisMatchIndexToShow, so
-                            ' every index needs a trailing comma. For example, "2,5," lists feeds
-                            ' 2 and 5.
-                            If msMisMatchIndexToShow.Contains(iFeedIndex & ",") Then
+                            ' A feed is listed when "index," occurs as a whole entry in
+                            ' msMisMatchIndexToShow, so every index needs a trailing comma. For
+                            ' example, "2,5," lists feeds 2 and 5.
+                            If ("," & msMisMatchIndexToShow).Contains("," & iFeedIndex & ",") Then
                                 grdFeedLibrary.Rows.Add()
 
                                 ' the row text
@@ -370,9 +370,8 @@ Public Class frmMissingFeedsIncomposites
                     DestroyCommonObjects()
                     e.Cancel = False
                 Else
-                    ' Any other reply, including Cancel, releases the objects and lets the close
-                    ' go ahead, because e.Cancel is not set.
-                    DestroyCommonObjects()
+                    ' Any other reply, including Cancel, keeps the form open by setting e.Cancel.
+                    e.Cancel = True
                 End If
             Else
                 e.Cancel = False
@@ -695,7 +694,7 @@ Public Class frmMissingFeedsIncomposites
         Catch ex As Exception
             moException.HandleException(ex)
         Finally
-            IsInvalidToSave = bStatus
+            IsInvalidToSave = bStatus OrElse iErrorCount > 0
         End Try
 
     End Function
