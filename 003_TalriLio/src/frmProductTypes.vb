@@ -94,7 +94,7 @@ Public Class frmProductTypes
                     .MinimumWidth = 10
                     .HeaderText = GetLangString(789)
                     .Visible = True
-                    .ReadOnly = False
+                    .ReadOnly = bIsReadOnly
                 End With
 
                 Dim oTextBoxColumn4 As New DataGridViewTextBoxColumn
@@ -339,6 +339,9 @@ Public Class frmProductTypes
                         If bResult Then
                             e.Cancel = False
                             mbHasChanges = False
+                        Else
+                            MsgBox(msErrorMsg, MsgBoxStyle.Critical + MsgBoxStyle.ApplicationModal + MsgBoxStyle.OkOnly, gsMessageBox_Title)
+                            e.Cancel = True
                         End If
                     Else
                         MsgBox(msErrorMsg, MsgBoxStyle.Critical + MsgBoxStyle.ApplicationModal + MsgBoxStyle.OkOnly, gsMessageBox_Title)
@@ -555,7 +558,7 @@ Public Class frmProductTypes
         ' Sorting reorders the rows; the hidden Index column keeps each row linked to its entry.
         moColSet.ApplyColorSettings_AfterSortingColumn(Me.grdProductTypes, e.ColumnIndex)
 
-        Me.ToolStripButtonStatus(False, False)
+        Me.ToolStripButtonStatus(True, False)
     End Sub
     Private Sub grdProductTypes_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles grdProductTypes.EditingControlShowing
         Try
@@ -771,12 +774,12 @@ Public Class frmProductTypes
 
     Private Sub grdProductTypes_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles grdProductTypes.CellContentClick
         Try
-            If e.RowIndex >= 0 Then
+            If e.RowIndex >= 0 AndAlso e.ColumnIndex = miConst_grdColIsDefault Then
                 mbHasChanges = True
                 Me.ToolStripButtonStatus(False, False)
                 btnAccept.Enabled = True
-                ' The default column stays editable at every permission level, because it is
-                ' created with ReadOnly set to False.
+                ' The default column is editable unless the list is read-only, because its
+                ' ReadOnly setting follows the permission level.
                 If e.ColumnIndex = 2 Then
                     ' Only one row may be the default. Ticking one clears the tick on every other
                     ' row and flags those rows as changed so the cleared value is saved too.
