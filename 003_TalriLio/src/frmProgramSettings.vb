@@ -29,6 +29,7 @@ Public Class frmProgramSettings
                     Else
                         'Check if there were erros that user may want to fix
                         'Show message and don’t close
+                        msErrorMsg = LanriVex.mGlobal.GetLangString(79) 'Error while saving the settings to the database.
                         MsgBox(msErrorMsg, MsgBoxStyle.Critical, mGlobal.gsMessageBox_Title)
                         e.Cancel = True
                     End If
