@@ -73,7 +73,9 @@ Public Class frmReportSettings
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Try
-            Me.SaveSettings()
+            If Not Me.SaveSettings() Then
+                MsgBox(msErrorMsg, MsgBoxStyle.Critical, gsMessageBox_Title)
+            End If
             moReportSetting.GetReportSettings()
 
         Catch ex As Exception
@@ -99,6 +101,7 @@ Public Class frmReportSettings
 
     Private Function SaveSettings() As Boolean
         Dim bReturn As Boolean = False
+        msErrorMsg = LanriVex.mGlobal.GetLangString(79) 'Error while saving the settings to the database.
         moReportSetting.HeaderSettings = cboHeaderSettings.SelectedItem
         moReportSetting.FooterSettings = cboFooterSettings.SelectedItem
 
