@@ -393,8 +393,8 @@ Public Class frmSetComponents
                 ElseIf VResult = Windows.Forms.DialogResult.Yes Then
                     If ValidateControls() Then
                         If ValidateEquation() Then
-                            ' If the save dialog is cancelled, SaveMapping still returns True and
-                            ' the form closes without writing a file.
+                            ' If the save dialog is cancelled, SaveMapping returns False and the
+                            ' form stays open.
                             If SaveMapping() Then
                                 DestroyCommonObjects()
                             Else
@@ -552,20 +552,21 @@ Public Class frmSetComponents
 
                     End If
                 ElseIf oResult = Windows.Forms.DialogResult.Cancel Then
-                    ' A cancelled dialog counts as success, so callers go on as if the save had
-                    ' finished.
-                    bAns = True
+                    ' A cancelled dialog counts as no save, so callers keep the unsaved
+                    ' changes.
+                    bAns = False
                 End If
             End With
 
-            If bAns = False Then
-                oSaveFileDialog.ShowDialog()
+            If bAns = False AndAlso oResult = System.Windows.Forms.DialogResult.OK Then
+                bAns = SaveMapping()
             End If
 
         Catch ex As Exception
             moexception.HandleException(ex)
         Finally
             oTempClone = Nothing
+            If oSaveFileDialog IsNot Nothing Then oSaveFileDialog.Dispose()
             SaveMapping = bAns
 
         End Try
@@ -669,6 +670,7 @@ Public Class frmSetComponents
                             End If
                         Next
 
+                        If Not bAns Then Exit For
                     Next
                 End If
 
@@ -709,6 +711,7 @@ Public Class frmSetComponents
                             End If
                         End If
 
+                        If Not bAns Then Exit For
                     Next
                 End If
             End If
@@ -1246,6 +1249,7 @@ Public Class frmSetComponents
         Catch ex As Exception
             moexception.HandleException(ex)
         Finally
+            oFileDlg.Dispose()
         End Try
 
     End Sub
@@ -1344,9 +1348,18 @@ Public Class frmSetComponents
 
                 ElseIf VResult = Windows.Forms.DialogResult.Yes Then
 
-                    ' Yes saves first and then clears, whether or not the save succeeded.
-                    SaveMapping()
-                    ClearMapping()
+                    ' Yes validates and saves first, and clears only when the save succeeded.
+                    If ValidateControls() Then
+                        If ValidateEquation() Then
+                            If SaveMapping() Then
+                                ClearMapping()
+                            End If
+                        Else
+                            MsgBox(msErrorMessage, MsgBoxStyle.Critical, gsMessageBox_Title)
+                        End If
+                    Else
+                        MsgBox(msErrorMessage, MsgBoxStyle.Critical, gsMessageBox_Title)
+                    End If
 
                 End If
             Else
