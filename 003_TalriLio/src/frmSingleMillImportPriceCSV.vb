@@ -144,7 +144,7 @@ Public Class frmSingleMillImportPriceCSV
             End If
 
         Catch ex As Exception
-            FillMills = True
+            FillMills = False
             moException.HandleException(ex)
         Finally
         End Try
@@ -268,9 +268,7 @@ Public Class frmSingleMillImportPriceCSV
 
             'Open the text file.
             If IO.File.Exists(sFileName) Then
-                ' This constructor opens the file for read and write, so a file that cannot be
-                ' opened for writing throws and the catch returns False.
-                oFstream = New IO.FileStream(sFileName, IO.FileMode.Open)
+                oFstream = New IO.FileStream(sFileName, IO.FileMode.Open, IO.FileAccess.Read)
                 If Not oFstream Is Nothing Then
                     'Open stream reader for text file.
                     oReader = New IO.StreamReader(oFstream)
@@ -475,6 +473,8 @@ PROC_EXIT:
             Exit Function
 
         Catch ex As Exception
+            bIsOk = False
+            msErrorMsg = mGlobal.GetLangString(692) & ":-" & sFilePath
             moException.HandleException(ex)
 
         Finally
@@ -489,8 +489,8 @@ PROC_EXIT:
     End Function
 
     ''' <summary>
-    ''' Probes by opening the file for read and write. Any failure, including a read-only file or
-    ''' missing rights, counts as locked. A missing file reports as not locked.
+    ''' Probes by opening the file for reading, sharing reads. A file held open for writing by
+    ''' another process counts as locked. A missing file reports as not locked.
     ''' </summary>
     Private Function IsFileLocked(ByVal sFile As String) As Boolean
         Dim bIsLocked As Boolean = True
@@ -498,7 +498,7 @@ PROC_EXIT:
 
         Try
             If IO.File.Exists(sFile) Then
-                oFs = New IO.FileStream(sFile, IO.FileMode.Open)
+                oFs = New IO.FileStream(sFile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
                 oFs.Close()
                 oFs.Dispose()
 
