@@ -131,8 +131,9 @@ Partial Public Class frmUserFeedbank
         Catch loEx As Exception
             '*** On error, set return value to indicate failure ***
             llRet = False
+            moException.HandleException(loEx)
         Finally
-            ' Any exception ends up here as False, and no message is shown to the user.
+            ' Any exception is passed to moException and ends up here as False.
             GetMasterFeedsData = llRet
         End Try
     End Function
