@@ -148,7 +148,6 @@ Partial Public Class frmUserFeedbank
                                     sErrorMsg = .ErrorMsg
                                 End If
                             End If
-                            .CloseConnection()
                         Else
                             ' if the update is already performed Then update the feedbank version to 10
                             sQuery = "UPDATE Feedbank_Properties SET Feedbank_Version = 10"
@@ -164,6 +163,7 @@ Partial Public Class frmUserFeedbank
                     Else
                         bDatabaseExits = True
                     End If
+                    .CloseConnection()
                 Else
                     ' The connection could not be opened, so its error text goes back to the
                     ' caller.
@@ -174,6 +174,7 @@ Partial Public Class frmUserFeedbank
         Catch ex As Exception
             bDatabaseExits = False
             moException.HandleException(ex)
+            oDatbase.CloseConnection()
         End Try
 
         UpdateUserFeedbank_Biotin_Choline_Values = bDatabaseExits
@@ -230,6 +231,8 @@ Partial Public Class frmUserFeedbank
                             MessageBox.Show(GetLangString(89) & vbNewLine & GetLangString(90), gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Me.Close()
                         End If
+                    Else
+                        Me.Close()
                     End If
                 Else
                     MessageBox.Show(GetLangString(91) & vbNewLine & GetLangString(90), gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -395,7 +398,7 @@ Partial Public Class frmUserFeedbank
         Try
             '-Checking if any feeds is already present in feedbank. If yes warning Message is displayed to user
             If IsFeedPresent() = True Then
-                If MessageBox.Show(GetLangString(648) & ":-" & chkFeedbanks.SelectedItems.Item(0) & vbNewLine & GetLangString(645), gsMessageBox_Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                If MessageBox.Show(GetLangString(648) & ":-" & chkFeedbanks.CheckedItems.Item(0) & vbNewLine & GetLangString(645), gsMessageBox_Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                     bIsMilexists = True
                 Else
                     bIsMilexists = False
