@@ -60,7 +60,7 @@ Public Class frmUserLogReport
             dtpFromDate.Enabled = False
             chkToDate.Enabled = True
             dtpToDate.Value = Today
-            dtpFromDate.Enabled = False
+            dtpToDate.Enabled = False
             lblStatus.Text = ""
             btnSelectUSer.Enabled = False
         Catch ex As Exception
