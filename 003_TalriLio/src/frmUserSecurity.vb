@@ -263,9 +263,11 @@ Public Class frmUserSecurity
               ' column 4 keeps the number.
               grdUserSecurity.Item(miConst_GridColIdx_AccessPerm, iLoop).Value = mocUserSecurity.UserPermissions(iMenuIndex).ToString
             End If
-            ' This keeps SecurityEnum in moMenuDataTable, by grid position, equal to the loaded
+            ' This keeps SecurityEnum in moMenuDataTable, by menu id, equal to the loaded
             ' level, so ReturnParent compares against real access levels.
-            moMenuDataTable.Rows(iLoop).Item(1) = mocUserSecurity.UserPermissions(iMenuIndex)
+            For Each oMenuRow As DataRow In moMenuDataTable.Select("MenuID=" & iMenuIndex)
+              oMenuRow.Item(1) = mocUserSecurity.UserPermissions(iMenuIndex)
+            Next
           Next
           bOK = True
           EnableStatusForEdit()
@@ -984,30 +986,34 @@ Public Class frmUserSecurity
           If moChildTable.Rows(iLoop).Item("MenuID") = grdUserSecurity.Rows(jLoop).Cells(miConst_GridColIdx_MenuIdx).Value Then
             grdUserSecurity.Rows(jLoop).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityIndex.ToString
             grdUserSecurity.Rows(jLoop).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityIndex
-            ' moMenuDataTable is addressed by position here, so its rows must stay in the same
-            ' order as the grid rows. ReturnParent reads SecurityEnum from it to limit later child
-            ' choices.
-            moMenuDataTable.Rows(jLoop).Item(1) = iSecurityIndex
+            ' moMenuDataTable is addressed by menu id here. ReturnParent reads SecurityEnum from
+            ' it to limit later child choices.
+            For Each oMenuRow As DataRow In moMenuDataTable.Select("MenuID=" & moChildTable.Rows(iLoop).Item("MenuID"))
+              oMenuRow.Item(1) = iSecurityIndex
+            Next
             'handle rows which can have only 3 level permissions, but which are having 5 level permissions
             If jLoop = 22 Or
                jLoop = 14 Or
                jLoop = 16 Or
-               jLoop = 17 Or
                jLoop = 15 Or
                jLoop = 30 Or
                jLoop = 29 Or
                jLoop = 28 Or
                jLoop = 27 Or
                jLoop = 19 Then
-              oComboBox = CType(grdUserSecurity.EditingControl, ComboBox)
+              If jLoop = grdUserSecurity.CurrentCell.RowIndex Then
+                oComboBox = CType(grdUserSecurity.EditingControl, ComboBox)
+              Else
+                oComboBox = Nothing
+              End If
               If iSecurityIndex > 1 Then
-                oComboBox.Text = GetLangString(264) '"Read/Write/Delete")
+                If Not oComboBox Is Nothing Then oComboBox.Text = GetLangString(264) '"Read/Write/Delete")
                 ' Row numbers here are grid positions, row n holding menu n + 1. On these rows the
                 ' visible cell is set to "5" for any level above No Access and to "1" for No
                 ' Access, while column 4 keeps iSecurityIndex.
                 grdUserSecurity.Rows(jLoop).Cells(miConst_GridColIdx_AccessPerm).Value = "5"
               Else
-                oComboBox.Text = GetLangString(260) '"No Access")
+                If Not oComboBox Is Nothing Then oComboBox.Text = GetLangString(260) '"No Access")
                 grdUserSecurity.Rows(jLoop).Cells(miConst_GridColIdx_AccessPerm).Value = "1"
               End If
             End If
@@ -1089,8 +1095,7 @@ Public Class frmUserSecurity
   ''' <summary>
   ''' The table holds one row per menu: MenuID, SecurityEnum and MenuParentID, where 0 marks a
   ''' top-level menu. SecurityEnum starts as the menu's own id and is replaced by the user's level
-  ''' once a user is loaded. Rows are also read by position alongside the grid, so their order must
-  ''' follow the grid's menu order.
+  ''' once a user is loaded. Rows are found by MenuID, so their order need not follow the grid's.
   ''' </summary>
   Private Sub CreateMenuDatatable()
     Dim oDr As DataRow
@@ -1321,8 +1326,8 @@ Public Class frmUserSecurity
               MsgBox(sErrorMsg, MsgBoxStyle.OkOnly, gsMessageBox_Title)
             End If
           ElseIf iResult = Windows.Forms.DialogResult.No Then
-            ' Choosing No drops the unsaved edits by blanking the id and clearing every grid row.
-            ClearControls()
+            ' Choosing No drops the unsaved edits by clearing the changed flag and every grid row.
+            ChangesDone(False)
             grdUserSecurity.Rows.Clear()
           End If
         End If
