@@ -216,4 +216,30 @@ Public Class JobsFeedsTests
         Assert.Contains("To: farm@test.example", sMail)
         Assert.Contains("filename=" & msFeedbank & ".jalnenex_feedbank", sMail)
     End Sub
+
+    ' Job 10: a file of two composites, the grid sorted by name (descending) and only the first row (Beta)
+    ' ticked: Beta is imported with its own feed, and Alpha is not.
+    <Fact>
+    Public Sub Composites_ImportedFromSortedGrid()
+        Dim sFile As String = Path.Combine(msDir, "Mixes.XML"), sXml As String = "<JALNENEX.FBM.Composites>"
+        For Each asMix As String() In {({"Alpha", "Corn"}), ({"Beta", "Soy"})}
+            sXml &= "<Composite><Name>" & asMix(0) & "</Name><Source/><Source_ID>" & asMix(0) & "1</Source_ID><Mill_ID/><Independent_Working_Price/><Working_Price/>" &
+                    "<Feeds><Feed><Name>" & asMix(1) & "</Name><Source/><Source_ID>" & asMix(1) & "1</Source_ID><Mill_ID>M1</Mill_ID><DM_Per>100</DM_Per></Feed></Feeds></Composite>"
+        Next
+        File.WriteAllText(sFile, sXml & "</JALNENEX.FBM.Composites>")
+        Using oImport As New TalriLio.frmImportComposites
+            oImport.GetType().GetProperty("SelectedMillID", AnyMember).SetValue(oImport, "M1")
+            oImport.Show()
+            CType(Field(oImport, "optXML"), RadioButton).Checked = True
+            Assert.Equal({"DialogForm[]"}, Answered(Sub() Invoke(oImport, "btnSelectFile_Click"), Sub(f) JobSetup.Reply(f, DialogResult.OK, sFile, "Open")))
+            Dim oGrid As DataGridView = CType(Field(oImport, "grdFeedsImported"), DataGridView)
+            oGrid.Sort(oGrid.Columns("CompName"), System.ComponentModel.ListSortDirection.Descending)
+            Assert.Equal("Beta", oGrid.Rows(0).Cells("CompName").Value)
+            Click(oGrid.Rows(0).Cells("Select"))
+            Assert.Empty(Answered(Sub() Invoke(oImport, "btnImport_Click")))
+        End Using
+        Dim oComposites As cComposite_Master = Composites()
+        Assert.Equal(1, oComposites.NoOfCompositesInMasterFeedbank)
+        Assert.Equal({"Beta", "Soy"}, {oComposites.CompositeName(0), oComposites.FeedDetails(0).FeedName(0)})
+    End Sub
 End Class
