@@ -29,10 +29,10 @@ Public Class cException
             ' trace. Example: a 5-character message found at position 20 fills indices 19 to 23,
             ' and Substring(26) skips indices 24 and 25.
             iPos = InStr(ex.ToString, ex.Message)
-            My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(iPos + Len(ex.Message) + 1))
+            My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(Math.Min(iPos + Len(ex.Message) + 1, ex.ToString.Length)))
             ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
             My.Application.Log.DefaultFileLogWriter.Close()
-            WriteLog(ex.ToString.Substring(iPos + Len(ex.Message) + 1), "", ex.Message)
+            WriteLog(ex.ToString.Substring(Math.Min(iPos + Len(ex.Message) + 1, ex.ToString.Length)), "", ex.Message)
         End If
 
     End Sub
