@@ -24,7 +24,7 @@ Friend Class cException
             ' "System.Exception: Boom" + CRLF + "   at X", InStr gives 19 and Substring(24) starts
             ' at "   at X".
             iIndex = InStr(ex.ToString, ex.Message)
-            My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(iIndex + Len(ex.Message) + 1))
+            My.Application.Log.WriteException(ex, TraceEventType.Error, ex.ToString.Substring(Math.Min(iIndex + Len(ex.Message) + 1, ex.ToString.Length)))
             ' Closed after each entry: under Mono an open log holds its file, which every part's log shares.
             My.Application.Log.DefaultFileLogWriter.Close()
         End If
