@@ -126,4 +126,24 @@ Public Class JalnoVanTests
             Assert.Equal(New Date(2024, 1, 15), x.StoredDate(0))
         Next
     End Sub
+
+    ' XML recipes carry no cost element; under a comma-decimal culture the header must still be copied whole.
+    <Fact>
+    Public Sub FormulaXML_ImportsUnderCommaDecimalCulture()
+        W("frm.xml", "<FormulationML><ProductRecipeList><ProductRecipe><RecipeCode>F9</RecipeCode><RecipePlant>P1</RecipePlant>" &
+          "<RecipeVersion>2</RecipeVersion><Batch>500.5</Batch><DateCreated>2024-01-15</DateCreated><IngredientAmountList>" &
+          "<IngredientAmount><IngredientCode>ING2</IngredientCode><IngAmount><Value>40</Value><Units>kg</Units></IngAmount></IngredientAmount>" &
+          "</IngredientAmountList></ProductRecipe></ProductRecipeList></FormulationML>")
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim o = NewFrm("frm.xml", FrmFmt.XML)
+            Assert.True(o.ImportFile())
+            Assert.Equal({1, 2, 1}, {o.NoOfFormulas, o.Version(0), o.NoOfIngredients(0)})
+            Assert.Equal({"ING2", "kg"}, {o.IngredientCode(0, 0), o.IngredientAmountUnits(0, 0)})
+            Assert.Equal(500.5, o.BatchSize(0))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCulture
+        End Try
+    End Sub
 End Class
