@@ -181,4 +181,20 @@ Public Class JobsSettingsTests
         Assert.Contains("CPX", IO.File.ReadAllText(sPrinted))
         oForm.Dispose()
     End Sub
+
+    ' Job 5: a save whose file dialog is cancelled leaves the typed mapping unsaved, so closing still asks about it.
+    <Fact>
+    Public Sub ComponentMapping_CancelledSaveKeepsEdits()
+        StartJobs()
+        Invoke(Nothing, "SaveKeyToConfig", "LastXMLMappingFile", "")
+        Dim oForm As New TalriLio.frmSetComponents
+        oForm.GetType().GetProperty("MappingFileFor", AnyMember).SetValue(oForm, TalriLio.mGlobal.MappingFor.ForXML)
+        oForm.Show()
+        Dim oGrid As DataGridView = Field(oForm, "grdComponentMap")
+        oGrid.GetType().GetMethod("OnCellContentClick", AnyMember).Invoke(oGrid, {New DataGridViewCellEventArgs(1, oGrid.Rows.GetFirstRow(DataGridViewElementStates.Visible))})
+        TypeIn(oGrid, oGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) Not r.ReadOnly AndAlso r.Visible).Index, 3, "DMX")
+        Assert.Single(Answered(Sub() Invoke(oForm, "tsbSaveMapping_Click"), Sub(f) Reply(f, DialogResult.Cancel)))
+        Assert.Single(Answered(Sub() oForm.Close(), Sub(f) Reply(f, DialogResult.No)))
+        oForm.Dispose()
+    End Sub
 End Class
