@@ -1022,16 +1022,15 @@ Public Class cIngredientImportExport
                 bValid = ValidateFile(True, sFileFullPath)
                 If bValid = True Then
                     If muFileFormat = FileFormatType.XF1 Then
-                        ExportXF1(sFileFullPath)
+                        bReturn = ExportXF1(sFileFullPath)
                     ElseIf muFileFormat = FileFormatType.XML Then
-                        ExportXML(sFileFullPath)
+                        bReturn = ExportXML(sFileFullPath)
 
                     End If
                 End If
 
             Else
             End If
-            bReturn = True
         Catch ex As Exception
             bReturn = False
             moException.HandleException(ex)
