@@ -1057,9 +1057,10 @@ Public Class cIngredientImportExport
 
     Public Function ExportXML(ByVal sFileFullPath As String) As Boolean
         Dim bReturn As Boolean = False
+        Dim iWriter As Xml.XmlWriter = Nothing
         Try
 
-            Dim iWriter As Xml.XmlWriter = Xml.XmlWriter.Create(sFileFullPath)
+            iWriter = Xml.XmlWriter.Create(sFileFullPath)
             iWriter.WriteStartDocument()
             ' The element nesting matches msConst_Xpath, so an exported file can be imported
             ' again.
@@ -1138,6 +1139,13 @@ Public Class cIngredientImportExport
         Catch ex As Exception
             moException.HandleException(ex)
         Finally
+            If Not iWriter Is Nothing Then
+                Try
+                    iWriter.Close()
+                Catch exClose As Exception
+                    moException.HandleException(exClose)
+                End Try
+            End If
             ExportXML = bReturn
         End Try
 
