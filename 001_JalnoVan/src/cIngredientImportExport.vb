@@ -746,6 +746,7 @@ Public Class cIngredientImportExport
             bReturn = True
             mbIngHdrProcessing = False
             mlIngIndex = 0
+            miNoOfIngredients = 0
 
             mbFirstLog = True
             WriteLog("----------------------------------------------------------", mlIngredientLIneNo)
