@@ -1235,7 +1235,7 @@ Public Class cIngredientImportExport
                             ' a header declaring "  5" followed by only 3 IN lines gives 5 > 3,
                             ' and the ingredient is dropped by pulling both counters back one
                             ' slot.
-                            If muIngredients(mlIngIndex - 1).sNoOfNutrients > muIngredients(mlIngIndex - 1).uNutrients.Length Then
+                            If (muIngredients(mlIngIndex - 1).uNutrients Is Nothing AndAlso muIngredients(mlIngIndex - 1).sNoOfNutrients > 0) OrElse (Not muIngredients(mlIngIndex - 1).uNutrients Is Nothing AndAlso muIngredients(mlIngIndex - 1).sNoOfNutrients > muIngredients(mlIngIndex - 1).uNutrients.Length) Then
                                 mlIngIndex -= 1
                                 miNoOfIngredients -= 1
                                 WriteLog(mGlobal.GetLangString("Ingredient Header at ") & mlIngredientLIneNo & mGlobal.GetLangString(" is not imported as No of Nutrients are less then provided NutrientCount "), lLinenumber)
