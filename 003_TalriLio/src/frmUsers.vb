@@ -109,13 +109,13 @@ Public Class frmUsers
                 With IsChangedCol
                     .MinimumWidth = 10
                     .HeaderText = "IsChanged"
-                    Me.Visible = False
+                    .Visible = False
                 End With
 
                 With IndexCol
                     .MinimumWidth = 10
                     .HeaderText = "Index"
-                    Me.Visible = False
+                    .Visible = False
                 End With
 
                 ' The order of these calls fixes the column indexes used by the miConst_grdCol
