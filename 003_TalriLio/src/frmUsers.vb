@@ -279,6 +279,9 @@ Public Class frmUsers
                     If bSaveErr Then
                         mbHasChanges = False
                         e.Cancel = False
+                    Else
+                        MsgBox(msErrorMsg, MsgBoxStyle.Critical, gsMessageBox_Title)
+                        e.Cancel = True
                     End If
                 ElseIf eResult = DialogResult.No Then
                     mbHasChanges = False
@@ -371,8 +374,7 @@ Public Class frmUsers
                 grdUsers.EndEdit()
             Else
                 bSuccess = False
-                ' The message is kept for the caller to show. btnAccept_Click shows it, while
-                ' FormClosing does not.
+                ' The message is kept for the caller to show.
                 msErrorMsg = mocUser.ErrorMessage
             End If
 
