@@ -197,4 +197,37 @@ Public Class JobsSettingsTests
         Assert.Single(Answered(Sub() oForm.Close(), Sub(f) Reply(f, DialogResult.No)))
         oForm.Dispose()
     End Sub
+
+    ' Job 4: a user with full access to User's Feedbank but none to creating one; Read Only picked on another of
+    ' its sub-menus stays, since the parent's level (not the next grid row's) bounds the choice.
+    <Fact>
+    Public Sub UserSecurity_ChildLevelBoundByItsParent()
+        StartJobs()
+        Dim oUser As New cUser, oLevels As New cUserSecurity(100) With {.UserId = "clerk"}, i As Integer
+        Assert.True(oUser.GetUsers(True))
+        i = oUser.NoOfUsers
+        Assert.True(oUser.AddUser(i, "clerk"))
+        oUser.UserPassword(i) = "pw"
+        oUser.UserType(i) = "U"
+        Assert.True(oUser.SaveUsers(), oUser.ErrorMessage)
+        For iIndex As Integer = 0 To 99
+            oLevels.UserPermissions(iIndex) = 4
+        Next
+        oLevels.UserPermissions(20) = 1
+        Assert.True(oLevels.SaveUserSecurity(), oLevels.ErrorMsg)
+        Dim oSecurity As New TalriLio.frmUserSecurity
+        Answered(Sub() oSecurity.Show(), Sub(f)
+                                             Dim oLookup As DataGridView = Field(f, "grdLookup")
+                                             MouseClick(oLookup(Field(f, "miSelect"), oLookup.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) "clerk".Equals(c.Value))).Index))
+                                             CType(Field(f, "btnAccept"), Button).PerformClick()
+                                         End Sub)
+        ' Grid row 20 is menu 21, a sub-menu of User's Feedbank (menu 19, level 4); menu 20 is at No Access.
+        Dim oGrid As DataGridView = Field(oSecurity, "grdUserSecurity")
+        oGrid.FirstDisplayedScrollingRowIndex = 20
+        MouseClick(oGrid(3, 20))
+        MouseClick(oGrid(3, 20))
+        CType(oGrid.EditingControl, ComboBox).SelectedValue = "2"
+        Assert.Equal("2", CStr(oGrid(4, 20).Value))
+        oSecurity.Dispose()
+    End Sub
 End Class
