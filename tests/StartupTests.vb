@@ -183,4 +183,26 @@ Public Class StartupTests
             Assert.True(asFailed.Count = 0, String.Join(" | ", asFailed))
         End Using
     End Sub
+
+    ' Company set-up with the administrator's name typed with a trailing space: the administrator then logs in with
+    ' the name as typed (the login trims it).
+    <Fact>
+    Public Sub CompanySetUp_AdminNameWithTrailingSpace_AdminLogsIn()
+        StartOnCopy()
+        Using oSetUp As New TalriLio.frmInitialCompScreen
+            oSetUp.Show()
+            Ctl(oSetUp, "txtCompanyId").Text = "TST"
+            Ctl(oSetUp, "txtAdminName").Text = "boss "
+            Ctl(oSetUp, "txtPassword").Text = "pw"
+            Ctl(oSetUp, "txtReEnterPwd").Text = "pw"
+            Assert.Equal({"frmMills"}, Opened(Sub() Run(oSetUp, "btnAccept_Click")))
+        End Using
+        Using oLogin As New TalriLio.frmLogin
+            oLogin.Show()
+            Ctl(oLogin, "txtUserId").Text = "boss "
+            Ctl(oLogin, "txtPassword").Text = "pw"
+            Assert.Empty(Opened(Sub() Run(oLogin, "btnAccept_Click")))
+            Assert.True(CBool(oLogin.GetType().GetProperty("IsLoginSuccessfull", Flags).GetValue(oLogin)))
+        End Using
+    End Sub
 End Class
