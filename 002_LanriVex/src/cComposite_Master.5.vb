@@ -22,7 +22,7 @@ Partial Public Class cComposite_Master
                     nFeedTotalWeightASFED = nFeedTotalWeightASFED + .oCompFeedDetails.FeedAmount_AsFed(iFeedCount)
                 Next
 
-                For iFeedCount = 0 To .oCompFeedDetails.NoOfFeedsInComposites
+                For iFeedCount = 0 To .oCompFeedDetails.NoOfFeedsInComposites - 1
                     '--- Tkt #1145
                     '------ AsFed
                     If muDoCalculationFor = CalculationAsPer.AsFed Then
