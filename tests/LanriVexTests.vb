@@ -186,4 +186,12 @@ Public Class LanriVexTests
         Assert.True(oImport.MapBrillComponentsToJALNENEXAndImport(), oImport.ErrorMessage)
         Assert.Equal({12.0, 20.0}, {CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Corn'")), CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Soy'"))})
     End Sub
+
+    ' The mix's lock, stored with the mix saved as a feed, reads back as it was saved.
+    <Fact>
+    Public Sub Composite_LockReadBackAsSaved()
+        Dim oSaved As cComposite_Master = SaveMix(), oRead As New cComposite_Master
+        Assert.True(oRead.GetComposites(False), oRead.ErrorMessage)
+        Assert.Equal(oSaved.IsCompositeLocked(0), oRead.IsCompositeLocked(0))
+    End Sub
 End Class
