@@ -19,8 +19,7 @@ Partial Public Class frmAddFeedsToMFB
     ''' </summary>
     Private Function CheckCHOComponentValue(ByRef oFeedChemicalComponent As LanriVex.cFeedChemicalComponent) As Boolean
         Try
-            ' This preset is overwritten by the first comparison. It only decides the result when
-            ' that comparison throws.
+            ' This preset is overwritten by the first comparison.
             CheckCHOComponentValue = True
             ' The test is <=, so a value equal to its limit passes. For example, with a MaxLimit
             ' of 40, a value of 40 passes and 40.1 fails. There is no lower bound, so zero and
@@ -124,9 +123,8 @@ Partial Public Class frmAddFeedsToMFB
             End If
         Catch ex As Exception
             ' If reading a value or looking up a limit throws, the exception goes to moException
-            ' and the function still returns normally. It returns the result of the last check
-            ' that finished. A throw on the first check returns True here, because the result was
-            ' preset to True.
+            ' and the function returns False, so an unchecked feed is not within limits.
+            CheckCHOComponentValue = False
             moException.HandleException(ex)
         Finally
 
@@ -141,7 +139,7 @@ Partial Public Class frmAddFeedsToMFB
     ''' </summary>
     Private Function CheckFATComponentValue(ByRef oFeedChemicalComponent As LanriVex.cFeedChemicalComponent) As Boolean
         Try
-            ' Overwritten by the first comparison. It only survives if that comparison throws.
+            ' Overwritten by the first comparison.
             CheckFATComponentValue = True
             ' Limits here are read from FAT_ChemicalComponents, indexed by the FAT_ members of
             ' cChemicalCompEnum. The CHO, IDs_CHO_PRT and IDs_FAs groups each read their own table
@@ -266,8 +264,8 @@ Partial Public Class frmAddFeedsToMFB
                 End If
             End If
         Catch ex As Exception
-            ' After handling, the function returns the last completed result. A throw on the first
-            ' fat check returns True, from the preset.
+            ' A throw on any fat check returns False.
+            CheckFATComponentValue = False
             moException.HandleException(ex)
         Finally
 
@@ -281,7 +279,7 @@ Partial Public Class frmAddFeedsToMFB
     ''' </summary>
     Private Function CheckIDs_CHO_PRTComponentValue(ByRef oFeedChemicalComponent As LanriVex.cFeedChemicalComponent) As Boolean
         Try
-            ' Overwritten by the first comparison. It matters only if that comparison throws.
+            ' Overwritten by the first comparison.
             CheckIDs_CHO_PRTComponentValue = True
             ' These limits come from IDs_CHO_PRT_ChemicalComponents, looked up by the IDS_ members
             ' of cChemicalCompEnum.
@@ -391,8 +389,8 @@ Partial Public Class frmAddFeedsToMFB
                 End If
             End If
         Catch ex As Exception
-            ' Handled exceptions leave the last completed result as the return value. A throw on
-            ' the first check returns True.
+            ' A handled exception returns False.
+            CheckIDs_CHO_PRTComponentValue = False
             moException.HandleException(ex)
         Finally
 
@@ -406,8 +404,7 @@ Partial Public Class frmAddFeedsToMFB
     ''' </summary>
     Private Function CheckIDs_FAComponentValue(ByRef oFeedChemicalComponent As LanriVex.cFeedChemicalComponent) As Boolean
         Try
-            ' Unlike the other checks, this preset is False. A throw on the very first comparison
-            ' therefore returns False instead of True.
+            ' Unlike the other checks, this preset is False.
             CheckIDs_FAComponentValue = False
 
             ' This comparison always assigns the result, replacing the preset whenever it
@@ -546,8 +543,8 @@ Partial Public Class frmAddFeedsToMFB
                 End If
             End If
         Catch ex As Exception
-            ' After handling, the function returns the last completed result. This is False only
-            ' if the first comparison threw, or a value had already failed its limit.
+            ' A handled exception returns False.
+            CheckIDs_FAComponentValue = False
             moException.HandleException(ex)
         Finally
 
