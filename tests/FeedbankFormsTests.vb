@@ -78,4 +78,18 @@ Public Class FeedbankFormsTests
         Assert.True(oUserFeeds.GetFeedDetails())
         Return oUserFeeds.NoOfFeedsInUserFeedBank
     End Function
+
+    ' Two feeds in one standard file: the fat and TFA readings of the first must not reach the second.
+    <Fact>
+    Public Sub ImportAnalysis_ReadingsStayWithTheirFeed()
+        Dim sXml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        File.WriteAllText(sXml, "<Standard_XML_Data><Report_Header/><Sample_Data><Lab_Name Value=""Other""/><Sample_No Value=""S1""/><Name Value=""Hay""/><Fat_EE Value=""5""/><TFA Value=""3""><Note Value=""0""/></TFA></Sample_Data>" & _
+            "<Sample_Data><Lab_Name Value=""Other""/><Sample_No Value=""S2""/><Name Value=""Silage""/><CP Value=""21.5""><Note Value=""0""/></CP></Sample_Data></Standard_XML_Data>")
+        Dim oImport As New cImportFeedAnalysis
+        oImport.FileToImport = sXml
+        Assert.True(oImport.LoadAnalysisFile(), oImport.ErrorMessage)
+        Dim Components = Function(iFeed As Integer) Enumerable.Range(0, oImport.NoOfChemicalComponenets(iFeed)).Select(Function(i) oImport.ImportedChemicalComponent(iFeed, i) & "=" & oImport.ImportedChemicalComponentValue(iFeed, i)).ToArray()
+        Assert.Equal({"EE=5", "TFA_EE=60", "TFA_DM=3"}, Components(0))
+        Assert.Equal({"CP=21.5"}, Components(1))
+    End Sub
 End Class
