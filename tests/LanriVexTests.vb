@@ -194,4 +194,31 @@ Public Class LanriVexTests
         Assert.True(oRead.GetComposites(False), oRead.ErrorMessage)
         Assert.Equal(oSaved.IsCompositeLocked(0), oRead.IsCompositeLocked(0))
     End Sub
+
+    ' Issue 40: a feed read back from a user feedbank has its CHO C and protein A rates and its C14:0
+    ' digestibility each from its own column.
+    <Fact>
+    Public Sub UserFeedbank_FeedReadBackWithItsOwnRates()
+        mGlobal.gnFeedbankVersion = 18
+        Dim oMaster As cFeed_Master = SaveFeeds(), oBank As New cFeedbank, iBank As Integer, iFeed As Integer
+        cInit.DefaultUserFeedbankPath = Path.Combine(msDbDir, "SAMPLE Feedbank.jalnenex_feedbank")
+        Exec("UPDATE ProgramSettings SET SettingValue='" & msDir & "' WHERE SettingID=3", "INSERT INTO CompanyDetails (CompanyID, CompanyName) VALUES ('TST', 'Test company')")
+        Assert.True(cCompany.GetCompanyDetails() AndAlso oBank.CreateFeedbank(iBank, "Farm"), oBank.ErrorMessage)
+        Dim oBanks As New DataTable
+        oBanks.Columns.Add("Feedbank")
+        oBanks.Rows.Add("Farm")
+        Dim oUser As New cFeed_UserFeedBank With {.FeedbanksToGetFeeds = oBanks}
+        Assert.True(oUser.AddFeed(iFeed, oMaster.FeedName(0), oMaster.FeedSourceID(0), "M1", cCompany.CompanyId))
+        With oMaster.FeedChemicalComponent(0)
+            .Rates_CHO_A1_kd = 300 : .Rates_CHO_C_kd = 2 : .Rates_PRT_A_kd = 150 : .IDFA_C12_0 = 80 : .IDFA_C14_0 = 70
+        End With
+        oUser.FeedChemicalComponent(iFeed) = oMaster.FeedChemicalComponent(0)
+        oUser.IsFeedEdited(iFeed) = True
+        Assert.True(oUser.SaveFeedDetails(), oUser.ErrorMessage)
+        Dim oRead As New cFeed_UserFeedBank With {.FeedbanksToGetFeeds = oBanks}
+        Assert.True(oRead.GetFeedDetails(), oRead.ErrorMessage)
+        With oRead.FeedChemicalComponent(0)
+            Assert.Equal({2.0F, 150.0F, 70.0F}, {.Rates_CHO_C_kd, .Rates_PRT_A_kd, .IDFA_C14_0})
+        End With
+    End Sub
 End Class
