@@ -28,7 +28,7 @@ Partial Public Class frmClearLog
 
             chkToDate.Enabled = True
             dtpToDate.Value = Today()
-            dtpFromDate.Enabled = False
+            dtpToDate.Enabled = False
 
             ' Preselected so the form passes the "at least one log type" check without further
             ' input.
