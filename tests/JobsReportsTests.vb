@@ -233,4 +233,21 @@ Public Class JobsReportsTests
         Assert.Contains("Corn", File.ReadAllText(msFile))
         oForm.Dispose()
     End Sub
+
+    ' Issue 40, cUserLog: a session logged in at 23:30 on the chosen end date lies in the range and is archived.
+    <Fact>
+    Public Sub UserLog_LateSessionOnEndDateArchived()
+        StartJobs()
+        Assert.True(cInit.UserLog.SaveToLog())
+        Assert.True(cInit.Database.OpenConnection())
+        cInit.Database.ExecuteQuery(PriroZo.CommandType.ExecuteNonQuery, "UPDATE UserLog SET user_login_time = #" & Format(Today.AddDays(-1), "MM/dd/yyyy") & " 23:30:00#")
+        cInit.Database.CloseConnection()
+        Dim oArchive As New TalriLio.frmLogHandling, oLog As New cUserLog
+        oArchive.Show()
+        Field(oArchive, "chkToDate").Checked = True
+        Field(oArchive, "dtpToDate").Value = Today.AddDays(-1)
+        Assert.Equal(2, Answer(Sub() Invoke(oArchive, "btnAccept_Click"), Sub(f) Reply(f, DialogResult.OK)).Count)
+        Assert.True(oLog.GetLogDetails() AndAlso oLog.NoOfLogDetails = 0 AndAlso oLog.GetArchiveLogDetails() AndAlso oLog.NoOfLogDetails = 1)
+        oArchive.Dispose()
+    End Sub
 End Class
