@@ -124,12 +124,7 @@ Public Class JobsSettingsTests
             Assert.Empty(Answered(Sub() Invoke(oForm, "btnAccept_Click")))
             oGrid.CurrentCell = oGrid.Rows(1).Cells(0)
         Next
-        Dim oSecurity As New TalriLio.frmUserSecurity
-        Answered(Sub() oSecurity.Show(), Sub(f)
-                                             Dim oLookup As DataGridView = Field(f, "grdLookup")
-                                             MouseClick(oLookup(Field(f, "miSelect"), oLookup.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) "clerk".Equals(c.Value))).Index))
-                                             CType(Field(f, "btnAccept"), Button).PerformClick()
-                                         End Sub)
+        Dim oSecurity As TalriLio.frmUserSecurity = ShowUserSecurity("clerk")
         ' The access cell clicked twice, which opens its combo, and No Access chosen there.
         oGrid = Field(oSecurity, "grdUserSecurity")
         MouseClick(oGrid(3, 2))
@@ -215,12 +210,7 @@ Public Class JobsSettingsTests
         Next
         oLevels.UserPermissions(20) = 1
         Assert.True(oLevels.SaveUserSecurity(), oLevels.ErrorMsg)
-        Dim oSecurity As New TalriLio.frmUserSecurity
-        Answered(Sub() oSecurity.Show(), Sub(f)
-                                             Dim oLookup As DataGridView = Field(f, "grdLookup")
-                                             MouseClick(oLookup(Field(f, "miSelect"), oLookup.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) "clerk".Equals(c.Value))).Index))
-                                             CType(Field(f, "btnAccept"), Button).PerformClick()
-                                         End Sub)
+        Dim oSecurity As TalriLio.frmUserSecurity = ShowUserSecurity("clerk")
         ' Grid row 20 is menu 21, a sub-menu of User's Feedbank (menu 19, level 4); menu 20 is at No Access.
         Dim oGrid As DataGridView = Field(oSecurity, "grdUserSecurity")
         oGrid.FirstDisplayedScrollingRowIndex = 20
@@ -230,4 +220,15 @@ Public Class JobsSettingsTests
         Assert.Equal("2", CStr(oGrid(4, 20).Value))
         oSecurity.Dispose()
     End Sub
+
+    ' User Security opens with its user lookup, where the user is picked.
+    Private Function ShowUserSecurity(ByVal sUser As String) As TalriLio.frmUserSecurity
+        Dim oSecurity As New TalriLio.frmUserSecurity
+        Answered(Sub() oSecurity.Show(), Sub(f)
+                                             Dim oLookup As DataGridView = Field(f, "grdLookup")
+                                             MouseClick(oLookup(Field(f, "miSelect"), oLookup.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) sUser.Equals(c.Value))).Index))
+                                             CType(Field(f, "btnAccept"), Button).PerformClick()
+                                         End Sub)
+        Return oSecurity
+    End Function
 End Class
