@@ -242,4 +242,19 @@ Public Class JobsFeedsTests
         Assert.Equal(1, oComposites.NoOfCompositesInMasterFeedbank)
         Assert.Equal({"Beta", "Soy"}, {oComposites.CompositeName(0), oComposites.FeedDetails(0).FeedName(0)})
     End Sub
+    ' Job 10: a changed composite's close answered Cancel (by its caption: Mono's No button also carries DialogResult
+    ' Cancel) keeps the form open with its feeds; No then closes it.
+    <Fact>
+    Public Sub Composites_CancelledCloseKeepsChanges()
+        Using oForm As New TalriLio.frmComposites
+            oForm.Show()
+            MakeMix(oForm)
+            SetAmounts(oForm, "500", "500")
+            Assert.Single(Answered(Sub() oForm.Close(), Sub(f) JobSetup.Reply(f, DialogResult.Cancel, Nothing, "Cancel")))
+            Assert.False(oForm.IsDisposed)
+            Assert.Equal("500", CDbl(CType(Field(oForm, "grdFeedDetails"), DataGridView).Rows(0).Cells("FED_FeedAmout").Value).ToString())
+            Assert.Single(Answered(Sub() oForm.Close(), Sub(f) JobSetup.Reply(f, DialogResult.No, Nothing, "No")))
+            Assert.True(oForm.IsDisposed)
+        End Using
+    End Sub
 End Class
