@@ -746,6 +746,7 @@ Public Class cIngredientImportExport
             bReturn = True
             mbIngHdrProcessing = False
             mlIngIndex = 0
+            miNoOfIngredients = 0
 
             mbFirstLog = True
             WriteLog("----------------------------------------------------------", mlIngredientLIneNo)
@@ -1022,16 +1023,15 @@ Public Class cIngredientImportExport
                 bValid = ValidateFile(True, sFileFullPath)
                 If bValid = True Then
                     If muFileFormat = FileFormatType.XF1 Then
-                        ExportXF1(sFileFullPath)
+                        bReturn = ExportXF1(sFileFullPath)
                     ElseIf muFileFormat = FileFormatType.XML Then
-                        ExportXML(sFileFullPath)
+                        bReturn = ExportXML(sFileFullPath)
 
                     End If
                 End If
 
             Else
             End If
-            bReturn = True
         Catch ex As Exception
             bReturn = False
             moException.HandleException(ex)
@@ -1058,9 +1058,10 @@ Public Class cIngredientImportExport
 
     Public Function ExportXML(ByVal sFileFullPath As String) As Boolean
         Dim bReturn As Boolean = False
+        Dim iWriter As Xml.XmlWriter = Nothing
         Try
 
-            Dim iWriter As Xml.XmlWriter = Xml.XmlWriter.Create(sFileFullPath)
+            iWriter = Xml.XmlWriter.Create(sFileFullPath)
             iWriter.WriteStartDocument()
             ' The element nesting matches msConst_Xpath, so an exported file can be imported
             ' again.
@@ -1139,6 +1140,13 @@ Public Class cIngredientImportExport
         Catch ex As Exception
             moException.HandleException(ex)
         Finally
+            If Not iWriter Is Nothing Then
+                Try
+                    iWriter.Close()
+                Catch exClose As Exception
+                    moException.HandleException(exClose)
+                End Try
+            End If
             ExportXML = bReturn
         End Try
 
@@ -1227,7 +1235,7 @@ Public Class cIngredientImportExport
                             ' a header declaring "  5" followed by only 3 IN lines gives 5 > 3,
                             ' and the ingredient is dropped by pulling both counters back one
                             ' slot.
-                            If muIngredients(mlIngIndex - 1).sNoOfNutrients > muIngredients(mlIngIndex - 1).uNutrients.Length Then
+                            If (muIngredients(mlIngIndex - 1).uNutrients Is Nothing AndAlso muIngredients(mlIngIndex - 1).sNoOfNutrients > 0) OrElse (Not muIngredients(mlIngIndex - 1).uNutrients Is Nothing AndAlso muIngredients(mlIngIndex - 1).sNoOfNutrients > muIngredients(mlIngIndex - 1).uNutrients.Length) Then
                                 mlIngIndex -= 1
                                 miNoOfIngredients -= 1
                                 WriteLog(mGlobal.GetLangString("Ingredient Header at ") & mlIngredientLIneNo & mGlobal.GetLangString(" is not imported as No of Nutrients are less then provided NutrientCount "), lLinenumber)

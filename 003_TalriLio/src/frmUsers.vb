@@ -109,13 +109,13 @@ Public Class frmUsers
                 With IsChangedCol
                     .MinimumWidth = 10
                     .HeaderText = "IsChanged"
-                    Me.Visible = False
+                    .Visible = False
                 End With
 
                 With IndexCol
                     .MinimumWidth = 10
                     .HeaderText = "Index"
-                    Me.Visible = False
+                    .Visible = False
                 End With
 
                 ' The order of these calls fixes the column indexes used by the miConst_grdCol
@@ -279,6 +279,9 @@ Public Class frmUsers
                     If bSaveErr Then
                         mbHasChanges = False
                         e.Cancel = False
+                    Else
+                        MsgBox(msErrorMsg, MsgBoxStyle.Critical, gsMessageBox_Title)
+                        e.Cancel = True
                     End If
                 ElseIf eResult = DialogResult.No Then
                     mbHasChanges = False
@@ -371,8 +374,7 @@ Public Class frmUsers
                 grdUsers.EndEdit()
             Else
                 bSuccess = False
-                ' The message is kept for the caller to show. btnAccept_Click shows it, while
-                ' FormClosing does not.
+                ' The message is kept for the caller to show.
                 msErrorMsg = mocUser.ErrorMessage
             End If
 
