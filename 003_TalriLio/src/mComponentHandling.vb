@@ -459,6 +459,7 @@ Friend Module mComponentHandling
             ' loop at 1, so this item is not listed twice.
             If cChemicalComponent.FAT_ChemicalComponents.Count > 0 Then
                 Dim i As Integer = 0
+                lsCurrentUnit = cChemicalComponent.FAT_ChemicalComponents.Item(i).ComponentMetricUnit
                 lnCurrentRow = grdComponents.Rows.Add()
                 With grdComponents.Rows(lnCurrentRow)
                     .Cells(msJALNENEXComponent).Value = cChemicalComponent.FAT_ChemicalComponents.Item(i).ComponentName
@@ -1279,6 +1280,7 @@ Friend Module mComponentHandling
         If e.RowIndex = miBioAvails_TabIndex Then lbSkipTab = False
         If e.RowIndex = miIDigest_TabIndex Then lbSkipTab = False
         If e.RowIndex = miMisc_TabIndex Then lbSkipTab = False
+        If e.RowIndex = miMycotoxin_TabIndex Then lbSkipTab = False
         ' The general-edit header exists only when those rows are built, so its index is compared
         ' only under this flag.
         If mbShowGeneralEditsRows = True Then
@@ -1412,18 +1414,20 @@ Friend Module mComponentHandling
 
     Friend Sub HandleComponentSort(ByVal sender As Object, ByVal e As DataGridViewSortCompareEventArgs)
         Try
-            If e.RowIndex1 = miGenenral_GrpRow And _
-               e.RowIndex1 = miBioAvails_GrpRow And _
-               e.RowIndex1 = miFAT_GrpRow And e.RowIndex1 = miIDS_FA_GrpRow And _
-               e.RowIndex1 = miIDS_PRT_GrpRow And e.RowIndex1 = miMineral_GrpRow And _
-               e.RowIndex1 = miVitamin_GrpRow And e.RowIndex1 = miMisc_GrpRow Then
+            If e.RowIndex1 = miGeneral_TabIndex Or _
+               e.RowIndex1 = miBioAvails_TabIndex Or _
+               e.RowIndex1 = miFAT_TabIndex Or e.RowIndex1 = miIDigest_TabIndex Or _
+               e.RowIndex1 = miAA_TabIndex Or e.RowIndex1 = miMinerals_TabIndex Or _
+               e.RowIndex1 = miVitamines_TabIndex Or e.RowIndex1 = miMisc_TabIndex Or _
+               e.RowIndex1 = miRATES_TabIndex Or e.RowIndex1 = miMycotoxin_TabIndex Then
                 e.Handled = True
             End If
-            If e.RowIndex2 = miGenenral_GrpRow And _
-                e.RowIndex2 = miBioAvails_GrpRow And _
-                e.RowIndex2 = miFAT_GrpRow And e.RowIndex2 = miIDS_FA_GrpRow And _
-                e.RowIndex2 = miIDS_PRT_GrpRow And e.RowIndex2 = miMineral_GrpRow And _
-                e.RowIndex2 = miVitamin_GrpRow And e.RowIndex2 = miMisc_GrpRow Then
+            If e.RowIndex2 = miGeneral_TabIndex Or _
+                e.RowIndex2 = miBioAvails_TabIndex Or _
+                e.RowIndex2 = miFAT_TabIndex Or e.RowIndex2 = miIDigest_TabIndex Or _
+                e.RowIndex2 = miAA_TabIndex Or e.RowIndex2 = miMinerals_TabIndex Or _
+                e.RowIndex2 = miVitamines_TabIndex Or e.RowIndex2 = miMisc_TabIndex Or _
+                e.RowIndex2 = miRATES_TabIndex Or e.RowIndex2 = miMycotoxin_TabIndex Then
                 e.Handled = True
             End If
         Catch ex As Exception
