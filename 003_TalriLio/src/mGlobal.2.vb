@@ -116,6 +116,7 @@ Partial Public Module mGlobal
                 If bAnswer Then
                     bAnswer = False
                     oDatabase = Nothing
+                    bOpened = False
                     sDatabasePath = Application.StartupPath & "\Database\Master Feedbank_StartupData.jalnenex_mfb"
                     If File.Exists(sDatabasePath) Then
 
@@ -152,6 +153,7 @@ Partial Public Module mGlobal
             If bAnswer Then
                 bAnswer = False
                 oDatabase = Nothing
+                bOpened = False
                 ' msUserDatabaseName is appended with no separator, so it must carry its own
                 ' leading backslash.
                 sDatabasePath = Application.StartupPath & msUserDatabaseName
@@ -469,8 +471,9 @@ Partial Public Module mGlobal
                 .KeyPreview = True
                 .ShowDialog()
             End With
-            ' This only clears the caller's reference. The form is not disposed here.
+            ' This disposes the form and clears the caller's reference.
             If bCloseForm Then
+                oFormToSet.Dispose()
                 oFormToSet = Nothing 'clean up
             End If
 
