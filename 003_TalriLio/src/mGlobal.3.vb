@@ -544,11 +544,11 @@ Partial Public Module mGlobal
                 MsgBox(GetLangString(759), MsgBoxStyle.Critical, gsMessageBox_Title)
             End If
             bResultVal = True
-            oStreamReader.Close()
 
         Catch ex As Exception
             moException.HandleException(ex)
         Finally
+            If Not oStreamReader Is Nothing Then oStreamReader.Close()
             ReadDatFile = bResultVal
         End Try
 
@@ -595,6 +595,7 @@ Partial Public Module mGlobal
         Dim bDHA_Updated As String = ""
         Dim bEPA_Updated As String = ""
         Dim bUpdated As Boolean = False
+        Dim bConnOpen As Boolean = False
 
         Dim oDataTable As DataTable = Nothing
         Dim oDataRows() As DataRow
@@ -606,6 +607,7 @@ Partial Public Module mGlobal
         Try
             oDatabase = cInit.Database
             If oDatabase.OpenConnection() Then
+                bConnOpen = True
 
                 sQuery = "SELECT DBValue FROM DBInfo WHERE DBKey =" & moGlobalGen.QuotedString("2DHA Updated", False)
                 ' Prefixing "" turns a missing result into an empty string, so the Trim below
@@ -708,7 +710,6 @@ Partial Public Module mGlobal
                         End If
                     End If
 
-                    oDatabase.CloseConnection()
                 Else
                     bUpdated = True
                 End If
@@ -716,11 +717,12 @@ Partial Public Module mGlobal
                 bUpdated = False
                 sErrorMsg = oDatabase.ErrorMsg
             End If
-            oDatabase = Nothing
         Catch ex As Exception
             bUpdated = False
             moException.HandleException(ex)
         Finally
+            If bConnOpen Then oDatabase.CloseConnection()
+            oDatabase = Nothing
             UpdateDHAAndEPAValuesToPerTFA = bUpdated
         End Try
     End Function
