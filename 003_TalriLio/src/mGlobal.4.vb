@@ -52,6 +52,8 @@ Partial Public Module mGlobal
                                 If Not oDatabase.TrustedConnection Then
                                     sConnection &= "User ID=" & oDatabase.SQLLoginId & ";"
                                     sConnection &= "Password=" & oDatabase.SQLPassword & ";"
+                                Else
+                                    sConnection &= "Integrated Security=SSPI;"
                                 End If
                             Else
                                 sConnection &= "Data Source=" & oDatabase.DatabaseServer & ";"
@@ -69,6 +71,9 @@ Partial Public Module mGlobal
                             oAccess.Open(sConnection)
                         Catch ex As Exception
                             moException.HandleException(ex)
+                            sErrorMsg = ex.Message
+                            oDatabase.CloseConnection()
+                            Return False
                         End Try
                         oCatalog.ActiveConnection = oAccess
                         For Each oTable In oCatalog.Tables
@@ -152,11 +157,13 @@ Partial Public Module mGlobal
                         oNewDatabase = Nothing
                     Else
                         bReturnValue = True
+                        oDatabase.CloseConnection()
                     End If
                 Else
                     ' Non-SQL Server databases report success without a marker, so this check
                     ' repeats on every call.
                     bReturnValue = True
+                    oDatabase.CloseConnection()
                 End If
             Else
                 bReturnValue = False
@@ -206,6 +213,8 @@ Partial Public Module mGlobal
                                 If Not oDatabase.TrustedConnection Then
                                     sConnection &= "User ID=" & oDatabase.SQLLoginId & ";"
                                     sConnection &= "Password=" & oDatabase.SQLPassword & ";"
+                                Else
+                                    sConnection &= "Integrated Security=SSPI;"
                                 End If
                             Else
                                 sConnection &= "Data Source=" & oDatabase.DatabaseServer & ";"
@@ -243,15 +252,15 @@ Partial Public Module mGlobal
                                             If oColumn.Type = ADOX.DataTypeEnum.adVarChar Or _
                                                oColumn.Type = ADOX.DataTypeEnum.adWChar Or _
                                                oColumn.Type = ADOX.DataTypeEnum.adVarWChar Then        'IsString Column...
-                                                ' Only columns whose Attributes equal adColNullable
-                                                ' exactly are changed; a column carrying any further
-                                                ' attribute flag is left as it is.
-                                                If oColumn.Attributes = ADOX.ColumnAttributesEnum.adColNullable Then 'IsNullable, so update Records to blank and remove Null attribute
+                                                ' Only columns whose Attributes include adColNullable
+                                                ' are changed; any further attribute flag does not
+                                                ' matter.
+                                                If (oColumn.Attributes And ADOX.ColumnAttributesEnum.adColNullable) = ADOX.ColumnAttributesEnum.adColNullable Then 'IsNullable, so update Records to blank and remove Null attribute
                                                     ' SQL Server refuses NOT NULL while any row still
                                                     ' holds NULL, so the blanks are written first; if
                                                     ' the UPDATE throws, the Catch skips the ALTER for
                                                     ' this column only.
-                                                    sSQL = "UPDATE " & oTable.Name & " SET " & oColumn.Name & " = '' WHERE " & oColumn.Name & " IS NULL"
+                                                    sSQL = "UPDATE [" & oTable.Name & "] SET [" & oColumn.Name & "] = '' WHERE [" & oColumn.Name & "] IS NULL"
                                                     oAccess.Execute(sSQL)
                                                     sSQL = "ALTER TABLE [" & oTable.Name & "] ALTER COLUMN [" & oColumn.Name & "] " & sColumnType & " NOT NULL"
                                                     oAccess.Execute(sSQL)
@@ -302,11 +311,13 @@ Partial Public Module mGlobal
                         oNewDatabase = Nothing
                     Else
                         bReturnValue = True
+                        oDatabase.CloseConnection()
                     End If
                 Else
                     ' Non-SQL Server databases report success without a marker, so this check
                     ' repeats on every call.
                     bReturnValue = True
+                    oDatabase.CloseConnection()
                 End If
             Else
                 bReturnValue = False
@@ -410,6 +421,7 @@ Partial Public Module mGlobal
                 Else
                     ' Already done; reported as success without touching Feeds_Data_2.
                     bReturnValue = True
+                    oDatabase.CloseConnection()
                 End If
             Else
                 bReturnValue = False
@@ -502,6 +514,7 @@ Partial Public Module mGlobal
                 Else
                     ' Already done; reported as success without touching either table.
                     bReturnValue = True
+                    oDatabase.CloseConnection()
                 End If
             Else
                 bReturnValue = False
