@@ -260,11 +260,11 @@ Partial Public Module mGlobal
 
                         End If
                     End If
-                    oDatabase.CloseConnection()
                 Else
                     'Product types are already updated.
                     bSuccess = True
                 End If
+                oDatabase.CloseConnection()
 
             Else
                 bSuccess = False
@@ -352,11 +352,11 @@ Partial Public Module mGlobal
 
                         End If
                     End If
-                    oDatabase.CloseConnection()
                 Else
                     'Product types are already updated.
                     bSuccess = True
                 End If
+                oDatabase.CloseConnection()
 
             Else
                 bSuccess = False
