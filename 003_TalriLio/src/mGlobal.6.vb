@@ -105,11 +105,12 @@ Partial Public Module mGlobal
                         End If
                     End If
 
-                    ' The connection is closed only on the path that applied the step.
+                    ' The connection is closed here on the path that applied the step.
                     odbInfo.CloseConnection()
                 Else
                     ' The flag is already set, so nothing is changed and the step reports success.
                     bReturnCode = True
+                    odbInfo.CloseConnection()
                 End If
             Else
                 bReturnCode = False
@@ -120,6 +121,7 @@ Partial Public Module mGlobal
 
         Catch ex As Exception
             bReturnCode = False
+            If odbInfo IsNot Nothing Then odbInfo.CloseConnection()
             moException.HandleException(ex)
         Finally
             ' The return value is assigned in Finally, so an exception still yields False.
@@ -225,6 +227,7 @@ Partial Public Module mGlobal
                     odbInfo.CloseConnection()
                 Else
                     bReturnCode = True
+                    odbInfo.CloseConnection()
                 End If
             Else
                 bReturnCode = False
@@ -317,6 +320,7 @@ Partial Public Module mGlobal
                     odbInfo.CloseConnection()
                 Else
                     bReturnCode = True
+                    odbInfo.CloseConnection()
                 End If
             Else
                 bReturnCode = False
@@ -421,6 +425,7 @@ Partial Public Module mGlobal
                     odbInfo.CloseConnection()
                 Else
                     bReturnCode = True
+                    odbInfo.CloseConnection()
                 End If
             Else
                 bReturnCode = False
@@ -645,6 +650,7 @@ Partial Public Module mGlobal
                     odbInfo.CloseConnection()
                 Else
                     bReturnCode = True
+                    odbInfo.CloseConnection()
                 End If
             Else
                 bReturnCode = False
