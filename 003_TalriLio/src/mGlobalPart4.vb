@@ -120,6 +120,7 @@ Partial Public Module mGlobal
                     ' The flag is already set, so this counts as success and leaves the data
                     ' untouched.
                     bRetValue = True
+                    Database.CloseConnection()
                 End If
             Else
                 bRetValue = False
@@ -129,6 +130,7 @@ Partial Public Module mGlobal
         Catch ex As Exception
             bRetValue = False
             moException.HandleException(ex)
+            cInit.Database.CloseConnection()
         Finally
             ' Assigned in Finally, so any exception returns False. On that path sErrorMsg is left
             ' unchanged and the exception goes to moException instead.
@@ -213,6 +215,7 @@ Partial Public Module mGlobal
                     Database.CloseConnection()
                 Else
                     bRetValue = True
+                    Database.CloseConnection()
                 End If
             Else
                 bRetValue = False
@@ -222,6 +225,7 @@ Partial Public Module mGlobal
         Catch ex As Exception
             bRetValue = False
             moException.HandleException(ex)
+            cInit.Database.CloseConnection()
         Finally
             UpdateDefaultValuesToNewNutrient = bRetValue
         End Try
@@ -315,6 +319,7 @@ Partial Public Module mGlobal
                     Database.CloseConnection()
                 Else
                     bRetValue = True
+                    Database.CloseConnection()
                 End If
             Else
                 bRetValue = False
@@ -324,6 +329,7 @@ Partial Public Module mGlobal
         Catch ex As Exception
             bRetValue = False
             moException.HandleException(ex)
+            cInit.Database.CloseConnection()
         Finally
             UpdateOtherLipidValues = bRetValue
         End Try
@@ -400,6 +406,7 @@ Partial Public Module mGlobal
                     Database.CloseConnection()
                 Else
                     bRetValue = True
+                    Database.CloseConnection()
                 End If
             Else
                 bRetValue = False
@@ -409,6 +416,7 @@ Partial Public Module mGlobal
         Catch ex As Exception
             bRetValue = False
             moException.HandleException(ex)
+            cInit.Database.CloseConnection()
         Finally
             UpdateDisplayFormulaInCompositeFeedsData = bRetValue
         End Try
@@ -507,9 +515,11 @@ Partial Public Module mGlobal
                         database1 = Nothing
                     Else
                         bRetValue = True
+                        Database.CloseConnection()
                     End If
                 Else
                     bRetValue = True
+                    Database.CloseConnection()
                 End If
             Else
                 bRetValue = False
