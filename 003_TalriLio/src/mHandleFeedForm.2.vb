@@ -119,7 +119,7 @@ Partial Module mHandleFeedForm
             ' The date pattern is read from the current culture when the columns are built. A
             ' culture change only takes effect after the grid is rebuilt.
             oTextBoxColumn.DefaultCellStyle.Format = CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
-            oTextBoxColumn.ValueType = Type.GetType("System.Datetime")
+            oTextBoxColumn.ValueType = Type.GetType("System.DateTime")
             oTextBoxColumn.Tag = GetLangString(100)
             dgvFeeds.Columns.Add(oTextBoxColumn)
             oTextBoxColumn = Nothing
@@ -130,7 +130,7 @@ Partial Module mHandleFeedForm
             oTextBoxColumn.ReadOnly = True
             oTextBoxColumn.HeaderText = GetLangString(713)
             oTextBoxColumn.DefaultCellStyle.Format = CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern
-            oTextBoxColumn.ValueType = Type.GetType("System.Datetime")
+            oTextBoxColumn.ValueType = Type.GetType("System.DateTime")
             oTextBoxColumn.Tag = GetLangString(100)
             dgvFeeds.Columns.Add(oTextBoxColumn)
             oTextBoxColumn = Nothing
@@ -540,7 +540,7 @@ Partial Module mHandleFeedForm
 
             bRet = True
         Catch ex As Exception
-            bRet = True
+            bRet = False
             moException.HandleException(ex)
         Finally
             AddColumnsForGeneralGroup = bRet
