@@ -400,7 +400,7 @@ Partial Module mHandleFeedForm
 
             bResults = True
         Catch ex As Exception
-            bResults = True
+            bResults = False
             moException.HandleException(ex)
         Finally
             AddColumnsForIDs_FAs_Group = bResults
@@ -444,7 +444,7 @@ Partial Module mHandleFeedForm
 
             bResults = True
         Catch ex As Exception
-            bResults = True
+            bResults = False
             moException.HandleException(ex)
         Finally
             AddColumnsForAdditivesGroup = bResults
@@ -485,7 +485,7 @@ Partial Module mHandleFeedForm
             muGroupPageDetails.Add(uTabPageDetails)
             bResults = True
         Catch ex As Exception
-            bResults = True
+            bResults = False
             moException.HandleException(ex)
         Finally
             AddColumnsForBioAvailsGroup = bResults
@@ -550,7 +550,7 @@ Partial Module mHandleFeedForm
 
             bResults = True
         Catch ex As Exception
-            bResults = True
+            bResults = False
             moException.HandleException(ex)
         Finally
             AddColumnsForOptimizeGroup = bResults
@@ -593,7 +593,7 @@ Partial Module mHandleFeedForm
 
             bResults = True
         Catch ex As Exception
-            bResults = True
+            bResults = False
             moException.HandleException(ex)
         Finally
             AddColumnsForMycotoxinGroup = bResults
