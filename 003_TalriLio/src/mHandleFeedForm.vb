@@ -190,7 +190,7 @@ Partial Module mHandleFeedForm
     ''' <summary>
     ''' Populate feed types check list.
     ''' </summary>
-    Friend Function FillFeedTypes(ByRef oCheckList As CheckedListBox, Optional ByVal oFeedtypesData As DataTable = Nothing) As Boolean
+    Friend Function FillFeedTypes(ByRef oCheckList As CheckedListBox, Optional ByRef oFeedtypesData As DataTable = Nothing) As Boolean
         ' Returns True only when the library call succeeds and it reports at least one feed type.
         Dim oFeedType As LanriVex.cFeedTypes = Nothing
 
@@ -353,7 +353,7 @@ Partial Module mHandleFeedForm
             End If
 
         Catch Ex As Exception
-            bRet = True
+            bRet = False
             moException.HandleException(Ex)
         Finally
             FillMills = bRet
@@ -401,7 +401,7 @@ Partial Module mHandleFeedForm
             End If
 
         Catch Ex As Exception
-            bRet = True
+            bRet = False
             moException.HandleException(Ex)
         Finally
             FillFeedPassword = bRet
