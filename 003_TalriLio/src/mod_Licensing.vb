@@ -554,12 +554,16 @@ Module mod_Licensing
             Dim _Request As Net.HttpWebRequest = CType(Net.WebRequest.Create(URL), Net.HttpWebRequest)
             _Request.Timeout = 3000
 
-            Dim _Response As Net.HttpWebResponse = CType(_Request.GetResponse, Net.HttpWebResponse)
-            If _Request.HaveResponse Then
-                If _Response.StatusCode = Net.HttpStatusCode.OK Then
-                    _retImage = Image.FromStream(_Response.GetResponseStream)
+            Using _Response As Net.HttpWebResponse = CType(_Request.GetResponse, Net.HttpWebResponse)
+                If _Request.HaveResponse Then
+                    If _Response.StatusCode = Net.HttpStatusCode.OK Then
+                        Dim _ImageStream As New System.IO.MemoryStream()
+                        _Response.GetResponseStream.CopyTo(_ImageStream)
+                        _ImageStream.Position = 0
+                        _retImage = Image.FromStream(_ImageStream)
+                    End If
                 End If
-            End If
+            End Using
         Catch ex As Net.WebException
             MsgBox("A web exception has occured [" & URL & "]." & vbNewLine &
                     " System returned: " & ex.Message, MsgBoxStyle.Exclamation, "Error!")
@@ -571,6 +575,9 @@ Module mod_Licensing
                     "  System returned: " & ex.Message, MsgBoxStyle.Exclamation, "Error!")
         Catch ex As System.IO.EndOfStreamException
             MsgBox("An IO stream exception has occured. System returned: " & ex.Message, MsgBoxStyle.Exclamation, "Error!")
+        Catch ex As ArgumentException
+            MsgBox("The content returned is not a valid image [" & URL & "]." & vbNewLine &
+                    "  System returned: " & ex.Message, MsgBoxStyle.Exclamation, "Error!")
         End Try
 
         Return _retImage
