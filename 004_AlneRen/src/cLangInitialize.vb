@@ -113,7 +113,7 @@ Friend Class cLangInitialize
     ' '************************************************************************
     Public Shared Function LoadLanguage() As Boolean
 
-        ' When the file fails to load, this returns False and LanguageLoaded stays unchanged;
+        ' When the file fails to load, this returns False and LanguageLoaded becomes False;
         ' nothing is thrown. By default the path is the LanguageFile folder under the startup path
         ' and the language is ENG.
         If msLanguageFilePath = "" Then
@@ -145,6 +145,8 @@ Friend Class cLangInitialize
                 mnFontCharSet = mobjLang.FontCharSet
                 LoadLanguage = True
                 moLangLoaded = True
+            Else
+                moLangLoaded = False
             End If
         End If
     End Function
