@@ -71,8 +71,8 @@ Friend Class cLangInitialize
     End Property
     ''' <summary>
     ''' Builds a new ClsLangMaint on every call. An empty path defaults to the startup folder's
-    ''' LanguageFile and an empty id defaults to ENG. The fonts and the loaded flag change only when
-    ''' the file loads.
+    ''' LanguageFile and an empty id defaults to ENG. The fonts change only when the file loads; a
+    ''' failed load clears the loaded flag.
     ''' </summary>
     Public Shared Function LoadLanguage() As Boolean
         Dim bSucceeded As Boolean
@@ -98,6 +98,8 @@ Friend Class cLangInitialize
 
             bSucceeded = True
             moLangLoaded = True
+        Else
+            moLangLoaded = False
         End If
 
         Return bSucceeded
