@@ -144,6 +144,7 @@ Public Class cModifyDatabase
 
     ' the version contained in the database,  or 0 if DB doesn't support versionning
     Private mnCurrentVersion As Single = 0
+    Private msCurrentVersion As String = ""
 
     Public WriteOnly Property ModifyDBForSystem() As LoginForSystem
         Set(ByVal Value As LoginForSystem)
@@ -413,6 +414,7 @@ Public Class cModifyDatabase
             End Select
 
             oForm.ShowDialog()
+            oForm.Dispose()
             oForm = Nothing
         Catch ex As Exception
             moException.HandleException(ex)
@@ -987,8 +989,8 @@ Public Class cModifyDatabase
                             End If
                         End If
 
-                        'If the line starts with 'V' or 'v', check if it contains 'DBNAME' 
-                        If String.Compare(UCase(Left(Trim(sTextLine), 1)), UCase("V")) = 0 Then
+                        'If the line starts with 'V' or 'v', or with 'DBNAME', process it 
+                        If String.Compare(UCase(Left(Trim(sTextLine), 1)), UCase("V")) = 0 Or Left(sTextLine, 6) = "DBNAME" Then
                             If Left(sTextLine, 6) = "DBNAME" Then
 
                                 iEqualPos = InStr(sTextLine, "=")
@@ -1006,7 +1008,7 @@ Public Class cModifyDatabase
                                 ' If present database version is lower than that of File version,
                                 ' processes the file.
 
-                                If moGlobalGen.CSng1(msLineVersion) > mnCurrentVersion Then
+                                If ValidateVersionNumbers(Mid(mArrLine(miConst_LineVersion), 2), msCurrentVersion) Then
 
                                     ' The DBINFO table is checked once per run, just before the
                                     ' first line that is newer than the stored version.
@@ -1351,6 +1353,7 @@ Public Class cModifyDatabase
         Dim sTempString As String = ""
         msLogMsg = ""
         Dim bPrintLog As Boolean = False
+        Dim sPrevTableName As String = ""
 
         Try
             bStatus = False
@@ -1375,6 +1378,7 @@ Public Class cModifyDatabase
                         DBModifyNet.mGlobal.WriteToLog(mihFile, vbNewLine & vbTab & msLogMsg & vbNewLine)
                     End If
                 End If
+                sPrevTableName = msTableName1
                 msTableName1 = .sTbName
                 If CheckVersionDate() Then
                     bStatus = True
@@ -1554,7 +1558,7 @@ Public Class cModifyDatabase
 
                         ' A relation heading is written when either table differs from the
                         ' previous relation line.
-                        If Trim(msTableName1) <> Trim(mStruDbDetails.sTbName) Or Trim(msTableName2) <> Trim(mStruDbAR.sPrimaryTbNm) Then
+                        If Trim(sPrevTableName) <> Trim(mStruDbDetails.sTbName) Or Trim(msTableName2) <> Trim(mStruDbAR.sPrimaryTbNm) Then
 
                             msLogMsg = mGlobal.GetLangString(47) & " " & mStruDbDetails.sTbName & mGlobal.GetLangString(48) & " " & mStruDbAR.sPrimaryTbNm
                             DBModifyNet.mGlobal.WriteToLog(mihFile, vbNewLine & vbTab & msLogMsg & vbNewLine)
@@ -1804,8 +1808,9 @@ Public Class cModifyDatabase
 
                 Case EnumDatabaseActions.AddField, EnumDatabaseActions.ModifyField 'AF=Addnew Field and MF=Modify Field
 
-                    ' iFldType is 0 when the type name was missing or unknown.
-                    If mStruDbAF.sFldName = "" Or mStruDbAF.iFldType = 0 Then
+                    ' iFldType is 0 when the type name was missing or unknown, and also for
+                    ' BigInt on SQL Server, which is accepted.
+                    If mStruDbAF.sFldName = "" Or (mStruDbAF.iFldType = 0 And Not (muDatabaseType = EnumDatabaseType.SqlServer AndAlso UBound(mArrLine) >= 5 AndAlso UCase(mArrLine(5)) = UCase("BigInt"))) Then
                         bFlag = False
                     Else
 
@@ -2029,6 +2034,7 @@ Public Class cModifyDatabase
                 sVersion = .ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, sSql)
                 ' remember the version to continue modification with the same version
                 sTempVersion = sVersion
+                msCurrentVersion = sVersion & ""
                 cGlobalGen.ReplaceDecimalSymbol(sTempVersion)
                 mnCurrentVersion = moGlobalGen.CSng1(sTempVersion & "")
 
