@@ -303,6 +303,7 @@ Public Class frmModifyDatabase
                 FileOpen(lFileNum, sTmp, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
                 ' Only the first line of the file is read.
                 sInternalVersion = Space(lSPACE8) & LineInput(lFileNum)
+                FileClose(lFileNum)
             End If
 
         Catch ex As Exception
