@@ -97,7 +97,7 @@ Partial Public Class C_ExpressionSolving
             For nIndex = 0 To nConditionArrayLength
 
               ' Keeps nIndex + 2 inside the array.
-              If nConditionArrayLength - nIndex > 2 Then
+              If nConditionArrayLength - nIndex >= 2 Then
                 If uaExpParsingTmp(nIndex).sElementType = "(" _
                     And uaExpParsingTmp(nIndex + 1).sElementType = "N" _
                     And uaExpParsingTmp(nIndex + 2).sElementType = ")" Then
@@ -123,8 +123,9 @@ Partial Public Class C_ExpressionSolving
           nParenthesesCount = 0
           sDebugMsg = ""
 
-          ' Finds the window to reduce. A "(", relational or logical token seen before any math
-          ' operator restarts the window. The first such token after a math operator closes it.
+          ' Finds the window to reduce. A "(" always restarts the window, so a parenthesized
+          ' operand is reduced first; a relational or logical token seen before any math operator
+          ' restarts it too. The first such token after a math operator closes it.
           For nIndex = 0 To nConditionArrayLength
 
             Select Case uaExpParsingTmp(nIndex).sElementType
@@ -148,9 +149,14 @@ Partial Public Class C_ExpressionSolving
                   nMathOperatorsCount = 0
                   ReDim uaterms(nMathOperatorsCount)
                 ElseIf bMathOperateurFound = True Then
+                  ' The parenthesized sub-expression is reduced first, so the window restarts on it.
+                  bMathOperateurFound = False
+                  sDebugMsg = "("
+                  nParenthesesCount = nParenthesesCount + 1
+                  nFirstMathOperatorIndex = nIndex
                   bOpeningParenthesisFound = True
-                  nLastMathOperatorIndex = nIndex - 1
-                  Exit For
+                  nMathOperatorsCount = 0
+                  ReDim uaterms(nMathOperatorsCount)
                 Else
                   sDebugMsg = "("
                   nParenthesesCount = nParenthesesCount + 1
@@ -179,7 +185,9 @@ Partial Public Class C_ExpressionSolving
 
                 Else
 
-                  If bExpressionFound = False Then
+                  ' A window opened on "(" that holds a lone term, as "( 5 )" in "2 * ( 5 )", closes
+                  ' here and is reduced like a lone number in parentheses.
+                  If bExpressionFound = False And nParenthesesCount = 0 Then
                     sDebugMsg = ""
                     nParenthesesCount = 0
                     nFirstMathOperatorIndex = nIndex + 1
@@ -187,6 +195,7 @@ Partial Public Class C_ExpressionSolving
                     nMathOperatorsCount = 0
                     ReDim uaterms(nMathOperatorsCount)
                   Else
+                    bExpressionFound = True
                     bOpeningParenthesisFound = True
 
                     If nParenthesesCount > 0 Then
@@ -541,7 +550,7 @@ Partial Public Class C_ExpressionSolving
             ElseIf (nIndex < nFirstMathOperatorIndex _
               Or nIndex > nLastMathOperatorIndex) _
               And (bOpeningParenthesisFound _
-              And bMathOperateurFound) Then
+              And (bMathOperateurFound Or bExpressionFound)) Then
               'RECOPY OF THE OTHER ELEMENTS
               uaReducedCondition(nArrayCpt) = uaExpParsingTmp(nIndex)
 
