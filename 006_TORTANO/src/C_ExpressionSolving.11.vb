@@ -713,6 +713,8 @@ Partial Public Class C_ExpressionSolving
 									Select Case muaLogicalOperators(iElementIndexForStringEvaluation).sOperator
 
 										Case "NOT"
+											' The result takes the NOT slot, so the element before it is kept.
+											iPrecedingElementIndex = iSearchIndex
 											iLogicalPriority = 1
 											If asCurrentExpression(iFollowingElementIndex).sElementType = ms_LOGICALOPERATOR Then
 												If muaLogicalOperators(asCurrentExpression(iFollowingElementIndex).iElementIndex).sOperator = "NOT" Then
