@@ -341,10 +341,10 @@ Partial Public Class C_ExpressionSolving
                                 lbIsFunctionAtStartOfString = IsFunctionAtStartOfString((sTempExpression), lbFunctionExists, lsFunctionName)
 
                                 If lbIsFunctionAtStartOfString Then
-                                    ' The text starts like a function call, but the name is not a
-                                    ' known function.
+                                    ' The text starts with a known function (MIN, MAX or ROUND) whose
+                                    ' brackets never close; the message names that function.
                                     If Not lbFunctionExists Then
-                                        sErrorText = ExpSolGlobal.GetLangString(37) + "MIN( " + ExpSolGlobal.GetLangString(38)
+                                        sErrorText = ExpSolGlobal.GetLangString(37) + Left$(sTempExpression, InStr(sTempExpression, "(")) + " " + ExpSolGlobal.GetLangString(38)
                                         WriteErrorToLogFile(sErrorText, True)
                                         Exit Function
                                     End If
@@ -643,7 +643,7 @@ Partial Public Class C_ExpressionSolving
 
                                 If lbIsFunctionAtStartOfString Then
                                     If Not lbFunctionExists Then
-                                        sErrorText = ExpSolGlobal.GetLangString(37) + "MIN( " + ExpSolGlobal.GetLangString(38)
+                                        sErrorText = ExpSolGlobal.GetLangString(37) + Left$(sTempExpression, InStr(sTempExpression, "(")) + " " + ExpSolGlobal.GetLangString(38)
                                         WriteErrorToLogFile(sErrorText, True)
                                         Exit Function
                                     End If
