@@ -292,10 +292,15 @@ Partial Public Class C_ExpressionSolving
                         End Select
                         Select Case lsTokenTypeNext
                             Case TOKEN_SPACE
-                                ' Unlike the number branch, NOT is accepted after a variable and a
+                                ' As in the number branch, NOT is rejected after a variable and a
                                 ' space.
                                 Select Case lsTokenTypeAfterNext
                                     Case ms_LOGICALOPERATOR
+                                        If (lsTokenAfterNext = "NOT") Then
+                                            lsStatus = lsToken & " " & GetLangString(69)
+                                            WriteErrorToLogFile(lsStatus, True)
+                                            Return False
+                                        End If
                                     Case ms_MATHOPERATOR, ")", "", ms_RELATIONOPERATOR
                                     Case Else
                                         lsStatus = lsToken & " " & GetLangString(69)
@@ -326,6 +331,11 @@ Partial Public Class C_ExpressionSolving
                             Case TOKEN_SPACE
                                 Select Case lsTokenTypeAfterNext
                                     Case ms_LOGICALOPERATOR
+                                        If (lsTokenAfterNext = "NOT") Then
+                                            lsStatus = lsToken & " " & GetLangString(69)
+                                            WriteErrorToLogFile(lsStatus, True)
+                                            Return False
+                                        End If
                                     Case ms_MATHOPERATOR, ")", "", ms_RELATIONOPERATOR
                                     Case Else
                                         lsStatus = lsToken & " " & GetLangString(69)
