@@ -413,6 +413,7 @@ Partial Public Class C_ExpressionSolving
 
                 sArgument2 = muaConTokenFunctions(Toki).sArgument2
 
+                ExpIndex = 0
                 AddNewExpression(sArgument2, ExpIndex)
                 If miStartExpIndexOfCondition = -1 Then miStartExpIndexOfCondition = ExpIndex
                 If ExpIndex > miEndExpIndexOfCondition Then miEndExpIndexOfCondition = ExpIndex
