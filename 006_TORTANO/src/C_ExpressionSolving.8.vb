@@ -264,6 +264,7 @@ Partial Public Class C_ExpressionSolving
                 End If
                 iCounter += 1
             Loop
+            If bErrorOccured Then mbErrorOccured = True
             RaiseEvent ShowProcessingStatus("")
         Catch e As Exception
             With moException
