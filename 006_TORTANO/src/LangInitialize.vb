@@ -145,8 +145,8 @@ Friend Class cLangInitialize
     End Property
 
     ''' <summary>
-    ''' Returns True only when the file loaded. Otherwise it returns False and leaves moLangLoaded
-    ''' as it was. Each call creates a new ClsLangMaint.
+    ''' Returns True only when the file loaded. Otherwise it returns False and clears
+    ''' moLangLoaded. Each call creates a new ClsLangMaint.
     ''' </summary>
     Public Shared Function LoadLanguage() As Boolean
         Dim bLoaded As Boolean
@@ -183,6 +183,8 @@ Friend Class cLangInitialize
 
                 LoadLanguage = True
                 moLangLoaded = True
+            Else
+                moLangLoaded = False
             End If
         End If
 
