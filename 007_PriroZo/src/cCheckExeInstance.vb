@@ -190,11 +190,11 @@ Imports System.Management
                     ReDim aArgs(1)
 
                     ' GetOwner fills aArgs(0) with the user and aArgs(1) with the domain. The
-                    ' domain is not compared. If no owner is returned, aArgs(0) stays Nothing,
-                    ' ToString throws and the result stays NotRunning.
+                    ' domain is not compared. If no owner is returned, aArgs(0) stays Nothing
+                    ' and that process is not counted.
                     moOneObj.InvokeMethod("GetOwner", aArgs)
 
-                    If (aArgs(0).ToString() = muUserOfCurrentProc) Then
+                    If (aArgs(0) IsNot Nothing AndAlso aArgs(0).ToString() = muUserOfCurrentProc) Then
 
                         iProcCount = iProcCount + 1
 
@@ -206,6 +206,8 @@ Imports System.Management
                         bOkToCont = False
 
                     End If
+
+                    moOneObj.Dispose()
 
                 Next
 
@@ -222,6 +224,11 @@ Imports System.Management
 
             moException.HandleException(ex)
 
+        Finally
+
+            If moOneObj IsNot Nothing Then moOneObj.Dispose()
+            If oProcNameFound IsNot Nothing Then oProcNameFound.Dispose()
+            If oProcQ IsNot Nothing Then oProcQ.Dispose()
 
         End Try
 
