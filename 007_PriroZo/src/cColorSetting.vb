@@ -854,6 +854,7 @@ Public Class cColorSetting
             End If
 
             frm.ShowDialog()
+            frm.Dispose()
             frm = Nothing
         Catch ex As Exception
             moException.HandleException(ex)
@@ -909,7 +910,7 @@ Public Class cColorSetting
 
     ''' <summary>
     ''' Paints the even colour on chosen rows instead of using AlternatingRowsDefaultCellStyle. An
-    ''' iColorRow of zero makes Mod throw. Any exception, including a row index past the end, stops
+    ''' iColorRow of zero makes Mod throw. Any exception stops
     ''' the loop and goes to HandleException, leaving later rows unchanged.
     ''' </summary>
     Public Sub ApplyColorSetting_ForGrid(ByVal grd As DataGridView, ByVal iColorRow As Integer)
@@ -927,21 +928,19 @@ Public Class cColorSetting
                     .DefaultCellStyle.SelectionBackColor = moBackColor
                     .DefaultCellStyle.SelectionForeColor = moForeColor
 
-                    ' Together with the extra increment at the end of the body, this visits every
-                    ' second index: 0, 2, 4 and so on.
-                    For liRowIndex = 0 To .Rows.Count
+                    ' This visits every index: 0, 1, 2 and so on.
+                    For liRowIndex = 0 To .Rows.Count - 1
                         For liCol = 0 To .Columns.Count - 1
                             ' With iColorRow = 2, indexes 0, 2, 4 pass the test and rows 1, 3, 5
-                            ' get the even colour. With iColorRow = 3, only indexes 0, 6, 12 pass,
-                            ' so rows 2, 8, 14 are painted.
-                            If (liRowIndex Mod iColorRow) = 0 Then
+                            ' get the even colour. With iColorRow = 3, indexes 0, 3, 6 pass,
+                            ' so rows 2, 5, 8 are painted.
+                            If (liRowIndex Mod iColorRow) = 0 AndAlso liRowIndex + (iColorRow - 1) < .Rows.Count Then
                                 .Rows(liRowIndex + (iColorRow - 1)).DefaultCellStyle.BackColor = moEvenColor
                             Else
                             End If
                             .Columns(liCol).HeaderCell.Style.BackColor = moUnSortColumnHeaderColor
                         Next
                         liCount = liCount + 1
-                        liRowIndex = liRowIndex + 1
                     Next
                 End With
             End If
