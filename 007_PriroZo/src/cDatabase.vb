@@ -769,6 +769,8 @@ Public Class cDatabase
         ' The flag is reset even when no connection existed, so the next OpenConnection builds a
         ' new connection object.
         mbConnectionOpen = False
+        ' Closing the connection ends any pending transaction, so it is no longer pending.
+        mbBeginTrans = False
 
     End Sub
 
@@ -814,9 +816,11 @@ Public Class cDatabase
                     End If
 
                     If ValidateReqProperties = True Then
-                        ' Jet 4.0 is used only when no provider was supplied, so a caller-supplied
-                        ' ProviderString takes precedence.
-                        If msProvider = "" Then
+                        ' Jet 4.0 is used when no provider was supplied or when the provider left
+                        ' over is the SQL Server or Oracle one, so any other ProviderString takes
+                        ' precedence.
+                        If msProvider = "" OrElse msProvider = "SQLOLEDB" OrElse _
+                           msProvider = "MSDAORA" Then
                             msProvider = "Microsoft.Jet.OLEDB.4.0"
                         End If
                     End If
