@@ -141,6 +141,7 @@ Public Class cLangInitialize
 
             Else
                 msErrorMessage = mobjLang.ErrorMessage
+                moLangLoaded = False
             End If
         End If
 
