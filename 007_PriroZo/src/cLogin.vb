@@ -120,7 +120,7 @@ Public Class cLogin
         Dim oConfig As System.Configuration.Configuration
         Dim oLogin As frmLogin
         Dim ofrmLogin As frmLogin
-        Dim imgPic As System.Drawing.Image
+        Dim imgPic As System.Drawing.Image = Nothing
         Dim sImagePath As String = ""
         Dim sConfigPath As String
         Dim sPassword As String
@@ -258,7 +258,7 @@ Public Class cLogin
                                 sRemPassword = ""
                                 bSuccess = False
                                 ReadFromConfig(msKeyWindowsAuth, sRemPassword, bSuccess)
-                                If bSuccess Then
+                                If bSuccess AndAlso sRemPassword = "True" Then
                                     ofrmLogin.optWindowsAuth.Checked = True
                                 Else
                                     ofrmLogin.optSqlAuth.Checked = True
@@ -355,6 +355,7 @@ Public Class cLogin
                                     If ofrmLogin.optWindowsAuth.Checked Then
                                         WriteSettingToConfig(msKeyWindowsAuth, True)
                                     Else
+                                        WriteSettingToConfig(msKeyWindowsAuth, False)
                                         WriteSettingToConfig(msKeySqlServerAuth, True)
                                         WriteSettingToConfig(msKeySQLUserId, msSqlUserId)
                                         sUserMsg = msSqlPassword
@@ -390,7 +391,12 @@ Public Class cLogin
             ' Dispose form if not needed anymore.
             ofrmLogin = Nothing
             oLogin.Close()
+            oLogin.Dispose()
             oLogin = Nothing
+            If Not imgPic Is Nothing Then
+                imgPic.Dispose()
+                imgPic = Nothing
+            End If
 
             'throw the bResult value it has
             ShowLogin = bResult
@@ -531,6 +537,11 @@ Public Class cLogin
                     moDatabase.CloseConnection()
                     bConnOpen = False
                 End If
+            End If
+
+            If bConnOpen = True Then
+                moDatabase.CloseConnection()
+                bConnOpen = False
             End If
 
             'throw the bResult value it has
@@ -693,16 +704,18 @@ Public Class cLogin
         Dim bConnOpen As Boolean 'set to true if a connection is already open
         Dim bSuccess As Boolean
         Dim sSqlStmt As String 'sql insert statement
+        Dim sEncPwd As String 'used to encrypt the password
         Try
             'intialize to false
             SavaUser = False
             bConnOpen = False
             bSuccess = False
             'sent the pwd for encryption before save start
-            Call EncryptPassword(msPassword)
+            sEncPwd = msPassword
+            Call EncryptPassword(sEncPwd)
             'first validate if the user exists
             If Not msUserId = "" Then
-                sSqlStmt = "INSERT INTO [Users] VALUES(" & "'" & Replace(msUserId, "'", "''") & "'" & "," & "'" & Replace(msPassword, "'", "''") & "'" & "," & "'" & Replace(msUserPermissions, "'", "''") & "'" & ")"
+                sSqlStmt = "INSERT INTO [Users] VALUES(" & "'" & Replace(msUserId, "'", "''") & "'" & "," & "'" & Replace(sEncPwd, "'", "''") & "'" & "," & "'" & Replace(msUserPermissions, "'", "''") & "'" & ")"
                 If SetConnection() = True Then
                     bConnOpen = True
                     moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSqlStmt)
