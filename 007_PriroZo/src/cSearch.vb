@@ -286,10 +286,10 @@ Imports System.Data.OleDb
         Dim numberRealStr As String = "0.0"
         Try
             Select Case sDataType
-                Case "Int16", "Int32", "Int64", "Single", "Double"
+                Case "Int16", "Int32", "Int64", "Single", "Double", "Decimal", "Byte", "SByte", "UInt16", "UInt32", "UInt64"
                     If IsNumeric(sSearchString) Then
                         ' The value goes in unquoted, which is why IsNumeric must pass first.
-                        msFilterExpression = "[" & msSourceSortedColumn & "] = " & sSearchString & ""
+                        msFilterExpression = "[" & msSourceSortedColumn & "] = " & CDec(sSearchString).ToString(System.Globalization.CultureInfo.InvariantCulture) & ""
                     Else
                         msFilterExpression = Nothing
                         mbSearchFound = False
@@ -305,13 +305,18 @@ Imports System.Data.OleDb
                     If IsDate(sSearchString) Then
                         ' Date literals in filter expressions are delimited with #, for example
                         ' [Born] = #1/2/2000#.
-                        msFilterExpression = "[" & msSourceSortedColumn & "] = #" & sSearchString & "#"
+                        msFilterExpression = "[" & msSourceSortedColumn & "] = #" & CDate(sSearchString).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
                     Else
                         msFilterExpression = Nothing
                         mbSearchFound = False
                         mbNext = False
                         msErrorMessage = GetLangString(125)
                     End If
+                Case Else
+                    msFilterExpression = Nothing
+                    mbSearchFound = False
+                    mbNext = False
+                    msErrorMessage = GetLangString(125)
             End Select
             ' Kept so GetNextRow can skip selection changes when the search text is empty.
             msSearchString = sSearchString
@@ -335,7 +340,7 @@ Imports System.Data.OleDb
 
             ' miGridLastRowIndex minus one is the row selected by the previous hit; that row is
             ' deselected before moving on.
-            If miGridLastRowIndex <> 0 And miGridLastRowIndex <> 1 Then
+            If miGridLastRowIndex <> 0 Then
                 moSourceGrid.Rows(miGridLastRowIndex - 1).Selected = False
             Else
                 moSourceGrid.Rows(miGridLastRowIndex).Selected = False
@@ -395,7 +400,7 @@ Imports System.Data.OleDb
         Try
             bFoundRow = False
 
-            If miGridLastRowIndex <> 0 And miGridLastRowIndex <> 1 Then
+            If miGridLastRowIndex <> 0 Then
                 moSourceGrid.Rows(miGridLastRowIndex - 1).Selected = False
             Else
                 moSourceGrid.Rows(miGridLastRowIndex).Selected = False
