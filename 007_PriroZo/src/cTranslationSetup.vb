@@ -423,8 +423,7 @@ Imports System.IO
                         'Check blank record in data file
                         'If blank record found then skip that record
                         If sReadDataLine.StartsWith(msSeperatorCharater) Then
-                            bFunctionPassed = False
-                            Exit While
+                            Continue While
                         End If
 
                         If sReadDataLine.Contains(msSeperatorCharater) Then
@@ -510,7 +509,7 @@ Imports System.IO
                     ' opens with an empty table so the user can pick another file or save a new
                     ' one.
                     If mbShowTransFileSelection Then
-                        If Not (msTranslationFileNameWithoutExtension = "") Then
+                        If Not (msTranslationFileNameWithoutExtension = "") AndAlso Not (moFrmTranslationSetup Is Nothing) Then
                             moFrmTranslationSetup.ErrorMessage = msTranslationFile & vbCrLf & GetLangString(186)
                         End If
                         'Assign Empty datatable to the translation form's datatable
@@ -612,12 +611,16 @@ Imports System.IO
                         ' error while writing leaves no file behind.
                         If System.IO.File.Exists(sTranslationFile) = True Then
                             If (System.IO.File.GetAttributes(sTranslationFile) And FileAttributes.ReadOnly) <> 0 Then
-                                moFrmTranslationSetup.ErrorMessage = GetLangString(146) & Space(1) & sTranslationFile
+                                If Not (moFrmTranslationSetup Is Nothing) Then
+                                    moFrmTranslationSetup.ErrorMessage = GetLangString(146) & Space(1) & sTranslationFile
+                                Else
+                                    msErrorMessage = GetLangString(146) & Space(1) & sTranslationFile
+                                End If
                             Else
                                 bFileWritable = True
+                                'Delete the existing translation file
+                                System.IO.File.Delete(sTranslationFile)
                             End If
-                            'Delete the existing translation file
-                            System.IO.File.Delete(sTranslationFile)
                         Else
                             bFileWritable = True
 
@@ -671,6 +674,12 @@ Imports System.IO
             bFunctionPassed = False
             moException.HandleException(excep)
         Finally
+            Try
+                If Not (nStreamWriter Is Nothing) Then nStreamWriter.Dispose()
+                If Not (bStreamWriter Is Nothing) Then bStreamWriter.Dispose()
+            Catch excepClose As Exception
+                moException.HandleException(excepClose)
+            End Try
             nStreamWriter = Nothing
             bStreamWriter = Nothing
             SaveDataInTranslationFile = bFunctionPassed
@@ -861,6 +870,12 @@ Imports System.IO
             moException.HandleException(excep)
         Finally
             mbShowTransFileDataInGrid = False
+            If Not (moFrmTranslationSetup Is Nothing) Then
+                RemoveHandler moFrmTranslationSetup.SaveTranslationFileData, AddressOf HandlerForSaveTranslation
+                RemoveHandler moFrmTranslationSetup.ChangeFileForTranslation, AddressOf HandlerForReadTranslation
+                moFrmTranslationSetup.Dispose()
+                moFrmTranslationSetup = Nothing
+            End If
             ShowTranslationForm = bFunctionPassed
         End Try
 
