@@ -155,7 +155,7 @@ Public Class frmLogin
         If chkRemPassword.Checked Then
             mbRememberPassword = True
         Else
-            mbRememberPassword = True
+            mbRememberPassword = False
         End If
     End Sub
 
@@ -163,12 +163,14 @@ Public Class frmLogin
         If chkRemPassword.Checked Then
             mbRememberPassword = True
         Else
-            mbRememberPassword = True
+            mbRememberPassword = False
         End If
     End Sub
     Private Sub chkRemPassword_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkRemPassword.CheckedChanged
         If chkRemPassword.Checked Then
             mbRememberPassword = True
+        Else
+            mbRememberPassword = False
         End If
     End Sub
 End Class
