@@ -278,7 +278,9 @@ Public Class frmLookup
         Set(ByVal value As String)
             ' The array grows to cover the index. Skipped indexes stay Nothing, which SetGrid
             ' treats as no format.
-            ReDim Preserve msColumnFormatting(iColumnIndex)
+            If msColumnFormatting Is Nothing OrElse msColumnFormatting.Length <= iColumnIndex Then
+                ReDim Preserve msColumnFormatting(iColumnIndex)
+            End If
             msColumnFormatting(iColumnIndex) = value
         End Set
     End Property
@@ -865,6 +867,7 @@ Public Class frmLookup
                     oDataTable.Rows.Add(oRow)
                 Next
 
+                moSelectedDataSet.Tables.Clear()
                 moSelectedDataSet.Tables.Add(oDataTable)
             Else
                 MsgBox(GetLangString(74))
@@ -1198,7 +1201,7 @@ Public Class frmLookup
                                         End If
                                     ElseIf bFoundFromRange Then
                                         If oGen.CLng1("" & moDataTable.Rows(iSubCounter)(iRangeColIndex)) >= oGen.CLng1(sFromRange) Then
-                                            If sToRange = "" Then
+                                            If sToRange = "" OrElse (bFoundToRange AndAlso oGen.CLng1("" & moDataTable.Rows(iSubCounter)(iRangeColIndex)) <= oGen.CLng1(sToRange)) Then
                                                 bFoundSingle = True
                                                 moDataTable.Rows(iSubCounter)(miSelect) = True
                                                 bApplyColorSetting = True
@@ -1233,7 +1236,7 @@ Public Class frmLookup
                                             ' When To is not found, marking stops at the first row
                                             ' whose value starts with the same letter as To,
                                             ' case-insensitive, and that row is not marked.
-                                            If ("" & moDataTable.Rows(iSubCounter)(iRangeColIndex).ToString.Substring(0, 1)).ToUpper = sToRange.Substring(0, 1).ToUpper Then
+                                            If Microsoft.VisualBasic.Left(moDataTable.Rows(iSubCounter)(iRangeColIndex).ToString, 1).ToUpper = sToRange.Substring(0, 1).ToUpper Then
                                                 Exit For
                                             Else
                                                 moDataTable.Rows(iSubCounter)(miSelect) = True
@@ -1261,7 +1264,7 @@ Public Class frmLookup
                                             bApplyColorSetting = True
                                         End If
                                     Else
-                                        If ("" & moDataTable.Rows(iSubCounter)(iRangeColIndex).ToString.Substring(0, 1)).ToUpper = sToRange.Substring(0, 1).ToUpper Then
+                                        If Microsoft.VisualBasic.Left(moDataTable.Rows(iSubCounter)(iRangeColIndex).ToString, 1).ToUpper = sToRange.Substring(0, 1).ToUpper Then
                                             Exit For
                                         Else
                                             moDataTable.Rows(iSubCounter)(miSelect) = True
@@ -2425,6 +2428,7 @@ Public Class frmLookup
                 End If
             End With
         Catch ex As Exception
+            moException.HandleException(ex)
         End Try
 
     End Sub
@@ -2458,6 +2462,7 @@ Public Class frmLookup
                         If SelectData(sCipherData) Then
                             tsbSaveList.Enabled = True
                             btnAccept.Enabled = True
+                            mnuAccept.Enabled = True
                         End If
                     End If
                 End While
@@ -2465,7 +2470,7 @@ Public Class frmLookup
             End If
             oLogin = Nothing
         Catch ex As Exception
-
+            moException.HandleException(ex)
         End Try
     End Sub
 
@@ -2532,7 +2537,7 @@ Public Class frmLookup
     End Function
 
     Private Sub SaveListFile(ByVal sListFile As String)
-        Dim oWriter As System.IO.StreamWriter
+        Dim oWriter As System.IO.StreamWriter = Nothing
         Dim sCipherData As String = ""
         Dim iCountLine As Integer = 0
         Dim oLogin As cLogin
@@ -2565,9 +2570,10 @@ Public Class frmLookup
                 oWriter.Close()
             End If
         Catch ex As Exception
-
+            Throw
         Finally
             mbRowSelectedToReturn = False
+            If Not oWriter Is Nothing Then oWriter.Close()
         End Try
     End Sub
 
