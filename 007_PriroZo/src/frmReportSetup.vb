@@ -158,9 +158,11 @@ Public Class frmReportSetup
             rdbRightAlign.Checked = False
             lblHeaderFontNameDisp.Text = GetLangString(107)
             lblHeaderFontSizeDisp.Text = 8
+            moHeaderFontStyle = FontStyle.Regular
             lblHeaderFontColorDisp.BackColor = Color.Black
             lblDetailFontNameDisp.Text = GetLangString(107)
             lblDetailFontSizeDisp.Text = 8
+            moDetailFontStyle = FontStyle.Regular
             lblDetailFontColorDisp.BackColor = Color.Black
 
             chkDisplayPageNo.Checked = False
