@@ -1019,7 +1019,7 @@ Partial Class frmTranslationSetup
 
             End If
             If grdTransSetup.CurrentCell.ColumnIndex = 3 Then
-                If moExtraColumnDataType.FullName = "System.Double" Then
+                If Not moExtraColumnDataType Is Nothing AndAlso moExtraColumnDataType.FullName = "System.Double" Then
                     If IsNumeric(e.KeyChar) Then
                         mbKeyPressed = True
                         e.Handled = False
@@ -1033,7 +1033,7 @@ Partial Class frmTranslationSetup
                     ElseIf Not CheckDecimalSymbol(e, sender.Text) Then
                         e.KeyChar = vbNullChar
                     End If
-                ElseIf moExtraColumnDataType.FullName = "System.String" Then
+                ElseIf moExtraColumnDataType Is Nothing OrElse moExtraColumnDataType.FullName = "System.String" Then
                     If e.KeyChar = ChrW(Keys.Back) Then
                         e.Handled = False
                         mbKeyPressed = True
@@ -1288,6 +1288,7 @@ Partial Class frmTranslationSetup
             End If
 
         Catch ex As Exception
+            bReturn = False
             moException.HandleException(ex)
         Finally
            
@@ -1535,8 +1536,11 @@ Partial Class frmTranslationSetup
 
                                                     Else
 
-                                                        grdTransSetup.CurrentRow.Cells(miGrdColIndex_Source).Value = "" & moLookupObject.SelectedDataSet.Tables(0).Rows(iIndex).Item(0)
-                                                        grdTransSetup.CurrentRow.Cells(miGrdColIndex_IsRowEdited).Value = "Y"
+                                                        If iRowIndexSelected <> e.RowIndex Then
+                                                            grdTransSetup.Rows.Insert(iRowIndexSelected, 1)
+                                                        End If
+                                                        grdTransSetup.Rows(iRowIndexSelected).Cells(miGrdColIndex_Source).Value = "" & moLookupObject.SelectedDataSet.Tables(0).Rows(iIndex).Item(0)
+                                                        grdTransSetup.Rows(iRowIndexSelected).Cells(miGrdColIndex_IsRowEdited).Value = "Y"
                                                         iRowIndexSelected += 1
                                                         mbChangeMade = True
                                                         SetButtonStatus(True)
@@ -1616,8 +1620,11 @@ Partial Class frmTranslationSetup
 
                                             Else
 
-                                                grdTransSetup.CurrentRow.Cells(miGrdColIndex_Source).Value = "" & moLookupObject.SelectedDataSet.Tables(0).Rows(iIndex).Item(0)
-                                                grdTransSetup.CurrentRow.Cells(miGrdColIndex_IsRowEdited).Value = "Y"
+                                                If iRowIndexSelected <> e.RowIndex Then
+                                                    grdTransSetup.Rows.Insert(iRowIndexSelected, 1)
+                                                End If
+                                                grdTransSetup.Rows(iRowIndexSelected).Cells(miGrdColIndex_Source).Value = "" & moLookupObject.SelectedDataSet.Tables(0).Rows(iIndex).Item(0)
+                                                grdTransSetup.Rows(iRowIndexSelected).Cells(miGrdColIndex_IsRowEdited).Value = "Y"
                                                 iRowIndexSelected += 1
                                                 mbChangeMade = True
                                                 SetButtonStatus(True)
