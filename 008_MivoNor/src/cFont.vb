@@ -120,7 +120,7 @@ Public Class cFont
     Public Function SelectFont() As Boolean
 
         Dim frmFont As New FontDialog()
-        Dim oFont As Font
+        Dim oFont As Font = Nothing
 
         Try
 
@@ -157,6 +157,11 @@ Public Class cFont
         Catch ex As Exception
             msErrMsg = GetLangString(298)
             Return False
+        Finally
+            If oFont IsNot Nothing Then
+                oFont.Dispose()
+            End If
+            frmFont.Dispose()
         End Try
 
     End Function
