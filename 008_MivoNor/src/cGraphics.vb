@@ -33,6 +33,7 @@ Public Class cGraphics
         End Get
         Set(ByVal Value As String)
             If Value <> msFilePath Then
+                msFilePath = Value
                 RaiseEvent GraphicsChanged()
             End If
             msFilePath = Value
@@ -70,17 +71,17 @@ Public Class cGraphics
             Height = mnHeight
         End Get
         Set(ByVal Value As Single)
-            ' The change test uses the value before it is clamped. With Height at 2, setting 3
-            ' still raises GraphicsChanged although 2 is stored again.
-            If mnHeight <> Value Then
-                RaiseEvent GraphicsChanged()
-            End If
+            ' The change test uses the value after it is clamped and after it is stored.
             ' Height is kept within 0.2 to 2. For example, 5 is stored as 2 and 0.1 is stored as
             ' 0.2.
             If Value < mnMinHeight Then
                 Value = mnMinHeight
             ElseIf Value > mnMaxHeight Then
                 Value = mnMaxHeight
+            End If
+            If mnHeight <> Value Then
+                mnHeight = Value
+                RaiseEvent GraphicsChanged()
             End If
             mnHeight = Value
         End Set
@@ -98,15 +99,16 @@ Public Class cGraphics
             Width = mnWidth
         End Get
         Set(ByVal Value As Single)
-            ' Same order as Height: the event fires on the raw value, then the value is clamped to
-            ' 0.2 to 2.
-            If mnWidth <> Value Then
-                RaiseEvent GraphicsChanged()
-            End If
+            ' Same order as Height: the value is clamped to 0.2 to 2, stored, then the event
+            ' fires.
             If Value < mnMinWidth Then
                 Value = mnMinWidth
             ElseIf Value > mnMaxWidth Then
                 Value = mnMaxWidth
+            End If
+            If mnWidth <> Value Then
+                mnWidth = Value
+                RaiseEvent GraphicsChanged()
             End If
             mnWidth = Value
         End Set
@@ -175,9 +177,11 @@ Public Class cGraphics
 #End Region
 
     ''' <summary>
-    ''' This is a shallow copy that carries the GraphicsChanged subscribers over to the copy.
+    ''' This is a shallow copy that starts with no GraphicsChanged subscribers.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Return MemberwiseClone()
+        Dim oCopy As cGraphics = DirectCast(MemberwiseClone(), cGraphics)
+        oCopy.GraphicsChangedEvent = Nothing
+        Return oCopy
     End Function
 End Class
