@@ -21,9 +21,9 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As EnumPageOrientation)
             If Value <> muOrientation Then
+                muOrientation = Value
                 RaiseEvent PageSettingChanged()
             End If
-            muOrientation = Value
         End Set
     End Property
     Private mnLeftMargin As Single
@@ -33,9 +33,9 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnLeftMargin Then
+                mnLeftMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
-            mnLeftMargin = Value
         End Set
     End Property
     Private mnRightMargin As Single
@@ -45,9 +45,9 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnRightMargin Then
+                mnRightMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
-            mnRightMargin = Value
         End Set
     End Property
 
@@ -58,9 +58,9 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnTopMargin Then
+                mnTopMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
-            mnTopMargin = Value
         End Set
     End Property
     Private mnBottomMargin As Single
@@ -70,9 +70,9 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnBottomMargin Then
+                mnBottomMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
-            mnBottomMargin = Value
         End Set
     End Property
     Private muPageType As PaperKind
@@ -82,9 +82,9 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As PaperKind)
             If Value <> muPageType Then
+                muPageType = Value
                 RaiseEvent PageSettingChanged()
             End If
-            muPageType = Value
         End Set
     End Property
 
