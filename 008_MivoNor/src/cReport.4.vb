@@ -259,13 +259,15 @@ Partial Public Class cReport
                                 End If
                                 'the reports in the drop-down list still showed after delete
                                 'loop through the list of reports and only include ones that are not deleted
-                                For i = 0 To moReportList.Count - 1
-                                    objReportList = moReportList(i)
-                                    If objReportList.ReportName = msReportName Then
-                                        moReportList.RemoveAt(i)
-                                        Exit For
-                                    End If
-                                Next
+                                If bOuterResult = True Then
+                                    For i = 0 To moReportList.Count - 1
+                                        objReportList = moReportList(i)
+                                        If objReportList.ReportName = msReportName Then
+                                            moReportList.RemoveAt(i)
+                                            Exit For
+                                        End If
+                                    Next
+                                End If
                             Else
                                 bOuterResult = False
                                 msErrorMsg = moDatabase.ErrorMsg
@@ -291,6 +293,9 @@ Partial Public Class cReport
                     ' This is cleared so the Catch block never rolls back a transaction that has
                     ' already ended.
                     bTransStarted = False
+                Else
+                    bOuterResult = False
+                    msErrorMsg = moDatabase.ErrorMsg
                 End If
                 moDatabase.CloseConnection()
             End If
@@ -358,6 +363,9 @@ Partial Public Class cReport
                 If bResult = True Then
                     'check if Souce Report exists
                     bResult = IsExists(sSourceRptName, oldReportId)
+                    If bResult = True AndAlso oldReportId <= 0 Then
+                        bResult = False
+                    End If
                     If bResult = True Then
                         'Check if the target already exists
                         bResult = IsExists(sTargetRptName, lDupReportId)
@@ -460,6 +468,7 @@ Partial Public Class cReport
                 moDatabase.RollbackTrans()
                 bTransStarted = False
             End If
+            moDatabase.CloseConnection()
             msErrorMsg = GetLangString(330)
             If moException.WriteToLog = True Then msErrorMsg = msErrorMsg & vbCrLf & GetLangString(308)
             moException.HandleException(ex)
