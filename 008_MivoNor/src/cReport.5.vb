@@ -310,11 +310,11 @@ Cleanup:
 						oRenderTable.SplitHorzBehavior = SplitBehaviorEnum.SplitIfNeeded
 					End If
 
-					DisplaySectionOnPosition(oSection, oRenderTable)
+					bIsNumber = DisplaySectionOnPosition(oSection, oRenderTable)
 					If oSection.SkipLineAfter Then
 						moDocument.RenderBlockText("")
 					End If
-					oSection.RenderComplete = True
+					oSection.RenderComplete = bIsNumber
 				End If
 			Else
 				' A failed font lookup or alignment discards the table, so nothing of the section
@@ -410,6 +410,11 @@ Cleanup:
 
 		Catch ex As Exception
 			bIsNumber = False
+			msErrorMsg = GetLangString(367)
+			If moException.WriteToLog = True Then
+				msErrorMsg = msErrorMsg & vbCrLf & GetLangString(308)
+			End If
+			moException.HandleException(ex)
 		Finally
 			DisplaySectionOnPosition = bIsNumber
 		End Try
@@ -483,9 +488,7 @@ Cleanup:
 					' header/value columns 0 to 3, and the second holds columns 0 and 1.
 					If lRowCntCnt <> Fix(oColumn.OrderNo) Then 'we must check Fix(ordernumber) because it is single
 						' Before a new group starts, the previous group's table is closed and
-						' rendered straight into the body with RenderBlock. Only the last group
-						' goes through DisplaySectionOnPosition, so only that group can land in a
-						' page header or footer.
+						' placed through DisplaySectionOnPosition, the same way as the last group.
 						If oRenderTable IsNot Nothing Then
 
 							oTableCol = oRenderTable.Cols.Item(lColCnt)
@@ -515,9 +518,11 @@ Cleanup:
 							If bIsNumber Then
 								bIsNumber = SetLineSpacing(oRenderTable, oSection.LineSpacing, oSection.CustomSpacing)
 								If bIsNumber Then
-									moDocument.RenderBlock(oRenderTable)
+									bIsNumber = DisplaySectionOnPosition(oSection, oRenderTable)
 								End If
-							Else
+							End If
+							If Not bIsNumber Then
+								oRenderTable = Nothing
 								GoTo Cleanup
 							End If
 						End If
@@ -614,33 +619,33 @@ Cleanup:
 							GoTo Cleanup
 						End If
 					End With
+					' Each visible column takes two table columns: the header at the even index and
+					' the value at the odd index.
+					lColCnt += 2
+					lColCntDetails += 2
 				End If
 
-				' Each visible column takes two table columns: the header at the even index and
-				' the value at the odd index.
-				lColCnt += 2
-				lColCntDetails += 2
 				lCnt += 1
 			End While
 
 Cleanup:
-			oTableCol = oRenderTable.Cols.Item(lColCnt)
-			oRenderTable.Rows(0)(lColCnt).Text = Space(4)
-			oTableCol.Style.TextColor = Color.Transparent
-
-			If oSection.BorderStyle = EnumTableBorderStyle.BelowHeader Or oSection.BorderStyle = EnumTableBorderStyle.None Or oSection.BorderStyle = EnumTableBorderStyle.None Or oSection.BorderStyle = EnumTableBorderStyle.TopBottom Or oSection.BorderStyle = EnumTableBorderStyle.Top Then
-				oTableCol.Style.GridLines.Left = New LineDef(Color.Transparent)
-			Else
-				oTableCol.Style.GridLines.Left = New LineDef(Color.Black)
-			End If
-			oTableCol.Style.GridLines.Bottom = New LineDef(Color.Transparent)
-			oTableCol.Style.GridLines.Right = New LineDef(Color.Transparent)
-			oTableCol.Style.GridLines.Top = New LineDef(Color.Transparent)
-			oTableCol.Style.GridLines.Horz = New LineDef(Color.Transparent)
-			oTableCol.Style.GridLines.Vert = New LineDef(Color.Transparent)
-			oTableCol.Visible = True
-
 			If oRenderTable IsNot Nothing Then
+				oTableCol = oRenderTable.Cols.Item(lColCnt)
+				oRenderTable.Rows(0)(lColCnt).Text = Space(4)
+				oTableCol.Style.TextColor = Color.Transparent
+
+				If oSection.BorderStyle = EnumTableBorderStyle.BelowHeader Or oSection.BorderStyle = EnumTableBorderStyle.None Or oSection.BorderStyle = EnumTableBorderStyle.None Or oSection.BorderStyle = EnumTableBorderStyle.TopBottom Or oSection.BorderStyle = EnumTableBorderStyle.Top Then
+					oTableCol.Style.GridLines.Left = New LineDef(Color.Transparent)
+				Else
+					oTableCol.Style.GridLines.Left = New LineDef(Color.Black)
+				End If
+				oTableCol.Style.GridLines.Bottom = New LineDef(Color.Transparent)
+				oTableCol.Style.GridLines.Right = New LineDef(Color.Transparent)
+				oTableCol.Style.GridLines.Top = New LineDef(Color.Transparent)
+				oTableCol.Style.GridLines.Horz = New LineDef(Color.Transparent)
+				oTableCol.Style.GridLines.Vert = New LineDef(Color.Transparent)
+				oTableCol.Visible = True
+
 				bIsNumber = AlignTable(oRenderTable, oSection.Align)
 				If bIsNumber Then
 					bIsNumber = SetBorderStyle(oRenderTable, oSection.BorderStyle, oSection.Type, 0)
@@ -648,7 +653,7 @@ Cleanup:
 				If bIsNumber Then
 					bIsNumber = SetLineSpacing(oRenderTable, oSection.LineSpacing, oSection.CustomSpacing)
 					If bIsNumber Then
-						DisplaySectionOnPosition(oSection, oRenderTable)
+						bIsNumber = DisplaySectionOnPosition(oSection, oRenderTable)
 					End If
 				End If
 			End If
@@ -656,7 +661,7 @@ Cleanup:
 			If oSection.SkipLineAfter = True Then
 				moDocument.RenderBlockText(" ")
 			End If
-			oSection.RenderComplete = True
+			oSection.RenderComplete = bIsNumber
 
 		Catch ex As Exception
 			bIsNumber = False
