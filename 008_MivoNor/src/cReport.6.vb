@@ -334,6 +334,7 @@ Partial Public Class cReport
 
         End Select
         moCurrentSection = Nothing
+        mbSectionStarted = False
         EndSection = True
       Else
         EndSection = False
@@ -734,6 +735,7 @@ Partial Public Class cReport
 			End With
 			' Modal; EndReport does not return until the preview window is closed.
 			frm.ShowDialog()
+			frm.Dispose()
 		End If
 	End Function
 
