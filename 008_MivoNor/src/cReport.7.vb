@@ -26,22 +26,22 @@ Partial Public Class cReport
             sInsert = mlReportId & "," & _
             moGlobalGen.QuotedString(msReportDescription) & "," & _
             moGlobalGen.QuotedString(oFont.Name) & "," & _
-            oFont.Size & "," & _
+            Convert.ToString(oFont.Size, System.Globalization.CultureInfo.InvariantCulture) & "," & _
             moGlobalGen.QuotedString(moLogo1.FilePath) & "," & _
             moGlobalGen.QuotedString(GetAlignInStringFormat(moLogo1.Alignment)) & "," & _
             moGlobalGen.QuotedString(moLogo2.FilePath) & "," & _
             moGlobalGen.QuotedString(GetAlignInStringFormat(moLogo2.Alignment)) & "," & _
             moGlobalGen.QuotedString("Inch") & "," & _
-            moPageSettings.LeftMargin & "," & _
-            moPageSettings.RightMargin & "," & _
-            moPageSettings.TopMargin & "," & _
-            moPageSettings.BottomMargin & "," & _
-            mnLogoHeight & "," & mnLogoWidth & "," & _
+            Convert.ToString(moPageSettings.LeftMargin, System.Globalization.CultureInfo.InvariantCulture) & "," & _
+            Convert.ToString(moPageSettings.RightMargin, System.Globalization.CultureInfo.InvariantCulture) & "," & _
+            Convert.ToString(moPageSettings.TopMargin, System.Globalization.CultureInfo.InvariantCulture) & "," & _
+            Convert.ToString(moPageSettings.BottomMargin, System.Globalization.CultureInfo.InvariantCulture) & "," & _
+            Convert.ToString(mnLogoHeight, System.Globalization.CultureInfo.InvariantCulture) & "," & Convert.ToString(mnLogoWidth, System.Globalization.CultureInfo.InvariantCulture) & "," & _
             moGlobalGen.QuotedString(GetLocationInStringFormat(muPageNoLocation)) & "," & _
             moGlobalGen.QuotedString(GetLocationInStringFormat(muDateLocation)) & "," & _
             moGlobalGen.QuotedString(moReportHeader.Text) & "," & _
             moGlobalGen.QuotedString(moReportHeader.Font.Name) & "," & _
-            moReportHeader.Font.Size & ","
+            Convert.ToString(moReportHeader.Font.Size, System.Globalization.CultureInfo.InvariantCulture) & ","
 
             ' GetFontStyle overwrites both style variables on every call. It must run before
             ' each block that appends them, or the previous element's styles would be saved.
@@ -55,7 +55,7 @@ Partial Public Class cReport
 
             sInsert = sInsert & moGlobalGen.QuotedString(moPageHeader.Text) & "," & _
             moGlobalGen.QuotedString(moPageHeader.Font.Name) & "," & _
-            moPageHeader.Font.Size & ","
+            Convert.ToString(moPageHeader.Font.Size, System.Globalization.CultureInfo.InvariantCulture) & ","
 
             GetFontStyle(moPageHeader.Font, sReportHeaderFontStyle, sReportFooterFontStyle)
 
@@ -66,7 +66,7 @@ Partial Public Class cReport
 
             sInsert = sInsert & moGlobalGen.QuotedString(moPageFooter.Text) & "," & _
             moGlobalGen.QuotedString(moPageFooter.Font.Name) & "," & _
-            moPageFooter.Font.Size & ","
+            Convert.ToString(moPageFooter.Font.Size, System.Globalization.CultureInfo.InvariantCulture) & ","
 
             GetFontStyle(moPageFooter.Font, sReportHeaderFontStyle, sReportFooterFontStyle)
 
@@ -85,7 +85,7 @@ Partial Public Class cReport
             sInsert = sInsert & sPortrait & "," & _
             moGlobalGen.QuotedString(moReportFooter.Text) & "," & _
             moGlobalGen.QuotedString(moReportFooter.Font.Name) & "," & _
-            moReportFooter.Font.Size & ","
+            Convert.ToString(moReportFooter.Font.Size, System.Globalization.CultureInfo.InvariantCulture) & ","
 
             GetFontStyle(moReportFooter.Font, sReportHeaderFontStyle, sReportFooterFontStyle)
 
