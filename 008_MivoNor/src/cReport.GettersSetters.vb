@@ -481,13 +481,15 @@ Partial Public Class cReport
     End Property
 
     ''' <summary>
-    ''' ReDim Preserve resizes the array to exactly iImgIndex + 1 slots. Setting index 5 and then
-    ''' index 2 drops images 3 to 5, and a negative index throws.
+    ''' ReDim Preserve grows the array to iImgIndex + 1 slots only when the index is past its end,
+    ''' so images at higher indexes are kept, and a negative index throws.
     ''' </summary>
     Default Public WriteOnly Property ChartImages(ByVal iImgIndex As Integer) As Image
         Set(ByVal Value As Image)
 
-            ReDim Preserve moChartImageArray(iImgIndex)
+            If moChartImageArray Is Nothing OrElse iImgIndex > moChartImageArray.GetUpperBound(0) Then
+                ReDim Preserve moChartImageArray(iImgIndex)
+            End If
             moChartImageArray(iImgIndex) = Value
         End Set
     End Property
