@@ -260,7 +260,9 @@ Partial Public Class cReport
             oDataReader.Close()
             oDataReader = Nothing
           End If
-
+        Else
+          bAns = False
+          msErrorMsg = moDatabase.ErrorMsg
         End If
       End If
       ReadReportList = bAns
@@ -506,6 +508,7 @@ Partial Public Class cReport
 
           Else
             msErrorMsg = .ErrorMsg
+            bAns = False
           End If
         End With 'Database
       End If
@@ -659,7 +662,7 @@ Partial Public Class cReport
               .Reader_GetFieldValue(oDataReader, sTopMargin, "MarginTop")
               .Reader_GetFieldValue(oDataReader, sBottomMargin, "MarginBottom")
 
-              ' The result of SetPageSettings is replaced by the title result below.
+              ' A failed SetPageSettings skips the title and every later block.
               bAns = SetPageSettings(moPageSettings, sPortrait, sLeftMargin, sRightMargin, sTopMargin, sBottomMargin)
 
               '*************************************************************************************************************************************
@@ -681,7 +684,7 @@ Partial Public Class cReport
               ' and the default font size is used.
               If iFontSize = Nothing Then iFontSize = CInt(oDefaultFont.Size)
 
-              bAns = SetTextElementProperties(moReportHeader, sText, sFontName, iFontSize, sBold, sItalic, lFontColor, sFileAlign)
+              If bAns Then bAns = SetTextElementProperties(moReportHeader, sText, sFontName, iFontSize, sBold, sItalic, lFontColor, sFileAlign)
               If bAns Then
 
                 'PageHeader
