@@ -334,7 +334,7 @@ Partial Public Class cReport
                 oPDFExporter.Document = moDocument
 
                 'Export the report
-                moDocument.Export(sFilePath)
+                oPDFExporter.Export(sFilePath)
 
             End If
 
