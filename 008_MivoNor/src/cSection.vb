@@ -495,6 +495,12 @@ Public Class cSection
         ' Assigning the clone's WithEvents field hooks the copy's own handler to the cloned title.
         oClone.moTitle = moTitle.Clone
 
+        oClone.moData = CType(moData.Clone(), Object(,))
+        oClone.moHeaderObjects = New Collection(Of Object)
+        For ctr = 0 To moHeaderObjects.Count - 1
+            oClone.moHeaderObjects.Add(moHeaderObjects(ctr))
+        Next
+
         Return oClone
 
     End Function
@@ -559,7 +565,7 @@ Public Class cSection
         Get
             ' Returns Nothing for ValueOnNextRow sections or an unknown ColId.
             If muSectionType = mEnumerations.EnumSectionType.ValueOnSameRow Then
-                If ValidateColumnId(iColId) Then
+                If ValidateColumnId(iColId) AndAlso UBound(moData, 2) >= 1 Then
                     Return moData(iColId, 1)
                 End If
             Else
