@@ -25,12 +25,13 @@ Public Class cTextElement
             Text = msText
         End Get
         Set(ByVal Value As String)
-            ' The event fires before the new value is stored, so a handler reading Text still sees
-            ' the old text.
-            If Value <> msText Then
+            ' The new value is stored before the event fires, so a handler reading Text sees
+            ' the new text.
+            Dim bChanged As Boolean = (Value <> msText)
+            msText = Value
+            If bChanged Then
                 RaiseEvent TextChanged()
             End If
-            msText = Value
         End Set
 
     End Property
@@ -52,10 +53,9 @@ Public Class cTextElement
         End Get
         Set(ByVal Value As Alignments)
             If muAlign <> Value Then
+                muAlign = Value
                 RaiseEvent TextChanged()
             End If
-
-            muAlign = Value
         End Set
     End Property
 
@@ -66,10 +66,9 @@ Public Class cTextElement
         End Get
         Set(ByVal Value As Color)
             If Value <> moColor Then
+                moColor = Value
                 RaiseEvent TextChanged()
             End If
-
-            moColor = Value
         End Set
     End Property
 
@@ -105,6 +104,7 @@ Public Class cTextElement
         ' MemberwiseClone copies the text, colour and alignment; the font is replaced by its own
         ' clone so font edits on the copy don't affect this element.
         oClone = MemberwiseClone()
+        oClone.TextChangedEvent = Nothing
         oClone.moFont = New cFont
         oClone.moFont = moFont.Clone
         Return oClone
