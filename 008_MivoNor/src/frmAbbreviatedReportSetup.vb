@@ -14,6 +14,7 @@ Public Class frmAbbreviatedReportSetup
 
             'Caption of Page      'Report Setup
             Me.Text = GetLangString(51)
+            SetCaption()
 
 
             SetToolTip()
