@@ -315,10 +315,10 @@ Partial Public Class frmReportSetup
         ' two rows means at least two real columns, and the last real column cannot be deleted.
         If grdDetails.RowCount > 2 Then
             lColId = grdDetails(0, e.Row.Index).Value
-            ' Model columns are matched to the grid row by ColId, but renumbering below indexes
-            ' them by row position. Model column order must therefore match grid row order.
+            ' Model columns are matched to the grid row by ColId, but renumbering below for a new
+            ' report indexes them by row position. Model column order must therefore match grid row order.
             For lIdx1 = 0 To mocReport.Sections.Item(miIndex - 1).Columns.Count - 1
-                If mocReport.Sections.Item(miIndex - 1).Columns.Item(lIdx1).ColId = lColId Then
+                If mocReport.Sections.Item(miIndex - 1).Columns.Item(lIdx1).ColId = lColId AndAlso mocReport.Sections.Item(miIndex - 1).Columns.Item(lIdx1).Status <> PriroZo.mCommonGlobals.ModifyStatus.DEL_RCD Then
                     Dim iRetVal As DialogResult = MessageBox.Show(GetLangString(417) & lColId & "?", Text, MessageBoxButtons.YesNo)
                     If iRetVal = DialogResult.Yes Then
                         If mbNewReport Then
@@ -334,12 +334,11 @@ Partial Public Class frmReportSetup
                             mocReport.Sections.Item(miIndex - 1).Columns.RemoveAt(lIdx1)
                         Else
                             ' The column stays in the collection, marked for deletion from the
-                            ' database on save. The grid rows are renumbered the same way.
-                            For lIdx2 = e.Row.Index To grdDetails.RowCount - 2
-                                'delete from database
-                                mocReport.Sections.Item(miIndex - 1).Columns.Item(lIdx2).ColId = lIdx2
-                                grdDetails.Rows(lIdx2).Cells(0).Value = lIdx2
-                            Next
+                            ' database on save. ColIds in the model and the grid are left as they
+                            ' are: the save deletes the column by its stored ColId and renumbers
+                            ' the later columns itself, and grid rows are matched to the model by
+                            ' ColId.
+                            'delete from database
                             mocReport.Sections.Item(miIndex - 1).Columns.Item(lIdx1).Status = PriroZo.mCommonGlobals.ModifyStatus.DEL_RCD
                         End If
                         mbDetailChangeMade = True
