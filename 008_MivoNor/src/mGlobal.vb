@@ -53,6 +53,8 @@ Module mGlobal
             ' Example: "C:\a\b.txt" has its last backslash at position 5, so Mid from 6 returns
             ' "b.txt".
             ExtractFileName = Mid(sFile, lLastPos + 1)
+        Else
+            ExtractFileName = sFile
         End If
     End Function
 End Module
