@@ -22,6 +22,7 @@ Public Class frmAbbreviatedReportSetup
             Me.Text = mGlobal.GetLangString(51)
 
             SetToolTip()
+            SetCaption()
             ' Runs before the read so that a failed or partial read leaves empty fields and Left
             ' alignment instead of the designer captions.
             ClearAll()
@@ -111,8 +112,11 @@ Public Class frmAbbreviatedReportSetup
                                         ByVal e As System.EventArgs) Handles btnCustSelectLogo.Click
 
         Try
-            ' An empty string comes back on cancel or on error, which blanks the displayed path.
-            Me.lblCustLogoFileNameDisplay.Text = OpenFileDialogResult()
+            ' An empty string comes back on cancel or on error, which keeps the displayed path.
+            Dim sSelected As String = OpenFileDialogResult()
+            If sSelected <> "" Then
+                Me.lblCustLogoFileNameDisplay.Text = sSelected
+            End If
 
         Catch exp As Exception
             moException.HandleException(exp)
@@ -134,7 +138,9 @@ Public Class frmAbbreviatedReportSetup
                 ' pipe is fixed to bmp and jpg.
                 .Filter = mGlobal.GetLangString(347) & "(*.bmp; *.jpg)|*.bmp; *.jpg"
                 .Title = mGlobal.GetLangString(346)
-                .ShowDialog()
+                If .ShowDialog() <> DialogResult.OK Then
+                    Return ""
+                End If
             End With
 
             If objOpenFileDialog.CheckPathExists Or _
