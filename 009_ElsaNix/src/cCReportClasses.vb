@@ -11,10 +11,11 @@ Public Class cPageSetting
             Return muOrientation
         End Get
         Set(ByVal Value As mEnumerations.EnumPageOrientation)
-            ' The event is raised before the new value is stored, so a handler reading Orientation
-            ' or AvailablePageWidth still sees the old value. The margin and page type setters
+            ' The event is raised after the new value is stored, so a handler reading Orientation
+            ' or AvailablePageWidth sees the new value. The margin and page type setters
             ' work the same way.
             If Not Value = muOrientation Then
+                muOrientation = Value
                 RaiseEvent PageSettingChanged()
             End If
             muOrientation = Value
@@ -28,6 +29,7 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnLeftMargin Then
+                mnLeftMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
             mnLeftMargin = Value
@@ -41,6 +43,7 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnRightMargin Then
+                mnRightMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
             mnRightMargin = Value
@@ -54,6 +57,7 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnTopMargin Then
+                mnTopMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
             mnTopMargin = Value
@@ -67,6 +71,7 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnBottomMargin Then
+                mnBottomMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
             mnBottomMargin = Value
@@ -80,6 +85,7 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As mEnumerations.EnumPaperSize)
             If Value <> muPageType Then
+                muPageType = Value
                 RaiseEvent PageSettingChanged()
             End If
             muPageType = Value
@@ -398,7 +404,7 @@ Public Class cFont
     End Sub
 
     Public Function SelectFont() As Boolean
-        Dim oFont As System.Drawing.Font
+        Dim oFont As System.Drawing.Font = Nothing
         Dim oDialog As New System.Windows.Forms.FontDialog
 
         Try
@@ -406,6 +412,8 @@ Public Class cFont
                 oFont = New System.Drawing.Font(msName, miSize, System.Drawing.FontStyle.Bold)
             ElseIf Not mbBold And mbItalic Then
                 oFont = New System.Drawing.Font(msName, miSize, System.Drawing.FontStyle.Italic)
+            ElseIf mbBold And mbItalic Then
+                oFont = New System.Drawing.Font(msName, miSize, System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Italic)
             Else
                 oFont = New System.Drawing.Font(msName, miSize, System.Drawing.FontStyle.Regular)
             End If
@@ -430,6 +438,9 @@ Public Class cFont
             ' ErrorMessage is only set on failure and is not cleared by a later success.
             msErrMsg = mGlobal.GetLangString(298)
             SelectFont = False
+        Finally
+            If oFont IsNot Nothing Then oFont.Dispose()
+            oDialog.Dispose()
         End Try
     End Function
 
