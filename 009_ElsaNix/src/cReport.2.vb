@@ -17,7 +17,7 @@ Partial Public Class cReport
     ''' <summary>
     ''' Overwrites the tblCustomerSettings row of the current application with the shared customer
     ''' fields. It issues only an UPDATE, so the row must already exist. Returns False when
-    ''' validation or the connection fails, or when an exception is thrown.
+    ''' validation or the connection fails, when no row is updated, or when an exception is thrown.
     ''' </summary>
     Public Function SaveCustSettings() As Boolean
 
@@ -51,6 +51,7 @@ Partial Public Class cReport
                     lRecsAffected = .ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                     If lRecsAffected <= 0 Then
                         bResult = False
+                        bErrOccurred = True
                         If .ErrorMsg <> "" Then msErrorMsg = .ErrorMsg
                     ElseIf .ErrorMsg = "" Then
                         bResult = True
