@@ -368,6 +368,9 @@ Partial Public Class cReport
                         uPosArray(uPosArray.Length - 1) = oPos
                     Next
                 End If
+            Else
+                msErrorMsg = moDatabase.ErrorMsg
+                Return False
             End If
             Return True
         Catch excep As Exception
