@@ -286,12 +286,14 @@ Partial Public Class cReport
 
                                 ' The cached list is updated only after the database delete
                                 ' succeeded. Only the first entry with a matching name is removed.
-                                For iIndex = 0 To moReportList.Count - 1
-                                    If moReportList(iIndex).ReportName = msReportName Then
-                                        moReportList.RemoveAt(iIndex)
-                                        Exit For
-                                    End If
-                                Next
+                                If bSuccess Then
+                                    For iIndex = 0 To moReportList.Count - 1
+                                        If moReportList(iIndex).ReportName = msReportName Then
+                                            moReportList.RemoveAt(iIndex)
+                                            Exit For
+                                        End If
+                                    Next
+                                End If
                             Else
                                 bSuccess = False
                                 msErrorMsg = moDatabase.ErrorMsg
@@ -316,6 +318,9 @@ Partial Public Class cReport
                     End If
 
                     bInTrans = False
+                Else
+                    bSuccess = False
+                    msErrorMsg = moDatabase.ErrorMsg
                 End If
 
                 moDatabase.CloseConnection()
@@ -327,6 +332,7 @@ Partial Public Class cReport
                 moDatabase.RollbackTrans()
                 bInTrans = False
             End If
+            moDatabase.CloseConnection()
             msErrorMsg = GetLangString(327)
             If moException.WriteToLog Then
                 msErrorMsg = msErrorMsg & ControlChars.NewLine & _
@@ -394,7 +400,7 @@ Partial Public Class cReport
 
                 If bSuccess Then
                     ' Get the Source ReportId
-                    bSuccess = IsExists(sSourceRptName, lSourceId)
+                    bSuccess = IsExists(sSourceRptName, lSourceId) AndAlso lSourceId > 0
 
                     If bSuccess Then
                         bSuccess = IsExists(sTargetRptName, lTargetId)
@@ -502,6 +508,7 @@ Partial Public Class cReport
                 moDatabase.RollbackTrans()
                 bInTrans = False
             End If
+            moDatabase.CloseConnection()
             msErrorMsg = GetLangString(330)
             If moException.WriteToLog Then
                 msErrorMsg = msErrorMsg & ControlChars.NewLine & _
