@@ -733,24 +733,26 @@ Partial Public Class cReport
 
             Next
 
-            'Hide the last column
-            tcColumn = oTable.Cols(iColumnNo)
-            oTable.Rows(0).Item(iColumnNo).Text = Space(4)
-            tcColumn.Style.TextColor = Color.Transparent
+            If Not oTable Is Nothing Then
+                'Hide the last column
+                tcColumn = oTable.Cols(iColumnNo)
+                oTable.Rows(0).Item(iColumnNo).Text = Space(4)
+                tcColumn.Style.TextColor = Color.Transparent
 
-            'Set borders for elements
-            If oSection.BorderStyle = EnumTableBorderStyle.BelowHeader Or oSection.BorderStyle = EnumTableBorderStyle.None Or oSection.BorderStyle = EnumTableBorderStyle.None Or oSection.BorderStyle = EnumTableBorderStyle.TopBottom Or oSection.BorderStyle = EnumTableBorderStyle.Top Then
-                tcColumn.Style.GridLines.Left = New LineDef(Color.Transparent)
-            Else
-                tcColumn.Style.GridLines.Left = New LineDef(Color.Black)
+                'Set borders for elements
+                If oSection.BorderStyle = EnumTableBorderStyle.BelowHeader Or oSection.BorderStyle = EnumTableBorderStyle.None Or oSection.BorderStyle = EnumTableBorderStyle.None Or oSection.BorderStyle = EnumTableBorderStyle.TopBottom Or oSection.BorderStyle = EnumTableBorderStyle.Top Then
+                    tcColumn.Style.GridLines.Left = New LineDef(Color.Transparent)
+                Else
+                    tcColumn.Style.GridLines.Left = New LineDef(Color.Black)
+                End If
+
+                tcColumn.Style.GridLines.Bottom = New LineDef(Color.Transparent)
+                tcColumn.Style.GridLines.Right = New LineDef(Color.Transparent)
+                tcColumn.Style.GridLines.Top = New LineDef(Color.Transparent)
+                tcColumn.Style.GridLines.Horz = New LineDef(Color.Transparent)
+                tcColumn.Style.GridLines.Vert = New LineDef(Color.Transparent)
+                tcColumn.Visible = True
             End If
-
-            tcColumn.Style.GridLines.Bottom = New LineDef(Color.Transparent)
-            tcColumn.Style.GridLines.Right = New LineDef(Color.Transparent)
-            tcColumn.Style.GridLines.Top = New LineDef(Color.Transparent)
-            tcColumn.Style.GridLines.Horz = New LineDef(Color.Transparent)
-            tcColumn.Style.GridLines.Vert = New LineDef(Color.Transparent)
-            tcColumn.Visible = True
 
             If Not oTable Is Nothing Then
 
