@@ -171,7 +171,7 @@ Partial Public Class cReport
         mbPageJustStarted = True
         ' The first page is skipped because the section draws its own headers there. Headers
         ' repeat only while a cSection is the object being rendered.
-        If moDocument.CurrentPage.Index <> 1 AndAlso TypeOf moCurrentRender Is cSection Then
+        If moDocument.CurrentPage.Index <> 0 AndAlso TypeOf moCurrentRender Is cSection Then
             With CType(moCurrentRender, cSection)
                 ' Once the section has finished rendering, a new page gets no repeated headers.
                 If Not .RenderComplete Then
@@ -251,7 +251,7 @@ Partial Public Class cReport
                 oPDFExport = New C1.C1Preview.Export.PdfExporter
                 oPDFExport.ShowOptions = False
                 oPDFExport.Document = moDocument
-                moDocument.Export(sFile)
+                oPDFExport.Export(sFile)
             End If
 
             Return bReturn
