@@ -570,10 +570,12 @@ Partial Public Class cReport
 
     Default Public WriteOnly Property ChartImages(ByVal iImgIndex As Integer) As Image
         Set(ByVal Value As Image)
-            ' ReDim Preserve resizes the array to exactly iImgIndex, so setting a lower index
-            ' than any set before truncates the array and drops the images above it. Indexes
+            ' ReDim Preserve grows the array only when iImgIndex is past its end, so setting
+            ' a lower index keeps the images already stored above it. Indexes
             ' need not be filled in order; skipped slots stay Nothing.
-            ReDim Preserve moChartImageArray(iImgIndex)
+            If moChartImageArray Is Nothing OrElse UBound(moChartImageArray) < iImgIndex Then
+                ReDim Preserve moChartImageArray(iImgIndex)
+            End If
             moChartImageArray(iImgIndex) = Value
         End Set
     End Property
