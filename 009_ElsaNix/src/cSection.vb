@@ -478,7 +478,7 @@ Public Class cSection
         Get
             ' Returns Nothing for other section types or an unknown ColId.
             If muSectionType = mEnumerations.EnumSectionType.ValueOnSameRow Then
-                If ValidateColumnId(iColId) Then
+                If UBound(moData, 2) > 0 AndAlso ValidateColumnId(iColId) Then
                     Return moData(iColId, 1)
                 End If
             End If
