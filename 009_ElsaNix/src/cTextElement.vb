@@ -102,6 +102,7 @@ Public Class cTextElement
         ' MemberwiseClone leaves both elements on one font object; it is replaced by a copy so
         ' font edits on the clone leave the original alone.
         objTextElement = CType(MemberwiseClone(), cTextElement)
+        objTextElement.TextChangedEvent = Nothing
         objTextElement.moFont = New cFont
         objTextElement.moFont = CType(moFont.Clone(), cFont)
         Return objTextElement
