@@ -110,7 +110,7 @@ Public Class frmReport
     ''=========================================================================================================================
     Private Sub SavePDF(ByVal Sender As Object, ByVal e As EventArgs)
         Dim oDialog As New SaveFileDialog
-        ' Any failure in the dialog or the export is caught here, and the user sees no message.
+        ' Any failure in the dialog or the export is caught here and shown to the user.
         Try
             With oDialog
                 .DefaultExt = ".pdf"
@@ -129,6 +129,7 @@ Public Class frmReport
                 exporter.Export(oDialog.FileName)
             End If
         Catch ex As Exception
+            MessageBox.Show(GetLangString(390) & vbCrLf & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
@@ -173,6 +174,7 @@ Public Class frmReport
                 exporter.Export(oDialog.FileName)
             End If
         Catch ex As Exception
+            MessageBox.Show(GetLangString(396) & vbCrLf & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
@@ -225,6 +227,7 @@ Public Class frmReport
                 exporter.Export(oDialog.FileName)
             End If
         Catch ex As Exception
+            MessageBox.Show(GetLangString(392) & vbCrLf & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
