@@ -387,7 +387,7 @@ Partial Public Class frmReportSetup
   ''' </summary>
   Private Function ColorDialogResult(ByRef oColor As Color) As Boolean
 
-    Dim oColorDialog As ColorDialog
+    Dim oColorDialog As ColorDialog = Nothing
 
     Try
 
@@ -402,6 +402,8 @@ Partial Public Class frmReportSetup
 
     Catch ex As Exception
       moException.HandleException(ex)
+    Finally
+      If oColorDialog IsNot Nothing Then oColorDialog.Dispose()
     End Try
 
     Return False
