@@ -357,7 +357,7 @@ Partial Public Class frmReportSetup
                         If Not mbSetGeneralSettings Then Exit Sub
                         SetSectionDataProperties()
                         If Not mbSetSectionSettings Then Exit Sub
-                        For i = 0 To cmbSections.Items.Count - 1
+                        For i = 0 To mocReport.Sections.Count - 1
                             If mocReport.Sections.Count > 0 Then
                                 If mocReport.Sections.Item(i).ValidateSection = True Then
                                     mbSetSectionSettings = True
