@@ -53,6 +53,7 @@ Partial Public Class frmReportSetup
 
             ofrmReportNameLookUp.ShowInTaskbar = False
             ofrmReportNameLookUp.ShowDialog()
+            ofrmReportNameLookUp.Dispose()
             ofrmReportNameLookUp = Nothing
 
             If gsSelectedReportName <> "" Then
