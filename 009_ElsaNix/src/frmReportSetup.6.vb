@@ -254,11 +254,14 @@ Partial Public Class frmReportSetup
                 If TypeOf e.Control Is TextBox Then
                     Dim txtValidate As TextBox
                     txtValidate = CType(e.Control, TextBox)
+                    RemoveHandler txtValidate.KeyDown, AddressOf Grid_KeyDown
+                    RemoveHandler txtValidate.KeyPress, AddressOf Grid_KeyPress
                     AddHandler txtValidate.KeyDown, AddressOf Grid_KeyDown
                     AddHandler txtValidate.KeyPress, AddressOf Grid_KeyPress
                 ElseIf TypeOf e.Control Is ComboBox Then
                     Dim cmbValidate As ComboBox
                     cmbValidate = CType(e.Control, ComboBox)
+                    RemoveHandler cmbValidate.SelectionChangeCommitted, AddressOf Grid_SelectionChangeCommitted
                     AddHandler cmbValidate.SelectionChangeCommitted, AddressOf Grid_SelectionChangeCommitted
                 End If
 
@@ -270,6 +273,7 @@ Partial Public Class frmReportSetup
 
                     If Not cboEdit Is Nothing Then
                         cboEdit.DropDownStyle = ComboBoxStyle.DropDown
+                        RemoveHandler cboEdit.KeyPress, AddressOf Grid_KeyPress
                         AddHandler cboEdit.KeyPress, AddressOf Grid_KeyPress
                     End If
                 End If
