@@ -355,7 +355,7 @@ Partial Public Class frmReportSetup
         ' value separately. Mono validates hidden controls too when the form closes; a hidden box
         ' is never left.
         If Not txtSequenceNo.Visible Then Exit Sub
-        If Me.txtSequenceNo.Text <> "" Then
+        If Me.txtSequenceNo.Text <> "" AndAlso Microsoft.VisualBasic.IsNumeric(txtSequenceNo.Text) Then
             mnSeqNo = CSng(txtSequenceNo.Text)
         Else
             e.Cancel = True
@@ -497,9 +497,9 @@ Partial Public Class frmReportSetup
                 cboLineSpacing.Text = msOneHalfLineSpacing
             End If
 
-            ' A zero spacing leaves the box untouched, so it keeps its earlier text, which
-            ' SaveSection writes back as CustomSpacing.
-            If mocReport.Sections.Item(iSectionIndex).CustomSpacing <> 0 Then txtCustomSpacing.Text = mocReport.Sections.Item(iSectionIndex).CustomSpacing
+            ' A zero spacing empties the box, which SaveSection writes back as 0, so the box never
+            ' keeps an earlier section's spacing.
+            If mocReport.Sections.Item(iSectionIndex).CustomSpacing <> 0 Then txtCustomSpacing.Text = mocReport.Sections.Item(iSectionIndex).CustomSpacing Else txtCustomSpacing.Text = ""
 
             If mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.LeftAlign Then
                 cboSectionTitleAlign.Text = msLeft
