@@ -153,11 +153,11 @@ Public Class ClsLangMaint
   End Property
   Friend Property FontCharSet(ByVal iIndex As Integer) As Short
     Get
-      FontCharSet = mnFontChar
+      FontCharSet = mLangDefinition(iIndex).nFontCharSet
     End Get
     Set(ByVal Value As Short)
       If Value >= 0 And Value <= 255 Then
-        mnFontChar = Value
+        mLangDefinition(iIndex).nFontCharSet = Value
       End If
     End Set
   End Property
@@ -698,6 +698,11 @@ Public Class ClsLangMaint
         End If
         For iLangCnt = 1 To miTOTALLANGUAGES 'Loop through all available items to get at which index the language ID matches.
           If mLangDefinition(iLangCnt).sLangID = sCurLangId Then 'When we find the matching index
+            mLangDefinition(iLangCnt).sLangID = msLangId
+            mLangDefinition(iLangCnt).sLangName = msLangName
+            mLangDefinition(iLangCnt).sFontName = msSysFont
+            mLangDefinition(iLangCnt).nFontSize = mnFontSize
+            mLangDefinition(iLangCnt).nFontCharSet = mnFontChar
             sSection = msLANGSECTIONPREFIX & CStr(iLangCnt) 'sSection will be resolved to LANG & iLangCnt
             WriteINIFileSettings(msINIFilePath, sSection, msLANGIDKEY, msLangId) 'Write Language ID
             WriteINIFileSettings(msINIFilePath, sSection, msLANGNAMEKEY, msLangName) 'Write Language Name
@@ -776,6 +781,16 @@ Public Class ClsLangMaint
                 Exit For
               End If
             Next iLangTotal
+          End If
+        Next iLangCnt
+        For iLangCnt = miLANG_DEFINITION + 1 To miTOTALLANGUAGES
+          If mLangDefinition(iLangCnt).sLangID = msLangId Then
+            mLangDefinition(iLangCnt).sLangID = ""
+            mLangDefinition(iLangCnt).sLangName = ""
+            mLangDefinition(iLangCnt).sFontName = ""
+            mLangDefinition(iLangCnt).nFontSize = 0
+            mLangDefinition(iLangCnt).nFontCharSet = 0
+            Exit For
           End If
         Next iLangCnt
 
@@ -1004,7 +1019,7 @@ Public Class ClsLangMaint
         iLangMsg = iLangMsg - 1
       Loop
 
-      If iLangMsg >= 0 Then
+      If iLangMsg >= 1 Then
         sData = "32"
         FilePut(iLangFile, sData)
 
@@ -1037,6 +1052,9 @@ Public Class ClsLangMaint
         Kill(msLangFile)
       End If
     Catch ex As Exception
+      If iLangFile > 0 Then
+        FileClose({iLangFile})
+      End If
     End Try
   End Function
 
@@ -1129,6 +1147,9 @@ Public Class ClsLangMaint
       FileClose({iLangFileID})
       FileClose({iBytePos})
     Catch excep As Exception
+      If iLangFileID > 0 Then
+        FileClose({iLangFileID})
+      End If
       moException.HandleException(excep)
     End Try
   End Function
@@ -1294,6 +1315,7 @@ Public Class ClsLangMaint
                   End If
 
                 Next iLangMsg
+                miLangMsgCnt = iLangMsgCnt
               End If
 
               FileClose({iLangFileIDEnglish})
@@ -1306,7 +1328,7 @@ Public Class ClsLangMaint
         ' the Language File was not found, defualt to English
         ' and set mnCurLangPtr to the English language.
 
-        If msPrevLangId = vbNullString Then
+        If msPrevLangId = vbNullString OrElse msLangId = msPrevLangId Then
           'nothing to do
         Else
           msLangId = msPrevLangId
@@ -1341,6 +1363,12 @@ Public Class ClsLangMaint
         SaveLanguageFile()
       End If
     Catch excep As Exception
+      If iLangFileID > 0 Then
+        FileClose({iLangFileID})
+      End If
+      If iLangFileIDEnglish > 0 Then
+        FileClose({iLangFileIDEnglish})
+      End If
       moException.HandleException(excep)
     End Try
 
