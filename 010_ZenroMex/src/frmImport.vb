@@ -458,10 +458,16 @@ Public Class frmImport
                             liCount2 = objLang.Messages.Length
                             ReDim Preserve objLang.Messages(liCount2)
                             objLang.Messages(objLang.Messages.Length - 1).MessageID = CShort(oDataSet.Tables(0).Rows(liMsgCount)(0))
-                            objLang.Messages(objLang.Messages.Length - 1).Message = CType(oDataSet.Tables(0).Rows(liMsgCount)(1), Char())
+                            objLang.Messages(objLang.Messages.Length - 1).Message = CType("" & oDataSet.Tables(0).Rows(liMsgCount)(1), Char())
                             objLang.Messages(objLang.Messages.Length - 1).MessageDate = Now
                         End If
                     Next
+                Else
+                    lsMsg = "Error occurred while loading language file"
+                    WriteToLog(lsMsg)
+                    MessageBox.Show(lsMsg)
+                    mnuLog.Enabled = True
+                    Exit Sub
                 End If
                 If objLang.SaveLanguageFile = True Then
                     lsMsg = "Total Records Found=" & CType(oDataSet.Tables(0).Rows.Count, String)
