@@ -286,12 +286,14 @@ Public Class frmLangDefSetup
 
                 HandleState(False)
 
-                ' English can never be deleted. Choosing the blank entry leaves the Delete
-                ' button's state unchanged.
+                ' English can never be deleted. Choosing the blank entry disables the Delete
+                ' button.
                 If sLangId = "ENG" Then
                     mnuDelete.Enabled = False
                 ElseIf cboLanguage.Text <> "" Then
                     mnuDelete.Enabled = True
+                Else
+                    mnuDelete.Enabled = False
                 End If
                 If cboLanguage.Text = "" Then
                     txtLangName.Enabled = False
@@ -358,6 +360,7 @@ Public Class frmLangDefSetup
 
                 End If
             End With
+            oFont.Dispose()
 
         Catch Excep As System.Exception
 
