@@ -6,7 +6,7 @@ Public Class frmLangMaint
     Private mDataTable As DataTable
     Private mlastRow As DataGridViewRow
     Private mbLastRowSelected, mbKeyPressed, mbChangeId, mbSaveFile As Boolean
-    Private mbSpellChecked, mbColorSettings, mbSpellCheck, mbGoToFirst As Boolean
+    Private mbSpellChecked, mbColorSettings, mbSpellCheck, mbGoToFirst, mbFileLoaded As Boolean
     Private msLastSearch, msFullPath, msLangPath, msFilename, msLangId, msProgramid As String
     Private msSpelling, msProductVersion As String
     Private msCompareMessage_LangId, msMessage_LangId As String
@@ -37,6 +37,7 @@ Public Class frmLangMaint
         Dim dtModfiedRows As DataTable
         Dim drData As DataRow
         Dim bSave As Boolean
+        Dim iMsgCount As Integer
 
         Try
             ' Added rows are appended to the language object at the next index, and modified rows
@@ -46,6 +47,7 @@ Public Class frmLangMaint
 
             ' Cleared first so an exception part way through leaves the data marked as unsaved.
             mbSaveFile = False
+            iMsgCount = mobjLangMaint.MessageCount
             If Not dtRows Is Nothing Then
                 bSave = True
                 For Each drData In dtRows.Rows
@@ -62,12 +64,18 @@ Public Class frmLangMaint
                     mobjLangMaint.MessageDate(CInt(drData("ID"))) = CDate(drData("Date"))
                 Next drData
             End If
+            If bSave = True Then
+                If Not mobjLangMaint.SaveLanguageFile() Then
+                    ' A failed write keeps the row states, so the edits are still prompted for.
+                    ' The rows added above are taken back, so the next save adds them once.
+                    mobjLangMaint.MessageCount = iMsgCount
+                    mobjLangMaint.UpdateMessageId()
+                    Exit Sub
+                End If
+            End If
             ' AcceptChanges clears the row states, so the next GetChanges returns only edits made
             ' after this save. The close prompts rely on this.
             mobjLangMaint.mFillDataTable.AcceptChanges()
-            If bSave = True Then
-                mobjLangMaint.SaveLanguageFile()
-            End If
             ' mbSaveFile is True only when every step above succeeded. Close and FormClosing check
             ' it after calling this, so a failed save keeps the file open.
             mbSaveFile = True
@@ -102,6 +110,7 @@ Public Class frmLangMaint
                         Else
                             mobjLangMaint = New ClsLangMaint
                             LoadFileToConvert(sProgramId, sLangId, sLangPath, False)
+                            If Not mbFileLoaded Then Exit Sub
                             ' A file written over an earlier conversion starts at version 1.01,
                             ' and a first conversion starts at 1.
                             mobjLangMaint.mnVersionNo = 1.01
@@ -111,6 +120,7 @@ Public Class frmLangMaint
                     Else
                         mobjLangMaint = New ClsLangMaint
                         LoadFileToConvert(sProgramId, sLangId, sLangPath, False)
+                        If Not mbFileLoaded Then Exit Sub
                         mobjLangMaint.mnVersionNo = 1
                         mobjLangMaint.SaveLanguageFile()
                         MsgBox(sProgramName & ".lng file is converted to " & sProgramName & ".lang")
@@ -131,6 +141,7 @@ Public Class frmLangMaint
                              ByVal sLangPath As String, _
                              ByVal bNewFile As Boolean)
         Try
+            mbFileLoaded = False
             mDataTable = New DataTable("Language")
             mobjLangMaint.ProgramID = sProgramId
             mobjLangMaint.LanguageID = sLangId
@@ -142,6 +153,7 @@ Public Class frmLangMaint
                     Exit Sub
                 End If
             End If
+            mbFileLoaded = True
         Catch ex As Exception
             moException.HandleException(ex)
         End Try
@@ -155,6 +167,7 @@ Public Class frmLangMaint
                          ByVal sLangPath As String, _
                          ByVal bNewFile As Boolean)
         Try
+            mbFileLoaded = False
             With mobjLangMaint
                 .ProgramID = sProgramId
                 .LanguageID = sLangId
@@ -206,6 +219,7 @@ Public Class frmLangMaint
                 mobjLangMaint.ColorSettings.ApplyColorSetting_ForGrid(grdLanguage)
                 mobjLangMaint.ColorSettings.ApplyColorSettings_ForReadOnlyColumn(grdLanguage)
             End If
+            mbFileLoaded = True
         Catch ex As Exception
             moException.HandleException(ex)
         End Try
@@ -369,6 +383,7 @@ Public Class frmLangMaint
                                 mobjLangMaint.ColorSettings.ApplyColorSettings_ForReadOnlyColumn(grdLanguage)
                             End If
                             Call ReadFile(sProgramId, sLangId, sLangPath, True)
+                            If Not mbFileLoaded Then Exit Sub
                             mobjLangMaint.mbCreateNewFile = True
                             ' The label is built in the same "ID :path Version: n" shape that
                             ' Change ID and Increment Version parse.
@@ -449,6 +464,8 @@ Public Class frmLangMaint
         Try
             If TypeOf e.Control Is TextBox Then
                 With CType(e.Control, TextBox)
+                    RemoveHandler .KeyPress, AddressOf txt_KeyPress
+                    RemoveHandler .Leave, AddressOf txt_Leave
                     AddHandler .KeyPress, AddressOf txt_KeyPress
                     AddHandler .Leave, AddressOf txt_Leave
                     ' Limits every message typed in the grid to 80 characters.
@@ -588,7 +605,7 @@ Public Class frmLangMaint
                 For Each MyRow In grdLanguage.Rows
                     ' mbGoToFirst is set by the First button. It makes the next Find Next restart
                     ' from the top and forget the previous match.
-                    If mbGoToFirst = True Then
+                    If mbGoToFirst = True OrElse mlastRow Is Nothing Then
                         mlastRow = Nothing
                         With MyRow.Cells(2)
                             If InStr(LCase(.Value), LCase(msLastSearch)) Then
@@ -754,6 +771,7 @@ Public Class frmLangMaint
                 ' The first line of the file is appended to the window title after eight spaces.
                 ' Without the file the string stays empty and the title is unchanged.
                 sInternalVersion = Space(8) & LineInput(lFileNumber)
+                FileClose(lFileNumber)
             End If
         Catch ex As Exception
             ' Any read error falls back to no internal version.
@@ -941,6 +959,12 @@ Public Class frmLangMaint
 
                     msCompareMessage_LangId = sLangId
                     If objLangMaint.LoadLanguageFileNewFormat() Then
+                        Dim lstAdded As New List(Of DataRow)
+                        Dim lstModified As New List(Of DataRow)
+                        For Each drData In mobjLangMaint.mFillDataTable.Rows
+                            If drData.RowState = DataRowState.Added Then lstAdded.Add(drData)
+                            If drData.RowState = DataRowState.Modified Then lstModified.Add(drData)
+                        Next drData
                         If objLangMaint.MessageCount > mobjLangMaint.MessageCount Then
                             ' When the compare file has more messages, the main table gets blank
                             ' rows to hold them. For example, 8 main messages and 10 compare
@@ -949,7 +973,7 @@ Public Class frmLangMaint
                             For nCount = 1 To objLangMaint.MessageCount - mobjLangMaint.MessageCount
                                 Try
                                     drData = mobjLangMaint.mFillDataTable.NewRow
-                                    drData("Id") = mobjLangMaint.MessageCount + nCount
+                                    drData("Id") = mobjLangMaint.MessageCount + 1
                                     mobjLangMaint.mFillDataTable.Rows.Add(drData)
                                     mobjLangMaint.AddLanguageId()
                                 Catch exp As Exception
@@ -980,14 +1004,21 @@ Public Class frmLangMaint
                         grdLanguage.Columns(miCompMessage).ReadOnly = True
                         ' AcceptChanges clears the row states set while filling the compare column
                         ' and padding rows, so those values are not prompted for or written as
-                        ' edits by SaveLangFile.
+                        ' edits by SaveLangFile. Rows added or edited before the compare file was
+                        ' opened get their state back.
                         mobjLangMaint.mFillDataTable.AcceptChanges()
+                        For Each drData In lstAdded
+                            drData.SetAdded()
+                        Next drData
+                        For Each drData In lstModified
+                            drData.SetModified()
+                        Next drData
 
                         grdLanguage.DataSource = mobjLangMaint.mFillDataTable
                         grdLanguage.Refresh()
                         bStatus = True
                     End If
-                    FileMenuStatus(False, True, False, True, True, True, True, True)
+                    FileMenuStatus(False, True, False, True, False, True, True, True)
                     OtherMenuStatus(True, True, True, True, True)
                     NavigationButtonStatus(True, True, True, True)
                     If bStatus Then
@@ -1011,7 +1042,7 @@ Public Class frmLangMaint
             ' Unlocks the compare column in the table so it can be filled again by the next
             ' compare file.
             mobjLangMaint.mFillDataTable.Columns(miCompMessage).ReadOnly = False
-            FileMenuStatus(False, True, True, False, True, True, True, True)
+            FileMenuStatus(False, True, True, False, False, True, True, True)
             OtherMenuStatus(True, True, True, True, True)
             NavigationButtonStatus(True, True, True, True)
             mnuExport.Enabled = True
@@ -1062,7 +1093,7 @@ Public Class frmLangMaint
         Try
 
             ' When there are no unsaved edits, the form closes without a prompt.
-            If mbSaveFile = True Then
+            If mbSaveFile = True OrElse grdLanguage.CurrentCell Is Nothing Then
                 Call On_FormClosing()
                 Exit Sub
             End If
