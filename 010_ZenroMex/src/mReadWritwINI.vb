@@ -9,7 +9,7 @@ Module mReadWritwINI
 
   Private Declare Function GetPrivateProfileString Lib "kernel32" _
           Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, _
-          ByVal lpKeyName As Object, ByVal lpDefault As String, _
+          ByVal lpKeyName As String, ByVal lpDefault As String, _
           ByVal lpReturnedString As String, ByVal nSize As Integer, _
           ByVal lpFileName As String) As Integer
 
