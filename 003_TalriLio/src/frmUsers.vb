@@ -537,6 +537,7 @@ Public Class frmUsers
 
                         If oDeleteUserDT.Rows.Count > 0 Then
 
+                            msErrorMsg = ""
                             For iRowCntr = 0 To (oDeleteUserDT.Rows.Count - 1)
                                 ' Each failing row overwrites msErrorMsg, so only the last failure
                                 ' message is shown below.
@@ -767,6 +768,7 @@ Public Class frmUsers
                     ToolStripButtonStatus(True, True)
                 End If
             Else
+                iCurrRowIndex = grdUsers.CurrentRow.Index
                 If grdUsers.Rows(iCurrRowIndex).Selected Then
                     ToolStripButtonStatus(True, False)
                 End If
