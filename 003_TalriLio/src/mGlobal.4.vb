@@ -232,6 +232,9 @@ Partial Public Module mGlobal
                             oAccess.Open(sConnection)
                         Catch ex As Exception
                             moException.HandleException(ex)
+                            sErrorMsg = ex.Message
+                            oDatabase.CloseConnection()
+                            Return False
                         End Try
                         oCatalog.ActiveConnection = oAccess
                         For Each oTable In oCatalog.Tables
