@@ -458,6 +458,9 @@ Partial Public Module mGlobal
                             oConnectionAccess.Open(StrConnection)
                         Catch ex As Exception
                             moException.HandleException(ex)
+                            sErrorMsg = ex.Message
+                            Database.CloseConnection()
+                            Return False
                         End Try
                         oCatalog.ActiveConnection = oConnectionAccess
 
