@@ -113,6 +113,7 @@ Partial Public Module mGlobal
 						.CloseConnection()
 					Else
 						Success = True
+						.CloseConnection()
 					End If
 				Else
 					Success = False
@@ -293,10 +294,12 @@ Partial Public Module mGlobal
 							.CloseConnection()
 						Else
 							Success = True
+							.CloseConnection()
 						End If
 					Else
 						Success = True
 						'if access no need to update anything.
+						.CloseConnection()
 					End If
 				Else
 					Success = False
@@ -471,6 +474,7 @@ Partial Public Module mGlobal
 						.CloseConnection()
 					Else
 						Success = True
+						.CloseConnection()
 					End If
 				Else
 					Success = False
