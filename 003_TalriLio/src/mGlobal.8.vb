@@ -220,6 +220,7 @@ Partial Public Module mGlobal
                         ' The flag is already True, so the step counts as done and nothing is
                         ' changed.
                         blnSuccess = True
+                        .CloseConnection()
                     End If
                 Else
                     ' The connection could not be opened. The caller gets the database's error
@@ -309,6 +310,7 @@ Partial Public Module mGlobal
                         .CloseConnection()
                     Else
                         blnSuccess = True
+                        .CloseConnection()
                     End If
                 Else
                     blnSuccess = False
@@ -401,6 +403,7 @@ Partial Public Module mGlobal
                         .CloseConnection()
                     Else
                         blnSuccess = True
+                        .CloseConnection()
                     End If
                 Else
                     blnSuccess = False
