@@ -231,4 +231,30 @@ Public Class JobsSettingsTests
                                          End Sub)
         Return oSecurity
     End Function
+
+    ' Job 4: the administrator's delete is refused with message 138; deleting another user after that asks only
+    ' its question, with no error left over from the refused delete.
+    <Fact>
+    Public Sub Users_DeleteAfterARefusedDeleteShowsNoOldError()
+        StartJobs()
+        Dim oUser As New cUser, i As Integer
+        Assert.True(oUser.GetUsers(True))
+        i = oUser.NoOfUsers
+        Assert.True(oUser.AddUser(i, "clerk"))
+        oUser.UserPassword(i) = "pw"
+        oUser.UserType(i) = "U"
+        Assert.True(oUser.SaveUsers(), oUser.ErrorMessage)
+        Dim oForm As New TalriLio.frmUsers
+        oForm.Show()
+        Dim oGrid As DataGridView = Field(oForm, "grdUsers")
+        For Each sUser As String In {"tester", "clerk"}
+            oGrid.ClearSelection()
+            oGrid.Rows.Cast(Of DataGridViewRow).First(Function(r) sUser.Equals(r.Cells(0).Value)).Selected = True
+            Dim asShown As List(Of String) = Answered(Sub() Invoke(oForm, "tsbDelete_Click"), Sub(f) Reply(f, DialogResult.Yes))
+            Assert.Equal(If(sUser = "tester", 2, 1), asShown.Count)
+            If sUser = "tester" Then Assert.Contains(TalriLio.mGlobal.GetLangString(138), asShown(1))
+        Next
+        Assert.True(oUser.GetUsers(True) AndAlso oUser.NoOfUsers = 1 AndAlso oUser.UserName(0) = "tester")
+        oForm.Dispose()
+    End Sub
 End Class
