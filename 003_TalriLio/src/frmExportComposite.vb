@@ -167,7 +167,7 @@ Public Class frmExportComposite
             End If
 
         Catch ex As Exception
-            bSuccess = True
+            bSuccess = False
             moException.HandleException(ex)
         Finally
             FillMills = bSuccess
