@@ -155,7 +155,7 @@ Public Class cInit
         Try
 
             Dim plain As String = plainText.Replace(vbNullChar, "")
-            Dim plainValueBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(plainText)
+            Dim plainValueBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(plain)
             Dim keyTextHashBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(GetHashValue(keyText))
             Dim iV As Byte() = {&H17, &H5C, &HD, &HE7, &H36, &H7B, &H25, 7, &H56, &H35, &H63, &H2C, &HEA, &HBA, &H16, &H7A}
 
