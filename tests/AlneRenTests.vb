@@ -63,4 +63,30 @@ Public Class AlneRenTests
         End Try
         Assert.Contains("Not Found", CStr(aoArgs(0)))
     End Sub
+
+    ' A language is loaded, then a reload finds no file (as when a newly chosen language's file is missing): texts
+    ' then come as with no language loaded (a numeric id gives ""), not from the emptied loader, which throws.
+    <Fact>
+    Public Sub Language_ReloadWithoutItsFile_TextsComeAsWithNoLanguage()
+        Dim oLang As Type = GetType(cJALNENEXUserFeedbankDetails).Assembly.GetType("AlneRen.cLangInitialize")
+        Dim LoadLanguage As Func(Of Boolean) = Function() CBool(oLang.GetMethod("LoadLanguage", AnyMember).Invoke(Nothing, Nothing))
+        Dim GetLangString As Func(Of String, String) = Function(sId) CStr(oLang.GetMethod("GetLangString", AnyMember).Invoke(Nothing, {sId}))
+        Dim oPath As Reflection.PropertyInfo = oLang.GetProperty("LanguageFilePath", AnyMember)
+        Dim sOldPath As Object = oPath.GetValue(Nothing)
+        oPath.SetValue(Nothing, Path.Combine(Path.GetDirectoryName(GetType(AlneRenTests).Assembly.Location), "LanguageFile"))
+        Try
+            Assert.True(LoadLanguage())
+            Assert.Equal("No feed names need to be updated.", GetLangString("15"))
+            oPath.SetValue(Nothing, msDir)
+            Dim bLoaded As Boolean = True
+            Answered(Sub() bLoaded = LoadLanguage())
+            Assert.False(bLoaded)
+            Dim sText As String = Nothing
+            Answered(Sub() sText = GetLangString("15"))
+            Assert.Equal("", sText)
+        Finally
+            oPath.SetValue(Nothing, sOldPath)
+            oLang.GetProperty("LanguageLoaded", AnyMember).SetValue(Nothing, False)
+        End Try
+    End Sub
 End Class
