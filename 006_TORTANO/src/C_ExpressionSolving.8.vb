@@ -114,6 +114,7 @@ Partial Public Class C_ExpressionSolving
 
                 sExpression = muaExpTokenFunctions(nFuntionLoopCount).sArgument2
 
+                iNewExpIndex = 0
                 AddNewExpression(sExpression, iNewExpIndex)
 
                 If iNewExpIndex = 0 Then
