@@ -50,4 +50,19 @@ Public Class DBModifyTests
         Assert.Contains("not enough information: v1.3,2024-01-18,XX,Customer", sLog)
         Assert.DoesNotContain("Customer,Old", sLog)
     End Sub
+
+    ' Issue 42: versions compare part by part, so a script line of version 2.10 is applied to a database at 2.9.
+    <Fact>
+    Public Sub Script_LineOfVersionTwoTen_AppliedToDatabaseAtTwoNine()
+        Dim sMdb As String = Path.Combine(msDir, "v.mdb")
+        File.WriteAllBytes(sMdb, {})
+        Run(sMdb, "v2.9,2024-01-15,AT,Customer", "v2.9,2024-01-15,AF,Customer,Id,Long Integer,NOT NULL")
+        Run(sMdb, "v2.10,2024-01-16,AF,Customer,Extra,Text,10")
+
+        Dim oDb As New PriroZo.cDatabase With {.DatabaseType = PriroZo.DataSourceType.Access, .MDBPath = sMdb, .DatabaseName = "v.mdb"}
+        Assert.True(oDb.OpenConnection())
+        Assert.Equal({"Id", "Extra"}, oDb.GetDataSet("SELECT * FROM Customer WHERE 1=0", "Customer").Tables(0).Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+        Assert.Equal("2.10", oDb.ExecuteQuery(PriroZo.CommandType.ExecuteScalar, "SELECT DBValue FROM DBINFO WHERE DBKey = 'DBVersion'"))
+        oDb.CloseConnection()
+    End Sub
 End Class

@@ -41,4 +41,16 @@ Public Class TortanoTests
         Assert.Contains("bracket", moSolver.ExpressionErrorMessage, StringComparison.OrdinalIgnoreCase)
         Assert.False(moSolver.IsValidExpression("MG+1)"))
     End Sub
+
+    ' Issue 42: in a condition, a product whose right operand is a parenthesized sum is solved as a whole
+    ' (2*(3+1) = 8) before the relation decides whether the expression is solved.
+    <Fact>
+    Public Sub Condition_ParenthesizedRightOperand_SolvedBeforeRelation()
+        moSolver.Condition = "A*(B+1)>7"
+        Assert.Equal("2", Solve("A"))
+        moSolver.Condition = "A*(B+1)<7"
+        moSolver.Expression = "A"
+        Assert.False(moSolver.SolveExpression())
+        Assert.Equal("", moSolver.ExpressionResultValue)
+    End Sub
 End Class
