@@ -124,6 +124,8 @@ Public Class cLangInitialize
                 mnFontCharSet = mobjLang.FontCharSet
                 LoadLanguage = True
                 moLangLoaded = True
+            Else
+                moLangLoaded = False
             End If
         End If
     End Function
