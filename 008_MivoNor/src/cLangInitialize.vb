@@ -125,6 +125,8 @@ Public Class cLangInitialize
                 mnFontCharSet = mobjLang.FontCharSet
                 LoadLanguage = True
                 moLangLoaded = True
+            Else
+                moLangLoaded = False
             End If
         End If
 
