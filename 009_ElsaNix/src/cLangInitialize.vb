@@ -83,8 +83,8 @@ Public Class cLangInitialize
 
     ''' <summary>
     ''' Empty path and id fall back to the LanguageFile folder under the startup path and "ENG".
-    ''' Returns True only when the file loads. On failure the result is False and the loaded
-    ''' flag and font settings keep their old values, though mobjLang has already been replaced.
+    ''' Returns True only when the file loads. On failure the result is False, the loaded flag is
+    ''' cleared and the font settings keep their old values, as mobjLang has already been replaced.
     ''' </summary>
     Public Shared Function LoadLanguage() As Boolean
         If msLanguageFilePath = "" Then
@@ -105,6 +105,8 @@ Public Class cLangInitialize
             mnFontCharSet = mobjLang.FontCharSet
             LoadLanguage = True
             moLangLoaded = True
+        Else
+            moLangLoaded = False
         End If
 
     End Function
