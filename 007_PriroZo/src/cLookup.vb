@@ -267,10 +267,11 @@ Option Explicit On
 
 	Public WriteOnly Property ColumnFormatting(ByVal iColumnIndex As Integer) As String
 		Set(ByVal Value As String)
-			' ReDim Preserve sizes the array to this index, so set the indexes in ascending order.
-			' Setting index 1 after index 3 shrinks the array to two entries and drops the formats
-			' for 2 and 3. Setting index 3 first leaves 0 to 2 as Nothing.
-			ReDim Preserve msColumnFormatting(iColumnIndex)
+			' The array grows to cover the index and never shrinks, so indexes may be set in any
+			' order. Setting index 3 first leaves 0 to 2 as Nothing.
+			If msColumnFormatting Is Nothing OrElse msColumnFormatting.Length <= iColumnIndex Then
+				ReDim Preserve msColumnFormatting(iColumnIndex)
+			End If
 			msColumnFormatting(iColumnIndex) = Value
 		End Set
 	End Property
