@@ -112,4 +112,17 @@ Public Class OleDbTests
         Assert.Matches(".+ '" & Text.RegularExpressions.Regex.Escape(oMissing.MDBPath) & "'$", oMissing.ErrorMsg)
     End Sub
 
+    ' Closing the connection ends a pending transaction, so the next one begins after reopening.
+    <Fact>
+    Public Sub ClosedInTransaction_NextTransactionBegins()
+        Assert.True(moDb.BeginTrans())
+        Exec("DELETE * FROM Feeds WHERE Name = 'Oats'")
+        moDb.CloseConnection()
+        Assert.True(moDb.OpenConnection(), moDb.ErrorMsg)
+        Assert.True(moDb.BeginTrans(), moDb.ErrorMsg)
+        Exec("DELETE * FROM Feeds")
+        Assert.True(moDb.RollbackTrans(), moDb.ErrorMsg)
+        Assert.Equal(2, CInt(Exec("SELECT COUNT(*) FROM Feeds", mCommonGlobals.CommandType.ExecuteScalar)))
+    End Sub
+
 End Class

@@ -94,4 +94,14 @@ Public Class PriroZoTests
         End Using
     End Sub
 
+    ' A translation file line with an empty source is skipped; the lines after it are still read.
+    <Fact>
+    Public Sub Translation_LineWithEmptySourceIsSkipped()
+        Dim sDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "trans" & Guid.NewGuid().ToString("N"))).FullName
+        File.WriteAllLines(Path.Combine(sDir, "Map.trn"), {"Corn|C1", "|C2", "Oats|O1"})
+        Dim oTrans As New cTranslationSetup With {.DefaultTransFilePath = sDir, .TranslationFileNameWithoutExtension = "Map", .TranslationFileExtension = ".trn", .SeperatorCharater = "|"}
+        Assert.True(oTrans.ReadDatafromTranslationFile(), oTrans.ErrorMessage)
+        Assert.Equal({"Corn", "Oats"}, oTrans.TranslationDatatable.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Source"))))
+    End Sub
+
 End Class
