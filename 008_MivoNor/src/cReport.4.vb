@@ -305,6 +305,7 @@ Partial Public Class cReport
                 moDatabase.RollbackTrans()
                 bTransStarted = False
             End If
+            moDatabase.CloseConnection()
             msErrorMsg = GetLangString(327)
             If moException.WriteToLog = True Then msErrorMsg = msErrorMsg & vbCrLf & GetLangString(308)
             moException.HandleException(ex)
