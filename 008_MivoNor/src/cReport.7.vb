@@ -188,7 +188,7 @@ Partial Public Class cReport
             s = s & sNewPage & "," & _
             moGlobalGen.CInt1(oSection.BorderStyle) & "," & _
             oSection.LineSpacing & "," & _
-            oSection.CustomSpacing & "," & _
+            Convert.ToString(oSection.CustomSpacing, System.Globalization.CultureInfo.InvariantCulture) & "," & _
             oSection.Type & "," & _
             moGlobalGen.QuotedString(GetLocationInStringFormat(oSection.PositionOnReport)) & "," & _
             oSection.SequenceNo
@@ -242,7 +242,7 @@ Partial Public Class cReport
             End If
 
             s = s & sVisible & "," & _
-            oColumn.Width & "," & _
+            Convert.ToString(oColumn.Width, System.Globalization.CultureInfo.InvariantCulture) & "," & _
             moGlobalGen.QuotedString(oColumn.ColumnFormat) & "," & _
             moGlobalGen.QuotedString(oColumn.HeaderText) & "," & _
             moGlobalGen.QuotedString(oColumn.HeaderFont.Name) & "," & _
@@ -265,8 +265,8 @@ Partial Public Class cReport
             s = s & moGlobalGen.QuotedString(sStyle) & "," & _
             moGlobalGen.QuotedString(GetAlignInStringFormat(oColumn.DetailAlignment)) & "," & _
             oColumn.DetailFontColor.ToArgb() & "," & _
-            oColumn.OrderNo & "," & _
-            oColumn.DetailWidth
+            Convert.ToString(oColumn.OrderNo, System.Globalization.CultureInfo.InvariantCulture) & "," & _
+            Convert.ToString(oColumn.DetailWidth, System.Globalization.CultureInfo.InvariantCulture)
 
             ' The row ends with OrderNo and then DetailWidth. This order must match the table
             ' columns.
