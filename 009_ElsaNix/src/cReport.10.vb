@@ -27,12 +27,12 @@ Partial Public Class cReport
                                                 moGlobalGen.QuotedString(moLogo2.FilePath, False) & "," & _
                                                 moGlobalGen.QuotedString(GetAlignInStringFormat(moLogo2.Alignment), False) & "," & _
                                                 moGlobalGen.QuotedString("Inch", False) & "," & _
-                                                 moPageSettings.LeftMargin & "," & _
-                                                moPageSettings.RightMargin & "," & _
-                                                moPageSettings.TopMargin & "," & _
-                                                moPageSettings.BottomMargin & "," & _
-                                                mnLogoHeight & "," & _
-                                                mnLogoWidth & "," & _
+                                                 Convert.ToString(moPageSettings.LeftMargin, System.Globalization.CultureInfo.InvariantCulture) & "," & _
+                                                Convert.ToString(moPageSettings.RightMargin, System.Globalization.CultureInfo.InvariantCulture) & "," & _
+                                                Convert.ToString(moPageSettings.TopMargin, System.Globalization.CultureInfo.InvariantCulture) & "," & _
+                                                Convert.ToString(moPageSettings.BottomMargin, System.Globalization.CultureInfo.InvariantCulture) & "," & _
+                                                Convert.ToString(mnLogoHeight, System.Globalization.CultureInfo.InvariantCulture) & "," & _
+                                                Convert.ToString(mnLogoWidth, System.Globalization.CultureInfo.InvariantCulture) & "," & _
                                                 moGlobalGen.QuotedString(GetLocationInStringFormat(muPageNoLocation), False) & "," & _
                                                 moGlobalGen.QuotedString(GetLocationInStringFormat(muDateLocation), False) & "," & _
                                                 moGlobalGen.QuotedString(moReportHeader.Text, False) & "," & _
@@ -146,7 +146,7 @@ Partial Public Class cReport
             sSectionInsertQuery = sSectionInsertQuery & sTmpB & "," & _
                                                         moGlobalGen.CInt1(oSection.BorderStyle) & "," & _
                                                         oSection.LineSpacing & "," & _
-                                                        oSection.CustomSpacing & "," & _
+                                                        Convert.ToString(oSection.CustomSpacing, System.Globalization.CultureInfo.InvariantCulture) & "," & _
                                                         oSection.Type & "," & _
                                                         moGlobalGen.QuotedString(GetLocationInStringFormat(oSection.PositionOnReport), False) & "," & _
                                                         oSection.SequenceNo 'Borderstyle
@@ -184,7 +184,7 @@ Partial Public Class cReport
                 sTempB = moGlobalGen.QuotedString("N", False)
             End If
             sReportDetailQuery = sReportDetailQuery & sTempB & "," & _
-                                 oColumn.Width & "," & _
+                                 Convert.ToString(oColumn.Width, System.Globalization.CultureInfo.InvariantCulture) & "," & _
                                  moGlobalGen.QuotedString(oColumn.ColumnFormat, False) & "," & _
                                  moGlobalGen.QuotedString(oColumn.HeaderText, False) & "," & _
                                  moGlobalGen.QuotedString(oColumn.HeaderFont.Name, False) & "," & _
@@ -202,8 +202,8 @@ Partial Public Class cReport
             sReportDetailQuery = sReportDetailQuery & moGlobalGen.QuotedString(sFontStyleBold, False) & "," & _
                                                       moGlobalGen.QuotedString(GetAlignInStringFormat(oColumn.DetailAlignment), False) & "," & _
                                                       oColumn.DetailFontColor.ToArgb & "," & _
-                                                      oColumn.OrderNo & "," & _
-                                                      oColumn.DetailWidth
+                                                      Convert.ToString(oColumn.OrderNo, System.Globalization.CultureInfo.InvariantCulture) & "," & _
+                                                      Convert.ToString(oColumn.DetailWidth, System.Globalization.CultureInfo.InvariantCulture)
 
             Dim sMySqlInsertQuery As String = "INSERT INTO tblReportDetails VALUES(" & sReportDetailQuery & ")"
             moDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sMySqlInsertQuery)
