@@ -286,6 +286,7 @@ Partial Public Class cReport
 
                 ' CurrentSection returns Nothing from here until the next StartSection.
                 moCurrentSection = Nothing
+                mbSectionStarted = False
                 EndSection = True
             Else
                 EndSection = False
