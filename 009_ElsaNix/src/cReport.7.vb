@@ -691,6 +691,7 @@ Partial Public Class cReport
             ' A zoom factor of 1 opens the preview at 100 percent.
             oView.C1PrintPreview.PreviewPane.ZoomFactor = 1
             oView.ShowDialog()
+            oView.Dispose()
         End If
 
 
