@@ -53,6 +53,7 @@ Public Class cGraphics
         End Get
         Set(ByVal Value As mCommonGlobals.Alignments)
             If Value <> muAlign Then
+                muAlign = Value
                 RaiseEvent GraphicsChanged()
             End If
             muAlign = Value
