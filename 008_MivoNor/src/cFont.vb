@@ -9,9 +9,9 @@ Public Class cFont
 #Region " Common Record Set block "
 #Region " Publicly Exposed Variables and Properties "
     ''' <summary>
-    ''' Raised by every property setter before the new value is stored, so a handler reading the
-    ''' property still sees the old value. SelectFont and SetDefaults write the fields directly and
-    ''' never raise it.
+    ''' Raised by every property setter after the new value is stored, so a handler reading the
+    ''' property sees the new value. SelectFont and SetDefaults write the fields directly and never
+    ''' raise it.
     ''' </summary>
     Public Event FontChanged()
 
@@ -23,6 +23,7 @@ Public Class cFont
         Set(ByVal Value As String)
             ' The event fires only on a real change, but the value is stored in either case.
             If Value <> msName Then
+                msName = Value
                 RaiseEvent FontChanged()
             End If
             msName = Value
@@ -35,6 +36,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Integer)
             If Value <> miSize Then
+                miSize = Value
                 RaiseEvent FontChanged()
             End If
             miSize = Value
@@ -47,6 +49,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Boolean)
             If mbBold <> Value Then
+                mbBold = Value
                 RaiseEvent FontChanged()
             End If
             mbBold = Value
@@ -59,6 +62,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Boolean)
             If mbItalic <> Value Then
+                mbItalic = Value
                 RaiseEvent FontChanged()
             End If
             mbItalic = Value
@@ -74,6 +78,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Single)
             If mnFontChar <> Value Then
+                mnFontChar = Value
                 RaiseEvent FontChanged()
             End If
             mnFontChar = Value
