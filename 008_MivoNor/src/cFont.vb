@@ -206,11 +206,13 @@ Public Class cFont
     End Function
 
     ''' <summary>
-    ''' This is a shallow copy. The FontChanged subscribers and moException are carried over to the
-    ''' copy.
+    ''' This is a shallow copy that starts with no FontChanged subscribers. moException is carried
+    ''' over to the copy.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Return MemberwiseClone()
+        Dim oCopy As cFont = DirectCast(MemberwiseClone(), cFont)
+        oCopy.FontChangedEvent = Nothing
+        Return oCopy
     End Function
 #End Region
 
