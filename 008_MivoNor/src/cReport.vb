@@ -150,6 +150,7 @@ Partial Public Class cReport
             lRows = CType(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSql), Long)
             If lRows <= 0 Then
               bAns = False
+              bRollBackTrans = True
               ' When the database reports no error, msErrorMsg keeps its earlier value.
               If .ErrorMsg = "" Then
               Else
