@@ -114,4 +114,51 @@ Public Class MivoNorTests
         Assert.True(oCheck.ValidReportDataVersion("1.0"))
         Assert.False(oCheck.ValidReportDataVersion("1.1"))
     End Sub
+
+    ' Issue 42: a same-row section in the page header keeps each whole-number OrderNo group there;
+    ' the first group went into the body, which the document clears when it starts.
+    <Fact>
+    Public Sub SameRowSectionInPageHeader_KeepsEveryGroup()
+        cReport.Database.CloseConnection()
+        cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
+        cReport.Database.MDBPath = NewDb("ph.mdb")
+        Dim oDb As cDatabase = Open("ph.mdb")
+        Exec(oDb, "UPDATE tblSections SET PosOnReport = 'PH' WHERE SectionId = 1")
+        oDb.CloseConnection()
+        Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T", .SaveToFile = True, .OutPutFormat = EnumOututFormat.PDF, .ExportPath = msDir}
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        Assert.True(oReport.StartSection("Head"))
+        oReport.CurrentSection(1) = "Mill A"
+        oReport.CurrentSection(2) = "2024"
+        Assert.True(oReport.EndSection())
+        Assert.True(oReport.EndReport(), oReport.ErrorMessage)
+        Assert.Equal({"Head1|Mill A", "Head2|2024", "Feed report"},
+                     File.ReadAllLines(Path.Combine(msDir, "Tpl.PDF")).Select(Function(s) s.Replace(ControlChars.Tab, "|")).Where(Function(s) s.StartsWith("Head") OrElse s = "Feed report"))
+    End Sub
+
+    ' Issue 42: a template added where decimals are written with a comma keeps its fractional
+    ' margins and column widths.
+    <Fact>
+    Public Sub TemplateAddedUnderCommaDecimals_KeepsItsFractions()
+        cReport.Database.CloseConnection()
+        cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
+        cReport.Database.MDBPath = NewDb("comma.mdb")
+        Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T"}
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        oReport.ReportName = "Mine"
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.True(cReport.Database.OpenConnection())    ' as ShowMaintenance does before the setup form adds one
+            Assert.True(oReport.AddReport(), oReport.ErrorMessage)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCulture
+            cReport.Database.CloseConnection()
+        End Try
+        Dim oDb As cDatabase = Open("comma.mdb")
+        Assert.Equal("0.5 1.5 4", String.Join(" ", {Exec(oDb, "SELECT MarginLeft FROM tblGeneral WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar),
+                     Exec(oDb, "SELECT MAX(ColWidth) FROM tblReportDetails WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar),
+                     Exec(oDb, "SELECT COUNT(*) FROM tblReportDetails WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar)}.Select(Function(o) Convert.ToString(o, Globalization.CultureInfo.InvariantCulture))))
+        oDb.CloseConnection()
+    End Sub
 End Class
