@@ -95,10 +95,8 @@ Partial Public Class frmReportSetup
 							Next
 							mocReport.Sections.Item(miIndex - 1).Columns.RemoveAt(i)
 						Else
-							For iRow = e.Row.Index To grdDetails.RowCount - 2
-								mocReport.Sections.Item(miIndex - 1).Columns.Item(iRow).ColId = iRow
-								grdDetails.Rows(iRow).Cells(0).Value = iRow
-							Next
+							' ColIds stay as stored: the save deletes the column by its ColId and renumbers
+							' the later columns itself, and grid rows are matched to columns by ColId.
 							mocReport.Sections.Item(miIndex - 1).Columns.Item(i).Status = mCommonGlobals.ModifyStatus.DEL_RCD
 						End If
 
