@@ -38,8 +38,8 @@ Module mGlobal
 
 	''' <summary>
 	''' Returns the text after the last backslash of the trimmed path: "C:\Reports\a.rpt" gives
-	''' "a.rpt". Blank input, a name with no backslash, or a path ending in a backslash gives an
-	''' empty string.
+	''' "a.rpt". A name with no backslash is returned as it is; blank input or a path ending in a
+	''' backslash gives an empty string.
 	''' </summary>
 	Friend Function ExtractFileName(ByVal sFile As String) As String
         '**********************************************************************************
@@ -76,7 +76,7 @@ Module mGlobal
 
             Else
 
-                'Nothing
+                ExtractFileName = sFile
             End If
 
         End If
