@@ -103,7 +103,11 @@ Public Class frmAbbreviatedReportSetup
     Private Sub btnCustSelectLogo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCustSelectLogo.Click
         Try
             'Select and open logo file for customization 'Customizing your report
-            lblCustLogoFileNameDisplay.Text = OpenFileDialogResult()
+            ' An empty string comes back on cancel or on error, which keeps the displayed path.
+            Dim sSelected As String = OpenFileDialogResult()
+            If sSelected <> "" Then
+                lblCustLogoFileNameDisplay.Text = sSelected
+            End If
         Catch myException As Exception
             moException.HandleException(myException)
         End Try
@@ -119,9 +123,9 @@ Public Class frmAbbreviatedReportSetup
                 ' part of the filter.
                 .Filter = GetLangString(347) & "(*.bmp; *.jpg)|*.bmp; *.jpg"
                 .Title = GetLangString(346)
-                ' The dialog result is not checked. A fresh dialog's FileName stays empty on
-                ' cancel, so cancelling clears the path shown.
-                .ShowDialog()
+                If .ShowDialog() <> DialogResult.OK Then
+                    Return ""
+                End If
                 If .CheckPathExists Or .CheckFileExists Then
                     If .FileName <> "" Then
                         sFileName = .FileName
