@@ -29,4 +29,31 @@ Public Class LanguageTests
         Assert.Equal("", oLang.GetLanguageString(CStr(iLastId + 1)))
     End Sub
 
+    ''' <summary>
+    ''' A language's file with fewer messages than the English one (here GENUT's first 30) gets the rest from the
+    ''' English file, and their texts are found like its own.
+    ''' </summary>
+    <Fact>
+    Public Sub ShorterLanguageFileTakesTheRestFromEnglish()
+        Dim sPath As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(LanguageTests).Assembly.Location), "LanguageFile")
+        Dim sDir As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        IO.File.Copy(IO.Path.Combine(sPath, "GENUTENG.LANG"), IO.Path.Combine(sDir, "GENUTENG.LANG"))
+        Dim oEnglish As New ZenroMex.ClsLangMaint With {.ProgramID = "GENUT", .LanguageID = "ENG", .LanguageFilePath = sDir}
+        Try
+            Assert.True(oEnglish.LoadLanguageFileNewFormat())
+            Dim aoMessages() As ZenroMex.ClsLangMaint.MessageRcd = oEnglish.Messages
+            ReDim Preserve aoMessages(30)
+            oEnglish.Messages = aoMessages
+            oEnglish.LanguageFile = IO.Path.Combine(sDir, "GENUTFRA.LANG")
+            Assert.True(oEnglish.SaveLanguageFile())
+            Dim oLang As New ZenroMex.ClsLangMaint With {.ProgramID = "GENUT", .LanguageID = "FRA", .LanguageFilePath = sDir}
+            Assert.True(oLang.LoadLanguageFileNewFormat())
+            Assert.Equal({"Color Settings", "For Import"}, {oLang.GetLanguageString("23"), oLang.GetLanguageString("194")})
+        Finally
+            ' Language id and path are shared by every ClsLangMaint.
+            oEnglish.LanguageID = "ENG"
+            oEnglish.LanguageFilePath = sPath
+        End Try
+    End Sub
+
 End Class

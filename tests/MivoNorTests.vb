@@ -161,4 +161,48 @@ Public Class MivoNorTests
                      Exec(oDb, "SELECT COUNT(*) FROM tblReportDetails WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar)}.Select(Function(o) Convert.ToString(o, Globalization.CultureInfo.InvariantCulture))))
         oDb.CloseConnection()
     End Sub
+
+    ' In maintenance of the saved template (programmer use), columns 2 and 4 of five are deleted and the last one's
+    ' description is edited; the save keeps columns 1, 3 and 5, numbered 1 to 3. Mono's grid removes a selected row
+    ' on Delete without raising UserDeletingRow, so the test raises it before removing the row, as .NET's grid does.
+    <Fact>
+    Public Sub Maintenance_TwoColumnsDeletedFromSavedTemplate()
+        cReport.Database.CloseConnection()
+        cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
+        cReport.Database.MDBPath = NewDb("del.mdb")
+        Dim oDb As cDatabase = Open("del.mdb")
+        For iCol As Integer = 3 To 5
+            Exec(oDb, "INSERT INTO tblReportDetails (ReportId, SectionId, ColNumber, ColVisible, ColWidth, ColFormat, ColText, HeaderSize, HeaderAlign, DetailSize, DetailAlign, OrderNo, DetailWidth) " &
+                      $"VALUES (1, 2, {iCol}, 'Y', 1.5, 'String', 'Rows{iCol}', 8, 'Left', 8, 'Left', 0, 1)")
+        Next
+        oDb.CloseConnection()
+        Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T", .ForProgrammerUse = True}
+        Answered(Sub() Assert.True(oReport.ShowMaintenance(), oReport.ErrorMessage), Sub(f)
+                                                                                       Select Case f.GetType().Name
+                                                                                           Case "frmReportSetup"
+                                                                                               Field(f, "btnRptLookup").PerformClick()
+                                                                                               Field(f, "cmbSections").SelectedIndex = 2
+                                                                                               Dim oGrid As DataGridView = Field(f, "grdDetails")
+                                                                                               ' Column 2, then column 4, the third row once column 2 is gone.
+                                                                                               For Each iRow As Integer In {1, 2}
+                                                                                                   Dim oArgs As New DataGridViewRowCancelEventArgs(oGrid.Rows(iRow))
+                                                                                                   Invoke(oGrid, "OnUserDeletingRow", oArgs)
+                                                                                                   If Not oArgs.Cancel Then oGrid.Rows.RemoveAt(iRow)
+                                                                                               Next
+                                                                                               TypeIn(oGrid, 2, 1, "Edited")
+                                                                                               Field(f, "btnSave").PerformClick()
+                                                                                               Field(f, "btnCancel").PerformClick()
+                                                                                           Case "frmReportNameLookUp"
+                                                                                               Field(f, "grdReports")(0, 0).Value = True
+                                                                                               Invoke(f, "btnAccept_Click")
+                                                                                           Case Else
+                                                                                               Reply(f, DialogResult.Yes)
+                                                                                       End Select
+                                                                                   End Sub)
+        cReport.Database.CloseConnection()
+        oDb = Open("del.mdb")
+        Assert.Equal({"1 Rows1 ", "2 Rows3 ", "3 Rows5 Edited"}, oDb.GetDataTableUsingDataReader("SELECT ColNumber, ColText, ColDesc FROM tblReportDetails WHERE ReportId = 1 AND SectionId = 2 ORDER BY ColNumber", "t").Rows.
+                     Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
+        oDb.CloseConnection()
+    End Sub
 End Class
