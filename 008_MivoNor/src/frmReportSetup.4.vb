@@ -165,10 +165,13 @@ Partial Class frmReportSetup
 
                 If TypeOf e.Control Is TextBox Then
                     Box = e.Control
+                    RemoveHandler Box.KeyDown, AddressOf Grid_KeyDown
+                    RemoveHandler Box.KeyPress, AddressOf Grid_KeyPress
                     AddHandler Box.KeyDown, New KeyEventHandler(AddressOf Grid_KeyDown)
                     AddHandler Box.KeyPress, New KeyPressEventHandler(AddressOf Grid_KeyPress)
                 ElseIf TypeOf e.Control Is ComboBox Then
                     ComboBox = e.Control
+                    RemoveHandler ComboBox.SelectionChangeCommitted, AddressOf Grid_SelectionChangeCommitted
                     AddHandler ComboBox.SelectionChangeCommitted, New EventHandler(AddressOf Grid_SelectionChangeCommitted)
                 End If
 
@@ -182,6 +185,7 @@ Partial Class frmReportSetup
                         oComboBox.DropDownStyle = ComboBoxStyle.DropDown
 
                         'adds event to handle the key press
+                        RemoveHandler oComboBox.KeyPress, AddressOf Grid_KeyPress
                         AddHandler oComboBox.KeyPress, New KeyPressEventHandler(AddressOf Grid_KeyPress)
                     End If
                 End If
