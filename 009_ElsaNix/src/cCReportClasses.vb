@@ -221,6 +221,7 @@ Public Class cGraphics
         End Get
         Set(ByVal Value As String)
             If Value <> msFilePath Then
+                msFilePath = Value
                 RaiseEvent GraphicsChanged()
             End If
             msFilePath = Value
@@ -234,6 +235,7 @@ Public Class cGraphics
         End Get
         Set(ByVal Value As mCommonGlobals.Alignments)
             If Value <> muAlign Then
+                muAlign = Value
                 RaiseEvent GraphicsChanged()
             End If
             muAlign = Value
@@ -246,16 +248,16 @@ Public Class cGraphics
             Height = mnHeight
         End Get
         Set(ByVal Value As Single)
-            ' The event compares the value before it is clamped, and handlers still see the old
-            ' height.
-            If mnHeight <> Value Then
-                RaiseEvent GraphicsChanged()
-            End If
-            ' Keeps Height between 0.2 and 2.0: 3.0 is stored as 2.0 and 0.1 as 0.2.
+            ' Keeps Height between 0.2 and 2.0: 3.0 is stored as 2.0 and 0.1 as 0.2. The event
+            ' compares the clamped value and fires after it is stored.
             If Value < mnMinHeight Then
                 Value = mnMinHeight
             ElseIf Value > mnMaxHeight Then
                 Value = mnMaxHeight
+            End If
+            If mnHeight <> Value Then
+                mnHeight = Value
+                RaiseEvent GraphicsChanged()
             End If
             mnHeight = Value
         End Set
@@ -267,14 +269,15 @@ Public Class cGraphics
             Width = mnWidth
         End Get
         Set(ByVal Value As Single)
-            If mnWidth <> Value Then
-                RaiseEvent GraphicsChanged()
-            End If
-            ' Keeps Width between 0.2 and 2.0, the same limits as Height.
+            ' Keeps Width between 0.2 and 2.0, the same limits and order as Height.
             If Value < mnMinWidth Then
                 Value = mnMinWidth
             ElseIf Value > mnMaxWidth Then
                 Value = mnMaxWidth
+            End If
+            If mnWidth <> Value Then
+                mnWidth = Value
+                RaiseEvent GraphicsChanged()
             End If
             mnWidth = Value
         End Set
