@@ -329,9 +329,9 @@ Partial Public Class cReport
 
     ''' <summary>
     ''' Builds one entry per tblPositions row for this section, in the order the rows come back.
-    ''' uPosArray is only ever grown here, so it must come in as Nothing. With no rows or a query
-    ''' error it stays Nothing and the function still returns True. Exceptions are swallowed and
-    ''' only give False, with no message set.
+    ''' uPosArray is only ever grown here, so it must come in as Nothing. With no rows it stays
+    ''' Nothing and the function still returns True; a query error gives False with the database
+    ''' message. Exceptions are swallowed and only give False, with no message set.
     ''' </summary>
     Private Function ReadAvailablePos(ByVal isectionId As Integer, ByRef oDataReader As IDataReader, _
       ByRef uPosArray() As EnumPosOnReport) As Boolean
@@ -375,6 +375,9 @@ Partial Public Class cReport
                         uPosArray(uPosArray.Length - 1) = uPos
                     Next iRow
                 End If
+            Else
+                msErrorMsg = moDatabase.ErrorMsg
+                Return False
             End If
             ReadAvailablePos = True
         Catch ex As Exception
