@@ -189,4 +189,40 @@ Public Class ElsaNixTests
                      Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
         oDb.CloseConnection()
     End Sub
+
+    ' Issue 42: copying a template whose source name no template of the type has fails and adds none.
+    <Fact>
+    Public Sub TemplateCopiedFromMissingSource_Fails()
+        Dim sDb As String = NewDb("nosrc.mdb")
+        Dim oReport As cReport = NewReport(sDb)
+        Assert.False(oReport.CopyReport("Nope", "Copy"))
+        Assert.Equal("Error while copying the report.", oReport.ErrorMessage)
+        Dim oDb As cDatabase = Open("nosrc.mdb")
+        Assert.Equal(1, CInt(Exec(oDb, "SELECT COUNT(*) FROM tblReportName", mCommonGlobals.CommandType.ExecuteScalar)))
+        oDb.CloseConnection()
+    End Sub
+
+    ' Issue 42: in the customer settings dialog, a logo picker cancelled keeps the saved logo, and Accept saves it again.
+    <Fact>
+    Public Sub CustomerSettings_LogoPickCancelledKeepsTheSavedLogo()
+        Dim sDb As String = NewDb("cust.mdb")
+        Dim oDb As cDatabase = Open("cust.mdb")
+        Exec(oDb, "UPDATE tblCustomerSettings SET CustomerLogoFile = 'C:\Logos\mill.bmp', CustomerLogoAlignment = 'Right'")
+        oDb.CloseConnection()
+        Dim oReport As cReport = NewReport(sDb)
+        Assert.Equal({"frmAbbreviatedReportSetup[]", "DialogForm[]"},
+                     Answered(Sub() Assert.True(oReport.ShowAbbMaintenance(), oReport.ErrorMessage),
+                              Sub(f)
+                                  If TypeOf f Is frmAbbreviatedReportSetup Then
+                                      Field(f, "btnCustSelectLogo").PerformClick()
+                                      Field(f, "btnAccept").PerformClick()
+                                  Else
+                                      Reply(f, DialogResult.Cancel, Nothing, "Cancel")
+                                  End If
+                              End Sub))
+        oDb = Open("cust.mdb")
+        Dim oRow As DataRow = oDb.GetDataTableUsingDataReader("SELECT CustomerLogoFile, CustomerLogoAlignment, UserName FROM tblCustomerSettings", "t").Rows(0)
+        Assert.Equal("C:\Logos\mill.bmp|Right|Tester", String.Join("|", oRow.ItemArray))
+        oDb.CloseConnection()
+    End Sub
 End Class
