@@ -25,12 +25,13 @@ Public Class cTextElement
             Text = msText
         End Get
         Set(ByVal Value As String)
-            ' The event fires before the field is updated, so a handler reading Text still sees
-            ' the old value.
-            If Value <> msText Then
+            ' The field is updated before the event fires, so a handler reading Text sees the
+            ' new value.
+            Dim bChanged As Boolean = (Value <> msText)
+            msText = Value
+            If bChanged Then
                 RaiseEvent TextChanged()
             End If
-            msText = Value
         End Set
     End Property
 
@@ -53,9 +54,9 @@ Public Class cTextElement
 
         Set(ByVal Value As PriroZo.mCommonGlobals.Alignments)
             If muAlign <> Value Then
+                muAlign = Value
                 RaiseEvent TextChanged()
             End If
-            muAlign = Value
 
         End Set
     End Property
@@ -65,9 +66,9 @@ Public Class cTextElement
         End Get
         Set(ByVal value As System.Drawing.Color)
             If value <> moColor Then
+                moColor = value
                 RaiseEvent TextChanged()
             End If
-            moColor = value
         End Set
     End Property
 
