@@ -295,6 +295,7 @@ Partial Public Class frmReportSetup
                 oColor = oColorDialog.Color
                 bResult = True
             End If
+            oColorDialog.Dispose()
             oColorDialog = Nothing
             Return bResult
         Catch ex As Exception
