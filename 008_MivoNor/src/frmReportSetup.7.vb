@@ -210,7 +210,7 @@ Partial Public Class frmReportSetup
                     If Not mbSetGeneralSettings Then Exit Sub
                     SetSectionDataProperties()
                     If Not mbSetSectionSettings Then Exit Sub
-                    For i As Integer = 0 To cmbSections.Items.Count - 1
+                    For i As Integer = 0 To mocReport.Sections.Count - 1
                         If mocReport.Sections.Count = 0 Then
                             mbSetSectionSettings = True
                         ElseIf mocReport.Sections.Item(i).ValidateSection Then
