@@ -312,13 +312,13 @@ Partial Public Class frmReportSetup
     End Function
 
     ''' <summary>
-    ''' An empty box cancels validation, so focus stays in the box and mnSeqNo keeps its previous
-    ''' value. Non-empty text is converted to Single.
+    ''' An empty box or text that is no number cancels validation, so focus stays in the box and
+    ''' mnSeqNo keeps its previous value. A number is converted to Single.
     ''' </summary>
     Private Sub txtSequenceNo_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtSequenceNo.Validating
         ' Mono validates hidden controls too when the form closes; a hidden box is never left.
         If Not txtSequenceNo.Visible Then Exit Sub
-        If txtSequenceNo.Text <> "" Then
+        If txtSequenceNo.Text <> "" AndAlso Microsoft.VisualBasic.IsNumeric(txtSequenceNo.Text) Then
             mnSeqNo = txtSequenceNo.Text
         Else
             e.Cancel = True
@@ -450,10 +450,12 @@ Partial Public Class frmReportSetup
                 cboLineSpacing.Text = msOneHalfLineSpacing
             End If
 
-            ' A zero custom spacing leaves the box as it is, so an unset value is not shown as
-            ' "0".
+            ' A zero custom spacing empties the box, so an unset value is not shown as "0" and the
+            ' box never keeps an earlier section's spacing.
             If mocReport.Sections.Item(iSectionIndex).CustomSpacing <> 0 Then
                 txtCustomSpacing.Text = mocReport.Sections.Item(iSectionIndex).CustomSpacing
+            Else
+                txtCustomSpacing.Text = ""
             End If
 
             If mocReport.Sections.Item(iSectionIndex).Align = mCommonGlobals.Alignments.LeftAlign Then
