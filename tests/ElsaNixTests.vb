@@ -225,4 +225,19 @@ Public Class ElsaNixTests
         Assert.Equal("C:\Logos\mill.bmp|Right|Tester", String.Join("|", oRow.ItemArray))
         oDb.CloseConnection()
     End Sub
+
+    ' Issue 42: a same-row section ended before any value was written to it (the grid still its 1x1 placeholder)
+    ' is rendered with its headers and empty values.
+    <Fact>
+    Public Sub SameRowSectionWithoutValues_ExportsItsHeaders()
+        Dim oReport As cReport = NewReport(NewDb("empty.mdb"))
+        oReport.SaveToFile = True
+        oReport.OutPutFormat = EnumOututFormat.PDF
+        oReport.ExportPath = msDir
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        Assert.True(oReport.StartSection("Head"))
+        Assert.True(oReport.EndSection())
+        Assert.True(oReport.EndReport(), oReport.ErrorMessage)
+        Assert.Equal({"Feed report", "Head1", "Head2"}, File.ReadAllLines(Path.Combine(msDir, "Tpl.PDF")).Select(Function(s) s.Replace(ControlChars.Tab, "|")))
+    End Sub
 End Class

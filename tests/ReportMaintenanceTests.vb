@@ -85,4 +85,33 @@ Public Class ReportMaintenanceTests
         Assert.False(New ElsaNix.cDBCheck With {.ClientDatabasePath = msDb, .MasterDatabasePath = msDb}.ValidReportDataVersion("1.0"))
         Assert.Equal("9.0", Run("SELECT DBValue FROM DBInfo WHERE DBKey = 'DBVersion'"))
     End Sub
+
+    ' Issue 42: a new report's section sequence number (ElsaNix) left with text that is no number is refused with
+    ' the form's message; a number is taken.
+    <Fact>
+    Public Sub ElsaNix_SequenceNumberOfNewReportChecked()
+        StartJobs()
+        File.Copy(ElsaNix.cReport.Database.MDBPath, msDb)
+        ElsaNix.cReport.Database.CloseConnection()
+        ElsaNix.cReport.Database.MDBPath = msDb
+        Dim oReport As New ElsaNix.cReport With {.ApplicationName = "JALNENEX", .ReportType = "UserFeedbankRpt", .NewReport = True}
+        Dim abCancel As New List(Of Boolean), oSeqNo As Object = Nothing
+        Dim asForms As List(Of String) = Answered(Sub() Assert.True(oReport.ShowMaintenance(), oReport.ErrorMessage), Sub(f)
+            If f.GetType().Name <> "frmReportSetup" Then Return
+            Field(f, "txtReportType").Text = "T"
+            Field(f, "txtRpt").Text = "Mine"
+            Field(f, "tabReportSetting").SelectedTab = Field(f, "tabDetail")
+            For Each sText As String In {"x", "2"}
+                Field(f, "txtSequenceNo").Text = sText
+                Dim oArgs As New System.ComponentModel.CancelEventArgs
+                Invoke(f, "txtSequenceNo_Validating", f, oArgs)
+                abCancel.Add(oArgs.Cancel)
+            Next
+            oSeqNo = Field(f, "mnSeqNo")
+            f.GetType().GetMethod("SetChangesToFalse", AnyMember).Invoke(f, Nothing)
+        End Sub)
+        Assert.Equal({"frmReportSetup[]", "MessageBoxForm[Please enter the sequence number of the section.]"}, asForms)
+        Assert.Equal({True, False}, abCancel)
+        Assert.Equal(2.0F, CSng(oSeqNo))
+    End Sub
 End Class
