@@ -365,6 +365,24 @@ Partial Public Class frmReportSetup
         grdDetails.SelectionMode = DataGridViewSelectionMode.CellSelect
     End Sub
 
+    ''' <summary>
+    ''' The Delete key hands each selected row to grdDetails_UserDeletingRow and takes out the
+    ''' rows it lets go, as the grid does on .NET; Mono's grid removes them without raising the event.
+    ''' </summary>
+    Private Sub grdDetails_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdDetails.KeyDown
+        Try
+            If e.KeyCode = Keys.Delete And grdDetails.AllowUserToDeleteRows Then
+                For Each oRow As DataGridViewRow In grdDetails.SelectedRows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList
+                    Dim oArgs As New DataGridViewRowCancelEventArgs(oRow)
+                    grdDetails_UserDeletingRow(sender, oArgs)
+                    If Not oArgs.Cancel Then grdDetails.Rows.Remove(oRow)
+                Next
+            End If
+        Catch ex As Exception
+            moException.HandleException(ex)
+        End Try
+    End Sub
+
     Private Sub grdDetails_RowHeaderMouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles grdDetails.RowHeaderMouseClick
         ' With full rows selected, the Delete key removes the row through UserDeletingRow.
         ' Clicking a row header is therefore the only way to delete a column.
