@@ -149,8 +149,8 @@ Public Class ElsaNixTests
     End Sub
 
     ' In maintenance of the saved template (programmer use), columns 2 and 4 of five are deleted and the last one's
-    ' description is edited; the save keeps columns 1, 3 and 5, numbered 1 to 3. Mono's grid removes a selected row
-    ' on Delete without raising UserDeletingRow, so the test raises it before removing the row, as .NET's grid does.
+    ' description is edited; the save keeps columns 1, 3 and 5, numbered 1 to 3. Each column
+    ' is picked by its row header and deleted with the Delete key.
     <Fact>
     Public Sub Maintenance_TwoColumnsDeletedFromSavedTemplate()
         Dim oReport As cReport = NewReport(NewDb("del.mdb"))
@@ -169,9 +169,8 @@ Public Class ElsaNixTests
                                                                                                Dim oGrid As DataGridView = Field(f, "grdDetails")
                                                                                                ' Column 2, then column 4, the third row once column 2 is gone.
                                                                                                For Each iRow As Integer In {1, 2}
-                                                                                                   Dim oArgs As New DataGridViewRowCancelEventArgs(oGrid.Rows(iRow))
-                                                                                                   Invoke(oGrid, "OnUserDeletingRow", oArgs)
-                                                                                                   If Not oArgs.Cancel Then oGrid.Rows.RemoveAt(iRow)
+                                                                                                   MouseClick(oGrid.Rows(iRow).HeaderCell)
+                                                                                                   GetType(Control).GetMethod("WndProc", AnyMember).Invoke(oGrid, {Message.Create(oGrid.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero)})
                                                                                                Next
                                                                                                TypeIn(oGrid, 2, 1, "Edited")
                                                                                                Field(f, "btnSave").PerformClick()
