@@ -22,7 +22,7 @@ Partial Public Class frmReportSetup
     Friend WithEvents lblAvaiblablePosOnReport As System.Windows.Forms.Label
     Friend WithEvents chkPosOnReport As System.Windows.Forms.CheckedListBox
 
-    Private cultureInfo As CultureInfo
+    Private cultureInfo As CultureInfo = CultureInfo.CurrentCulture
     ''' <summary>
     ''' These are zero-based, contiguous positions from 0 to 17, one value each. Inserting a new one
     ''' in the middle means shifting every later constant up by one so that no two share a position.

@@ -47,7 +47,7 @@ Partial Public Class frmReportSetup
     Friend WithEvents chkPosOnReport As System.Windows.Forms.CheckedListBox
 #End Region
 
-    Private cultureInfo As System.Globalization.CultureInfo
+    Private cultureInfo As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
     ''' <summary>
     ''' Column positions run from 0 to 17 with no gaps or repeats. Inserting a column means
     ''' renumbering every later constant. If two constants share a value, both read and write the
