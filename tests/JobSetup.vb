@@ -78,6 +78,14 @@ Friend Module JobSetup
         Next
     End Sub
 
+    ' Types sText into a text box key by key: the box gets each character's message.
+    Friend Sub TypeKeys(ByVal oBox As TextBox, ByVal sText As String)
+        oBox.Text = ""
+        For Each cKey As Char In sText
+            GetType(Control).GetMethod("WndProc", AnyMember).Invoke(oBox, {Message.Create(oBox.Handle, &H102, New IntPtr(AscW(cKey)), IntPtr.Zero)})
+        Next
+    End Sub
+
     ' Mill M1 added as the default mill; sName, if given, is its name.
     Friend Sub AddDefaultMill(Optional ByVal sName As String = Nothing)
         Dim oMill As New cMill, i As Integer

@@ -164,7 +164,7 @@ Public Class MivoNorTests
 
     ' In maintenance of the saved template (programmer use), columns 2 and 4 of five are deleted and the last one's
     ' description is edited; the save keeps columns 1, 3 and 5, numbered 1 to 3. Each column
-    ' is picked by its row header and deleted with the Delete key.
+    ' is picked by its row header and deleted with the Delete key; the top margin typed is saved.
     <Fact>
     Public Sub Maintenance_TwoColumnsDeletedFromSavedTemplate()
         cReport.Database.CloseConnection()
@@ -189,6 +189,7 @@ Public Class MivoNorTests
                                                                                                    GetType(Control).GetMethod("WndProc", AnyMember).Invoke(oGrid, {Message.Create(oGrid.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero)})
                                                                                                Next
                                                                                                TypeIn(oGrid, 2, 1, "Edited")
+                                                                                               TypeKeys(Field(f, "txtTop"), "2.5")
                                                                                                Field(f, "btnSave").PerformClick()
                                                                                                Field(f, "btnCancel").PerformClick()
                                                                                            Case "frmReportNameLookUp"
@@ -202,6 +203,7 @@ Public Class MivoNorTests
         oDb = Open("del.mdb")
         Assert.Equal({"1 Rows1 ", "2 Rows3 ", "3 Rows5 Edited"}, oDb.GetDataTableUsingDataReader("SELECT ColNumber, ColText, ColDesc FROM tblReportDetails WHERE ReportId = 1 AND SectionId = 2 ORDER BY ColNumber", "t").Rows.
                      Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
+        Assert.Equal(2.5, CDbl(oDb.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, "SELECT MarginTop FROM tblGeneral WHERE ReportId = 1")))
         oDb.CloseConnection()
     End Sub
 End Class
