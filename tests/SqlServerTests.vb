@@ -28,9 +28,10 @@ Public Class SqlServerTests
         End Using
     End Function
 
-    ' The first row of sSql, read straight from this test's database file.
+    ' The first row of sSql, read straight from this test's database file, opened in WAL as the stand-in opens it: a
+    ' connection in another journal mode would have to wait for the program's connections to close.
     Private Function ReadFile(ByVal sSql As String) As Object()
-        Using oFile As New SqliteConnection("Data Source=" & Path.Combine(msFolder, msDatabase & ".sqlite"))
+        Using oFile As New SqliteConnection("Data Source=" & Path.Combine(msFolder, msDatabase & ".sqlite") & ";Journal Mode=WAL")
             oFile.Open()
             Using oCommand As New SqliteCommand(sSql, oFile), oRow As SqliteDataReader = oCommand.ExecuteReader()
                 Assert.True(oRow.Read())
@@ -134,7 +135,7 @@ Public Class SqlServerTests
         Try
             StartSqlServer()
             Assert.True(cInit.UserLog.SaveToLog())
-            Using oFile As New SqliteConnection("Data Source=" & Path.Combine(msFolder, msDatabase & ".sqlite"))
+            Using oFile As New SqliteConnection("Data Source=" & Path.Combine(msFolder, msDatabase & ".sqlite") & ";Journal Mode=WAL")
                 oFile.Open()
                 Using oCommand As New SqliteCommand("INSERT INTO UserLog VALUES (100, 'old', '2020-01-01 10:00:00', '2020-01-01 11:00:00', ''); " &
                                                     "INSERT INTO UserLogArchived VALUES (100, 'old', '2020-01-01 10:00:00', '2020-01-01 11:00:00', '')", oFile)
