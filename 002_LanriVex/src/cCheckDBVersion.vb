@@ -250,6 +250,9 @@ Public Class cCheckDBVersion
                             End If
                         End If
                     End If
+                    ' A step whose key is already set leaves the connection open, so it is closed here
+                    ' once the chain has run.
+                    moDatabse.CloseConnection()
                 End If
             End If
 
