@@ -992,7 +992,7 @@ Public Class frmLookup
                 Case "DateTime"
                     If IsDate(sSearchString) Then
                         ' Dates use the # delimiters of DataTable filter expressions.
-                        sFilterExpression = "[" & sColumnName & "] = #" & sSearchString & "#"
+                        sFilterExpression = "[" & sColumnName & "] = #" & CDate(sSearchString).ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#"
                     Else
                         sFilterExpression = Nothing
                     End If
