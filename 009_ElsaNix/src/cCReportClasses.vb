@@ -323,6 +323,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As String)
             If Value <> msName Then
+                msName = Value
                 RaiseEvent FontChanged()
             End If
             msName = Value
@@ -337,6 +338,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Integer)
             If Value <> miSize Then
+                miSize = Value
                 RaiseEvent FontChanged()
             End If
             miSize = Value
@@ -351,6 +353,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Boolean)
             If mbBold <> Value Then
+                mbBold = Value
                 RaiseEvent FontChanged()
             End If
             mbBold = Value
@@ -364,6 +367,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Boolean)
             If mbItalic <> Value Then
+                mbItalic = Value
                 RaiseEvent FontChanged()
             End If
             mbItalic = Value
@@ -377,6 +381,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Single)
             If mnFontChar <> Value Then
+                mnFontChar = Value
                 RaiseEvent FontChanged()
             End If
             mnFontChar = Value
