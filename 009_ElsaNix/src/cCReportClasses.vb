@@ -485,6 +485,8 @@ Public Class cFont
     End Function
 
     Function Clone() As Object Implements System.ICloneable.Clone
-        Clone = Me.MemberwiseClone()
+        Dim oCopy As cFont = CType(Me.MemberwiseClone(), cFont)
+        oCopy.FontChangedEvent = Nothing
+        Clone = oCopy
     End Function
 End Class
