@@ -147,4 +147,98 @@ Public Class ElsaNixTests
         Assert.Equal(4, CInt(Exec(oDb, "SELECT COUNT(*) FROM tblReportDetails WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar)))
         oDb.CloseConnection()
     End Sub
+
+    ' In maintenance of the saved template (programmer use), columns 2 and 4 of five are deleted and the last one's
+    ' description is edited; the save keeps columns 1, 3 and 5, numbered 1 to 3. Each column
+    ' is picked by its row header and deleted with the Delete key; the top margin typed is saved.
+    <Fact>
+    Public Sub Maintenance_TwoColumnsDeletedFromSavedTemplate()
+        Dim oReport As cReport = NewReport(NewDb("del.mdb"))
+        Dim oDb As cDatabase = Open("del.mdb")
+        For iCol As Integer = 3 To 5
+            Exec(oDb, "INSERT INTO tblReportDetails (ReportId, SectionId, ColNumber, ColVisible, ColWidth, ColFormat, ColText, HeaderSize, HeaderAlign, DetailSize, DetailAlign, OrderNo, DetailWidth) " &
+                      $"VALUES (1, 2, {iCol}, 'Y', 1.5, 'String', 'Rows{iCol}', 8, 'Left', 8, 'Left', 0, 1)")
+        Next
+        oDb.CloseConnection()
+        oReport.ForProgrammerUse = True
+        Answered(Sub() Assert.True(oReport.ShowMaintenance(), oReport.ErrorMessage), Sub(f)
+                                                                                       Select Case f.GetType().Name
+                                                                                           Case "frmReportSetup"
+                                                                                               Field(f, "btnRptLookup").PerformClick()
+                                                                                               Field(f, "cmbSections").SelectedIndex = 2
+                                                                                               Dim oGrid As DataGridView = Field(f, "grdDetails")
+                                                                                               ' Column 2, then column 4, the third row once column 2 is gone.
+                                                                                               For Each iRow As Integer In {1, 2}
+                                                                                                   MouseClick(oGrid.Rows(iRow).HeaderCell)
+                                                                                                   GetType(Control).GetMethod("WndProc", AnyMember).Invoke(oGrid, {Message.Create(oGrid.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero)})
+                                                                                               Next
+                                                                                               TypeIn(oGrid, 2, 1, "Edited")
+                                                                                               TypeKeys(Field(f, "txtTop"), "2.5")
+                                                                                               Field(f, "btnSave").PerformClick()
+                                                                                               Field(f, "btnCancel").PerformClick()
+                                                                                           Case "frmReportNameLookUp"
+                                                                                               Field(f, "grdReports")(0, 0).Value = True
+                                                                                               Invoke(f, "btnAccept_Click")
+                                                                                           Case Else
+                                                                                               Reply(f, DialogResult.Yes)
+                                                                                       End Select
+                                                                                   End Sub)
+        cReport.Database.CloseConnection()
+        oDb = Open("del.mdb")
+        Assert.Equal({"1 Rows1 ", "2 Rows3 ", "3 Rows5 Edited"}, oDb.GetDataTableUsingDataReader("SELECT ColNumber, ColText, ColDesc FROM tblReportDetails WHERE ReportId = 1 AND SectionId = 2 ORDER BY ColNumber", "t").Rows.
+                     Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
+        Assert.Equal(2.5, CDbl(oDb.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, "SELECT MarginTop FROM tblGeneral WHERE ReportId = 1")))
+        oDb.CloseConnection()
+    End Sub
+
+    ' Issue 42: copying a template whose source name no template of the type has fails and adds none.
+    <Fact>
+    Public Sub TemplateCopiedFromMissingSource_Fails()
+        Dim sDb As String = NewDb("nosrc.mdb")
+        Dim oReport As cReport = NewReport(sDb)
+        Assert.False(oReport.CopyReport("Nope", "Copy"))
+        Assert.Equal("Error while copying the report.", oReport.ErrorMessage)
+        Dim oDb As cDatabase = Open("nosrc.mdb")
+        Assert.Equal(1, CInt(Exec(oDb, "SELECT COUNT(*) FROM tblReportName", mCommonGlobals.CommandType.ExecuteScalar)))
+        oDb.CloseConnection()
+    End Sub
+
+    ' Issue 42: in the customer settings dialog, a logo picker cancelled keeps the saved logo, and Accept saves it again.
+    <Fact>
+    Public Sub CustomerSettings_LogoPickCancelledKeepsTheSavedLogo()
+        Dim sDb As String = NewDb("cust.mdb")
+        Dim oDb As cDatabase = Open("cust.mdb")
+        Exec(oDb, "UPDATE tblCustomerSettings SET CustomerLogoFile = 'C:\Logos\mill.bmp', CustomerLogoAlignment = 'Right'")
+        oDb.CloseConnection()
+        Dim oReport As cReport = NewReport(sDb)
+        Assert.Equal({"frmAbbreviatedReportSetup[]", "DialogForm[]"},
+                     Answered(Sub() Assert.True(oReport.ShowAbbMaintenance(), oReport.ErrorMessage),
+                              Sub(f)
+                                  If TypeOf f Is frmAbbreviatedReportSetup Then
+                                      Field(f, "btnCustSelectLogo").PerformClick()
+                                      Field(f, "btnAccept").PerformClick()
+                                  Else
+                                      Reply(f, DialogResult.Cancel, Nothing, "Cancel")
+                                  End If
+                              End Sub))
+        oDb = Open("cust.mdb")
+        Dim oRow As DataRow = oDb.GetDataTableUsingDataReader("SELECT CustomerLogoFile, CustomerLogoAlignment, UserName FROM tblCustomerSettings", "t").Rows(0)
+        Assert.Equal("C:\Logos\mill.bmp|Right|Tester", String.Join("|", oRow.ItemArray))
+        oDb.CloseConnection()
+    End Sub
+
+    ' Issue 42: a same-row section ended before any value was written to it (the grid still its 1x1 placeholder)
+    ' is rendered with its headers and empty values.
+    <Fact>
+    Public Sub SameRowSectionWithoutValues_ExportsItsHeaders()
+        Dim oReport As cReport = NewReport(NewDb("empty.mdb"))
+        oReport.SaveToFile = True
+        oReport.OutPutFormat = EnumOututFormat.PDF
+        oReport.ExportPath = msDir
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        Assert.True(oReport.StartSection("Head"))
+        Assert.True(oReport.EndSection())
+        Assert.True(oReport.EndReport(), oReport.ErrorMessage)
+        Assert.Equal({"Feed report", "Head1", "Head2"}, File.ReadAllLines(Path.Combine(msDir, "Tpl.PDF")).Select(Function(s) s.Replace(ControlChars.Tab, "|")))
+    End Sub
 End Class

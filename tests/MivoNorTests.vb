@@ -114,4 +114,96 @@ Public Class MivoNorTests
         Assert.True(oCheck.ValidReportDataVersion("1.0"))
         Assert.False(oCheck.ValidReportDataVersion("1.1"))
     End Sub
+
+    ' Issue 42: a same-row section in the page header keeps each whole-number OrderNo group there;
+    ' the first group went into the body, which the document clears when it starts.
+    <Fact>
+    Public Sub SameRowSectionInPageHeader_KeepsEveryGroup()
+        cReport.Database.CloseConnection()
+        cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
+        cReport.Database.MDBPath = NewDb("ph.mdb")
+        Dim oDb As cDatabase = Open("ph.mdb")
+        Exec(oDb, "UPDATE tblSections SET PosOnReport = 'PH' WHERE SectionId = 1")
+        oDb.CloseConnection()
+        Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T", .SaveToFile = True, .OutPutFormat = EnumOututFormat.PDF, .ExportPath = msDir}
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        Assert.True(oReport.StartSection("Head"))
+        oReport.CurrentSection(1) = "Mill A"
+        oReport.CurrentSection(2) = "2024"
+        Assert.True(oReport.EndSection())
+        Assert.True(oReport.EndReport(), oReport.ErrorMessage)
+        Assert.Equal({"Head1|Mill A", "Head2|2024", "Feed report"},
+                     File.ReadAllLines(Path.Combine(msDir, "Tpl.PDF")).Select(Function(s) s.Replace(ControlChars.Tab, "|")).Where(Function(s) s.StartsWith("Head") OrElse s = "Feed report"))
+    End Sub
+
+    ' Issue 42: a template added where decimals are written with a comma keeps its fractional
+    ' margins and column widths.
+    <Fact>
+    Public Sub TemplateAddedUnderCommaDecimals_KeepsItsFractions()
+        cReport.Database.CloseConnection()
+        cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
+        cReport.Database.MDBPath = NewDb("comma.mdb")
+        Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T"}
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        oReport.ReportName = "Mine"
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.True(cReport.Database.OpenConnection())    ' as ShowMaintenance does before the setup form adds one
+            Assert.True(oReport.AddReport(), oReport.ErrorMessage)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCulture
+            cReport.Database.CloseConnection()
+        End Try
+        Dim oDb As cDatabase = Open("comma.mdb")
+        Assert.Equal("0.5 1.5 4", String.Join(" ", {Exec(oDb, "SELECT MarginLeft FROM tblGeneral WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar),
+                     Exec(oDb, "SELECT MAX(ColWidth) FROM tblReportDetails WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar),
+                     Exec(oDb, "SELECT COUNT(*) FROM tblReportDetails WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar)}.Select(Function(o) Convert.ToString(o, Globalization.CultureInfo.InvariantCulture))))
+        oDb.CloseConnection()
+    End Sub
+
+    ' In maintenance of the saved template (programmer use), columns 2 and 4 of five are deleted and the last one's
+    ' description is edited; the save keeps columns 1, 3 and 5, numbered 1 to 3. Each column
+    ' is picked by its row header and deleted with the Delete key; the top margin typed is saved.
+    <Fact>
+    Public Sub Maintenance_TwoColumnsDeletedFromSavedTemplate()
+        cReport.Database.CloseConnection()
+        cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
+        cReport.Database.MDBPath = NewDb("del.mdb")
+        Dim oDb As cDatabase = Open("del.mdb")
+        For iCol As Integer = 3 To 5
+            Exec(oDb, "INSERT INTO tblReportDetails (ReportId, SectionId, ColNumber, ColVisible, ColWidth, ColFormat, ColText, HeaderSize, HeaderAlign, DetailSize, DetailAlign, OrderNo, DetailWidth) " &
+                      $"VALUES (1, 2, {iCol}, 'Y', 1.5, 'String', 'Rows{iCol}', 8, 'Left', 8, 'Left', 0, 1)")
+        Next
+        oDb.CloseConnection()
+        Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T", .ForProgrammerUse = True}
+        Answered(Sub() Assert.True(oReport.ShowMaintenance(), oReport.ErrorMessage), Sub(f)
+                                                                                       Select Case f.GetType().Name
+                                                                                           Case "frmReportSetup"
+                                                                                               Field(f, "btnRptLookup").PerformClick()
+                                                                                               Field(f, "cmbSections").SelectedIndex = 2
+                                                                                               Dim oGrid As DataGridView = Field(f, "grdDetails")
+                                                                                               ' Column 2, then column 4, the third row once column 2 is gone.
+                                                                                               For Each iRow As Integer In {1, 2}
+                                                                                                   MouseClick(oGrid.Rows(iRow).HeaderCell)
+                                                                                                   GetType(Control).GetMethod("WndProc", AnyMember).Invoke(oGrid, {Message.Create(oGrid.Handle, &H100, New IntPtr(Keys.Delete), IntPtr.Zero)})
+                                                                                               Next
+                                                                                               TypeIn(oGrid, 2, 1, "Edited")
+                                                                                               TypeKeys(Field(f, "txtTop"), "2.5")
+                                                                                               Field(f, "btnSave").PerformClick()
+                                                                                               Field(f, "btnCancel").PerformClick()
+                                                                                           Case "frmReportNameLookUp"
+                                                                                               Field(f, "grdReports")(0, 0).Value = True
+                                                                                               Invoke(f, "btnAccept_Click")
+                                                                                           Case Else
+                                                                                               Reply(f, DialogResult.Yes)
+                                                                                       End Select
+                                                                                   End Sub)
+        cReport.Database.CloseConnection()
+        oDb = Open("del.mdb")
+        Assert.Equal({"1 Rows1 ", "2 Rows3 ", "3 Rows5 Edited"}, oDb.GetDataTableUsingDataReader("SELECT ColNumber, ColText, ColDesc FROM tblReportDetails WHERE ReportId = 1 AND SectionId = 2 ORDER BY ColNumber", "t").Rows.
+                     Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
+        Assert.Equal(2.5, CDbl(oDb.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, "SELECT MarginTop FROM tblGeneral WHERE ReportId = 1")))
+        oDb.CloseConnection()
+    End Sub
 End Class

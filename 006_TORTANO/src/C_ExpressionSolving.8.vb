@@ -114,6 +114,7 @@ Partial Public Class C_ExpressionSolving
 
                 sExpression = muaExpTokenFunctions(nFuntionLoopCount).sArgument2
 
+                iNewExpIndex = 0
                 AddNewExpression(sExpression, iNewExpIndex)
 
                 If iNewExpIndex = 0 Then
@@ -264,6 +265,7 @@ Partial Public Class C_ExpressionSolving
                 End If
                 iCounter += 1
             Loop
+            If bErrorOccured Then mbErrorOccured = True
             RaiseEvent ShowProcessingStatus("")
         Catch e As Exception
             With moException

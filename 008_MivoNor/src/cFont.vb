@@ -9,9 +9,9 @@ Public Class cFont
 #Region " Common Record Set block "
 #Region " Publicly Exposed Variables and Properties "
     ''' <summary>
-    ''' Raised by every property setter before the new value is stored, so a handler reading the
-    ''' property still sees the old value. SelectFont and SetDefaults write the fields directly and
-    ''' never raise it.
+    ''' Raised by every property setter after the new value is stored, so a handler reading the
+    ''' property sees the new value. SelectFont and SetDefaults write the fields directly and never
+    ''' raise it.
     ''' </summary>
     Public Event FontChanged()
 
@@ -23,6 +23,7 @@ Public Class cFont
         Set(ByVal Value As String)
             ' The event fires only on a real change, but the value is stored in either case.
             If Value <> msName Then
+                msName = Value
                 RaiseEvent FontChanged()
             End If
             msName = Value
@@ -35,6 +36,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Integer)
             If Value <> miSize Then
+                miSize = Value
                 RaiseEvent FontChanged()
             End If
             miSize = Value
@@ -47,6 +49,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Boolean)
             If mbBold <> Value Then
+                mbBold = Value
                 RaiseEvent FontChanged()
             End If
             mbBold = Value
@@ -59,6 +62,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Boolean)
             If mbItalic <> Value Then
+                mbItalic = Value
                 RaiseEvent FontChanged()
             End If
             mbItalic = Value
@@ -74,6 +78,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Single)
             If mnFontChar <> Value Then
+                mnFontChar = Value
                 RaiseEvent FontChanged()
             End If
             mnFontChar = Value
@@ -120,7 +125,7 @@ Public Class cFont
     Public Function SelectFont() As Boolean
 
         Dim frmFont As New FontDialog()
-        Dim oFont As Font
+        Dim oFont As Font = Nothing
 
         Try
 
@@ -157,6 +162,11 @@ Public Class cFont
         Catch ex As Exception
             msErrMsg = GetLangString(298)
             Return False
+        Finally
+            If oFont IsNot Nothing Then
+                oFont.Dispose()
+            End If
+            frmFont.Dispose()
         End Try
 
     End Function
@@ -196,11 +206,13 @@ Public Class cFont
     End Function
 
     ''' <summary>
-    ''' This is a shallow copy. The FontChanged subscribers and moException are carried over to the
-    ''' copy.
+    ''' This is a shallow copy that starts with no FontChanged subscribers. moException is carried
+    ''' over to the copy.
     ''' </summary>
     Public Function Clone() As Object Implements ICloneable.Clone
-        Return MemberwiseClone()
+        Dim oCopy As cFont = DirectCast(MemberwiseClone(), cFont)
+        oCopy.FontChangedEvent = Nothing
+        Return oCopy
     End Function
 #End Region
 

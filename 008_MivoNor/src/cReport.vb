@@ -150,6 +150,7 @@ Partial Public Class cReport
             lRows = CType(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSql), Long)
             If lRows <= 0 Then
               bAns = False
+              bRollBackTrans = True
               ' When the database reports no error, msErrorMsg keeps its earlier value.
               If .ErrorMsg = "" Then
               Else
@@ -260,7 +261,9 @@ Partial Public Class cReport
             oDataReader.Close()
             oDataReader = Nothing
           End If
-
+        Else
+          bAns = False
+          msErrorMsg = moDatabase.ErrorMsg
         End If
       End If
       ReadReportList = bAns
@@ -506,6 +509,7 @@ Partial Public Class cReport
 
           Else
             msErrorMsg = .ErrorMsg
+            bAns = False
           End If
         End With 'Database
       End If
@@ -659,7 +663,7 @@ Partial Public Class cReport
               .Reader_GetFieldValue(oDataReader, sTopMargin, "MarginTop")
               .Reader_GetFieldValue(oDataReader, sBottomMargin, "MarginBottom")
 
-              ' The result of SetPageSettings is replaced by the title result below.
+              ' A failed SetPageSettings skips the title and every later block.
               bAns = SetPageSettings(moPageSettings, sPortrait, sLeftMargin, sRightMargin, sTopMargin, sBottomMargin)
 
               '*************************************************************************************************************************************
@@ -681,7 +685,7 @@ Partial Public Class cReport
               ' and the default font size is used.
               If iFontSize = Nothing Then iFontSize = CInt(oDefaultFont.Size)
 
-              bAns = SetTextElementProperties(moReportHeader, sText, sFontName, iFontSize, sBold, sItalic, lFontColor, sFileAlign)
+              If bAns Then bAns = SetTextElementProperties(moReportHeader, sText, sFontName, iFontSize, sBold, sItalic, lFontColor, sFileAlign)
               If bAns Then
 
                 'PageHeader

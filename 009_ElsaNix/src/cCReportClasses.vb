@@ -11,10 +11,11 @@ Public Class cPageSetting
             Return muOrientation
         End Get
         Set(ByVal Value As mEnumerations.EnumPageOrientation)
-            ' The event is raised before the new value is stored, so a handler reading Orientation
-            ' or AvailablePageWidth still sees the old value. The margin and page type setters
+            ' The event is raised after the new value is stored, so a handler reading Orientation
+            ' or AvailablePageWidth sees the new value. The margin and page type setters
             ' work the same way.
             If Not Value = muOrientation Then
+                muOrientation = Value
                 RaiseEvent PageSettingChanged()
             End If
             muOrientation = Value
@@ -28,6 +29,7 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnLeftMargin Then
+                mnLeftMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
             mnLeftMargin = Value
@@ -41,6 +43,7 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnRightMargin Then
+                mnRightMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
             mnRightMargin = Value
@@ -54,6 +57,7 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnTopMargin Then
+                mnTopMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
             mnTopMargin = Value
@@ -67,6 +71,7 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As Single)
             If Value <> mnBottomMargin Then
+                mnBottomMargin = Value
                 RaiseEvent PageSettingChanged()
             End If
             mnBottomMargin = Value
@@ -80,6 +85,7 @@ Public Class cPageSetting
         End Get
         Set(ByVal Value As mEnumerations.EnumPaperSize)
             If Value <> muPageType Then
+                muPageType = Value
                 RaiseEvent PageSettingChanged()
             End If
             muPageType = Value
@@ -215,6 +221,7 @@ Public Class cGraphics
         End Get
         Set(ByVal Value As String)
             If Value <> msFilePath Then
+                msFilePath = Value
                 RaiseEvent GraphicsChanged()
             End If
             msFilePath = Value
@@ -228,6 +235,7 @@ Public Class cGraphics
         End Get
         Set(ByVal Value As mCommonGlobals.Alignments)
             If Value <> muAlign Then
+                muAlign = Value
                 RaiseEvent GraphicsChanged()
             End If
             muAlign = Value
@@ -240,16 +248,16 @@ Public Class cGraphics
             Height = mnHeight
         End Get
         Set(ByVal Value As Single)
-            ' The event compares the value before it is clamped, and handlers still see the old
-            ' height.
-            If mnHeight <> Value Then
-                RaiseEvent GraphicsChanged()
-            End If
-            ' Keeps Height between 0.2 and 2.0: 3.0 is stored as 2.0 and 0.1 as 0.2.
+            ' Keeps Height between 0.2 and 2.0: 3.0 is stored as 2.0 and 0.1 as 0.2. The event
+            ' compares the clamped value and fires after it is stored.
             If Value < mnMinHeight Then
                 Value = mnMinHeight
             ElseIf Value > mnMaxHeight Then
                 Value = mnMaxHeight
+            End If
+            If mnHeight <> Value Then
+                mnHeight = Value
+                RaiseEvent GraphicsChanged()
             End If
             mnHeight = Value
         End Set
@@ -261,14 +269,15 @@ Public Class cGraphics
             Width = mnWidth
         End Get
         Set(ByVal Value As Single)
-            If mnWidth <> Value Then
-                RaiseEvent GraphicsChanged()
-            End If
-            ' Keeps Width between 0.2 and 2.0, the same limits as Height.
+            ' Keeps Width between 0.2 and 2.0, the same limits and order as Height.
             If Value < mnMinWidth Then
                 Value = mnMinWidth
             ElseIf Value > mnMaxWidth Then
                 Value = mnMaxWidth
+            End If
+            If mnWidth <> Value Then
+                mnWidth = Value
+                RaiseEvent GraphicsChanged()
             End If
             mnWidth = Value
         End Set
@@ -314,6 +323,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As String)
             If Value <> msName Then
+                msName = Value
                 RaiseEvent FontChanged()
             End If
             msName = Value
@@ -328,6 +338,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Integer)
             If Value <> miSize Then
+                miSize = Value
                 RaiseEvent FontChanged()
             End If
             miSize = Value
@@ -342,6 +353,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Boolean)
             If mbBold <> Value Then
+                mbBold = Value
                 RaiseEvent FontChanged()
             End If
             mbBold = Value
@@ -355,6 +367,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Boolean)
             If mbItalic <> Value Then
+                mbItalic = Value
                 RaiseEvent FontChanged()
             End If
             mbItalic = Value
@@ -368,6 +381,7 @@ Public Class cFont
         End Get
         Set(ByVal Value As Single)
             If mnFontChar <> Value Then
+                mnFontChar = Value
                 RaiseEvent FontChanged()
             End If
             mnFontChar = Value
@@ -398,7 +412,7 @@ Public Class cFont
     End Sub
 
     Public Function SelectFont() As Boolean
-        Dim oFont As System.Drawing.Font
+        Dim oFont As System.Drawing.Font = Nothing
         Dim oDialog As New System.Windows.Forms.FontDialog
 
         Try
@@ -406,6 +420,8 @@ Public Class cFont
                 oFont = New System.Drawing.Font(msName, miSize, System.Drawing.FontStyle.Bold)
             ElseIf Not mbBold And mbItalic Then
                 oFont = New System.Drawing.Font(msName, miSize, System.Drawing.FontStyle.Italic)
+            ElseIf mbBold And mbItalic Then
+                oFont = New System.Drawing.Font(msName, miSize, System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Italic)
             Else
                 oFont = New System.Drawing.Font(msName, miSize, System.Drawing.FontStyle.Regular)
             End If
@@ -430,6 +446,9 @@ Public Class cFont
             ' ErrorMessage is only set on failure and is not cleared by a later success.
             msErrMsg = mGlobal.GetLangString(298)
             SelectFont = False
+        Finally
+            If oFont IsNot Nothing Then oFont.Dispose()
+            oDialog.Dispose()
         End Try
     End Function
 
@@ -466,6 +485,8 @@ Public Class cFont
     End Function
 
     Function Clone() As Object Implements System.ICloneable.Clone
-        Clone = Me.MemberwiseClone()
+        Dim oCopy As cFont = CType(Me.MemberwiseClone(), cFont)
+        oCopy.FontChangedEvent = Nothing
+        Clone = oCopy
     End Function
 End Class

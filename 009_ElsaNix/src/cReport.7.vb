@@ -286,6 +286,7 @@ Partial Public Class cReport
 
                 ' CurrentSection returns Nothing from here until the next StartSection.
                 moCurrentSection = Nothing
+                mbSectionStarted = False
                 EndSection = True
             Else
                 EndSection = False
@@ -690,6 +691,7 @@ Partial Public Class cReport
             ' A zoom factor of 1 opens the preview at 100 percent.
             oView.C1PrintPreview.PreviewPane.ZoomFactor = 1
             oView.ShowDialog()
+            oView.Dispose()
         End If
 
 

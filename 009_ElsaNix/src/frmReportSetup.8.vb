@@ -95,10 +95,8 @@ Partial Public Class frmReportSetup
 							Next
 							mocReport.Sections.Item(miIndex - 1).Columns.RemoveAt(i)
 						Else
-							For iRow = e.Row.Index To grdDetails.RowCount - 2
-								mocReport.Sections.Item(miIndex - 1).Columns.Item(iRow).ColId = iRow
-								grdDetails.Rows(iRow).Cells(0).Value = iRow
-							Next
+							' ColIds stay as stored: the save deletes the column by its ColId and renumbers
+							' the later columns itself, and grid rows are matched to columns by ColId.
 							mocReport.Sections.Item(miIndex - 1).Columns.Item(i).Status = mCommonGlobals.ModifyStatus.DEL_RCD
 						End If
 
@@ -123,6 +121,24 @@ Partial Public Class frmReportSetup
 
 		grdDetails.SelectionMode = DataGridViewSelectionMode.CellSelect
 
+	End Sub
+
+	''' <summary>
+	''' The Delete key hands each selected row to grdDetails_UserDeletingRow and takes out the
+	''' rows it lets go, as the grid does on .NET; Mono's grid removes them without raising the event.
+	''' </summary>
+	Private Sub grdDetails_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles grdDetails.KeyDown
+		Try
+			If e.KeyCode = Keys.Delete And grdDetails.AllowUserToDeleteRows Then
+				For Each oRow As DataGridViewRow In grdDetails.SelectedRows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList
+					Dim oArgs As New DataGridViewRowCancelEventArgs(oRow)
+					grdDetails_UserDeletingRow(sender, oArgs)
+					If Not oArgs.Cancel Then grdDetails.Rows.Remove(oRow)
+				Next
+			End If
+		Catch ex As Exception
+			moException.HandleException(ex)
+		End Try
 	End Sub
 
 	''' <summary>
