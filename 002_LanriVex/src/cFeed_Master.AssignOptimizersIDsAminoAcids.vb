@@ -196,7 +196,7 @@ Partial Public Class cFeed_Master
     ' Purpose   : To assign chemical component IDs from a datarow to this object
     '---------------------------------------------------------------------------------------
     '
-#Region "REG: 596 - Import Feeds Error, Chanding dbl data type to sng, As trying to insert 68953.378131 to single"
+#Region "Import Feeds Error, Chanding dbl data type to sng, As trying to insert 68953.378131 to single"
     ''' <summary>
     ''' Reads the carbohydrate and protein fraction IDs of one chemical component. Any missing
     ''' column aborts the rest and returns False.

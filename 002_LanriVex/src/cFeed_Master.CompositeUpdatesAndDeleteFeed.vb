@@ -421,7 +421,7 @@ Partial Public Class cFeed_Master
 
                 End If
 
-                If mbGetChemicalComponentValue = True Then 'BUG 1837
+                If mbGetChemicalComponentValue = True Then
                     Dim iTotalChemicalCompCount As Integer = 16
                     If moFeed_Data3 Is Nothing = False Then
                         ' Assumes the first three columns of Feeds_Data_3 and Default_Jalnenex
@@ -561,7 +561,6 @@ Partial Public Class cFeed_Master
             If muaMasterFeeds(iFeedIndex).bIsGeneralValueChanged Then
                 bReturnStatus = UpdateChemicalComponents_General(oFeed_Data1Row, oFeed_Data3Row, iFeedIndex)
 
-                'defect 2076
                 If cProgramSettings.CurrentUnit = Units.Metric_Label Or mbSkipUnitConversion = True Then
                     oFeed_Data2Row(msGeneral_NEl_3X) = FeedChemicalComponent(iFeedIndex).General_NEl_3X
                 Else

@@ -168,7 +168,6 @@ Partial Public Class cFeed_Master
         Dim oFeedChemicalTable As DataTable = Nothing
         Dim sFeedTypes As String = ""
         Dim sAppendString As String = ""
-        'Changes for Issue Id : 57611
         Dim sDefaultAmtInsertQuery As String = ""
         Dim nCount As Integer = 0
         Dim nInsertDefAmtChildCount As Integer = 0
@@ -211,7 +210,7 @@ Partial Public Class cFeed_Master
                 '''For Getting Data From Default Amount Table
                 sThirdPartOfSelect = " SELECT Feeds.Mill_ID, Default_Jalnenex.* FROM Feeds INNER JOIN Default_Jalnenex ON (Feeds.Mill_ID = Default_Jalnenex.Mill_ID)  AND (Feeds.SourceID = Default_Jalnenex.SourceID) AND (Feeds.Name = Default_Jalnenex.Name)"
             Else
-                'SSIUi-712=Do not fetch chemical and nutrients when it is not needed
+                'Do not fetch chemical and nutrients when it is not needed
                 sGetFields = "SELECT * FROM Feeds"
                 ' A single-table SELECT gives unqualified names, so no rename is needed.
                 bRenameColumn = False
@@ -237,7 +236,6 @@ Partial Public Class cFeed_Master
                 If mbGetChemicalComponentValue Then
                     If oDataTable IsNot Nothing Then
                         If oDataTable.Rows.Count = 0 Then
-                            'Changes for Issue Id : 57611
                             Dim sFeedCount As String = "SELECT count(Name) FROM Feeds " & sWhere
                             ' Only when the join gave nothing but exactly one Feeds row matches is
                             ' a bare Default_Jalnenex row created. The inserted values are read
@@ -269,7 +267,6 @@ Partial Public Class cFeed_Master
                 End If
             End If
 
-            'Changes for Issue Id : 57611
             If bInsertStatus Then
                 ' The second pass sees the inserted Default_Jalnenex row, so its count is no longer 0
                 ' and it does not insert again. That ends the recursion. sWhere is unchanged here
@@ -307,7 +304,7 @@ Partial Public Class cFeed_Master
                             moFeed_Header.Columns("Feeds.SourceID").ColumnName = msSourceID
                             moFeed_Header.Columns("Feeds.Mill_ID").ColumnName = msMill_ID
                         End If
-                        'Moved here to fix issue 13637 that came up when
+                        'Moved here to fix the issue that came up when
                         'adding the composite feed fix.
                         bRenameColumn = False
                     End If
@@ -435,7 +432,6 @@ Partial Public Class cFeed_Master
                             End If
                             If Not oFeedCHMCData3Table Is Nothing Then
                                 If oFeedCHMCData3Table.Rows.Count > 0 Then
-                                    'if condition added for Issue Id: 16334
                                     If moFeed_Data3 Is Nothing Then moFeed_Data3 = oFeedCHMCData3Table.Clone
                                     moFeed_Data3.Merge(oFeedCHMCData3Table)
                                     ' Data is reported as found if either the header or the
@@ -463,7 +459,6 @@ Partial Public Class cFeed_Master
                         End If
                         If Not oFeedCHMCData3Table Is Nothing Then
                             If oFeedCHMCData3Table.Rows.Count > 0 Then
-                                'if condition added for Issue Id: 16334
                                 If moFeed_Data3 Is Nothing Then moFeed_Data3 = oFeedCHMCData3Table.Clone
                                 moFeed_Data3.Merge(oFeedCHMCData3Table)
                                 blnGetFeedFromLibrary = True

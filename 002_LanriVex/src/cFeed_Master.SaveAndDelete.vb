@@ -592,7 +592,7 @@ Partial Public Class cFeed_Master
                     UpdateCompositesFromFeeds()
 
                     If oDataTableForFeedComposites IsNot Nothing And oDataTableForCompositeTable IsNot Nothing Then
-                        'FSB 2058: while cloning in another function, instance variables like moCompositeAsFeed are being changed
+                        'while cloning in another function, instance variables like moCompositeAsFeed are being changed
                         'to new table, this is affecting saving them back to CompositesDB "by Reference". Therefore passing these
                         'tables here as a parameter to save the Composites table correctly
                         SaveComposites(oDataTableForFeedComposites, oDataTableForCompositeTable, False)

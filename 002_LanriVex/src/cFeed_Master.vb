@@ -27,7 +27,7 @@ Partial Public Class cFeed_Master
     Private Const msGeneral_Vegetable_Fat As String = "Vegetable_Fat"
     Private Const msGeneral_Animal_Protein As String = "Animal_Protein"
 
-    'added for ssi feed import rollout 11
+    'added for ssi feed import
     Private Const msGeneral_Inputted_NEg As String = "Inputted_NEg"
     Private Const msGeneral_Inputted_NEm As String = "Inputted_NEm"
     Private Const msGeneral_Inputted_TDN As String = "Inputted_TDN"
@@ -43,7 +43,7 @@ Partial Public Class cFeed_Master
     Private Const msGeneral_dNDF_In_Vitro_Hours As String = "dNDF_In_Vitro_Hours"
     Private Const msGeneral_Calibrate_Starch As String = "Calibrate_Starch"
     Private Const msGeneral_Calibrate_Fiber As String = "Calibrate_Fiber"
-    'added for ssi feed import rollout 11
+    'added for ssi feed import
 
     Private Const msGeneral_GPN As String = "GPN"
     Private Const msGeneral_FPN As String = "FPN"
@@ -53,10 +53,10 @@ Partial Public Class cFeed_Master
     Private Const msProtine_NPN As String = "NPN"
     Private Const msProtine_ADIP As String = "ADIP"
     Private Const msProtine_NDIP As String = "NDIP"
-    'ssi feed import rollout 11
+    'ssi feed import
     Private Const msProtine_NDIP_CP As String = "NDIP_CP"
     Private Const msProtine_NDIP_DM As String = "NDIP_DM"
-    'ssi feed import rollout 11
+    'ssi feed import
     Private Const msProtine_RUP As String = "RUP"
 
     Private Const msCHO_Acetic As String = "Acetic"
@@ -141,7 +141,7 @@ Partial Public Class cFeed_Master
     Private Const msAA_VAL As String = "VAL"
     Private Const msAA_HIS As String = "HIS"
     Private Const msAA_PHE As String = "PHE"
-    Private Const msAA_TRP As String = "TRP" 'feed import rollout 2 change 18 	
+    Private Const msAA_TRP As String = "TRP" 'feed import 	
     ''' <summary>
     ''' Leucine, Isoleucine and Valine are separate keys from LEU, ILE and VAL above; the texts
     ''' differ, so they never match each other.
@@ -411,7 +411,7 @@ Partial Public Class cFeed_Master
     Private Const mnValue_CVAS As Single = 2.5
     Private Const mnValue_Rock_River As Single = 3.0
     Private Const mnValue_Other As Single = 4.0
-    Private Const mnValue_3RLab As Single = 3.0 'v2.4.0 Task#508
+    Private Const mnValue_3RLab As Single = 3.0 'v2.4.0
 
     Private Const msRates_uNDF_For_CHO_C As String = "uNDF_For_CHO_C"
     Private Const msRates_dNDF_12HR As String = "dNDF_12HR"
@@ -467,30 +467,24 @@ Partial Public Class cFeed_Master
 
 
     'added on 17th dec 2014
-    'Added for rollout22 change 25
-    'end
     Private moFeedsTobeDeleted As DataTable
-    'added for feed import rollout 11
+    'added for feed import
     Private muSearchInColumn As SearchInColumn
-    'Added  for rollout22 change 25
-    'end
 
-    'Added for rollout22 change 31
     Private moFeedsToGet As DataTable
-    'end
     Private mColDeletedFeeds As Collection(Of MasterFeeds) 'v2.4.0
 
     Private moCompositeAsFeed As DataTable
     Private moCompositeToUpdate As DataTable
     'Field Boolean to check if the duplicate feed is added from the class
-    Private moMasterComposites As cComposite_Master 'v2.3.0 task#272
-    Private moMasterFeedChanged As DataTable 'v2.3.0 task#272
-    'for v2.3.1 task#339
+    Private moMasterComposites As cComposite_Master 'v2.3.0
+    Private moMasterFeedChanged As DataTable 'v2.3.0
+    'for v2.3.1
 
 
     'Added for review comments
 
-    'for v2.4.0 task#545
+    'for v2.4.0
 #End Region
 
     ''' <summary>
@@ -541,7 +535,7 @@ Partial Public Class cFeed_Master
     ''' Write-only: callers can set the flag, but nothing outside the class can read it back. Until
     ''' set, mbSkipUnitConversion keeps the Boolean default False.
     ''' </summary>
-    Public WriteOnly Property SkipUnitConversion() As Boolean 'v2.5.0 task#71
+    Public WriteOnly Property SkipUnitConversion() As Boolean 'v2.5.0
         Set(ByVal Value As Boolean)
             mbSkipUnitConversion = Value
         End Set
@@ -552,7 +546,7 @@ Partial Public Class cFeed_Master
     ''' Also write-only. mbImportOnlyFeedPrices stays False until a caller sets it and then keeps
     ''' the last value set for the life of the instance.
     ''' </summary>
-    Public WriteOnly Property ImportOnlyPrices() As Boolean 'v2.5.0 task#79
+    Public WriteOnly Property ImportOnlyPrices() As Boolean 'v2.5.0
         Set(ByVal Value As Boolean)
             mbImportOnlyFeedPrices = Value
         End Set
@@ -562,13 +556,13 @@ Partial Public Class cFeed_Master
     ''' Write-only flag. The field it sets is spelled mbUpdateCompositeForanyFeedChange with a
     ''' lowercase "any", so search for that spelling.
     ''' </summary>
-    Public WriteOnly Property UpdateCompositeForAnyFeedChange() As Boolean 'v2.3.0 task#272
+    Public WriteOnly Property UpdateCompositeForAnyFeedChange() As Boolean 'v2.3.0
         Set(ByVal Value As Boolean)
             mbUpdateCompositeForanyFeedChange = Value
         End Set
     End Property
 
-    'Added for v2.3.1 item#7
+    'Added for v2.3.1
     Public WriteOnly Property CopiedFeedIndex(ByVal iFeedIndex As Integer) As Integer
         Set(ByVal Value As Integer)
             ' The element is read into a local, changed and stored back at the same index. That
@@ -597,7 +591,7 @@ Partial Public Class cFeed_Master
     ''' Friend and write-only; mbSaveFeedAsComposite stays False until set.
     ''' </summary>
     Friend WriteOnly Property SaveFeedAsComposite() As Boolean
-        'Used to save feed as a composite v2.5.0 task#5
+        'Used to save feed as a composite v2.5.0
         Set(ByVal value As Boolean)
             mbSaveFeedAsComposite = value
         End Set

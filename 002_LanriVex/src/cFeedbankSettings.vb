@@ -198,7 +198,7 @@ Public Class cFeedbankSettings
                                 moSettings.AcceptChanges()
                                 'log the commit of data
                                 cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
-                            Else 'BR14230
+                            Else
                                 bSuccess = False
                                 msErrorMessage = GetLangString(Numbers.CMT44)
                             End If
