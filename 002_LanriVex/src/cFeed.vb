@@ -225,7 +225,7 @@ Public MustInherit Class cFeed
         Get
             If ValidateIndex(iFeedIndex) Then
                 Dim uTempFeedDetails As FeedDetails = muFeedDetails(iFeedIndex)
-                LastEditedOn = CDate(uTempFeedDetails.dtLastEditedOn.Date)
+                LastEditedOn = uTempFeedDetails.dtLastEditedOn.Date
             End If
         End Get
         Set(ByVal dtValue As Date)
@@ -450,7 +450,7 @@ Public MustInherit Class cFeed
         Get
             If ValidateIndex(iFeedIndex) Then
                 Dim uTempFeedDetails As FeedDetails = muFeedDetails(iFeedIndex)
-                PriceLastEditedOn = CDate(uTempFeedDetails.dtPriceLastEditedOn.Date)
+                PriceLastEditedOn = uTempFeedDetails.dtPriceLastEditedOn.Date
             End If
         End Get
         Set(ByVal dtValue As Date)
@@ -508,7 +508,7 @@ Public MustInherit Class cFeed
         Get
             If ValidateIndex(iFeedIndex) Then
                 Dim uTempFeedDetails As FeedDetails = muFeedDetails(iFeedIndex)
-                SampleSubmissionDate = CDate(uTempFeedDetails.dtSubmissionDate.Date)
+                SampleSubmissionDate = uTempFeedDetails.dtSubmissionDate.Date
             End If
         End Get
         Set(ByVal dtValue As Date)
@@ -661,7 +661,7 @@ Public MustInherit Class cFeed
         Get
             If ValidateIndex(iFeedIndex) Then
                 Dim uTempFeedDetails As FeedDetails = muFeedDetails(iFeedIndex)
-                JALNENEX_CreateDate = CDate(uTempFeedDetails.dtJALNENEX_CreateDate.Date)
+                JALNENEX_CreateDate = uTempFeedDetails.dtJALNENEX_CreateDate.Date
             End If
         End Get
         Set(ByVal dtValue As Date)

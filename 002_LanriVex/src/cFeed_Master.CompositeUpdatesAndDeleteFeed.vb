@@ -78,8 +78,8 @@ Partial Public Class cFeed_Master
 
                 ' The loop bound includes NoOfFeedsInMasterFeedBank itself.
                 For iFeedNotAvailIndex = 0 To oFeedsFromComposite.NoOfFeedsInMasterFeedBank
-                    bTempStatus = oFeedToAdd.AddFeed(iFeedIndex, CType(oCompositeFeedToAdd.FeedName(iFeedNotAvailIndex).Trim, String), oCompositeFeedToAdd.FeedSourceID(iFeedNotAvailIndex).Trim, _
-                                    CType(oCompositeToAdd.CompositeMillID(iCompIndex).Trim, String))
+                    bTempStatus = oFeedToAdd.AddFeed(iFeedIndex, oCompositeFeedToAdd.FeedName(iFeedNotAvailIndex).Trim, oCompositeFeedToAdd.FeedSourceID(iFeedNotAvailIndex).Trim, _
+                                    oCompositeToAdd.CompositeMillID(iCompIndex).Trim)
                     If bTempStatus = True Then
                         bFedWasAddedToComp = True
                         oFeedToAdd.FeedChemicalComponent(iFeedIndex) = oFeedsFromComposite.FeedChemicalComponent(iFeedNotAvailIndex)

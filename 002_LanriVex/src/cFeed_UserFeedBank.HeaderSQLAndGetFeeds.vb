@@ -170,9 +170,9 @@ Partial Public Class cFeed_UserFeedBank
                                   moGlobalGen.QuotedString(FeedSourceID(iFeedIndex), False) & "," & _
                                   moGlobalGen.QuotedString(FeedMillID(iFeedIndex), False) & "," & _
                                   moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & "," & _
-                                  moGlobalGen.QuotedString(CStr(FeedType(iFeedIndex)), False) & "," & _
-                                  moGlobalGen.QuotedString(CStr(sLastUpdtDate), False) & "," & _
-                                  moGlobalGen.QuotedString(CStr(sPriceLastUpdtDate), False) & "," & _
+                                  moGlobalGen.QuotedString(FeedType(iFeedIndex), False) & "," & _
+                                  moGlobalGen.QuotedString(sLastUpdtDate, False) & "," & _
+                                  moGlobalGen.QuotedString(sPriceLastUpdtDate, False) & "," & _
                                   moGlobalGen.QuotedString(cInit.CurrentLoggedInUser, False) & "," & _
                                   moGlobalGen.QuotedString(CStr(nBasePrice), False) & "," & _
                                   moGlobalGen.QuotedString(CStr(nBasePrice), False) & "," & _
@@ -196,9 +196,9 @@ Partial Public Class cFeed_UserFeedBank
                                                               moGlobalGen.QuotedString(FeedSourceID(iFeedIndex), False) & "," & _
                                                               moGlobalGen.QuotedString(FeedMillID(iFeedIndex), False) & "," & _
                                                               moGlobalGen.QuotedString(Me.FeedName(iFeedIndex), False) & "," & _
-                                                              moGlobalGen.QuotedString(CStr(FeedType(iFeedIndex)), False) & "," & _
-                                                              moGlobalGen.QuotedString(CStr(sLastUpdtDate), False) & "," & _
-                                                              moGlobalGen.QuotedString(CStr(sPriceLastUpdtDate), False) & "," & _
+                                                              moGlobalGen.QuotedString(FeedType(iFeedIndex), False) & "," & _
+                                                              moGlobalGen.QuotedString(sLastUpdtDate, False) & "," & _
+                                                              moGlobalGen.QuotedString(sPriceLastUpdtDate, False) & "," & _
                                                               moGlobalGen.QuotedString(cInit.CurrentLoggedInUser, False) & "," & _
                                                               moGlobalGen.QuotedString(CStr(nBasePrice), False) & "," & _
                                                               moGlobalGen.QuotedString(CStr(nBasePrice), False) & "," & _
@@ -238,8 +238,8 @@ Partial Public Class cFeed_UserFeedBank
                                             " WorkingPrice = " & moGlobalGen.QuotedString(CStr(nBasePrice), False) & ", " & _
                                             " IndependentWorkingPrice=" & CStr(muaUserFeedbanksFeeds(iFeedIndex).bIdFeedHasIndependentWkgPrice) & ", " & _
                                             " AvailableInMill = " & CStr(True) & ", " & _
-                                            " LastUpdateDate = " & moGlobalGen.QuotedString(CStr(sLastUpdtDate), False) & ", " & _
-                                            " Price_LastUpdateDate = " & moGlobalGen.QuotedString(CStr(sPriceLastUpdtDate), False) & ", " & _
+                                            " LastUpdateDate = " & moGlobalGen.QuotedString(sLastUpdtDate, False) & ", " & _
+                                            " Price_LastUpdateDate = " & moGlobalGen.QuotedString(sPriceLastUpdtDate, False) & ", " & _
                                             " EditedBy= " & moGlobalGen.QuotedString(cInit.CurrentLoggedInUser, False) & ", " & _
                                             " Density= " & moGlobalGen.QuotedString(CStr(FeedChemicalComponent(iFeedIndex).General_Density), False) & ", " & _
                                             " FeedDataSource = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & ", " & _
@@ -265,8 +265,8 @@ Partial Public Class cFeed_UserFeedBank
                                             " WorkingPrice = " & moGlobalGen.QuotedString(CStr(nBasePrice), False) & ", " & _
                                             " IndependentWorkingPrice=" & CStr(muaUserFeedbanksFeeds(iFeedIndex).bIdFeedHasIndependentWkgPrice) & ", " & _
                                             " AvailableInMill = " & CStr(True) & ", " & _
-                                            " LastUpdateDate = " & moGlobalGen.QuotedString(CStr(sLastUpdtDate), False) & ", " & _
-                                            " Price_LastUpdateDate = " & moGlobalGen.QuotedString(CStr(sPriceLastUpdtDate), False) & ", " & _
+                                            " LastUpdateDate = " & moGlobalGen.QuotedString(sLastUpdtDate, False) & ", " & _
+                                            " Price_LastUpdateDate = " & moGlobalGen.QuotedString(sPriceLastUpdtDate, False) & ", " & _
                                             " EditedBy= " & moGlobalGen.QuotedString(cInit.CurrentLoggedInUser, False) & ", " & _
                                             " Density= " & moGlobalGen.QuotedString(CStr(FeedChemicalComponent(iFeedIndex).General_Density), False) & ", " & _
                                             " FeedDataSource = " & moGlobalGen.QuotedString(cCompany.CompanyId, False) & ", " & _

@@ -653,17 +653,17 @@ Public Class cFeedbank
                     Else
                         bAddFeedbank = True
                         drFeedbank = moFeedbanksTable.NewRow()
-                        drFeedbank.Item(msFeedbank_Index) = CInt(moFeedbanksTable.Rows.Count + 1)
+                        drFeedbank.Item(msFeedbank_Index) = moFeedbanksTable.Rows.Count + 1
                     End If
                 Else
                     bAddFeedbank = True
                     drFeedbank = moFeedbanksTable.NewRow()
-                    drFeedbank.Item(msFeedbank_Index) = CInt(moFeedbanksTable.Rows.Count + 1)
+                    drFeedbank.Item(msFeedbank_Index) = moFeedbanksTable.Rows.Count + 1
                 End If
             Else
                 bAddFeedbank = True
                 drFeedbank = moFeedbanksTable.NewRow()
-                drFeedbank.Item(msFeedbank_Index) = CInt(moFeedbanksTable.Rows.Count + 1)
+                drFeedbank.Item(msFeedbank_Index) = moFeedbanksTable.Rows.Count + 1
             End If
             If bAddFeedbank Then
                 drFeedbank.Item(msFeedbank_Name) = sFeedBankName
@@ -796,17 +796,17 @@ Public Class cFeedbank
                     Else
                         bAddFeedbank = True
                         drFeedbank = moFeedbanksTable.NewRow()
-                        drFeedbank.Item(msFeedbank_Index) = CInt(moFeedbanksTable.Rows.Count + 1)
+                        drFeedbank.Item(msFeedbank_Index) = moFeedbanksTable.Rows.Count + 1
                     End If
                 Else
                     bAddFeedbank = True
                     drFeedbank = moFeedbanksTable.NewRow()
-                    drFeedbank.Item(msFeedbank_Index) = CInt(moFeedbanksTable.Rows.Count + 1)
+                    drFeedbank.Item(msFeedbank_Index) = moFeedbanksTable.Rows.Count + 1
                 End If
             Else
                 bAddFeedbank = True
                 drFeedbank = moFeedbanksTable.NewRow()
-                drFeedbank.Item(msFeedbank_Index) = CInt(moFeedbanksTable.Rows.Count + 1)
+                drFeedbank.Item(msFeedbank_Index) = moFeedbanksTable.Rows.Count + 1
             End If
             If bAddFeedbank Then
                 drFeedbank.Item(msFeedbank_Name) = sFeedBankName
