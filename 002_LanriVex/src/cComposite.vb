@@ -418,8 +418,7 @@ Public MustInherit Class cComposite
     Public Property CompositeSubmissionDate(ByVal iCompIndex As Integer) As Date
         Get
             If ValidateIndex(iCompIndex) = True Then
-                Dim oCompositeDetails As CompositeDetails = muaCompositeDetails(iCompIndex)
-                Return oCompositeDetails.dtSubmissionDate.Date
+                Return muaCompositeDetails(iCompIndex).dtSubmissionDate.Date
             End If
             Return Nothing
         End Get

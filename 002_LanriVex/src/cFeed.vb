@@ -224,8 +224,7 @@ Public MustInherit Class cFeed
     Public Property LastEditedOn(ByVal iFeedIndex As Integer) As Date
         Get
             If ValidateIndex(iFeedIndex) Then
-                Dim uTempFeedDetails As FeedDetails = muFeedDetails(iFeedIndex)
-                LastEditedOn = uTempFeedDetails.dtLastEditedOn.Date
+                LastEditedOn = muFeedDetails(iFeedIndex).dtLastEditedOn.Date
             End If
         End Get
         Set(ByVal dtValue As Date)
@@ -449,8 +448,7 @@ Public MustInherit Class cFeed
     Public Property PriceLastEditedOn(ByVal iFeedIndex As Integer) As Date
         Get
             If ValidateIndex(iFeedIndex) Then
-                Dim uTempFeedDetails As FeedDetails = muFeedDetails(iFeedIndex)
-                PriceLastEditedOn = uTempFeedDetails.dtPriceLastEditedOn.Date
+                PriceLastEditedOn = muFeedDetails(iFeedIndex).dtPriceLastEditedOn.Date
             End If
         End Get
         Set(ByVal dtValue As Date)
@@ -507,8 +505,7 @@ Public MustInherit Class cFeed
     Public Property SampleSubmissionDate(ByVal iFeedIndex As Integer) As Date
         Get
             If ValidateIndex(iFeedIndex) Then
-                Dim uTempFeedDetails As FeedDetails = muFeedDetails(iFeedIndex)
-                SampleSubmissionDate = uTempFeedDetails.dtSubmissionDate.Date
+                SampleSubmissionDate = muFeedDetails(iFeedIndex).dtSubmissionDate.Date
             End If
         End Get
         Set(ByVal dtValue As Date)
@@ -660,8 +657,7 @@ Public MustInherit Class cFeed
     Public Property JALNENEX_CreateDate(ByVal iFeedIndex As Integer) As Date
         Get
             If ValidateIndex(iFeedIndex) Then
-                Dim uTempFeedDetails As FeedDetails = muFeedDetails(iFeedIndex)
-                JALNENEX_CreateDate = uTempFeedDetails.dtJALNENEX_CreateDate.Date
+                JALNENEX_CreateDate = muFeedDetails(iFeedIndex).dtJALNENEX_CreateDate.Date
             End If
         End Get
         Set(ByVal dtValue As Date)
