@@ -283,18 +283,18 @@ Partial Public Class cFeed_Master
                             nInitial_Macro_Lab = mnValue_DairyOne
                             'Set INITIAL_MACRO_LAB = 2.5
                         ElseIf sLabWorkedWith = msLabType_DairyLand Then
-                            nInitial_Macro_Lab = 2.5
+                            nInitial_Macro_Lab = mnValue_DairyLand
                         ElseIf sLabWorkedWith = msLabType_CVAS Then
-                            nInitial_Macro_Lab = 2.5
+                            nInitial_Macro_Lab = mnValue_CVAS
                             'Set INITIAL_MACRO_LAB = 3
                         ElseIf sLabWorkedWith = msLabType_Rock_River Then
-                            nInitial_Macro_Lab = 3
+                            nInitial_Macro_Lab = mnValue_Rock_River
                             'Set INITIAL_MACRO_LAB = 4
 
                         ElseIf sLabWorkedWith = msLabType_Other Then
-                            nInitial_Macro_Lab = 4
+                            nInitial_Macro_Lab = mnValue_Other
                         ElseIf sLabWorkedWith = msLabType_3RLab Then
-                            nInitial_Macro_Lab = 3
+                            nInitial_Macro_Lab = mnValue_3RLab
 
 
                         End If
