@@ -211,7 +211,7 @@ Partial Public Class cCompositeFeed
 
 #Region "Public Function AddFeed"
     'Adds an feed to the Feeds collection.
-    Public Function AddFeed(ByRef iFeedIndex As Integer, ByVal sFeedName As String, ByVal sSourceID As String, ByVal sMillIS As String) As Boolean
+    Public Function AddFeed(ByRef iFeedIndex As Integer, ByVal sFeedName As String, ByVal sSourceID As String, ByVal sMillID As String) As Boolean
         'Function       Name            Type           Description
         'Param             iFeedIndex      Integer        Index of the feed
         'Returns                           Boolean        True if the feed was added
@@ -221,7 +221,7 @@ Partial Public Class cCompositeFeed
         Try
             ' The detail record is added only after the base call succeeds, so the base feed list
             ' and this list grow together. A failed base call adds nothing and returns False.
-            If MyBase.AddFeed(iFeedIndex, sFeedName, sSourceID, sMillIS) Then
+            If MyBase.AddFeed(iFeedIndex, sFeedName, sSourceID, sMillID) Then
                 bAllOk = True
                 ' Appends a default record (zero amounts, all flags False); callers set the values
                 ' afterwards through the indexed properties.

@@ -82,18 +82,18 @@ Public MustInherit Class cFeed
     ''' True on success, and then iFeedIndex is the new last position.
     ''' </summary>
     Protected Function AddFeed(ByRef iFeedIndex As Integer, ByVal sFeedName As String,
-                               ByVal sSourceID As String, ByVal sMillIS As String) As Boolean
+                               ByVal sSourceID As String, ByVal sMillID As String) As Boolean
         Dim bFuncRetn As Boolean = False
         Try
             Dim uTempFeedDetails As FeedDetails = New FeedDetails()
             uTempFeedDetails.sFeedName = sFeedName
-            uTempFeedDetails.sFeedMillID = sMillIS
+            uTempFeedDetails.sFeedMillID = sMillID
             uTempFeedDetails.sFeedSourceID = sSourceID
             uTempFeedDetails.bIsFeedPurchased = True
 
             ' iFeedIndex is passed ByRef, so a match found here comes back to the caller unchanged
             ' by this method.
-            If Not IsFeedExits(sFeedName, sMillIS, sSourceID, iFeedIndex) Then
+            If Not IsFeedExits(sFeedName, sMillID, sSourceID, iFeedIndex) Then
                 uTempFeedDetails.oChemicalComponents = New cFeedChemicalComponent
                 ' Count is read before Add, so it equals the index the new entry will take. For
                 ' example, with 3 feeds the new one gets index 3.

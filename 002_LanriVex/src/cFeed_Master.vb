@@ -571,9 +571,9 @@ Partial Public Class cFeed_Master
             ' CopiedFeedIndex(i) = value, and there is no getter. iFeedIndex is zero-based, and
             ' Collection(Of T).Item throws ArgumentOutOfRangeException for a value below 0 or at
             ' or above Count.
-            Dim msMasterFeed As MasterFeeds = muaMasterFeeds.Item(iFeedIndex)
-            msMasterFeed.iCopiedFeedIndex = Value
-            muaMasterFeeds.Item(iFeedIndex) = msMasterFeed
+            Dim uMasterFeed As MasterFeeds = muaMasterFeeds.Item(iFeedIndex)
+            uMasterFeed.iCopiedFeedIndex = Value
+            muaMasterFeeds.Item(iFeedIndex) = uMasterFeed
         End Set
     End Property
 
