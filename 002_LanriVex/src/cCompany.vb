@@ -48,15 +48,15 @@ Public Class cCompany
             End If
         End Set
         Get
-            Dim bCompId As String = ""
+            Dim sCompId As String = ""
             If ValidateData() = True Then
                 ' Prefixing with an empty string makes a database null read back as an empty
                 ' string instead of raising.
                 If ("" & moCompany.Rows(0)(msField_CompanyId)) <> "" Then
-                    bCompId = "" & moCompany.Rows(0)(msField_CompanyId)
+                    sCompId = "" & moCompany.Rows(0)(msField_CompanyId)
                 End If
             End If
-            Return bCompId
+            Return sCompId
         End Get
     End Property
 
@@ -70,13 +70,13 @@ Public Class cCompany
             End If
         End Set
         Get
-            Dim bCompName As String = ""
+            Dim sCompName As String = ""
             If ValidateData() = True Then
                 If ("" & moCompany.Rows(0)(msField_CompanyName)) <> "" Then
-                    bCompName = CStr(moCompany.Rows(0)(msField_CompanyName))
+                    sCompName = CStr(moCompany.Rows(0)(msField_CompanyName))
                 End If
             End If
-            Return bCompName
+            Return sCompName
         End Get
     End Property
 
@@ -87,13 +87,13 @@ Public Class cCompany
             End If
         End Set
         Get
-            Dim bAddress1 As String = ""
+            Dim sAddress1 As String = ""
             If ValidateData() Then
                 ' With no loaded row every getter returns an empty string, so callers cannot
                 ' tell a blank field from missing data.
-                bAddress1 = "" & moCompany.Rows(0)(msField_CompanyAddress)
+                sAddress1 = "" & moCompany.Rows(0)(msField_CompanyAddress)
             End If
-            Return bAddress1
+            Return sAddress1
         End Get
     End Property
 
@@ -104,11 +104,11 @@ Public Class cCompany
             End If
         End Set
         Get
-            Dim bAddress2 As String = ""
+            Dim sAddress2 As String = ""
             If ValidateData() Then
-                bAddress2 = "" & moCompany.Rows(0)(msField_CompanyAddress2)
+                sAddress2 = "" & moCompany.Rows(0)(msField_CompanyAddress2)
             End If
-            Return bAddress2
+            Return sAddress2
         End Get
     End Property
 
@@ -119,11 +119,11 @@ Public Class cCompany
             End If
         End Set
         Get
-            Dim bCity As String = ""
+            Dim sCity As String = ""
             If ValidateData() Then
-                bCity = "" & moCompany.Rows(0)(msField_CompanyCity)
+                sCity = "" & moCompany.Rows(0)(msField_CompanyCity)
             End If
-            Return bCity
+            Return sCity
         End Get
     End Property
 
@@ -134,11 +134,11 @@ Public Class cCompany
             End If
         End Set
         Get
-            Dim bState As String = ""
+            Dim sState As String = ""
             If ValidateData() Then
-                bState = "" & moCompany.Rows(0)(msField_CompanyState)
+                sState = "" & moCompany.Rows(0)(msField_CompanyState)
             End If
-            Return bState
+            Return sState
         End Get
     End Property
 
@@ -149,13 +149,13 @@ Public Class cCompany
             End If
         End Set
         Get
-            Dim bZipCode As String = ""
+            Dim sZipCode As String = ""
             If ValidateData() Then
-                bZipCode = "" & moCompany.Rows(0)(msField_CompanyZip)
+                sZipCode = "" & moCompany.Rows(0)(msField_CompanyZip)
             Else
 
             End If
-            Return bZipCode
+            Return sZipCode
         End Get
     End Property
 
@@ -166,11 +166,11 @@ Public Class cCompany
             End If
         End Set
         Get
-            Dim bCountry As String = ""
+            Dim sCountry As String = ""
             If ValidateData() Then
-                bCountry = "" & moCompany.Rows(0)(msField_CompanyCountry)
+                sCountry = "" & moCompany.Rows(0)(msField_CompanyCountry)
             End If
-            Return bCountry
+            Return sCountry
         End Get
     End Property
 
@@ -181,11 +181,11 @@ Public Class cCompany
             End If
         End Set
         Get
-            Dim bPhone As String = ""
+            Dim sPhone As String = ""
             If ValidateData() Then
-                bPhone = "" & moCompany.Rows(0)(msField_CompanyPhone)
+                sPhone = "" & moCompany.Rows(0)(msField_CompanyPhone)
             End If
-            Return bPhone
+            Return sPhone
         End Get
     End Property
 
@@ -196,11 +196,11 @@ Public Class cCompany
             End If
         End Set
         Get
-            Dim bFax As String = ""
+            Dim sFax As String = ""
             If ValidateData() Then
-                bFax = "" & moCompany.Rows(0)(msField_CompanyFax)
+                sFax = "" & moCompany.Rows(0)(msField_CompanyFax)
             End If
-            Return bFax
+            Return sFax
         End Get
     End Property
 
@@ -211,11 +211,11 @@ Public Class cCompany
             End If
         End Set
         Get
-            Dim bEmail As String = ""
+            Dim sEmail As String = ""
             If ValidateData() Then
-                bEmail = "" & moCompany.Rows(0)(msField_CompanyEMail)
+                sEmail = "" & moCompany.Rows(0)(msField_CompanyEMail)
             End If
-            Return bEmail
+            Return sEmail
         End Get
     End Property
 
