@@ -33,7 +33,7 @@ Partial Public Class cFeed_UserFeedBank
         Dim sSQLFeedString As String = ""
         Dim nFeedBnkID As Integer = 0
         Dim nFeedID As Integer = 0
-        Dim mnCompFeedId As Integer                                              'To add a new feed
+        Dim iCompFeedId As Integer                                              'To add a new feed
         Dim oUserFbnkFeed As UserFeedbankFeeds
         Dim nCompFeedCounter As Integer = 0
 
@@ -65,42 +65,42 @@ Partial Public Class cFeed_UserFeedBank
                                         ' empty list.
                                         For nFeedID = 0 To loMasterFeedBank.NoOfFeedsInMasterFeedBank
                                             ' Values are read from the master with nFeedID and
-                                            ' written to this object with mnCompFeedId. The two
+                                            ' written to this object with iCompFeedId. The two
                                             ' indexes are not interchangeable.
-                                            AddFeed(mnCompFeedId, loMasterFeedBank.FeedName(nFeedID), loMasterFeedBank.FeedSourceID(nFeedID), loMasterFeedBank.FeedMillID(nFeedID), cCompany.CompanyId)
+                                            AddFeed(iCompFeedId, loMasterFeedBank.FeedName(nFeedID), loMasterFeedBank.FeedSourceID(nFeedID), loMasterFeedBank.FeedMillID(nFeedID), cCompany.CompanyId)
                                             ' The entry is read here, changed by the assignments
                                             ' below, and stored back into the same slot after the
                                             ' property setters.
-                                            oUserFbnkFeed = muaUserFeedbanksFeeds(mnCompFeedId)
-                                            IsFeedEdited(mnCompFeedId) = True
-                                            FeedName(mnCompFeedId) = loMasterFeedBank.FeedName(nFeedID)
-                                            FeedMillID(mnCompFeedId) = loMasterFeedBank.FeedMillID(nFeedID)
-                                            FeedSourceID(mnCompFeedId) = loMasterFeedBank.FeedSourceID(nFeedID)
-                                            FeedPrice(mnCompFeedId) = loMasterFeedBank.FeedPrice(nFeedID)
-                                            FeedType(mnCompFeedId) = loMasterFeedBank.FeedType(nFeedID)
-                                            FeedPassword(mnCompFeedId) = loMasterFeedBank.FeedPassword(nFeedID)
-                                            FeedNote(mnCompFeedId) = loMasterFeedBank.FeedNote(nFeedID)
+                                            oUserFbnkFeed = muaUserFeedbanksFeeds(iCompFeedId)
+                                            IsFeedEdited(iCompFeedId) = True
+                                            FeedName(iCompFeedId) = loMasterFeedBank.FeedName(nFeedID)
+                                            FeedMillID(iCompFeedId) = loMasterFeedBank.FeedMillID(nFeedID)
+                                            FeedSourceID(iCompFeedId) = loMasterFeedBank.FeedSourceID(nFeedID)
+                                            FeedPrice(iCompFeedId) = loMasterFeedBank.FeedPrice(nFeedID)
+                                            FeedType(iCompFeedId) = loMasterFeedBank.FeedType(nFeedID)
+                                            FeedPassword(iCompFeedId) = loMasterFeedBank.FeedPassword(nFeedID)
+                                            FeedNote(iCompFeedId) = loMasterFeedBank.FeedNote(nFeedID)
                                             ' The lock flag is inverted on copy. A feed that is
                                             ' unlocked in the master arrives locked here, and a
                                             ' locked one arrives unlocked.
-                                            IsFeedLockedForEditing(mnCompFeedId) = Not (loMasterFeedBank.IsFeedLockedForEditing(nFeedID))
+                                            IsFeedLockedForEditing(iCompFeedId) = Not (loMasterFeedBank.IsFeedLockedForEditing(nFeedID))
                                             ' The working price starts equal to the master price
                                             ' and is flagged as independent of it.
-                                            oUserFbnkFeed.nFeedWorkingPrice = FeedPrice(mnCompFeedId)
+                                            oUserFbnkFeed.nFeedWorkingPrice = FeedPrice(iCompFeedId)
                                             oUserFbnkFeed.bIdFeedHasIndependentWkgPrice = True
                                             oUserFbnkFeed.bIsFeedPurchased = loMasterFeedBank.IsFeedPurchased(nFeedID)
-                                            IsFeedPurchased(mnCompFeedId) = loMasterFeedBank.IsFeedPurchased(nFeedID)
+                                            IsFeedPurchased(iCompFeedId) = loMasterFeedBank.IsFeedPurchased(nFeedID)
                                             oUserFbnkFeed.nFeedDensity = loMasterFeedBank.FeedChemicalComponent(nFeedID).General_Density
-                                            FeedChemicalComponent(mnCompFeedId) = loMasterFeedBank.FeedChemicalComponent(nFeedID)
-                                            muaUserFeedbanksFeeds(mnCompFeedId) = oUserFbnkFeed
+                                            FeedChemicalComponent(iCompFeedId) = loMasterFeedBank.FeedChemicalComponent(nFeedID)
+                                            muaUserFeedbanksFeeds(iCompFeedId) = oUserFbnkFeed
                                             ' DBNull, the zero date and 1/1/1900 all mean the
                                             ' master feed has no edit date, so today's date is
                                             ' stored instead.
                                             If IsDBNull(loMasterFeedBank.LastEditedOn(nFeedID)) Or loMasterFeedBank.LastEditedOn(nFeedID) = CDate("#12:00:00 AM#") Or loMasterFeedBank.LastEditedOn(nFeedID) = #1/1/1900# Then
                                                 'User request.
-                                                LastEditedOn(mnCompFeedId) = Now.Date
+                                                LastEditedOn(iCompFeedId) = Now.Date
                                             Else
-                                                LastEditedOn(mnCompFeedId) = loMasterFeedBank.LastEditedOn(nFeedID)
+                                                LastEditedOn(iCompFeedId) = loMasterFeedBank.LastEditedOn(nFeedID)
                                             End If
 
                                             ' With no price date in the master, the feed's own
@@ -108,39 +108,39 @@ Partial Public Class cFeed_UserFeedBank
                                             ' today's date is used.
                                             If IsDBNull(loMasterFeedBank.PriceLastEditedOn(nFeedID)) Or loMasterFeedBank.PriceLastEditedOn(nFeedID) = CDate("#12:00:00 AM#") Or loMasterFeedBank.PriceLastEditedOn(nFeedID) = #1/1/1900# Then
                                                 If Not IsDBNull(loMasterFeedBank.LastEditedOn(nFeedID)) And loMasterFeedBank.LastEditedOn(nFeedID) <> CDate("#12:00:00 AM#") And loMasterFeedBank.LastEditedOn(nFeedID) <> #1/1/1900# Then
-                                                    PriceLastEditedOn(mnCompFeedId) = loMasterFeedBank.LastEditedOn(nFeedID)
+                                                    PriceLastEditedOn(iCompFeedId) = loMasterFeedBank.LastEditedOn(nFeedID)
                                                 Else
-                                                    PriceLastEditedOn(mnCompFeedId) = Now.Date()
+                                                    PriceLastEditedOn(iCompFeedId) = Now.Date()
                                                 End If
                                             Else
-                                                PriceLastEditedOn(mnCompFeedId) = loMasterFeedBank.PriceLastEditedOn(nFeedID)
+                                                PriceLastEditedOn(iCompFeedId) = loMasterFeedBank.PriceLastEditedOn(nFeedID)
                                             End If
 
-                                            FeedLab(mnCompFeedId) = loMasterFeedBank.FeedLab(nFeedID)
-                                            FeedLabSampleID(mnCompFeedId) = loMasterFeedBank.FeedLabSampleID(nFeedID)
+                                            FeedLab(iCompFeedId) = loMasterFeedBank.FeedLab(nFeedID)
+                                            FeedLabSampleID(iCompFeedId) = loMasterFeedBank.FeedLabSampleID(nFeedID)
 
                                             ' This check also treats 1/1/0001 as missing. A
                                             ' missing sample date is stored as 1/1/1900, not as
                                             ' today.
                                             If IsDBNull(loMasterFeedBank.SampleSubmissionDate(nFeedID)) Or loMasterFeedBank.SampleSubmissionDate(nFeedID) = CDate("#12:00:00 AM#") Or loMasterFeedBank.SampleSubmissionDate(nFeedID) = #1/1/1900# Or loMasterFeedBank.SampleSubmissionDate(nFeedID) = CDate("#1/1/0001#") Then
                                                 'User request.
-                                                SampleSubmissionDate(mnCompFeedId) = Date.Parse("1/1/1900").Date.ToShortDateString
+                                                SampleSubmissionDate(iCompFeedId) = Date.Parse("1/1/1900").Date.ToShortDateString
                                             Else
-                                                SampleSubmissionDate(mnCompFeedId) = loMasterFeedBank.SampleSubmissionDate(nFeedID)
+                                                SampleSubmissionDate(iCompFeedId) = loMasterFeedBank.SampleSubmissionDate(nFeedID)
                                             End If
 
-                                            TAG_ID(mnCompFeedId) = loMasterFeedBank.TAG_ID(nFeedID)
-                                            ALT_ID_1(mnCompFeedId) = loMasterFeedBank.ALT_ID_1(nFeedID)
-                                            ALT_ID_2(mnCompFeedId) = loMasterFeedBank.ALT_ID_2(nFeedID)
-                                            ALT_ID_3(mnCompFeedId) = loMasterFeedBank.ALT_ID_3(nFeedID)
-                                            ALT_ID_4(mnCompFeedId) = loMasterFeedBank.ALT_ID_4(nFeedID)
-                                            ProductType(mnCompFeedId) = loMasterFeedBank.ProductType(nFeedID)
+                                            TAG_ID(iCompFeedId) = loMasterFeedBank.TAG_ID(nFeedID)
+                                            ALT_ID_1(iCompFeedId) = loMasterFeedBank.ALT_ID_1(nFeedID)
+                                            ALT_ID_2(iCompFeedId) = loMasterFeedBank.ALT_ID_2(nFeedID)
+                                            ALT_ID_3(iCompFeedId) = loMasterFeedBank.ALT_ID_3(nFeedID)
+                                            ALT_ID_4(iCompFeedId) = loMasterFeedBank.ALT_ID_4(nFeedID)
+                                            ProductType(iCompFeedId) = loMasterFeedBank.ProductType(nFeedID)
                                             ' Nutrient spec display is copied only for composite
                                             ' feeds. Every other feed type gets False.
-                                            If Me.FeedType(mnCompFeedId) = "Composite" Then
-                                                DisplayNutrientsSpecs(mnCompFeedId) = loMasterFeedBank.DisplayNutrientsSpecs(nFeedID)
+                                            If Me.FeedType(iCompFeedId) = "Composite" Then
+                                                DisplayNutrientsSpecs(iCompFeedId) = loMasterFeedBank.DisplayNutrientsSpecs(nFeedID)
                                             Else
-                                                DisplayNutrientsSpecs(mnCompFeedId) = False
+                                                DisplayNutrientsSpecs(iCompFeedId) = False
                                             End If
 
                                         Next
