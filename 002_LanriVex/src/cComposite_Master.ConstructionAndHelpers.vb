@@ -22,24 +22,22 @@ Partial Public Class cComposite_Master
         Dim nCompositePrice_AsDM As Single
         Dim nCompositePrice_AsFED As Single
         Dim oFeedDatatable As DataTable
-        Dim bIsCompositeEdited As Boolean '-- 26Ago 2013 - DONT MISS --- if comp is already idexed - dont index again unless any change happens------ORF-ACSB-030 
+        Dim bIsCompositeEdited As Boolean '-- 26Ago 2013 - DONT MISS --- if comp is already idexed - dont index again unless any change happens
         Dim dtCompositeStoredDate As DateTime '--- store date and time when compositew as last calclualted -- for DONT MISS
-        ''INCIDENT-0006163-------START
         Dim oCompFeedDetails As cCompositeFeed
         Dim nBatchWeight As Single
         Dim bBatchWeightFed As Single
         Dim bCompositeAsFeedsaved As Boolean
-        '''-END-
-        Dim bCompSaved As Boolean            '-- need to know if composite saved - to disbale delete button --- ORF-ACSB-029
-        Dim sLab As String                  '--- ORF-ACSB-042  STARTS-----------Dec2010
+        Dim bCompSaved As Boolean            '-- need to know if composite saved - to disbale delete button
+        Dim sLab As String                  '--- STARTS-----------Dec2010
         Dim sLabSampleID As String
         Dim dtSubmissionDate As DateTime
         Dim sTAG_ID As String
         Dim sALT_ID_1 As String
         Dim sALT_ID_2 As String
         Dim sALT_ID_3 As String
-        Dim sALT_ID_4 As String                          '--- ORF-ACSB-042  ENDS--------
-        Dim sProduct_Type As String 'PRJ-SEP021-ACSB-001
+        Dim sALT_ID_4 As String                          '--- ENDS--------
+        Dim sProduct_Type As String
         '''''---NEW CHANGES ---THIRD PARTY 16FEB2014----START---''
         Dim bDisplayCompositeNutrientSpec As Boolean
 
@@ -58,14 +56,14 @@ Partial Public Class cComposite_Master
     ' Path of Library used for Import-export
     Private msJALNENEXLibraryPath As String = ""
     'To get the default Mill in configuration file  ---------STARTS-------Dec 16 2011
-    Private mbMillIDFieldIsPresentInLibrary As Boolean = False  'INCIDENT-0013806
+    Private mbMillIDFieldIsPresentInLibrary As Boolean = False
     Private mbSaveFeedsToMasterFeedbank As Boolean = False
     Private mbDoCalculationForReport As Boolean = False
     Private miCurrentCompLevel As Integer = 0 'Starts with Zero. Done for the Export-Import from Levels Deep
     Private mbIncludeCompositewithinComposites As Boolean = False
     Private msLogFileName As String = "" 'Log file name for the Import
-    Private msDefaultProductType As String = "" 'PRJ-SEP021-ACSB-001
-    Private mbImportMixInMix As Boolean = False '-- Project-IM to import Mixure in Mixture ---ACSB-001
+    Private msDefaultProductType As String = ""
+    Private mbImportMixInMix As Boolean = False '-- to import Mixure in Mixture
 
     'To get the default Mill to  Import Composite based on that Mill
     Private Function GetDefaultMill() As String

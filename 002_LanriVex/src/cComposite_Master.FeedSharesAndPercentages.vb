@@ -7,7 +7,6 @@ Imports PriroZo
 Partial Public Class cComposite_Master
     Inherits cComposite
 
-    '--- Tkt #1088
     Private Sub CalculateFeedPercentForEachFeed(ByRef uMasterComposite As MasterCompositesDetails)
         ' All feeds are totalled before any share is worked out, because each share needs the
         ' complete total. Example: as-fed amounts 30 and 70 give 30% and 70%.
@@ -23,7 +22,6 @@ Partial Public Class cComposite_Master
                 Next
 
                 For iFeedCount = 0 To .oCompFeedDetails.NoOfFeedsInComposites - 1
-                    '--- Tkt #1145
                     '------ AsFed
                     If muDoCalculationFor = CalculationAsPer.AsFed Then
                         ' Single division by zero gives Infinity or NaN rather than an exception.
@@ -47,7 +45,6 @@ Partial Public Class cComposite_Master
 
     Private Sub CalculateCompositePriceForEachComposite(ByRef uMasterComposite As MasterCompositesDetails)
         '------------------------------------------------------------
-        '----- Tkt #1088
         '----- Routine to Calculate price of composites only from Database Value..
         '----- first loop gather the feed details from data base by amount DM value...(we need no matter which nCompposite value we take until its from DATABASE)
         '----- second for update FEED price by calculated value of amount FED/AS DM (We can not update before calculate the price at Runtime) 
@@ -230,7 +227,6 @@ Partial Public Class cComposite_Master
         Try
             With mColMasterComposites(iCompIndex)
                 If .oFeedDatatable IsNot Nothing Then
-                    '-- TKT #1092
                     If .oFeedDatatable.GetChanges() IsNot Nothing Then
                         ' This point is reached only while the feed table holds uncommitted row
                         ' changes. Calling it twice with no edit in between copies master data

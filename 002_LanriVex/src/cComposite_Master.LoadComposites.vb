@@ -8,10 +8,10 @@ Imports JalnoVan
 Partial Public Class cComposite_Master
     Inherits cComposite
 
-    'Diary Id-6189- Added new variable for handling notification message for wrong Composites added in the log file.
+    'Added new variable for handling notification message for wrong Composites added in the log file.
     '---started---
     '---ended---
-    'Diary Id- 1638 - Added new variable for pulling the version value.
+    'Added new variable for pulling the version value.
     '---Started---
     '----Ended---
 
@@ -31,7 +31,7 @@ Partial Public Class cComposite_Master
             With cInit.Database
                 bDBConnIsOpen = .OpenConnection()
                 If bDBConnIsOpen Then
-                    'Diary Id- 5938 - This will pull all the Composites and Composites within Composites of selected Composites based on its FeedName, FeedSourceID and FeedMill_ID 
+                    'This will pull all the Composites and Composites within Composites of selected Composites based on its FeedName, FeedSourceID and FeedMill_ID 
                     '----Started----
                     If moCompositeDataToGet Is Nothing Then
                         ' With no request list and no feed list, every composite row is loaded.
@@ -165,7 +165,7 @@ Partial Public Class cComposite_Master
             With cInit.Database
                 bDBConnIsOpen = .OpenConnection()
                 If bDBConnIsOpen Then
-                    'Diary Id- 5938 - This will pull all the Composites and Composites within Composites of selected Composites based on its FeedName, FeedSourceID and FeedMill_ID 
+                    'This will pull all the Composites and Composites within Composites of selected Composites based on its FeedName, FeedSourceID and FeedMill_ID 
                     '----Started----
                     If moCompositeDataToGet Is Nothing Then
                         If moFeedDataToGetComposite Is Nothing Then
@@ -201,7 +201,7 @@ Partial Public Class cComposite_Master
 
                     If Not moCompositeDataToGet Is Nothing Then
                         If moCompositeDataToGet.Rows.Count > 0 Then
-                            'Diary Id- 5647 - This will allow to get only those Composites, which will meets given specifications 
+                            'This will allow to get only those Composites, which will meets given specifications 
                             '----Started----
                             If Not moCompositeDataToGet.Columns.Contains("IsFetched") Then
                                 moCompositeDataToGet.Columns.Add("IsFetched")
@@ -270,7 +270,7 @@ Partial Public Class cComposite_Master
         Try
             With cInit.Database
                 sCommand = "SELECT * FROM Composite_Feeds_Data WHERE 1=1"
-                'Diary Id- 5647 - Added this when Composite need to be Added. 
+                'Added this when Composite need to be Added. 
                 '------Started--------
                 If moCompositeData Is Nothing Then
                     ' CompLevel is added here to a new or existing table. The sort on CompLevel
@@ -284,14 +284,14 @@ Partial Public Class cComposite_Master
                 End If
 
                 Dim sCommandN As String = sCommand
-                'Diary Id- 5647 - This will Add those Composites, which will meets given specifications( CompFeedtype=Composite or Feed , Source=JALNENEX , ICP Dates).
+                'This will Add those Composites, which will meets given specifications( CompFeedtype=Composite or Feed , Source=JALNENEX , ICP Dates).
                 For Each oRow As DataRow In oCompositeToGet.Rows
                     oCompositeDt = Nothing
 
                     sFeedWhereClause = " AND " & msField_CompName & " = " & moGlobalGen.QuotedString("" & oRow.Item(msField_CompName), False) & _
                                                             " AND " & msField_MillID & " = " & moGlobalGen.QuotedString("" & oRow.Item(msField_MillID), False) & _
                                                             " AND " & msField_SourceID & " = " & moGlobalGen.QuotedString("" & oRow.Item(msField_SourceID), False)
-                    'Diary Id- 5647 - This will Add those Composites within composite if the given property is enable.
+                    'This will Add those Composites within composite if the given property is enable.
                     '------Started--------
                     If mbIncludeCompositewithinComposites Then
                         If Not moCompositeData Is Nothing Then
@@ -301,11 +301,11 @@ Partial Public Class cComposite_Master
 
                             ' Rows already in moCompositeData for this key are not fetched again.
                             oDrArray = moCompositeData.Select(sFilter)
-                            'Diary Id-7340 Change condition, Composite level will mentioned only for Composite Level is not Equal to 0
+                            'Change condition, Composite level will mentioned only for Composite Level is not Equal to 0
                             If Not oDrArray Is Nothing Then
                                 If oDrArray.Length > 0 Then
                                     For Each oExistRow As DataRow In oDrArray
-                                        'Diary Id-7340 Change condition, Composite level will mentioned only for Composite Level is not Equal to 0
+                                        'Change condition, Composite level will mentioned only for Composite Level is not Equal to 0
                                         If moGlobalGen.CInt1("" & oExistRow.Item("CompLevel")) <> 0 Then
                                             oExistRow.Item("CompLevel") = miCurrentCompLevel
                                         End If
@@ -339,7 +339,7 @@ Partial Public Class cComposite_Master
                         oCompositeDt = .GetDataTableUsingDataReader(sCommandN + sFeedWhereClause, msTable_composite)
                         moCompositeData.Merge(oCompositeDt)
                     End If
-                    'Diary Id-6651 - To avoid an infinte loop in recursive call.
+                    'To avoid an infinte loop in recursive call.
                     '---------Started---------------------'
                     If mbIncludeCompositewithinComposites Then
                         ' oCompositeDt is reset for each request row and set only when rows were
@@ -435,7 +435,7 @@ Partial Public Class cComposite_Master
 
     Public Function GetCompositesFromFeedLibrary(ByRef bWrongComposite As Boolean) As Boolean
         'This private procedure will fetch the composite data from the database and store it in "CompositeDataStructure".
-        'Diary Id- 6189 - This notification message will appear if fetched the wrong Composite in library due to some other processing program which is causing this issue, 
+        'This notification message will appear if fetched the wrong Composite in library due to some other processing program which is causing this issue, 
         'with adding this notification message it will helps to fix the issue as and when found or raised using existing code.
         Dim bOKSoFar As Boolean = False
         Dim sCommand As String = ""
@@ -472,7 +472,7 @@ Partial Public Class cComposite_Master
                 bDBConnIsOpen = .OpenConnection()
 
                 If bDBConnIsOpen Then
-                    'Diary Id- 5938 - This will pull all the Composites and Composites within Composites of selected Composites from FeedLibrary based on its CompositeName, Source, SourceID and Mill_ID.
+                    'This will pull all the Composites and Composites within Composites of selected Composites from FeedLibrary based on its CompositeName, Source, SourceID and Mill_ID.
                     '----Started----
                     If moCompositeDataToGet Is Nothing Then
                         ' On this path only blank tables are prepared. oChemDt, oChemDt2,
@@ -551,7 +551,7 @@ Partial Public Class cComposite_Master
                                     ' and logged. Its CompositeFeeds and chemical rows stay
                                     ' merged, but no Feeds row is added for it.
                                     If oCompositeDt.Rows.Count > 1 Then
-                                        'Diary Id- 6189 - Stop the processing and give the operator an error message letting the operator know some wrong composite has been added to the library.
+                                        'Stop the processing and give the operator an error message letting the operator know some wrong composite has been added to the library.
                                         '----Started---
                                         bWrongComposite = True
                                         oRow.Item("WrongComposite") = "X"
@@ -609,7 +609,7 @@ Partial Public Class cComposite_Master
                     Else
                         bOKSoFar = False
                     End If
-                    'Diary Id 1638 - Added this code to get the version property
+                    'Added this code to get the version property
                     '----Started----
                     oFBSystemProp = .GetDataTableUsingDataReader("SELECT * FROM Feedbank_Properties", "Feedbank_Properties")
                     If Not oFBSystemProp Is Nothing Then

@@ -112,7 +112,7 @@ Partial Public Class cImportExportComposites
                         ' A mill that fails validation falls back to the default mill.
                         If Not IsValidMill(sMillID, sMillID) Then
                             sMillID = msDefaultMill
-                            moMasterComposites.TotalCompositeAmount_FED = nTotalBatchWt_Read 'Fix Case 14 & 30(ID=2008) 25Aug
+                            moMasterComposites.TotalCompositeAmount_FED = nTotalBatchWt_Read 'Fix 25Aug
                             moMasterComposites.AddComposite(iCompIndex, sCompositeName, sMillID, sCentralArticleCode)
                             moMasterComposites.CompositeName(iCompIndex) = sCompositeName
                             moMasterComposites.CompositeSourceID(iCompIndex) = sCentralArticleCode
@@ -122,7 +122,7 @@ Partial Public Class cImportExportComposites
                             ' A valid file mill is overridden by the mill chosen by the user, when
                             ' one is set.
                             If msSelectedMillID <> "" Then
-                                sMillID = msSelectedMillID 'Changes as per ISSUE 110
+                                sMillID = msSelectedMillID
                             End If
 
                             bIsCompositeSolvable = True
@@ -132,7 +132,7 @@ Partial Public Class cImportExportComposites
                         If bIsCompositeSolvable = True Then
 
                             'Add MillID AS a Composite Manually.
-                            For iIndex = 0 To mColCompositeToFetch.Count - 1 'Step 1
+                            For iIndex = 0 To mColCompositeToFetch.Count - 1
                                 If mColCompositeToFetch(iIndex).sMillID = sMillID Then
                                     bIsCompositionPresent = False
                                     tCompDetails = mColCompositeToFetch(iIndex)
@@ -161,7 +161,6 @@ Partial Public Class cImportExportComposites
                                 tCompDetails.oFeed.SourceToGetFeeds = SourceForFeed.FromMasterFeedbank
                                 bIsOperationSuccess = tCompDetails.oFeed.GetFeedDetails
                                 If bIsOperationSuccess Then
-                                    'Fix for ID =5188 
                                     If bIsOperationSuccess Then
                                         mColCompositeToFetch.Add(tCompDetails)
                                     Else
@@ -176,7 +175,7 @@ Partial Public Class cImportExportComposites
                             'Check if composite is already present in masterfile
                             If moMasterComposites.IsCompositeExits(sCompositeName, sMillID, sCentralArticleCode) Then
                                 eType = ErrorType.DuplicateCompCode
-                                moMasterComposites.TotalCompositeAmount_FED = nTotalBatchWt_Read 'Fix Case 14 & 30(ID=2008) 25Aug
+                                moMasterComposites.TotalCompositeAmount_FED = nTotalBatchWt_Read 'Fix 25Aug
                                 moMasterComposites.AddComposite(iCompIndex, sCompositeName, sMillID, sCentralArticleCode)
                                 moMasterComposites.CompositeName(iCompIndex) = sCompositeName
                                 moMasterComposites.CompositeSourceID(iCompIndex) = sCentralArticleCode
@@ -195,7 +194,7 @@ Partial Public Class cImportExportComposites
                                 xBOMNode = xCompNode.ChildNodes(2) 'Point to BOM node
                                 If Not xBOMNode Is Nothing Then
                                     If xBOMNode.HasChildNodes Then
-                                        For iIndex = 0 To xBOMNode.ChildNodes.Count - 1 'Step 1
+                                        For iIndex = 0 To xBOMNode.ChildNodes.Count - 1
                                             xBOMFeedNode = xBOMNode.ChildNodes(iIndex)
                                             If Not xBOMFeedNode Is Nothing Then
                                                 ' The feed mill starts as the composite's mill. The
@@ -282,7 +281,7 @@ Partial Public Class cImportExportComposites
                                                 ' only, together with the price read from the header
                                                 ' and the working-price flag.
                                                 If Not bIsCompositeAdded Then
-                                                    moMasterComposites.TotalCompositeAmount_FED = nTotalBatchWt_Read 'Changes as per Fix of Issue. Case 14 (ID=2008) #2 25Aug
+                                                    moMasterComposites.TotalCompositeAmount_FED = nTotalBatchWt_Read 'Changes as per Fix 25Aug
                                                     moMasterComposites.AddComposite(iCompIndex, sCompositeName, sMillID, sCentralArticleCode)
                                                     moMasterComposites.CompositeName(iCompIndex) = sCompositeName
                                                     moMasterComposites.CompositeSourceID(iCompIndex) = sCentralArticleCode
@@ -302,7 +301,6 @@ Partial Public Class cImportExportComposites
                                                     aRows = moFeedDetails.Select(sExpression)
 
                                                     If aRows.Length > 0 Then
-                                                        'Correcting the issue no 301
                                                         For Each dr As DataRow In aRows
                                                             If dr("Mill_ID") = sMillID Then
                                                                 sFeedName = dr("Name")
@@ -361,7 +359,7 @@ Partial Public Class cImportExportComposites
 
                                         ' A bill of materials with no feed entries still records
                                         ' the composite, with status NoFeedsInComp.
-                                        moMasterComposites.TotalCompositeAmount_FED = nTotalBatchWt_Read 'Fix Case 14 & 30(ID=2008) 25Aug
+                                        moMasterComposites.TotalCompositeAmount_FED = nTotalBatchWt_Read 'Fix 25Aug
                                         moMasterComposites.AddComposite(iCompIndex, sCompositeName, sMillID, sCentralArticleCode)
                                         moMasterComposites.CompositeName(iCompIndex) = sCompositeName
                                         moMasterComposites.CompositeSourceID(iCompIndex) = sCentralArticleCode
@@ -373,7 +371,7 @@ Partial Public Class cImportExportComposites
                                     moMasterComposites.CompositeName(iCompIndex) = sCompositeName
                                     moMasterComposites.CompositeSourceID(iCompIndex) = sCentralArticleCode
                                     moMasterComposites.CompositeMillID(iCompIndex) = sMillID
-                                    moMasterComposites.TotalCompositeAmount_FED = nTotalBatchWt_Read 'Fix Case 14 & 30(ID=2008) 25Aug
+                                    moMasterComposites.TotalCompositeAmount_FED = nTotalBatchWt_Read 'Fix 25Aug
                                     eType = ErrorType.NoFeedsInComp
                                 End If
                             End If
@@ -474,7 +472,6 @@ ExitSub:
                 If Not dtCompDetails Is Nothing Then
                     oCompToSave.CompositeDataToGetComposites = dtCompDetails
 
-                    'Fix for ticket 12188
                     oCompToSave.TotalCompositeAmount_FED = cProgramSettings.DefaultBatchWeight
                     oCompToSave.GetComposites(False)
 
@@ -504,7 +501,7 @@ ExitSub:
                                 .IsWorkingPriceSet(iNewCompIndex) = True
                             End If
 
-                            'Fix for case no 31 - remove the composite feeds that are not in the imported composite from the array
+                            'Remove the composite feeds that are not in the imported composite from the array
                             iFinalCompositeFeedIndex = oCompToSave.FeedDetails(iNewCompIndex).NoOfFeedsInComposites - 1
                             For index As Integer = 0 To oCompToSave.FeedDetails(iNewCompIndex).NoOfFeedsInComposites - 1 'Also delete the feed that was added before
                                 If bProceedToReadNext = False AndAlso index <= iFinalCompositeFeedIndex Then

@@ -11,8 +11,6 @@ Partial Public Class cImportExportFeeds
 
 	'*********for the speed improvement program*********
 	'******************speed improvement variable***********
-	'---- Added for SCR#1128
-	'--- Added for SCR#1128
 	'*************************************************************************************************
 	'Procedure : InitializeCommonObject
 	'Purpose   : Method is called to create the object
@@ -20,7 +18,7 @@ Partial Public Class cImportExportFeeds
 	'Outputs   : None
 	'Modification history:
 	'   Date        Reason
-	'	22-Nov-05	SCR 555 - Added error handling to ImportFeed
+	'	22-Nov-05	Added error handling to ImportFeed
 	'************************************************************************************************************************
 	Private Sub InitializeCommonObject()
 		Try
@@ -97,7 +95,7 @@ Partial Public Class cImportExportFeeds
 	'Outputs   : returns success or failure
 	'Modification history:
 	'   Date        Reason
-	'	22-Nov-05	SCR 555 - Created to get rid of overloaded call to mGetDefaultMill
+	'	22-Nov-05	Created to get rid of overloaded call to mGetDefaultMill
 	'							in GetMills
 	'************************************************************************************************************************
 	Private Function GetDefaultMill() As String
@@ -166,8 +164,8 @@ Partial Public Class cImportExportFeeds
 	'Outputs   : returns true or false
 	'Modification history:
 	'   Date        Reason
-	'	04-Jan-06	SCR 563 - Added Bio-Availables to import/export
-	'	27-Nov-06	SCR 763 - FEED_MOISTURE UNITS ON FEED SCREEN - undo changes made for SCR 563
+	'	04-Jan-06	Added Bio-Availables to import/export
+	'	27-Nov-06	FEED_MOISTURE UNITS ON FEED SCREEN - undo changes
 	'************************************************************************************************************************
 	Private Function AddMisMatchingFeed(ByRef iFeedIndex As Integer, ByVal sFeedName As String, ByVal sSourceID As String, ByVal sMillID As String, ByVal iImpIndex As Integer) As Boolean
 		Dim bRetValue As Boolean
@@ -244,7 +242,6 @@ Partial Public Class cImportExportFeeds
 		End Try
 	End Function
 
-	'----Start SCR#1128
 	Private Function AddMatchingFeedForPrices(ByRef iFeedIndex As Integer, ByVal iIngIndex As Integer) As Boolean
 		Dim bRetValue As Boolean
 		Dim oImportedFeedsDetails As ImportedFeedsDetails
@@ -281,7 +278,6 @@ Partial Public Class cImportExportFeeds
 			AddMatchingFeedForPrices = bRetValue
 		End Try
 	End Function
-	'----End SCR#1128
 	'*************************************************************************************************
 	'Procedure : CheckBioAvailComponentValue
 	'Purpose   : This function checks values of BioAvails Components
