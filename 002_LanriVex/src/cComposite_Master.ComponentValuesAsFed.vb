@@ -376,7 +376,6 @@ Partial Public Class cComposite_Master
             oFeedChemicalComponent.Mycotoxin_Vomitoxin = Me.CompositeChemicalComponent_DM(iCompIndex).Mycotoxin_Vomitoxin * (fPercentFeed / 100)
             oFeedChemicalComponent.Mycotoxin_Zearalenone = Me.CompositeChemicalComponent_DM(iCompIndex).Mycotoxin_Zearalenone * (fPercentFeed / 100)
 
-            '-- PR 708
             If oFeedChemicalComponent.Protine_CP <> 0 Then
                 oFeedChemicalComponent.General_Animal_Protein = oFeedChemicalComponent.General_Animal_Protein / mColMasterComposites(iCompIndex).nBatchWeight / oFeedChemicalComponent.Protine_CP * 100.0F
             Else

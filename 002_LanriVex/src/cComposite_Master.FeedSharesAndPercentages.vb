@@ -120,7 +120,6 @@ Partial Public Class cComposite_Master
                                             .FeedPrice(iFdCount) = oMasterFeeds.FeedPrice(iCount)
                                             .FeedType(iFdCount) = oMasterFeeds.FeedType(iCount)
 
-                                            '-- EP-868, EP-266 -----
                                             If Not IsDBNull(oMasterFeeds.LastEditedOn(iCount)) And oMasterFeeds.LastEditedOn(iCount) <> "#12:00:00 AM#" Then
                                                 .LastEditedOn(iFdCount) = oMasterFeeds.LastEditedOn(iCount)
                                             Else
@@ -255,7 +254,6 @@ Partial Public Class cComposite_Master
                                                 .FeedType(iFdCount) = oMasterFeeds.FeedType(iCount)
 
 
-                                                '-- EP-868, EP-266 -----
                                                 If Not IsDBNull(oMasterFeeds.LastEditedOn(iCount)) And oMasterFeeds.LastEditedOn(iCount) <> "#12:00:00 AM#" Then
                                                     .LastEditedOn(iFdCount) = oMasterFeeds.LastEditedOn(iCount)
                                                 Else

@@ -64,7 +64,6 @@ Partial Public Class cComposite_Master
 
 
         Catch ex As Exception
-            'AM02-4735-AM-174'
             moException.HandleException(ex)
 
         Finally
@@ -107,7 +106,6 @@ Partial Public Class cComposite_Master
 
 
         Catch ex As Exception
-            'AM02-4735-AM-174'
             moException.HandleException(ex)
 
         Finally
@@ -153,7 +151,6 @@ Partial Public Class cComposite_Master
 
 
         Catch ex As Exception
-            'AM02-4735-AM-174'
             moException.HandleException(ex)
 
         Finally
@@ -205,7 +202,6 @@ Partial Public Class cComposite_Master
 
 
         Catch ex As Exception
-            'AM02-4735-AM-174'
             moException.HandleException(ex)
 
         Finally
@@ -253,7 +249,6 @@ Partial Public Class cComposite_Master
 
 
         Catch ex As Exception
-            'AM02-4735-AM-174'
             moException.HandleException(ex)
 
         Finally
@@ -305,7 +300,6 @@ Partial Public Class cComposite_Master
 
 
         Catch ex As Exception
-            'AM02-4735-AM-174'
             moException.HandleException(ex)
 
         Finally

@@ -314,7 +314,7 @@ Partial Public Class cComposite_Master
                     ' details in one hit using the cFeed_Master class, than the
                     ' "AssignChemicalComponents" function of cFeed (NOT cFeed_Master!).
 
-                    '''''''''LIMS-226 Get feeds from either feedlib or masterfeedbank based on user access rights 5-July-11 - Start''''''''''''''''''''
+                    '''''''''Get feeds from either feedlib or masterfeedbank based on user access rights 5-July-11 - Start''''''''''''''''''''
                     moFeedsInComposites = New cFeed_Master
                     ' Feed details are first fetched from the master feed bank. The source is
                     ' switched to the feed library below before chemical components are assigned.
@@ -440,7 +440,7 @@ Partial Public Class cComposite_Master
                                 ' oChemicalDetails.
                                 If oExisting_CompositeData.Length > 0 Then
                                     'ChemicalDetails Columns are same as FeedDetails columns so we are using Feed_Master class object to assign Chemical Component.
-                                    '''''''''LIMS-226 Get feeds from either feedlib or masterfeedbank based on user access rights 5-July-11 - Start''''''''''''''''''''
+                                    '''''''''Get feeds from either feedlib or masterfeedbank based on user access rights 5-July-11 - Start''''''''''''''''''''
                                     moFeedsInComposites.SourceToGetFeeds = mGlobal.SourceForFeed.FromFeedLibrary
                                     ' The second analysis row is optional;
                                     ' oExisting_CompositeData_Row stays Nothing when there is no

@@ -213,7 +213,7 @@ Partial Public Class cImportExportComposites
     ''' The element written and read is Rabon_AF, even though the constant is named for
     ''' Tetrachlorvinphos.
     ''' </summary>
-    Private Const msCompositeTAGS_Tetrachlorvinphos_AF As String = "Rabon_AF" 'DRT 8797	'10 jun 2013    'Tag name now changed to Rabon AF from Tetrachlorvinphos AF
+    Private Const msCompositeTAGS_Tetrachlorvinphos_AF As String = "Rabon_AF" '10 jun 2013    'Tag name now changed to Rabon AF from Tetrachlorvinphos AF
     Private Const msCompositeTAGS_Thiamine_AF As String = "Thiamine_AF" '10 jun 2013
 #End Region
 
@@ -249,12 +249,12 @@ Partial Public Class cImportExportComposites
     ''' <summary>
     ''' This XF1 reader supplies NoOfFormulas and FormulaCode for the import loop.
     ''' </summary>
-    Private WithEvents moImportXF1 As JalnoVan.cFormulaImportExport 'DRT 8230
+    Private WithEvents moImportXF1 As JalnoVan.cFormulaImportExport
     Private moFeedDetails As System.Data.DataTable
     Private muPricingUnit As mGlobal.PricingUnit
     Private moIngPrice As JalnoVan.cIngPrice
     Private moDT_CompositeData As System.Data.DataTable
-    Private miImpCompIndex As Integer '16Feb2017 DRT 8742
+    Private miImpCompIndex As Integer '16Feb2017
 #End Region
 #Region "Properties"
 
@@ -400,7 +400,7 @@ Partial Public Class cImportExportComposites
         End Get
     End Property
 
-    '29 Jul 2019 DRT 8967
+    '29 Jul 2019
     Public WriteOnly Property ImportWorkingPrice As Boolean
         Set(value As Boolean)
             mbImportWorkingPrice = value
@@ -547,7 +547,7 @@ Partial Public Class cImportExportComposites
                     Else
                         bReturn = False
                     End If
-                ElseIf muSourceOfImportExport = mGlobal.ImportExportData.XF1 Then   'DRT 8230
+                ElseIf muSourceOfImportExport = mGlobal.ImportExportData.XF1 Then
                     bReturn = Me.ReadXF1File()
                 ElseIf muSourceOfImportExport = mGlobal.ImportExportData.BMXML Then
                     xmlDoc.XmlResolver = Nothing
@@ -634,14 +634,14 @@ Partial Public Class cImportExportComposites
                             Next
                             cInit.Database.CloseConnection()
                         End If
-                    ElseIf muSourceOfImportExport = mGlobal.ImportExportData.XF1 Then   'DRT 8230
+                    ElseIf muSourceOfImportExport = mGlobal.ImportExportData.XF1 Then
                         If cInit.Database.OpenConnection = True Then
-                            moFeedDetails = moMasterFeeds.FeedsDataTable 'DRT 8230
+                            moFeedDetails = moMasterFeeds.FeedsDataTable
                             ' XF1 formulas do not stop on a failed formula. The result of
                             ' ValidateAndAddCompositeFromXF1 is not checked, and bReturn is True
                             ' once the connection opened.
-                            For icnt = 0 To Me.moImportXF1.NoOfFormulas - 1 'DRT 8230
-                                RaiseEvent DisplayStatus(mGlobal.GetLangString(311) & Me.moImportXF1.FormulaCode(icnt)) 'DRT 8593
+                            For icnt = 0 To Me.moImportXF1.NoOfFormulas - 1
+                                RaiseEvent DisplayStatus(mGlobal.GetLangString(311) & Me.moImportXF1.FormulaCode(icnt))
                                 ValidateAndAddCompositeFromXF1(icnt)
                             Next
 
@@ -684,7 +684,7 @@ Partial Public Class cImportExportComposites
                     End If
                     ' An empty status message clears the per-formula progress text raised inside
                     ' the loops.
-                    RaiseEvent DisplayStatus("") '16Jun2017 DRT 8593
+                    RaiseEvent DisplayStatus("") '16Jun2017
                 Else
                     ' This is reached when validation passed but no composite list was found or
                     ' the list was empty.

@@ -2,7 +2,6 @@ Imports PriroZo.cDatabase
 Imports PriroZo
 
 Public Class cProgramSettings
-    'MT019
     'Unit
     'Currency
     'Pathname
@@ -73,7 +72,7 @@ Public Class cProgramSettings
         End Set
     End Property
 
-    'MT019 Total batch weight should be persists.
+    'Total batch weight should be persists.
     Public Shared Property DefaultBatchWeight As Single
         Get
             Return mnTotalBatchWeight
@@ -83,7 +82,6 @@ Public Class cProgramSettings
         End Set
     End Property
 
-    ''''MT019
     Public Shared Property LabWorkedWith As String
         Get
             Return "" & moProgramSetting.Rows(miLabWorkedWith_RowIndex).Item(msField_SettingValue)
@@ -106,7 +104,7 @@ Public Class cProgramSettings
 
             With cInit.Database
                 If .OpenConnection() Then
-                    lbConnectionOpen = True                  'MT019
+                    lbConnectionOpen = True
 
                     lsSQL = "SELECT * " &
                            "FROM ProgramSettings ORDER BY " & msField_ProgramSettingId
@@ -171,8 +169,8 @@ Public Class cProgramSettings
                             msErrorMessage = GetLangString(80) 'Getting program settings from database failed.
                         End If
                     End If
-                    .CloseConnection()                      'MT019
-                    lbConnectionOpen = False                'MT019
+                    .CloseConnection()
+                    lbConnectionOpen = False
 
                 Else
                     msErrorMessage = .ErrorMsg
@@ -185,7 +183,7 @@ Public Class cProgramSettings
             moException.HandleException(ex)
         Finally
             ' This closes the connection when a return or an exception skipped the normal close.
-            If lbConnectionOpen Then cInit.Database.CloseConnection() 'MT019
+            If lbConnectionOpen Then cInit.Database.CloseConnection()
         End Try
 
     End Function
@@ -202,7 +200,7 @@ Public Class cProgramSettings
 
             With cInit.Database
                 If .OpenConnection Then
-                    lbConnectionOpen = True                 'MT019
+                    lbConnectionOpen = True
 
                     lsSQL = "SELECT * " &
                            "FROM ProgramSettings"
@@ -224,8 +222,8 @@ Public Class cProgramSettings
                     Else
                         msErrorMessage = GetLangString(79) 'Saving program settings to database failed.
                     End If
-                    .CloseConnection()                      'MT019
-                    lbConnectionOpen = False                'MT019
+                    .CloseConnection()
+                    lbConnectionOpen = False
 
                 Else
                     msErrorMessage = .ErrorMsg
@@ -236,7 +234,7 @@ Public Class cProgramSettings
             SaveProgramSettings = False
             moException.HandleException(ex)
         Finally
-            If lbConnectionOpen Then cInit.Database.CloseConnection()  'MT019
+            If lbConnectionOpen Then cInit.Database.CloseConnection()
         End Try
     End Function
 
