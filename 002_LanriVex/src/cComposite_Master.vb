@@ -407,7 +407,7 @@ Partial Public Class cComposite_Master
                     ' and Composite_feeds are committed or rolled back together.
                     .BeginTrans()   'Start the transaction
                     bTransStarted = True
-                    .ExecuteQuery(3, sSQL) 'If the composite is exists. when the user MERGE Composite first time another library.
+                    .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQL) 'If the composite is exists. when the user MERGE Composite first time another library.
                     If .ErrorMsg = "" Then 'If no error carry on with the next table, 
                         bReturnValue = True
                         'delete the feeds from the composite data table.
@@ -434,7 +434,7 @@ Partial Public Class cComposite_Master
                             ' constant. The filter uses the same three columns as the first
                             ' DELETE.
                             sSQL = "DELETE FROM Composite_feeds WHERE " & msField_CompName & " = " & moGlobalGen.QuotedString(sCompositeName, False) & " AND " & msField_MillID & "=" & moGlobalGen.QuotedString(sCompositeMillID, False) & " AND " & msField_SourceID & "=" & moGlobalGen.QuotedString(sCompositeSourceID, False)
-                            .ExecuteQuery(3, sSQL)   'If the composite is exists. when the user MERGE Composite first time another library.
+                            .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)   'If the composite is exists. when the user MERGE Composite first time another library.
                             If .ErrorMsg = "" Then 'If no error carry on with the next table, 
                                 bReturnValue = True
                             Else
@@ -570,7 +570,7 @@ Partial Public Class cComposite_Master
                     If .OpenConnection Then
                         .BeginTrans()   'Start the transaction
                         bTransStarted = True
-                        .ExecuteQuery(3, sSQL) 'If the composite is exists. when the user MERGE Composite first time another library.
+                        .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQL) 'If the composite is exists. when the user MERGE Composite first time another library.
                         If .ErrorMsg = "" Then 'If no error carry on with the next table, 
                             bReturnValue = True
                             'delete the feeds from the composite data table.
@@ -589,7 +589,7 @@ Partial Public Class cComposite_Master
                             End If
                             If bReturnValue Then
                                 sSQL = "DELETE FROM Composite_feeds WHERE " & msField_CompName & " = " & moGlobalGen.QuotedString(sCompositeName, False) & " AND " & msField_MillID & "=" & moGlobalGen.QuotedString(sCompositeMillID, False) & " AND " & msField_SourceID & "=" & moGlobalGen.QuotedString(sCompositeSourceID, False)
-                                .ExecuteQuery(3, sSQL)   'If the composite is exists. when the user MERGE Composite first time another library.
+                                .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)   'If the composite is exists. when the user MERGE Composite first time another library.
                                 If .ErrorMsg = "" Then 'If no error carry on with the next table, 
                                     bReturnValue = True
                                 Else
