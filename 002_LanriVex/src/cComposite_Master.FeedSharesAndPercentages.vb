@@ -157,7 +157,7 @@ Partial Public Class cComposite_Master
                                             If Not IsDBNull(oMasterFeeds.SampleSubmissionDate(iCount)) And oMasterFeeds.SampleSubmissionDate(iCount) <> "#12:00:00 AM#" Then
                                                 .SampleSubmissionDate(iFdCount) = oMasterFeeds.SampleSubmissionDate(iCount)
                                             Else
-                                                .SampleSubmissionDate(iFdCount) = CStr(Date.Parse("1/1/1900").Date.ToShortDateString)
+                                                .SampleSubmissionDate(iFdCount) = Date.Parse("1/1/1900").Date.ToShortDateString
                                             End If
 
 
@@ -171,7 +171,7 @@ Partial Public Class cComposite_Master
                                             If Not IsDBNull(oMasterFeeds.JALNENEX_CreateDate(iCount)) And oMasterFeeds.JALNENEX_CreateDate(iCount) <> "#12:00:00 AM#" Then
                                                 .JALNENEX_CreateDate(iFdCount) = oMasterFeeds.JALNENEX_CreateDate(iCount)
                                             Else
-                                                .JALNENEX_CreateDate(iFdCount) = CStr(Date.Parse("1/1/1900").Date.ToShortDateString)
+                                                .JALNENEX_CreateDate(iFdCount) = Date.Parse("1/1/1900").Date.ToShortDateString
                                             End If
 
                                             ' Only the first matching composite feed is updated. A
@@ -284,7 +284,7 @@ Partial Public Class cComposite_Master
                                                 If Not IsDBNull(oMasterFeeds.SampleSubmissionDate(iCount)) And oMasterFeeds.SampleSubmissionDate(iCount) <> "#12:00:00 AM#" Then
                                                     .SampleSubmissionDate(iFdCount) = oMasterFeeds.SampleSubmissionDate(iCount)
                                                 Else
-                                                    .SampleSubmissionDate(iFdCount) = CStr(Date.Parse("1/1/1900").Date.ToShortDateString)
+                                                    .SampleSubmissionDate(iFdCount) = Date.Parse("1/1/1900").Date.ToShortDateString
                                                 End If
                                                 .TAG_ID(iFdCount) = oMasterFeeds.TAG_ID(iCount)
                                                 .ALT_ID_1(iFdCount) = oMasterFeeds.ALT_ID_1(iCount)
@@ -296,7 +296,7 @@ Partial Public Class cComposite_Master
                                                 If Not IsDBNull(oMasterFeeds.JALNENEX_CreateDate(iCount)) And oMasterFeeds.JALNENEX_CreateDate(iCount) <> "#12:00:00 AM#" Then
                                                     .JALNENEX_CreateDate(iFdCount) = oMasterFeeds.JALNENEX_CreateDate(iCount)
                                                 Else
-                                                    .JALNENEX_CreateDate(iFdCount) = CStr(Date.Parse("1/1/1900").Date.ToShortDateString)
+                                                    .JALNENEX_CreateDate(iFdCount) = Date.Parse("1/1/1900").Date.ToShortDateString
                                                 End If
                                                 Exit For
                                                 '---End Change

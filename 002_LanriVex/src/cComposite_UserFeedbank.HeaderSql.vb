@@ -206,7 +206,7 @@ Partial Public Class cComposite_UserFeedbank
                                     " FeedDataSource = " & moGlobalGen.QuotedString(cCompany.CompanyId) & "," & _
                                     " Purchased=" & CStr(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.IsFeedPurchased(iFeedIndex)) & "," & _
                                     " Unlockable= " & CStr(Not Me.IsCompositeLocked(iCompIndex)) & ", " & _
-                                    " PWD = " & moGlobalGen.QuotedString(CStr(Me.CompositePasswordLable(iCompIndex))) & ", Notes =" & moGlobalGen.QuotedString(Me.CompositeNotes(iCompIndex) & vbNullString) & _
+                                    " PWD = " & moGlobalGen.QuotedString(Me.CompositePasswordLable(iCompIndex)) & ", Notes =" & moGlobalGen.QuotedString(Me.CompositeNotes(iCompIndex) & vbNullString) & _
                                    " WHERE Source = " & moGlobalGen.QuotedString(cCompany.CompanyId) & _
                                     " AND  SourceID = " & moGlobalGen.QuotedString(Me.CompositeSourceID(iCompIndex)) & _
                                     " AND  Mill_ID = " & moGlobalGen.QuotedString(Me.CompositeMillID(iCompIndex)) & _
@@ -240,7 +240,7 @@ Partial Public Class cComposite_UserFeedbank
                                   " FeedDataSource = " & moGlobalGen.QuotedString(cCompany.CompanyId) & "," & _
                                   " Purchased=" & CStr(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.IsFeedPurchased(iFeedIndex)) & "," & _
                                   " Unlockable= " & CStr(Not Me.IsCompositeLocked(iCompIndex)) & ", " & _
-                                  " PWD = " & moGlobalGen.QuotedString(CStr(Me.CompositePasswordLable(iCompIndex))) & ", Notes =" & moGlobalGen.QuotedString(Me.CompositeNotes(iCompIndex) & vbNullString) & "," & _
+                                  " PWD = " & moGlobalGen.QuotedString(Me.CompositePasswordLable(iCompIndex)) & ", Notes =" & moGlobalGen.QuotedString(Me.CompositeNotes(iCompIndex) & vbNullString) & "," & _
                                   " Lab = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedLab(iFeedIndex) & vbNullString) & ", " & _
                                   " LabSampleID = " & moGlobalGen.QuotedString(mColUserFeedbankComposites.Item(iCompIndex).oFeeds.FeedLabSampleID(iFeedIndex) & vbNullString) & "," & _
                                   " LabSubmissionDate = " & moGlobalGen.QuotedString(sLabSubDate & vbNullString) & "," & _

@@ -98,11 +98,11 @@ Partial Public Class cImportExportFeeds
             ' the same pattern.
             Dim uFeedDetails As ImportedFeedsDetails
             If bMatching Then
-                uFeedDetails = CType(mColMatchingFeed(iFeedIndex), ImportedFeedsDetails)
+                uFeedDetails = mColMatchingFeed(iFeedIndex)
                 uFeedDetails.oFeedDetails.sFeedName = Value
                 mColMatchingFeed(iFeedIndex) = uFeedDetails
             Else
-                uFeedDetails = CType(mColMisMatchFeeds(iFeedIndex), ImportedFeedsDetails)
+                uFeedDetails = mColMisMatchFeeds(iFeedIndex)
                 uFeedDetails.oFeedDetails.sFeedName = Value
                 mColMisMatchFeeds(iFeedIndex) = uFeedDetails
             End If
@@ -120,11 +120,11 @@ Partial Public Class cImportExportFeeds
         Set(ByVal Value As String)
             Dim uFeedDetails As ImportedFeedsDetails
             If bMatching Then
-                uFeedDetails = CType(mColMatchingFeed(iFeedIndex), ImportedFeedsDetails)
+                uFeedDetails = mColMatchingFeed(iFeedIndex)
                 uFeedDetails.oFeedDetails.sFeedSourceID = Value
                 mColMatchingFeed(iFeedIndex) = uFeedDetails
             Else
-                uFeedDetails = CType(mColMisMatchFeeds(iFeedIndex), ImportedFeedsDetails)
+                uFeedDetails = mColMisMatchFeeds(iFeedIndex)
                 uFeedDetails.oFeedDetails.sFeedSourceID = Value
                 mColMisMatchFeeds(iFeedIndex) = uFeedDetails
             End If
@@ -155,11 +155,11 @@ Partial Public Class cImportExportFeeds
         Set(ByVal Value As String)
             Dim uFeedDetails As ImportedFeedsDetails
             If bMatching Then
-                uFeedDetails = CType(mColMatchingFeed(iFeedIndex), ImportedFeedsDetails)
+                uFeedDetails = mColMatchingFeed(iFeedIndex)
                 uFeedDetails.oFeedDetails.sFeedMillID = Value
                 mColMatchingFeed(iFeedIndex) = uFeedDetails
             Else
-                uFeedDetails = CType(mColMisMatchFeeds(iFeedIndex), ImportedFeedsDetails)
+                uFeedDetails = mColMisMatchFeeds(iFeedIndex)
                 uFeedDetails.oFeedDetails.sFeedMillID = Value
                 mColMisMatchFeeds(iFeedIndex) = uFeedDetails
             End If
@@ -179,7 +179,7 @@ Partial Public Class cImportExportFeeds
         End Get
         Set(ByVal Value As Boolean)
             If Not bMatching Then
-                Dim uFeedDetails As ImportedFeedsDetails = CType(mColMisMatchFeeds(iFeedIndex), ImportedFeedsDetails)
+                Dim uFeedDetails As ImportedFeedsDetails = mColMisMatchFeeds(iFeedIndex)
                 uFeedDetails.bIsFeedNameAssignedToMisMatchCol = Value
                 mColMisMatchFeeds(iFeedIndex) = uFeedDetails
             End If
@@ -196,7 +196,7 @@ Partial Public Class cImportExportFeeds
             Return mColMisMatchFeeds(iFeedIndex).iMaterFeedIndexAssigned
         End Get
         Set(ByVal Value As Integer)
-            Dim uFeedDetails As ImportedFeedsDetails = CType(mColMisMatchFeeds(iFeedIndex), ImportedFeedsDetails)
+            Dim uFeedDetails As ImportedFeedsDetails = mColMisMatchFeeds(iFeedIndex)
             uFeedDetails.iMaterFeedIndexAssigned = Value
             mColMisMatchFeeds(iFeedIndex) = uFeedDetails
         End Set
@@ -373,7 +373,7 @@ Partial Public Class cImportExportFeeds
                                 'Add Infromation on div message
                                 RaiseEvent ImportFeedData(mGlobal.GetLangString(312) & " " & mColMatchingFeed.Item(iFeedIndex).oFeedDetails.sFeedName & " " & mGlobal.GetLangString(313))
                                 Call Me.AddMisMatchingFeed(iFeedIndexForFBMFeeds, mColMatchingFeed(iFeedIndex).oFeedDetails.sFeedName.Trim, mColMatchingFeed(iFeedIndex).oFeedDetails.sFeedSourceID.Trim, mColMatchingFeed(iFeedIndex).oFeedDetails.sFeedMillID, mColMatchingFeed.Item(iFeedIndex).iImportedIngIndex)
-                                uImportedFeedDetails = CType(mColMisMatchFeeds.Item(iFeedIndexForFBMFeeds), ImportedFeedsDetails)
+                                uImportedFeedDetails = mColMisMatchFeeds.Item(iFeedIndexForFBMFeeds)
                                 uImportedFeedDetails.bIsFeedNameAssignedToMisMatchCol = False
                                 mColMisMatchFeeds.Item(iFeedIndexForFBMFeeds) = uImportedFeedDetails
                                 uImportedFeedDetails = Nothing
@@ -623,7 +623,7 @@ Partial Public Class cImportExportFeeds
                             If AddMisMatchingFeed(iMisMatchFeedAddedNow, moImportFeed.IngredientName(iImportIngIndex), moImportFeed.IngredientCode(iImportIngIndex), moImportFeed.PlantCode(iImportIngIndex), iImportIngIndex) Then     'Add mismatch
                                 ' A new mismatch starts as unassigned until a master feed is
                                 ' chosen for it.
-                                Dim uImportedFeedDetails As ImportedFeedsDetails = CType(mColMisMatchFeeds.Item(iMisMatchFeedAddedNow), ImportedFeedsDetails)
+                                Dim uImportedFeedDetails As ImportedFeedsDetails = mColMisMatchFeeds.Item(iMisMatchFeedAddedNow)
                                 uImportedFeedDetails.bIsFeedNameAssignedToMisMatchCol = False
                                 mColMisMatchFeeds.Item(iMisMatchFeedAddedNow) = uImportedFeedDetails
                                 uImportedFeedDetails = Nothing

@@ -30,7 +30,7 @@ Public Class cPasswordLabel
         Get
             Dim sPsswdLbl As String = ""
             If VerifyIndex(iPasswdIndex) Then
-                sPsswdLbl = CStr(moPasswdData.Rows(iPasswdIndex)(msPsswdLbl).ToString() & "")
+                sPsswdLbl = moPasswdData.Rows(iPasswdIndex)(msPsswdLbl).ToString() & ""
             End If
             Return sPsswdLbl
         End Get

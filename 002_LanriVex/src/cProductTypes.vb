@@ -30,7 +30,7 @@ Public Class cProductTypes
         Get
             Dim sProdTypeId As String = ""
             If ValidateIndex(iProductTypeIndex) Then
-                sProdTypeId = CStr(moProductTypes.Rows(iProductTypeIndex)(msProductTypeID).ToString() & "")
+                sProdTypeId = moProductTypes.Rows(iProductTypeIndex)(msProductTypeID).ToString() & ""
             End If
             Return sProdTypeId
         End Get
@@ -45,7 +45,7 @@ Public Class cProductTypes
         Get
             Dim sProdType As String = ""
             If ValidateIndex(iProductTypeIndex) Then
-                sProdType = CStr(moProductTypes.Rows(iProductTypeIndex)(msProductType).ToString() & "")
+                sProdType = moProductTypes.Rows(iProductTypeIndex)(msProductType).ToString() & ""
             End If
             Return sProdType
         End Get
