@@ -73,8 +73,7 @@ Partial Public Class cComposite_Master
                             ' The distinct projection on the three key columns collapses a
                             ' composite that contains several of the requested feeds. If feeds A
                             ' and B are both in composite X, two merged rows become one X.
-                            Dim oCompFinalDt As DataTable = oCompSortDv.ToTable(True, sUniqueColumnName)
-                            moCompositeDataToGet = oCompFinalDt
+                            moCompositeDataToGet = oCompSortDv.ToTable(True, sUniqueColumnName)
                         End If
 
                     End If
@@ -193,8 +192,7 @@ Partial Public Class cComposite_Master
                             oCompSortDv.Sort = "Name,SourceID,Mill_ID ASC"
                             ' Unlike GetComposites, this ToTable keeps every row and column, so
                             ' duplicate keys stay in the request list.
-                            Dim oCompFinalDt As DataTable = oCompSortDv.ToTable()
-                            moCompositeDataToGet = oCompFinalDt
+                            moCompositeDataToGet = oCompSortDv.ToTable()
 
                         End If
                     End If

@@ -339,10 +339,9 @@ Partial Public Class cComposite_Master
                         sColumnNames(2) = msField_SourceID
                         sColumnNames(3) = msField_CompositeIndex
                     End If
-                    Dim oDataView As DataView = oFeedTable.DefaultView
                     ' ToTable(True, ...) keeps one row per distinct combination of the listed
                     ' columns, and only those columns.
-                    oFeedTable = oDataView.ToTable(True, sColumnNames)
+                    oFeedTable = oFeedTable.DefaultView.ToTable(True, sColumnNames)
                     ' The copy gets the mill ID edits below and is handed to the feed loader,
                     ' while oFeedTable keeps its own values for the loop further down.
                     oFullFeedData = oFeedTable.Copy()
