@@ -243,7 +243,7 @@ Partial Public Class cImportExportFeeds
 
         Dim lImIng_Index As Integer = 0
         Dim iIng_Index As Integer = 0
-        Dim sNutVal As Double = 0
+        Dim nNutVal As Double = 0
         Dim sNutCode As String = ""
         Dim sNutGroupName As String = ""
         Dim sResultValue As String = ""
@@ -264,7 +264,7 @@ Partial Public Class cImportExportFeeds
                 ' ingredient, not by position in oCol.
                 lImIng_Index = oCol.Item(iIng_Index).iImportedIngIndex
                 For lNut_Index As Integer = 0 To moImportFeed.NoOfNutriennts(lImIng_Index) - 1
-                    sNutVal = moImportFeed.NutrientValue(lImIng_Index, lNut_Index)
+                    nNutVal = moImportFeed.NutrientValue(lImIng_Index, lNut_Index)
                     sNutCode = moImportFeed.NutrientCode(lImIng_Index, lNut_Index)
 
                     ' sAMTComp is the raw code, and each assign method compares it with the
@@ -279,7 +279,7 @@ Partial Public Class cImportExportFeeds
                         ' The value travels as text, and each assign method converts it again with
                         ' moGlobalGen.CSng1. Double.ToString uses the current culture's decimal
                         ' separator.
-                        sResultValue = sNutVal.ToString
+                        sResultValue = nNutVal.ToString
 
                         If Convert.ToString(sNutGroupName) <> "" Then
                             ' Case expressions are evaluated in order and the first equal string
@@ -337,7 +337,7 @@ Partial Public Class cImportExportFeeds
     ''' look the same.
     ''' </summary>
     Private Function ReturnGeneralValues(ByRef oCol As ImportedFeedsDetails, ByVal sJALNENEXComp As String) As Single
-        Dim sTempVal As Single
+        Dim nTempVal As Single
         Dim iNutIndex As Integer = 0
         Dim bJalneNexNutGroupExists As Boolean = False
         Dim iImNut_Index As Integer = 0
@@ -352,7 +352,7 @@ Partial Public Class cImportExportFeeds
                 With moImportFeed
                     For iNutIndex = 0 To moImportFeed.NoOfNutriennts(iImNut_Index) - 1
                         If .NutrientCode(iImNut_Index, iNutIndex) = sJALNENEXComp Then
-                            sTempVal = .NutrientValue(iImNut_Index, iNutIndex)
+                            nTempVal = .NutrientValue(iImNut_Index, iNutIndex)
                             ' Exit For keeps the first match if the same key appears twice.
                             Exit For
                         End If
@@ -362,7 +362,7 @@ Partial Public Class cImportExportFeeds
                 With moImportFeed
                     For iNutIndex = 0 To moImportFeed.NoOfNutriennts(iImNut_Index) - 1
                         If .NutrientNo(iImNut_Index, iNutIndex).ToString = sJALNENEXComp Then
-                            sTempVal = .NutrientValue(iImNut_Index, iNutIndex)
+                            nTempVal = .NutrientValue(iImNut_Index, iNutIndex)
                             Exit For
                         End If
                     Next
@@ -370,10 +370,10 @@ Partial Public Class cImportExportFeeds
             End If
 
         Catch ex As Exception
-            sTempVal = 0.0
+            nTempVal = 0.0
             moException.HandleException(ex)
         Finally
-            ReturnGeneralValues = sTempVal
+            ReturnGeneralValues = nTempVal
         End Try
 
     End Function

@@ -37,7 +37,7 @@ Partial Public Class cImportExportFeeds
         Dim sEquationMultiplyingPart As String = ""
         Dim sComponentName As String = ""
         Dim sEquation As String = ""
-        Dim sComplineNutrientsValue As Double
+        Dim nComplineNutrientsValue As Double
         Dim sComplineResultValue As String = ""
         Dim sComplineJALNENEXName As String = ""
         Dim sGrpName As String = ""
@@ -62,14 +62,14 @@ Partial Public Class cImportExportFeeds
                 ' assignment gives it.
                 AssignComponentValues(ocol, sComplineResultValue, sComplineJALNENEXName, sGrpName)
                 'This is for Multiplication part
-                sComplineNutrientsValue = moImportFeed.NutrientValue(iIngIndex, iNutInd)
+                nComplineNutrientsValue = moImportFeed.NutrientValue(iIngIndex, iNutInd)
                 If bForPrice Then
-                    sComplineNutrientsValue = moImportFeed.IngredientPrice(iIngIndex)
+                    nComplineNutrientsValue = moImportFeed.IngredientPrice(iIngIndex)
                 End If
                 ' A component name of "0" or a zero input skips the conversion and keeps the raw
                 ' number. A zero still goes through the checks below, where a zero for General_DM
                 ' is rejected.
-                If sComponentName <> "0" And sComplineNutrientsValue <> 0 Then
+                If sComponentName <> "0" And nComplineNutrientsValue <> 0 Then
                     bIsOperatorExist = False
                     For nIndex As Integer = 0 To sOperators.Length - 1
                         ' An equation that starts with an operator is applied to the nutrient
@@ -80,7 +80,7 @@ Partial Public Class cImportExportFeeds
                         If sComponentName(0) = sOperators(nIndex) Then
                             ' The Double is turned into text with the current culture's number
                             ' format, so that culture's decimal separator reaches SolveEquation.
-                            sEquationDependent = sComplineNutrientsValue & sComponentName
+                            sEquationDependent = nComplineNutrientsValue & sComponentName
                             bIsOperatorExist = True
                             Exit For
                         End If
@@ -96,11 +96,11 @@ Partial Public Class cImportExportFeeds
                     msGrpName = sGrpName
                     msJALNENEXCompName = sComplineJALNENEXName
                     If sEquationDependent = "0" Or sEquationDependent = "" Then
-                        sComplineResultValue = sComplineNutrientsValue
+                        sComplineResultValue = nComplineNutrientsValue
                     Else
                         sComplineResultValue = SolveEquation(sEquationDependent)
                     End If
-                    If sComplineNutrientsValue <> 0 Or sComplineResultValue = "" Then
+                    If nComplineNutrientsValue <> 0 Or sComplineResultValue = "" Then
                         ' General_DM skips this dialog. Its zero result is handled after the limit
                         ' check instead.
                         If sComplineJALNENEXName <> cConstantsChemcalComponents.General_DM Then
@@ -168,7 +168,7 @@ Partial Public Class cImportExportFeeds
                 Else
                     ' The assignment turns the Double into text with the current culture's format.
                     ' CDbl later reads it back with the same culture.
-                    sComplineResultValue = sComplineNutrientsValue
+                    sComplineResultValue = nComplineNutrientsValue
                 End If
 
                 If bEquationResultStatus Then

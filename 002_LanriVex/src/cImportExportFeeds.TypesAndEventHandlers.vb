@@ -128,7 +128,7 @@ Partial Public Class cImportExportFeeds
         Dim iOpenIndex As Integer = 0
         Dim iCloseIndex As Integer = 0
         Dim iNameLength As Integer = 0
-        Dim sValue As Single = 0
+        Dim nValue As Single = 0
         Dim bIsFirstValue As Boolean = False
         Dim iComponentIndex As Integer = 0
         Dim sCombinedComp() As String = Nothing
@@ -148,7 +148,7 @@ Partial Public Class cImportExportFeeds
                     ' XML sources match on the nutrient code and other sources on the nutrient
                     ' number as text. The first match wins.
                     If .NutrientCode(iComponentIndex, iCount) = msJALNENEXCompName Then
-                        sValue = .NutrientValue(iComponentIndex, iCount)
+                        nValue = .NutrientValue(iComponentIndex, iCount)
                         Exit For
                     End If
                 Next
@@ -157,7 +157,7 @@ Partial Public Class cImportExportFeeds
             With moImportFeed
                 For iCount = 0 To moImportFeed.NoOfNutriennts(iComponentIndex) - 1
                     If .NutrientNo(iComponentIndex, iCount).ToString = msJALNENEXCompName Then
-                        sValue = .NutrientValue(iComponentIndex, iCount)
+                        nValue = .NutrientValue(iComponentIndex, iCount)
                         Exit For
                     End If
                 Next
@@ -165,16 +165,16 @@ Partial Public Class cImportExportFeeds
         End If
         ' The price replaces any nutrient value found above.
         If bGetPrice = True Then
-            sValue = moImportFeed.IngredientPrice(iComponentIndex)
+            nValue = moImportFeed.IngredientPrice(iComponentIndex)
         End If
 
         Catch ex As Exception
-            sValue = 0
+            nValue = 0
             moException.HandleException(ex)
         Finally
             ' The assignment sits in Finally so the caller gets 0 rather than an exception when
             ' the lookup fails.
-            ReturnComponentValue = sValue
+            ReturnComponentValue = nValue
         End Try
     End Function
 

@@ -2976,7 +2976,7 @@ Public Class cImportFeedAnalysis
     ''' </summary>
     Private Function CalculateCompValues_FeedAnalysisFarm(ByVal sComponentName As String, ByVal sCompDBName As String, _
                                                           ByVal nImportedValue As Single) As Single
-        Dim bReturnValue As Single = 0
+        Dim nReturnValue As Single = 0
         Dim dr() As DataRow = Nothing
         Dim nSPValue As Single = 0
         Dim nCP_ValueCalculated As Single = 0
@@ -2985,18 +2985,18 @@ Public Class cImportFeedAnalysis
                 Select Case sComponentName
                     Case cConstantsChemcalComponents.Vit_Vitamin_A
                         ' Scaled down by 1000: 5000 becomes 5.0.
-                        bReturnValue = nImportedValue * 0.001
+                        nReturnValue = nImportedValue * 0.001
                     Case cConstantsChemcalComponents.Vit_Vitamin_D
-                        bReturnValue = nImportedValue * 0.001
+                        nReturnValue = nImportedValue * 0.001
                     Case cConstantsChemcalComponents.Protine_ADIP
-                        bReturnValue = nImportedValue
+                        nReturnValue = nImportedValue
                     Case cConstantsChemcalComponents.Protine_NDIPCP
-                        bReturnValue = nImportedValue
+                        nReturnValue = nImportedValue
                     Case cConstantsChemcalComponents.Protine_NH3
                         If mnCompValue_SP > 0 Then
                             ' NH3 is restated relative to soluble protein: NH3 2.0 with SP 40
                             ' gives 2.0 / 0.40 = 5.0.
-                            bReturnValue = nImportedValue / (mnCompValue_SP / 100)
+                            nReturnValue = nImportedValue / (mnCompValue_SP / 100)
                         Else
                             If mnCompValue_SP_CP > 0 Then
                                 ' Without SP, soluble protein is rebuilt from CP and SP_CP. CP 18
@@ -3004,11 +3004,11 @@ Public Class cImportFeedAnalysis
                                 ' about 37.0. mnCP_Value is set only when the CP element is read,
                                 ' so CP has to precede NH3 for this branch.
                                 nCP_ValueCalculated = mnCP_Value * mnCompValue_SP_CP / 100
-                                bReturnValue = nImportedValue / (nCP_ValueCalculated / 100)
+                                nReturnValue = nImportedValue / (nCP_ValueCalculated / 100)
                             Else
                                 ' With neither SP nor SP_CP recorded, NH3 is stored as 0.
                                 nImportedValue = 0
-                                bReturnValue = 0
+                                nReturnValue = 0
                             End If
                         End If
                     Case cConstantsChemcalComponents.Rates_dNDF_12HR
@@ -3019,52 +3019,52 @@ Public Class cImportFeedAnalysis
                                 ' 70. While no NDF_OM value has been recorded the result stays 0,
                                 ' so within a feed the NDF_OM element has to come before the dNDF
                                 ' elements.
-                                bReturnValue = 100 - (nImportedValue / mnCompValue_aNDFom) * 100
+                                nReturnValue = 100 - (nImportedValue / mnCompValue_aNDFom) * 100
                             End If
                         Else
-                            bReturnValue = nImportedValue
+                            nReturnValue = nImportedValue
                         End If
                     Case cConstantsChemcalComponents.Rates_dNDF_30HR
                         If sCompDBName = "uNDFDom_IV_30hr" Or sCompDBName = "dNDF_30HR" Then
                             If (mnCompValue_aNDFom > 0) Then
-                                bReturnValue = 100 - (nImportedValue / mnCompValue_aNDFom) * 100
+                                nReturnValue = 100 - (nImportedValue / mnCompValue_aNDFom) * 100
 
                             End If
                         Else
-                            bReturnValue = nImportedValue
+                            nReturnValue = nImportedValue
                         End If
                     Case cConstantsChemcalComponents.Rates_dNDF_72HR
                         If sCompDBName = "uNDFDom_IV_72hr" Or sCompDBName = "dNDF_72HR" Then
                             If mnCompValue_aNDFom > 0 Then
-                                bReturnValue = 100 - (nImportedValue / mnCompValue_aNDFom) * 100
+                                nReturnValue = 100 - (nImportedValue / mnCompValue_aNDFom) * 100
                             End If
                         Else
-                            bReturnValue = nImportedValue
+                            nReturnValue = nImportedValue
                         End If
                     Case cConstantsChemcalComponents.Rates_dNDF_120HR
                         If sCompDBName = "uNDFDom_IV_120hr" Or sCompDBName = "dNDF_120HR" Then
                             If (mnCompValue_aNDFom > 0) Then
-                                bReturnValue = 100 - (nImportedValue / mnCompValue_aNDFom) * 100
+                                nReturnValue = 100 - (nImportedValue / mnCompValue_aNDFom) * 100
                             End If
                         Else
-                            bReturnValue = nImportedValue
+                            nReturnValue = nImportedValue
                         End If
                     Case cConstantsChemcalComponents.Rates_dNDF_240HR
                         If sCompDBName = "uNDFDom_IV_240hr" Or sCompDBName = "dNDF_240HR" Then
                             If (mnCompValue_aNDFom > 0) Then
-                                bReturnValue = 100 - (nImportedValue / mnCompValue_aNDFom) * 100
+                                nReturnValue = 100 - (nImportedValue / mnCompValue_aNDFom) * 100
                             End If
                         Else
-                            bReturnValue = nImportedValue
+                            nReturnValue = nImportedValue
                         End If
                     Case cConstantsChemcalComponents.General_NEl_3X, cConstantsChemcalComponents.General_Inputted_NEg, cConstantsChemcalComponents.General_Inputted_NEm
                         If cProgramSettings.CurrentUnit = Units.Metric_Label Then
                             ' In metric display these energy values are scaled by 2.2046 (pounds
                             ' per kilogram), so 1.60 becomes about 3.53. English display keeps the
                             ' imported figure.
-                            bReturnValue = nImportedValue * 2.2046F
+                            nReturnValue = nImportedValue * 2.2046F
                         Else
-                            bReturnValue = nImportedValue
+                            nReturnValue = nImportedValue
                         End If
                     Case cConstantsChemcalComponents.FAT_TFA_EE
                         If mnCompValue_FAT_EE > 0 Then
@@ -3072,22 +3072,22 @@ Public Class cImportFeedAnalysis
                             ' gives 3.0 / 0.05 = 60. FAT_AH is used only when FAT_EE is 0, and
                             ' with neither the result stays 0. The fat element must therefore come
                             ' before TFA in the file.
-                            bReturnValue = nImportedValue / (mnCompValue_FAT_EE / 100)
+                            nReturnValue = nImportedValue / (mnCompValue_FAT_EE / 100)
                         Else
                             If mnCompValue_FAT_AH > 0 Then
-                                bReturnValue = nImportedValue / (mnCompValue_FAT_AH / 100)
+                                nReturnValue = nImportedValue / (mnCompValue_FAT_AH / 100)
                             End If
                         End If
                     ' Any component without a rule here is stored exactly as imported.
                     Case Else
-                        bReturnValue = nImportedValue
+                        nReturnValue = nImportedValue
                 End Select
             End If
         Catch ex As Exception
-            bReturnValue = 0
+            nReturnValue = 0
             moException.HandleException(ex)
         Finally
-            CalculateCompValues_FeedAnalysisFarm = bReturnValue
+            CalculateCompValues_FeedAnalysisFarm = nReturnValue
         End Try
     End Function
     Private Sub moImportData_ImportFeedData(ByVal sFeed As String) Handles moImportData.ImportFeedData

@@ -324,7 +324,7 @@ Public Class cUser
         ' row's Index value and the result is False.
         Dim aUserFound As DataRow() = Nothing
         Dim sFilter As String = ""
-        Dim nUserRow As DataRow = Nothing
+        Dim oUserRow As DataRow = Nothing
         Dim bFound As Boolean = False
 
         Try
@@ -345,8 +345,8 @@ Public Class cUser
 
             End If
             If bFound Then
-                nUserRow = moUserData.NewRow
-                nUserRow.Item(msUserID) = sUserName
+                oUserRow = moUserData.NewRow
+                oUserRow.Item(msUserID) = sUserName
                 ' The new row takes the highest Index plus one, so 4 gives 5. On an empty table
                 ' nothing is selected, and the new row keeps the iUserIndex passed in.
                 sFilter = "Index= MAX(Index)"
@@ -358,20 +358,20 @@ Public Class cUser
                     End If
                 End If
 
-                nUserRow.Item(msIndex) = iUserIndex
+                oUserRow.Item(msIndex) = iUserIndex
                 ' New rows get empty strings rather than DBNull. The row reaches the database only
                 ' through SaveUsers.
-                nUserRow.Item(msPassword) = ""
-                nUserRow.Item(msUserType) = ""
-                nUserRow.Item(msPermissions) = ""
-                moUserData.Rows.Add(nUserRow)
+                oUserRow.Item(msPassword) = ""
+                oUserRow.Item(msUserType) = ""
+                oUserRow.Item(msPermissions) = ""
+                moUserData.Rows.Add(oUserRow)
             End If
         Catch ex As Exception
             bFound = False
             msErrorMessage = GetLangString(24)
             moException.HandleException(ex)
         Finally
-            nUserRow = Nothing
+            oUserRow = Nothing
             aUserFound = Nothing
             AddUser = bFound
         End Try
