@@ -68,7 +68,7 @@ Partial Public Class cComposite_Master
     'To get the default Mill to  Import Composite based on that Mill
     Private Function GetDefaultMill() As String
         Dim oDefaultMill As cMill 'Mill object initializing variable
-        Dim nFor As Integer '/For looping
+        Dim iMillIndex As Integer '/For looping
         GetDefaultMill = ""
 
         Try
@@ -77,11 +77,11 @@ Partial Public Class cComposite_Master
             If oDefaultMill.GetMills(True) Then
                 'Check if a Mill has been configured as default
                 'Finding out the default one and storing it as the default Mill
-                For nFor = 0 To oDefaultMill.NoOfMills - 1
+                For iMillIndex = 0 To oDefaultMill.NoOfMills - 1
                     ' Only the first mill flagged default, in list order, is taken.
-                    If oDefaultMill.IsMillSetAsDefault(nFor) = True Then
+                    If oDefaultMill.IsMillSetAsDefault(iMillIndex) = True Then
                         '-Get what is configured as Default----
-                        msDefaultMill = oDefaultMill.MillID(nFor)
+                        msDefaultMill = oDefaultMill.MillID(iMillIndex)
                         ''Exit once the default is found
                         Exit For
                     End If

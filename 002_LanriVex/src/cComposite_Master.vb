@@ -386,7 +386,7 @@ Partial Public Class cComposite_Master
         Dim iPosition As Integer = 0
         Dim uCompDetails As New MasterCompositesDetails
         Dim sSelect As String = ""
-        Dim uCEdr() As DataRow
+        Dim oFoundRows() As DataRow
         Dim bTransStarted As Boolean = False
         Try
             ' Values go through QuotedString; the table and column names come from the constants
@@ -416,11 +416,11 @@ Partial Public Class cComposite_Master
                         ' runs, so a rollback of that DELETE does not bring them back into
                         ' moCompositeData.
                         If moCompositeData IsNot Nothing Then
-                            uCEdr = moCompositeData.Select(sSelect)
-                            If uCEdr IsNot Nothing Then
-                                If uCEdr.Length > 0 Then
-                                    For Each uCe As DataRow In uCEdr
-                                        uCe.Delete()
+                            oFoundRows = moCompositeData.Select(sSelect)
+                            If oFoundRows IsNot Nothing Then
+                                If oFoundRows.Length > 0 Then
+                                    For Each oFoundRow As DataRow In oFoundRows
+                                        oFoundRow.Delete()
                                     Next
                                 End If
                             End If
@@ -490,9 +490,9 @@ Partial Public Class cComposite_Master
                                     ' Keeps CompIndex values in step with the collection after the
                                     ' removal. For example, removing position 2 turns CompIndex 3
                                     ' and 4 into 2 and 3, while rows at 0 to 2 are left alone.
-                                    uCEdr = moCompositeAsFeed.Select(msField_CompositeIndex & " > " & iPosition)
-                                    If uCEdr.Length > 0 Then
-                                        For Each uRow As DataRow In uCEdr
+                                    oFoundRows = moCompositeAsFeed.Select(msField_CompositeIndex & " > " & iPosition)
+                                    If oFoundRows.Length > 0 Then
+                                        For Each uRow As DataRow In oFoundRows
                                             ' With Option Strict Off, the Object cell is converted
                                             ' for the subtraction at run time; a non-numeric value
                                             ' here throws, and the Catch then makes the method
@@ -506,9 +506,9 @@ Partial Public Class cComposite_Master
                             ' UPDATE COMPOSITE INDEX IN '' TABLE COMPOSITE_FEEDS_DATA
                             If moCompositeData IsNot Nothing Then 'update composite_feeds_data
                                 If moCompositeData.Rows.Count > 0 Then
-                                    uCEdr = moCompositeData.Select(msField_CompositeIndex & " > " & iPosition)
-                                    If uCEdr.Length > 0 Then
-                                        For Each uRow As DataRow In uCEdr
+                                    oFoundRows = moCompositeData.Select(msField_CompositeIndex & " > " & iPosition)
+                                    If oFoundRows.Length > 0 Then
+                                        For Each uRow As DataRow In oFoundRows
                                             uRow.Item(msField_CompositeIndex) = uRow.Item(msField_CompositeIndex) - 1
                                         Next
                                     End If
@@ -559,7 +559,7 @@ Partial Public Class cComposite_Master
         Dim iPosition As Integer = 0
         Dim uCompDetails As New MasterCompositesDetails
         Dim sSelect As String = ""
-        Dim uCEdr() As DataRow
+        Dim oFoundRows() As DataRow
         Dim bTransStarted As Boolean = False
         Try
             sSQL = "DELETE FROM " & msTable_composite & " WHERE " & msField_CompName & " = " & moGlobalGen.QuotedString(sCompositeName, False) & " AND " & msField_MillID & "=" & moGlobalGen.QuotedString(sCompositeMillID, False) & " AND " & msField_SourceID & "=" & moGlobalGen.QuotedString(sCompositeSourceID, False)
@@ -577,11 +577,11 @@ Partial Public Class cComposite_Master
                             sSelect = "Name= " & moGlobalGen.QuotedString(sCompositeName, False) & " AND Mill_ID=" & moGlobalGen.QuotedString(sCompositeMillID, False) & " AND SourceID=" & moGlobalGen.QuotedString(sCompositeSourceID, False)
 
                             If moCompositeData IsNot Nothing Then
-                                uCEdr = moCompositeData.Select(sSelect)
-                                If uCEdr IsNot Nothing Then
-                                    If uCEdr.Length > 0 Then
-                                        For Each uCe As DataRow In uCEdr
-                                            uCe.Delete()
+                                oFoundRows = moCompositeData.Select(sSelect)
+                                If oFoundRows IsNot Nothing Then
+                                    If oFoundRows.Length > 0 Then
+                                        For Each oFoundRow As DataRow In oFoundRows
+                                            oFoundRow.Delete()
                                         Next
                                     End If
                                 End If

@@ -24,12 +24,12 @@ Partial Public Class cImportExportComposites
         sFeedName = ""
         Dim nFeedCount As Integer = 0
         Dim aRows As DataRow() = Nothing
-        Dim Sdata As String = ""
+        Dim sFeedFilter As String = ""
         Dim bErrorFound As Boolean = False
         Dim nFNAmtRow As Integer = 0
         Dim bFeedExists As Boolean = False
         Dim dt As DataTable
-        Dim frw As DataRow
+        Dim oCompositeRow As DataRow
         Dim sPlantCode As String = ""
         Dim sMillId As String = ""
         Dim sMillCode As String = ""
@@ -111,12 +111,12 @@ Partial Public Class cImportExportComposites
                                     ' of its own.
                                     If IsFeedExistsInFBM(nComp) Then
                                         If muComposites(nComp) = ErrorType.ValidComposite Then
-                                            frw = dt.NewRow
-                                            frw(0) = moMasterComposites.CompositeName(nComp)
-                                            frw(1) = moMasterComposites.CompositeMillID(nComp)
-                                            frw(2) = moMasterComposites.CompositeSourceID(nComp)
-                                            frw("CompIndex") = nComp
-                                            dt.Rows.Add(frw)
+                                            oCompositeRow = dt.NewRow
+                                            oCompositeRow(0) = moMasterComposites.CompositeName(nComp)
+                                            oCompositeRow(1) = moMasterComposites.CompositeMillID(nComp)
+                                            oCompositeRow(2) = moMasterComposites.CompositeSourceID(nComp)
+                                            oCompositeRow("CompIndex") = nComp
+                                            dt.Rows.Add(oCompositeRow)
                                         End If
                                     Else
                                         bErrorFound = True
@@ -198,8 +198,8 @@ Partial Public Class cImportExportComposites
                             sFeedSourceID = moMasterComposites.FeedDetails(nComp).FeedSourceID(nFeeds)
                             ' The feed name is taken from the feed table by mill and source ID.
                             ' When no row matches, the name from the file is kept.
-                            Sdata = "Mill_Id=" & moGlobalGen.QuotedString(sFeedMillID.Trim, False) & " AND SourceID=" & moGlobalGen.QuotedString(sFeedSourceID.Trim, False)
-                            aRows = moFeedDetails.Select(Sdata)
+                            sFeedFilter = "Mill_Id=" & moGlobalGen.QuotedString(sFeedMillID.Trim, False) & " AND SourceID=" & moGlobalGen.QuotedString(sFeedSourceID.Trim, False)
+                            aRows = moFeedDetails.Select(sFeedFilter)
                             If aRows.Length > 0 Then sFeedName = aRows(0)("Name")
 
                             ' AddFeedInComposite returns the new feed position in nFIndex, which
