@@ -22,10 +22,10 @@ Partial Public Class cComposite_Master
         Dim lCompFeedCounter As Integer = 0
         Dim sCompName As String = ""
         Dim sCompSourceID As String = ""
-        Dim s As String = ""
+        Dim sPreviousCompName As String = ""
         Dim sCompSource As String = ""
-        Dim sTemp As String = ""
-        Dim sTemp_MillID As String = ""
+        Dim sPreviousSource As String = ""
+        Dim sPreviousSourceID As String = ""
 
         Dim oCompositesInLibrary As DataTable = Nothing
         Dim oCurrentComposite As New MasterCompositesDetails
@@ -57,10 +57,10 @@ Partial Public Class cComposite_Master
                         sCompSource = "" & oCompositeRow("Source")
                         sCompSourceID = "" & oCompositeRow(msField_SourceID)
                         ' Consecutive rows with the same name, source and source ID (trimmed,
-                        ' case-insensitive) form one composite. s, sTemp and sTemp_MillID hold the
+                        ' case-insensitive) form one composite. sPreviousCompName, sPreviousSource and sPreviousSourceID hold the
                         ' previous row's name, source and source ID. Rows of one composite must
                         ' therefore be adjacent, or the composite is added again.
-                        If (s.Trim.ToUpper <> sCompName.Trim.ToUpper) Or (sCompSource.Trim.ToUpper <> sTemp.Trim.ToUpper) Or (sTemp_MillID.Trim.ToUpper <> sCompSourceID.Trim.ToUpper) Then
+                        If (sPreviousCompName.Trim.ToUpper <> sCompName.Trim.ToUpper) Or (sCompSource.Trim.ToUpper <> sPreviousSource.Trim.ToUpper) Or (sPreviousSourceID.Trim.ToUpper <> sCompSourceID.Trim.ToUpper) Then
                             lCompFeedCounter = 0
                             If AddComposite(lCompositeIndex, sCompName, sCompSourceID, sCompSource) Then
                                 'This is the source table(DataTable) from where we are getting info for...
@@ -174,9 +174,9 @@ Partial Public Class cComposite_Master
                         Else
                             oCurrentComposite = mColMasterComposites(lCompositeIndex - 1)
                         End If
-                        s = sCompName
-                        sTemp = sCompSource
-                        sTemp_MillID = sCompSourceID
+                        sPreviousCompName = sCompName
+                        sPreviousSource = sCompSource
+                        sPreviousSourceID = sCompSourceID
 
                         ' We save the index for this feed in the ADO table...so that
                         ' if necessary we can work out which record this refers to in
