@@ -287,7 +287,7 @@ Partial Public Class cImportExportFeeds
                             ' by GetDefaultChemComponets, or the nutrient falls through to Case
                             ' Else and is dropped.
                             Select Case sNutGroupName
-                                Case GetLangString(CStr(28))
+                                Case GetLangString(CStr(cChemicalCompGroupIDs.General))
                                     AssignGeneralValues(oCol.Item(iIng_Index), sResultValue, sAMTComp)
                                 Case GetLangString(CStr(33))
                                     AssignMineralValues(oCol.Item(iIng_Index), sResultValue, sAMTComp)

@@ -499,7 +499,7 @@ Partial Public Class cImportExportFeeds
             Case GetLangString(229)
                 ' & "" turns a Nothing value into an empty string before conversion.
                 oCol.oFeedDetails.nFeedPrice = moGlobalGen.CSng1(sResultValue & "")
-            Case GetLangString(28)
+            Case GetLangString(CStr(cChemicalCompGroupIDs.General))
                 AssignGeneralValues(oCol, sResultValue, sJALNENEXComp)
             Case GetLangString(33)
                 AssignMineralValues(oCol, sResultValue, sJALNENEXComp)
