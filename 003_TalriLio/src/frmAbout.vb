@@ -18,7 +18,7 @@ Public Class frmAbout
     ''' </summary>
     Private Sub frmAbout_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If mbAnotherFormOpen = False Then
-            'START TASK-120 - Esc menu 0201 and 0301 windows 
+            'Esc menu 0201 and 0301 windows 
             Select Case e.KeyCode
                 Case Keys.Escape
                     Me.Close()

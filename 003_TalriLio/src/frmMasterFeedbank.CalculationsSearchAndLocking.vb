@@ -4,7 +4,7 @@ Imports LanriVex
 Partial Public Class frmMasterFeedbank
     Inherits System.Windows.Forms.Form
 
-    'BSE-424 14/11/2017 Masterfeedbank code review
+    '14/11/2017 Masterfeedbank code review
 
     Private Sub CalculateFeedComponentValues(ByVal iCurrentRowIndex As Integer, ByVal iCurrentColIndex As Integer)
         Dim iCalculationToBePerformed As Integer = 0
@@ -88,7 +88,7 @@ Partial Public Class frmMasterFeedbank
 
                 End If
             End If
-            'BSE-284 n-6 % Fat Masterfeed units values are not being put into the value after saving the changes.
+            'n-6 % Fat Masterfeed units values are not being put into the value after saving the changes.
             If grdMasterFeeds.Columns(iCurrentColIndex).Name = cConstantsChemcalComponents.FAT_C12_0 _
             Or grdMasterFeeds.Columns(iCurrentColIndex).Name = cConstantsChemcalComponents.FAT_C14_0 _
             Or grdMasterFeeds.Columns(iCurrentColIndex).Name = cConstantsChemcalComponents.FAT_C16_0 _
@@ -259,8 +259,8 @@ Partial Public Class frmMasterFeedbank
                         grdMasterFeeds.Rows(iRowIndex).Cells(msChangedRow).Value = "1"
                         ' The commit and refresh run once per row, so each new value is committed
                         ' before focus moves to the next row.
-                        grdMasterFeeds.EndEdit(DataGridViewDataErrorContexts.Commit) 'BSE-333 DataGridView.EndEdit Method (DataGridViewDataErrorContexts)
-                        grdMasterFeeds.RefreshEdit()  'BSE-333 DataGridView.RefreshEdit Method
+                        grdMasterFeeds.EndEdit(DataGridViewDataErrorContexts.Commit) 'DataGridView.EndEdit Method (DataGridViewDataErrorContexts)
+                        grdMasterFeeds.RefreshEdit()  'DataGridView.RefreshEdit Method
 
                     Next
 
@@ -273,7 +273,7 @@ Partial Public Class frmMasterFeedbank
             btnSelectAll_FeedLocked.Visible = False
             ' The buttons swap and the save state is set even when the grid is Nothing or has no
             ' rows.
-            SetSaveStatus(True) 'BSE-333
+            SetSaveStatus(True)
         Catch ex As Exception
             moException.HandleException(ex)
         End Try
@@ -307,8 +307,8 @@ Partial Public Class frmMasterFeedbank
                         ' Every row is marked as changed, whatever its previous Unlockable value
                         ' was.
                         grdMasterFeeds.Rows(iRowIndex).Cells(msChangedRow).Value = "1"
-                        grdMasterFeeds.EndEdit(DataGridViewDataErrorContexts.Commit)  'BSE-333 DataGridView.EndEdit Method (DataGridViewDataErrorContexts)
-                        grdMasterFeeds.RefreshEdit() 'BSE-333 DataGridView.RefreshEdit Method 
+                        grdMasterFeeds.EndEdit(DataGridViewDataErrorContexts.Commit)  'DataGridView.EndEdit Method (DataGridViewDataErrorContexts)
+                        grdMasterFeeds.RefreshEdit() 'DataGridView.RefreshEdit Method 
                     Next
 
                 End If
@@ -319,7 +319,7 @@ Partial Public Class frmMasterFeedbank
             btnUnSelectAll_FeedLocked.Visible = False
             btnSelectAll_FeedLocked.Visible = True
             ' The save state is set even when no rows were touched.
-            SetSaveStatus(True) 'BSE-333
+            SetSaveStatus(True)
 
         Catch ex As Exception
             moException.HandleException(ex)

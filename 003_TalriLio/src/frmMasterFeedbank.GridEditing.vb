@@ -4,7 +4,6 @@ Imports PriroZo
 Partial Public Class frmMasterFeedbank
     Inherits System.Windows.Forms.Form
 
-    'KV 4867
     Private Const msNumber_Fromat As String = "#0.000000"
 
     Private Const msPriceLastUpdateDate As String = "Price_LastUpdateDate"
@@ -14,20 +13,16 @@ Partial Public Class frmMasterFeedbank
     Private Const msField_uNDF_For_CHO_C As String = "uNDF-For-CHO-C"
     Private Const msField_Use_UN_Ross As String = "Use-UN-Ross"
 
-    'KV 5045
     'Indicates weather text box value has changed for starch   
     Private mbStarchValueChanged As Boolean
 
 
-    'KV 7723
     'Indicates weather text box value has changed for dStarch2 if dStarch7 value changed or starch changed user want to update rates
     Private mbdStarch2ValueChanged As Boolean
 
-    'KV 7723
     'Indicates weather text box value has changed for  dStarch7  if dStarch2 value changed or starch changed user want to update rates
     Private mbdStarch7ValueChanged As Boolean
 
-    'KV 7723
     'Indicates weather text box value has changed for dHCHO_B1_kd if dStarch2 or dStarch7 or starch changed user want to update rates
     Private mbCHO_B1_kdValueChanged As Boolean
 
@@ -38,7 +33,6 @@ Partial Public Class frmMasterFeedbank
     Private mbRecalculatingRow As Boolean
 
 
-    'KV 6533
     Private Sub grdMasterFeeds_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles grdMasterFeeds.CellValidating
 
         Dim lnDM As Single = 0
@@ -252,7 +246,6 @@ Partial Public Class frmMasterFeedbank
                 Or grdMasterFeeds.Columns(e.ColumnIndex).Name = cConstantsChemcalComponents.Rates_dNDF_120HR _
                 Or grdMasterFeeds.Columns(e.ColumnIndex).Name = cConstantsChemcalComponents.Rates_dNDF_240HR Then
                     lnValue = moGlobalGen.CDbl1("" & grdMasterFeeds.Rows(e.RowIndex).Cells(e.ColumnIndex).EditedFormattedValue)
-                    'PR 5512
                     If lnValue > 100 Then
                         MessageBox.Show(grdMasterFeeds.Columns(e.ColumnIndex).Name & " " & GetLangString(720), gsMessageBox_Title, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         e.Cancel = True
@@ -299,7 +292,6 @@ Partial Public Class frmMasterFeedbank
                     End If
 
 
-                    'PR 2145
                     If grdMasterFeeds.Columns(e.ColumnIndex).Name <> msField_uNDF_For_CHO_C And grdMasterFeeds.Columns(e.ColumnIndex).Name <> msField_Use_UN_Ross Then
                         If IsApplyFormatForColumn(lnColIndex) Then
                             lnValue = moGlobalGen.CDbl1("" & grdMasterFeeds.Rows(lnRowIndex).Cells(lnColIndex).Value)
@@ -329,7 +321,6 @@ Partial Public Class frmMasterFeedbank
             End If
 
 
-            'KV 4880
             If Not mbDataLoading Then
                 ' At most one of these four flags is True: the one for whichever of dStarch2,
                 ' dStarch7, Starch or CHO_B1_kd was edited last. Edits to other columns leave all
@@ -356,11 +347,9 @@ Partial Public Class frmMasterFeedbank
                     mbStarchValueChanged = False
                 End If
             End If
-            'KV 4880 
             'if dStarch2 or dStarch7 or starch value changed then flag will be true.
             '******************************************************************************************
 
-            'PR 2843
             If Not mbDataGetting Then
                 If Not mbDataLoading Then
                     ' Price edits and all other edits are recorded separately, as "T" in arrays
@@ -393,7 +382,6 @@ Partial Public Class frmMasterFeedbank
 
     End Sub
 
-    'KV 4931
     Private Sub grdMasterFeeds_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles grdMasterFeeds.ColumnHeaderMouseClick
 
         Dim lColorSetting As New cColorSetting
@@ -407,7 +395,7 @@ Partial Public Class frmMasterFeedbank
             lTempDataView = moMasterFeeds.FeedsDataTable.DefaultView
 
 
-            'PR 1971-Sorting issue while edit price of the feed
+            'Sorting issue while edit price of the feed
             If grdMasterFeeds.Columns(e.ColumnIndex).Name = msPriceLastUpdateDate Then
                 lTempDataView.Sort = msPriceLastUpdateDate & " ASC"
             Else
@@ -426,7 +414,6 @@ Partial Public Class frmMasterFeedbank
 
 
     End Sub
-    'KV 4931
     Private Sub grdMasterFeeds_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles grdMasterFeeds.DataError
         'DataError occured when user enter the string value in Double column.
     End Sub
@@ -474,7 +461,6 @@ Partial Public Class frmMasterFeedbank
         End Try
 
     End Sub
-    'KV 4931
 
 
 End Class
