@@ -214,7 +214,7 @@ Public Class frmCompositeAnalysisRpt
 
                 ' These are set through the class, so they apply to every cReport, not only
                 ' moReport.
-                cReport.ReportIcon = DirectCast(frmMainScreen.Icon, System.Drawing.Icon)
+                cReport.ReportIcon = frmMainScreen.Icon
                 cReport.ReportCaption = GetLangString(167) 'Composite Analysis Report
                 If Not moMasterComposite Is Nothing Then
                     If moReport.ReadReport Then

@@ -138,8 +138,8 @@ Public Class frmFeedPasswords
     Private Sub SetColorSettings()
         Dim oColorSetting As New cColorSetting
         Try
-            oColorSetting.ApplyColorSettings_ForReadOnlyColumn(DirectCast(grdFeedPassword, DataGridView))
-            oColorSetting.ApplyColorSetting_ForGrid(DirectCast(grdFeedPassword, DataGridView))
+            oColorSetting.ApplyColorSettings_ForReadOnlyColumn(grdFeedPassword)
+            oColorSetting.ApplyColorSetting_ForGrid(grdFeedPassword)
         Catch ex As Exception
             moexception.HandleException(ex)
         End Try
@@ -824,7 +824,7 @@ Public Class frmFeedPasswords
 
     Private Sub grdFeedPassword_ColumnHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles grdFeedPassword.ColumnHeaderMouseClick
         Dim oColorSetting As New cColorSetting
-        oColorSetting.ApplyColorSettings_AfterSortingColumn(DirectCast(grdFeedPassword, DataGridView), e.ColumnIndex)
+        oColorSetting.ApplyColorSettings_AfterSortingColumn(grdFeedPassword, e.ColumnIndex)
     End Sub
 
     ''' <summary>

@@ -551,7 +551,7 @@ Public Class frmFeeedList
                         ' cFeedTypes returns no types, the combo box stays empty, ALL included.
                         cboFeedTypes.Items.Add(GetLangString(100))    '"ALL"
 
-                        For siloop = 0 To CInt(.NoOfFeedTypes() - 1)
+                        For siloop = 0 To .NoOfFeedTypes() - 1
                             ' Each internal type name is shown under its language string.
                             ' GetMasterFeedsData maps the same strings back to the type names.
                             If .FeedType(siloop).ToUpper.Equals("COMPOSITE") = True Then

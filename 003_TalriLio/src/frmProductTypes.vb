@@ -740,7 +740,7 @@ Public Class frmProductTypes
                     oDR = oTempDT.NewRow
                     oDR("ProductTypeID") = grdProductTypes.SelectedRows(iCount).Cells(miConst_grdColProductTypeId).Value
                     oDR("ProductType") = grdProductTypes.SelectedRows(iCount).Cells(miConst_grdColProductType).Value
-                    oDR("RowIndex") = CInt(grdProductTypes.SelectedRows(iCount).Index())
+                    oDR("RowIndex") = grdProductTypes.SelectedRows(iCount).Index()
                     oTempDT.Rows.Add(oDR)
                 Next
                 oTempDT.DefaultView.Sort = "RowIndex DESC"
