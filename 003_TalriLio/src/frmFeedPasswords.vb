@@ -811,8 +811,7 @@ Public Class frmFeedPasswords
                 grdFeedPassword.CurrentCell = grdFeedPassword.CurrentRow.Cells(1)
                 grdFeedPassword.CurrentCell.Selected = True
                 grdFeedPassword.BeginEdit(False)
-                Dim oEditingControl As Control = grdFeedPassword.EditingControl
-                Dim tb As TextBox = DirectCast(oEditingControl, TextBox)
+                Dim tb As TextBox = DirectCast(grdFeedPassword.EditingControl, TextBox)
                 tb.PasswordChar = "*"
                 tb.Text = grdFeedPassword.CurrentRow.Cells(1).Value
                 tb.SelectAll()

@@ -154,8 +154,7 @@ Partial Public Class frmMasterFeedbank
                     e.KeyChar = Nothing
                 End If
             Else '' Clipboard.PaseSelection
-                Dim str As String = Clipboard.GetText
-                If IsNumeric(str) Then
+                If IsNumeric(Clipboard.GetText) Then
                 Else
                     e.KeyChar = Nothing
                 End If
