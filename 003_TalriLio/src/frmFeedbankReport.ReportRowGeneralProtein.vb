@@ -39,19 +39,19 @@ Partial Public Class frmFeedbankReport
             For iFeedbankRowIndex = 0 To (moReportFormat.NoOfDetailsInFormat(iReportFormatIndex) - 1)
                 'loop through all the detail record in the grid so that can
                 'collect the information of the chemical component
-                Dim GridColumnsForReport_AKeyValue As GridColumnsForReport = mColGridColumnsForReport.Item(iFeedbankRowIndex)
+                Dim uGridColumn As GridColumnsForReport = mColGridColumnsForReport.Item(iFeedbankRowIndex)
                 Dim iGridColumnIndex As Integer
-                iGridColumnIndex = GridColumnsForReport_AKeyValue.iColumnIndex
+                iGridColumnIndex = uGridColumn.iColumnIndex
                 ' Report columns are one to the right of grid columns, so grid column 0 writes
                 ' report column 1.
                 iRptColumnIndex = iGridColumnIndex + 1
 
                 ' The localized name from string 712 is replaced by the CHO_peNDF constant so the
                 ' category helpers can match it. Every other name is passed through as stored.
-                If GridColumnsForReport_AKeyValue.sCompName = GetLangString(712) Then
+                If uGridColumn.sCompName = GetLangString(712) Then
                     sChemicalComponent = LanriVex.cConstantsChemcalComponents.CHO_peNDF
                 Else
-                    sChemicalComponent = GridColumnsForReport_AKeyValue.sCompName
+                    sChemicalComponent = uGridColumn.sCompName
                 End If
 
                 ' Names are compared as strings and the first matching case wins. If a
@@ -207,71 +207,71 @@ Partial Public Class frmFeedbankReport
         FillChemicalComponent_General_InReport = False
 
         Try
-            Dim oTmSection As ElsaNix.cSection = moReport.CurrentSection
+            Dim oSection As ElsaNix.cSection = moReport.CurrentSection
             'This is for General category
             Select Case sChemicalComp
                 Case LanriVex.cConstantsChemcalComponents.General_Conc
                     ' Values formatted with msNumberFormat get four fixed decimals, so 12.5
                     ' becomes "12.5000".
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Conc, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Conc, msNumberFormat)
 
                 Case LanriVex.cConstantsChemcalComponents.General_Density
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Density, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Density, msNumberFormat)
                 Case LanriVex.cConstantsChemcalComponents.General_DM
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_DM, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_DM, msNumberFormat)
                 Case LanriVex.cConstantsChemcalComponents.General_Forage
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Forage, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Forage, msNumberFormat)
                 Case LanriVex.cConstantsChemcalComponents.General_NEl_3X
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_NEl_3X, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_NEl_3X, msNumberFormat)
                 Case LanriVex.cConstantsChemcalComponents.General_Animal_Protein
                     ' An empty format string gives the default number text with no fixed decimals,
                     ' so 12.5 stays "12.5". These columns therefore show a different precision
                     ' from the neighbouring ones.
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Animal_Protein, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Animal_Protein, "")
                 Case LanriVex.cConstantsChemcalComponents.General_DNDF_X
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_DNDF_X, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_DNDF_X, "")
                 Case LanriVex.cConstantsChemcalComponents.General_dNDF_In_Vitro_Hours
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_dNDF_In_Vitro_Hours, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_dNDF_In_Vitro_Hours, "")
                 Case LanriVex.cConstantsChemcalComponents.General_dStarch2
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_dStarch2, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_dStarch2, "")
                 Case LanriVex.cConstantsChemcalComponents.General_dStarch7
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_dStarch7, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_dStarch7, "")
                 Case LanriVex.cConstantsChemcalComponents.General_Gosypol
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Gosypol, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Gosypol, "")
                 Case LanriVex.cConstantsChemcalComponents.General_Inputted_NEg
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Inputted_NEg, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Inputted_NEg, "")
                 Case LanriVex.cConstantsChemcalComponents.General_Inputted_NEm
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Inputted_NEm, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Inputted_NEm, "")
                 Case LanriVex.cConstantsChemcalComponents.General_Inputted_TDN
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Inputted_TDN, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Inputted_TDN, "")
                 Case LanriVex.cConstantsChemcalComponents.General_Salt
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Salt, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Salt, "")
                 Case LanriVex.cConstantsChemcalComponents.General_TSI
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_TSI, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_TSI, "")
                 Case LanriVex.cConstantsChemcalComponents.General_UNDF
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_UNDF, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_UNDF, "")
                 Case LanriVex.cConstantsChemcalComponents.General_Urea
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Urea, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Urea, "")
                 Case LanriVex.cConstantsChemcalComponents.General_Vegetable_Fat
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Vegetable_Fat, "")
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Vegetable_Fat, "")
 
                 Case LanriVex.cConstantsChemcalComponents.General_CP_NPN
                     ' From here the General values switch back to the fixed four-decimal format.
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_CP_NPN, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_CP_NPN, msNumberFormat)
 
                 Case LanriVex.cConstantsChemcalComponents.General_Calibrate_Starch
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Calibrate_Starch, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Calibrate_Starch, msNumberFormat)
                 Case LanriVex.cConstantsChemcalComponents.General_Calibrate_Fiber
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Calibrate_Fiber, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_Calibrate_Fiber, msNumberFormat)
                 Case LanriVex.cConstantsChemcalComponents.General_GPN
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_GPN, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_GPN, msNumberFormat)
                 Case LanriVex.cConstantsChemcalComponents.General_FPN
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_FPN, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).General_FPN, msNumberFormat)
 
             End Select
 
             ' This only clears the local reference. The section is still moReport.CurrentSection.
-            oTmSection = Nothing
+            oSection = Nothing
 
             FillChemicalComponent_General_InReport = True
 
@@ -297,30 +297,30 @@ Partial Public Class frmFeedbankReport
         FillChemicalComponent_PRT_InReport = False
 
         Try
-            Dim oTmSection As ElsaNix.cSection = moReport.CurrentSection
+            Dim oSection As ElsaNix.cSection = moReport.CurrentSection
             'This is for Protine category
             Select Case sChemicalComp
                 'Crude Protien percent of DM = CP
                 Case LanriVex.cConstantsChemcalComponents.Protine_CP
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_CP, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_CP, msNumberFormat)
                     'Soluble protien as percent of CP = Sp
                 Case LanriVex.cConstantsChemcalComponents.Protine_SP
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_SP, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_SP, msNumberFormat)
                     'Ammonia as % of SCP = SCPNH3
                 Case LanriVex.cConstantsChemcalComponents.Protine_NH3
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_NH3, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_NH3, msNumberFormat)
                     'ADIP
                 Case LanriVex.cConstantsChemcalComponents.Protine_ADIP
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_ADIP, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_ADIP, msNumberFormat)
                     'NDIP
                 Case LanriVex.cConstantsChemcalComponents.Protine_NDIPCP
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_NDIPCP, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_NDIPCP, msNumberFormat)
                     'RUP
                 Case LanriVex.cConstantsChemcalComponents.Protine_RUP
-                    oTmSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_RUP, msNumberFormat)
+                    oSection.CellValue(iRptColumnIndex, iReportRowIndex) = Format(moUserFeedbank.FeedChemicalComponent(iFeedIndex).Protine_RUP, msNumberFormat)
             End Select
 
-            oTmSection = Nothing
+            oSection = Nothing
 
             FillChemicalComponent_PRT_InReport = True
 

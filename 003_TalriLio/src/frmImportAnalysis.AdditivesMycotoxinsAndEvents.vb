@@ -417,7 +417,7 @@ Partial Public Class frmImportAnalysis
         End If
     End Sub
 
-    Private Sub frmSelectFormatToImport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmImportAnalysis_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This runs before the Try because the Catch below calls moException, which must already
         ' be set when anything inside fails.
         Call InitializeCommonObjects()

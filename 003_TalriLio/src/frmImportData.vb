@@ -718,7 +718,7 @@ Public Class frmImportData
     ''' <history>
     ''' 13-Oct-2011  Created
     ''' </history>
-    Private Sub frmSelectFormatToImport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmImportData_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This is created before the Try because the Catch below calls moException. The Catch
         ' blocks throughout the form also depend on it being set.
         InitializeCommonObjects()

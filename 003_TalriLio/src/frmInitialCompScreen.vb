@@ -79,7 +79,7 @@ Public Class frmInitialCompScreen
         Dim sPassword As String = ""
         Dim bSavedSuccessfully As Boolean = False
         Dim oFrmMill As Form = Nothing
-        Dim bFIsNull As Boolean = False
+        Dim bCloseForm As Boolean = False
         Dim iCnt As Integer = 0
         Try
             ''Get the Data from UI controls
@@ -118,7 +118,7 @@ Public Class frmInitialCompScreen
                                 oFrmMill = New frmMills
                                 '' 3rd Party Addition to the main MDI screen
                                 If (Not oFrmMill Is Nothing) Then
-                                    Call ShowFormWithProperties(oFrmMill, bFIsNull)
+                                    Call ShowFormWithProperties(oFrmMill, bCloseForm)
                                 End If
 
                             Else

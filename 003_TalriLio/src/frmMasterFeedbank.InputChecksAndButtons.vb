@@ -197,15 +197,15 @@ Partial Public Class frmMasterFeedbank
             End If
             Sendor.ForeColor = cColorSetting.ValueChangedColor
             grdMasterFeeds.CurrentCell.Style.ForeColor = cColorSetting.ValueChangedColor
-            Dim u As ChangedDataAsPerTab
-            u.lFeedIndex = grdMasterFeeds.Rows(grdMasterFeeds.CurrentRow.Index).Cells(msFeedIndex).Value
-            u.sGroupName = grdMasterFeeds.Columns(grdMasterFeeds.CurrentCell.ColumnIndex).Tag
+            Dim uChangedData As ChangedDataAsPerTab
+            uChangedData.lFeedIndex = grdMasterFeeds.Rows(grdMasterFeeds.CurrentRow.Index).Cells(msFeedIndex).Value
+            uChangedData.sGroupName = grdMasterFeeds.Columns(grdMasterFeeds.CurrentCell.ColumnIndex).Tag
             ' ChangedDataAsPerTab is declared and filled without New, so it is a structure.
             ' Contains therefore compares field values, and each (feed index, column group) pair
             ' is stored only once however many cells of that group are edited.
-            If muChagedFeedsAsPerTab.Contains(u) Then
+            If muChagedFeedsAsPerTab.Contains(uChangedData) Then
             Else
-                muChagedFeedsAsPerTab.Add(u)
+                muChagedFeedsAsPerTab.Add(uChangedData)
             End If
         Catch ex As Exception
             moException.HandleException(ex)
@@ -276,9 +276,9 @@ Partial Public Class frmMasterFeedbank
     Private Sub btnSaveList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveList.Click
         Dim bComposite As Boolean = False
         Dim moSaveList As SaveFileDialog = Nothing
-        Dim mtSavingData As DataTable = Nothing
+        Dim oSelectedFeeds As DataTable = Nothing
         Dim drNewRow As DataRow = Nothing
-        Dim louDateDoneinlist As DialogResult
+        Dim eDialogResult As DialogResult
         Dim lsFilename As String = ""
         Dim mnRowCount As Integer = 0
         Dim moCompMast As LanriVex.cComposite_Master = New LanriVex.cComposite_Master
@@ -286,7 +286,7 @@ Partial Public Class frmMasterFeedbank
         Try
             ' The table for the list comes from GetCloneTableForFeedsDeleted. Only the Name,
             ' SourceID and Mill_ID fields are filled for each chosen feed.
-            mtSavingData = moMasterFeeds.GetCloneTableForFeedsDeleted
+            oSelectedFeeds = moMasterFeeds.GetCloneTableForFeedsDeleted
             For mnRowCount = 0 To (grdMasterFeeds.RowCount - 1) Step 1
                 ' EditedFormattedValue counts a checkbox the user has just ticked but not yet
                 ' committed.
@@ -312,27 +312,27 @@ Partial Public Class frmMasterFeedbank
                     ' composite rows, and non-composite rows pass through the second clause
                     ' whatever value bComposite still holds.
                     If "" & grdMasterFeeds.Rows(mnRowCount).Cells(msFeedType).Value = "Composite" And bComposite Or "" & grdMasterFeeds.Rows(mnRowCount).Cells(msFeedType).Value <> "Composite" Then
-                        drNewRow = mtSavingData.NewRow
+                        drNewRow = oSelectedFeeds.NewRow
                         drNewRow(msFeedName) = "" & grdMasterFeeds.Rows(mnRowCount).Cells(msFeedName).Value
                         drNewRow(msSourceID) = "" & grdMasterFeeds.Rows(mnRowCount).Cells(msSourceID).Value
                         drNewRow(msMill_ID) = "" & grdMasterFeeds.Rows(mnRowCount).Cells(msMill_ID).Value
-                        mtSavingData.Rows.Add(drNewRow)
+                        oSelectedFeeds.Rows.Add(drNewRow)
                     End If
                 End If
             Next
             ' The dialog opens only when at least one feed qualified. If the user cancels, nothing
             ' is written.
-            If mtSavingData.Rows.Count > 0 Then
+            If oSelectedFeeds.Rows.Count > 0 Then
                 moSaveList = New SaveFileDialog
                 With moSaveList
                     .Title = GetLangString(88)
                     .InitialDirectory = Application.StartupPath()
                     .Filter = "Dat Files (*.dat)|*.dat"
-                    louDateDoneinlist = .ShowDialog()
-                    If louDateDoneinlist = Windows.Forms.DialogResult.OK Then
+                    eDialogResult = .ShowDialog()
+                    If eDialogResult = Windows.Forms.DialogResult.OK Then
                         lsFilename = .FileName
                         moMasterFeeds.FileToSaveList = lsFilename
-                        moMasterFeeds.SelectedFeedsToSaveInList = mtSavingData
+                        moMasterFeeds.SelectedFeedsToSaveInList = oSelectedFeeds
                         ' SaveFeedList writes to FileToSaveList. A False result is reported
                         ' through ErrorMessage.
                         If moMasterFeeds.SaveFeedList() Then
