@@ -211,15 +211,15 @@ Public Class frmImportComposites
                     ' EditedFormattedValue is read instead of Value because CellContentClick fires
                     ' before the checkbox edit is committed. Value would still hold the state from
                     ' before the click.
-                    If Me.grdFeedsImported.Rows(iRowIndex).Cells(0).EditedFormattedValue = True Then
+                    If Me.grdFeedsImported.Rows(iRowIndex).Cells(miGridCol_Select).EditedFormattedValue = True Then
                         Me.btnUnSelectAll.Enabled = True
                         Me.btnImport.Enabled = True
-                        Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(iRowIndex).Cells(4).Value), iRowIndex)
+                        Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(iRowIndex).Cells(miGridCol_CompIndex).Value), iRowIndex)
                     Else
                         bAtLeastOneIsChecked = Me.CheckIsAnyOtherRowChecked()
                         Me.btnImport.Enabled = bAtLeastOneIsChecked
                         Me.btnUnSelectAll.Enabled = bAtLeastOneIsChecked
-                        Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(iRowIndex).Cells(4).Value), iRowIndex)
+                        Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(iRowIndex).Cells(miGridCol_CompIndex).Value), iRowIndex)
                     End If
 
                 End If
@@ -278,7 +278,7 @@ Public Class frmImportComposites
                 Else
                     Me.lnkMissingFeeds.Visible = False
                 End If
-                If CStr(Me.grdFeedsImported.Rows(iRowIndex).Cells(0).EditedFormattedValue) = "True" Then
+                If CStr(Me.grdFeedsImported.Rows(iRowIndex).Cells(miGridCol_Select).EditedFormattedValue) = "True" Then
                     If msIndex.Length > 1 Then
                         Me.msMisMatchFeedIndex = Me.msMisMatchFeedIndex & msIndex
                         Me.miLinkAlreadyTrue += 1
@@ -328,7 +328,7 @@ Public Class frmImportComposites
         Dim iLoopIndex As Integer = 0
         Try
             For iLoopIndex = 0 To grdFeedsImported.RowCount - 1
-                If grdFeedsImported.Rows(iLoopIndex).Cells(0).EditedFormattedValue = True Then
+                If grdFeedsImported.Rows(iLoopIndex).Cells(miGridCol_Select).EditedFormattedValue = True Then
                     bOtherRowChecked = True
                     Exit For
                 End If
@@ -561,7 +561,7 @@ Public Class frmImportComposites
                 grdFeedsImported.Rows(lRowIndex).Cells(miGridCol_Select).Value = True
                 ' Each newly checked row that contains missing feeds adds its block and increments
                 ' the counter. Running Select All twice would add the blocks twice.
-                Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(lRowIndex).Cells(4).Value), lRowIndex)
+                Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(lRowIndex).Cells(miGridCol_CompIndex).Value), lRowIndex)
             Next
         Catch ex As Exception
             Call moException.HandleException(ex)
@@ -576,7 +576,7 @@ Public Class frmImportComposites
             Me.btnImport.Enabled = False
             For lRowIndex = 0 To grdFeedsImported.RowCount - 1
                 grdFeedsImported.Rows(lRowIndex).Cells(miGridCol_Select).Value = False
-                Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(lRowIndex).Cells(4).Value), lRowIndex)
+                Call Me.CheckCompositeContainsMissingFeed(CInt(Me.grdFeedsImported.Rows(lRowIndex).Cells(miGridCol_CompIndex).Value), lRowIndex)
             Next
             ' Resets the list explicitly. Rows with no mismatches never decrement the counter, so
             ' the list cannot rely on it alone.
@@ -679,7 +679,7 @@ Public Class frmImportComposites
                 ' Column 3 is miGridCol_CompMillID. Only the current cell's name or mill is
                 ' checked here. The other rows were checked by CellValidating when their cells
                 ' were left.
-                ElseIf .CurrentCell.ColumnIndex = 3 Then
+                ElseIf .CurrentCell.ColumnIndex = miGridCol_CompMillID Then
                     If "" & Me.grdFeedsImported.CurrentCell.EditedFormattedValue <> "" Then
 
                     Else
@@ -692,7 +692,7 @@ Public Class frmImportComposites
             End With 'WithMe.grdFeedsImported
 
             For lRwCtr = 0 To Me.grdFeedsImported.RowCount - 1
-                Me.lblStatus.Text = mGlobal.GetLangString(631) & Me.grdFeedsImported.Rows(lRwCtr).Cells(1).EditedFormattedValue
+                Me.lblStatus.Text = mGlobal.GetLangString(631) & Me.grdFeedsImported.Rows(lRwCtr).Cells(miGridCol_CompName).EditedFormattedValue
                 Me.oStatusStrip.Refresh()
 
                 lCompID = CInt(moGlobalGen.CInt1("" & Me.grdFeedsImported.Rows(lRwCtr).Cells(miGridCol_CompIndex).Value))
@@ -871,7 +871,7 @@ Public Class frmImportComposites
                 e.Cancel = True
 
             End If
-        ElseIf e.ColumnIndex = 3 Then
+        ElseIf e.ColumnIndex = miGridCol_CompMillID Then
             If "" & Me.grdFeedsImported.CurrentCell.EditedFormattedValue <> "" Then
 
             Else
