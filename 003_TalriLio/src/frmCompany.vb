@@ -54,8 +54,7 @@ Public Class frmCompany
     Private Const msConst_SettingValue As String = "SettingValue"
     Private Const miConst_RowCount As Integer = 10
     ''' <summary>
-    ''' Index of the hidden "IsChanged" column. It is the third column added in AddColumnsInGrid,
-    ''' and the key handlers write to Cells(2) directly.
+    ''' Index of the hidden "IsChanged" column. It is the third column added in AddColumnsInGrid.
     ''' </summary>
     Private Const miConst_grdColIsChanged As Integer = 2
 
@@ -625,7 +624,7 @@ Public Class frmCompany
 
                 mbHasChanges = True
 
-                grdCompany.CurrentRow.Cells(2).Value = "1"
+                grdCompany.CurrentRow.Cells(miConst_grdColIsChanged).Value = "1"
                 btnAccept.Enabled = True
                 sender.ForeColor = PriroZo.cColorSetting.ValueChangedColor
             End If
@@ -642,7 +641,7 @@ Public Class frmCompany
             ' flags the current row, enables Accept and colours both the editor and the cell.
             mbHasChanges = True
 
-            grdCompany.CurrentRow.Cells(2).Value = "1"
+            grdCompany.CurrentRow.Cells(miConst_grdColIsChanged).Value = "1"
             btnAccept.Enabled = True
             sender.ForeColor = PriroZo.cColorSetting.ValueChangedColor
             Me.grdCompany.CurrentCell.Style.ForeColor = PriroZo.cColorSetting.ValueChangedColor
