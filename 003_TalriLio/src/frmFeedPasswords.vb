@@ -198,7 +198,7 @@ Public Class frmFeedPasswords
             ColumnsVisibility()
             ' With no rows, Rows(0) throws and the Catch handles it after the other steps have
             ' run.
-            grdFeedPassword.CurrentCell = grdFeedPassword.Rows(0).Cells(1)
+            grdFeedPassword.CurrentCell = grdFeedPassword.Rows(0).Cells(miConst_grdColPassword)
             grdFeedPassword.CurrentCell.Selected = True
         Catch ex As Exception
             moexception.HandleException(ex)
@@ -477,8 +477,8 @@ Public Class frmFeedPasswords
             If grdFeedPassword.SelectedRows.Count > 0 Then
                 For iIndexRow = grdFeedPassword.SelectedRows.Count - 1 To 0 Step -1
                     oDRow = oDT_DeleteMill.NewRow()
-                    oDRow("PasswordLabel") = grdFeedPassword.SelectedRows(iIndexRow).Cells(0).Value
-                    oDRow("Password") = grdFeedPassword.SelectedRows(iIndexRow).Cells(1).Value
+                    oDRow("PasswordLabel") = grdFeedPassword.SelectedRows(iIndexRow).Cells(miConst_grdColPwdLabel).Value
+                    oDRow("Password") = grdFeedPassword.SelectedRows(iIndexRow).Cells(miConst_grdColPassword).Value
                     oDRow("RowIndex") = grdFeedPassword.SelectedRows(iIndexRow).Index
                     oDT_DeleteMill.Rows.Add(oDRow)
                 Next
@@ -502,7 +502,7 @@ Public Class frmFeedPasswords
         Dim iRowIndex As Integer
         Try
             iRowIndex = dGridRow.Cells(0).RowIndex
-            sPasswordLabel = dGridRow.Cells(0).Value
+            sPasswordLabel = dGridRow.Cells(miConst_grdColPwdLabel).Value
             If mocFeedPassword.DeletePassword(sPasswordLabel) Then
                 grdFeedPassword.Rows.RemoveAt(iRowIndex)
                 bIsSuccessful = True
@@ -808,12 +808,12 @@ Public Class frmFeedPasswords
     Private Sub grdFeedPassword_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdFeedPassword.CellContentClick
         Try
             If e.ColumnIndex = miConst_grdColPassword Then
-                grdFeedPassword.CurrentCell = grdFeedPassword.CurrentRow.Cells(1)
+                grdFeedPassword.CurrentCell = grdFeedPassword.CurrentRow.Cells(miConst_grdColPassword)
                 grdFeedPassword.CurrentCell.Selected = True
                 grdFeedPassword.BeginEdit(False)
                 Dim tb As TextBox = DirectCast(grdFeedPassword.EditingControl, TextBox)
                 tb.PasswordChar = "*"
-                tb.Text = grdFeedPassword.CurrentRow.Cells(1).Value
+                tb.Text = grdFeedPassword.CurrentRow.Cells(miConst_grdColPassword).Value
                 tb.SelectAll()
             End If
         Catch ex As Exception
