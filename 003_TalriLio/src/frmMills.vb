@@ -223,9 +223,9 @@ Public Class frmMills
 
         Try
             If grdMills.RowCount > 0 Then
-                If grdMills.CurrentRow.Cells(1).EditedFormattedValue <> "" Then
+                If grdMills.CurrentRow.Cells(miConst_grdColMillName).EditedFormattedValue <> "" Then
                     If mbHasChanges = True Then
-                        grdMills.CurrentRow.Cells(2).Value = "1"
+                        grdMills.CurrentRow.Cells(miConst_grdColIsChanged).Value = "1"
                         bReturn = True
                     Else
                         bReturn = True
@@ -235,9 +235,9 @@ Public Class frmMills
                     ' field to fix.
                     bReturn = False
                     msErrorMsg = GetLangString(36) '"Mill Name cannot be blank."
-                    grdMills.CurrentRow.Cells(1).Value = ""
-                    grdMills.CurrentRow.Cells(1).Selected = True
-                    grdMills.CurrentCell = grdMills.CurrentRow.Cells(1)
+                    grdMills.CurrentRow.Cells(miConst_grdColMillName).Value = ""
+                    grdMills.CurrentRow.Cells(miConst_grdColMillName).Selected = True
+                    grdMills.CurrentCell = grdMills.CurrentRow.Cells(miConst_grdColMillName)
                     grdMills.BeginEdit(False)
                 End If
 
@@ -382,10 +382,10 @@ Public Class frmMills
                         grdMills.Rows(grdMills.Rows.Count() - 1).Cells(miConst_grdColMillId).Style.ForeColor = Color.Red
                         grdMills.Rows(grdMills.Rows.Count() - 1).Cells(miConst_grdColMillName).Style.ForeColor = Color.Red
                         grdMills.Rows(grdMills.Rows.Count() - 1).Cells(miConst_grdColMillId).Value = sMill
-                        grdMills.Rows(grdMills.Rows.Count() - 1).Cells(2).Value = "1"
+                        grdMills.Rows(grdMills.Rows.Count() - 1).Cells(miConst_grdColIsChanged).Value = "1"
                         ' Row position RowCount - 1 matches the list position passed to AddMill
                         ' only while the grid holds one row per mill.
-                        grdMills.Rows(grdMills.Rows.Count() - 1).Cells(3).Value = grdMills.RowCount - 1
+                        grdMills.Rows(grdMills.Rows.Count() - 1).Cells(miConst_grdColIndex).Value = grdMills.RowCount - 1
                         ' Editing starts on the empty name cell, which validation will not let
                         ' stay blank.
                         grdMills.CurrentCell = grdMills.Rows(grdMills.Rows.Count - 1).Cells(miConst_grdColMillName)
@@ -591,7 +591,7 @@ Public Class frmMills
                 End If
 
                 ' Comparing "mill1" with "MILL1" counts as a duplicate.
-                If Convert.ToString(grdMills.Rows(i).Cells(0).Value).ToUpper = Convert.ToString(grdMills.Rows(iRowIndex).Cells(0).EditedFormattedValue).ToUpper Then
+                If Convert.ToString(grdMills.Rows(i).Cells(miConst_grdColMillId).Value).ToUpper = Convert.ToString(grdMills.Rows(iRowIndex).Cells(miConst_grdColMillId).EditedFormattedValue).ToUpper Then
                     bReturn = True
                     Exit For
                 End If
@@ -644,7 +644,7 @@ Public Class frmMills
             sMillID = dGridRow.Cells(miConst_grdColMillId).Value
             ' The hidden Index cell gives the mill's list position, used for the central and
             ' default flags.
-            iMillIndex = dGridRow.Cells(3).Value
+            iMillIndex = dGridRow.Cells(miConst_grdColIndex).Value
             bIsMillSetAsDefault = mocMill.IsMillSetAsDefault(iMillIndex)
             bIsMillCentral = mocMill.IsMillCentral(iMillIndex)
             If bIsMillCentral = False Then
@@ -743,8 +743,8 @@ Public Class frmMills
             If grdMills.SelectedRows.Count > 0 Then
                 For i = grdMills.SelectedRows.Count - 1 To 0 Step -1
                     oDataRow = dtDeleteMiil.NewRow()
-                    oDataRow("Mill_ID") = grdMills.SelectedRows(i).Cells(0).Value 'Mill ID
-                    oDataRow("Mill") = grdMills.SelectedRows(i).Cells(1).Value 'Mill Name
+                    oDataRow("Mill_ID") = grdMills.SelectedRows(i).Cells(miConst_grdColMillId).Value 'Mill ID
+                    oDataRow("Mill") = grdMills.SelectedRows(i).Cells(miConst_grdColMillName).Value 'Mill Name
                     oDataRow("RowIndex") = grdMills.SelectedRows(i).Index 'Index in the grid
                     dtDeleteMiil.Rows.Add(oDataRow) 'add the datarow to datatable 
                 Next i
@@ -780,7 +780,7 @@ Public Class frmMills
             If mbESCPressedOnGrid = False Then
                 oControl = grdMills.EditingControl
 
-                sMillName = grdMills.CurrentRow.Cells(1).EditedFormattedValue
+                sMillName = grdMills.CurrentRow.Cells(miConst_grdColMillName).EditedFormattedValue
                 sPlantCode = grdMills.CurrentRow.Cells(miConst_grdColPlantCode).EditedFormattedValue
 
                 If sMillName <> "" Then
