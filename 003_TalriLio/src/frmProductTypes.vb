@@ -21,9 +21,7 @@ Public Class frmProductTypes
 #Region "Constants for Grid and Columns Indexs"
     ''' <summary>
     ''' These indices are positions in the grid's Columns collection, so they must match the order
-    ''' in which AddColumnsInGrid adds the columns. The literals 2 and 4 in
-    ''' grdProductTypes_CellContentClick must also stay equal to miConst_grdColIsDefault and
-    ''' miConst_grdColIsChanged.
+    ''' in which AddColumnsInGrid adds the columns.
     ''' </summary>
     Private Const miConst_grdColProductTypeId As Integer = 0
     Private Const miConst_grdColProductType As Integer = 1
@@ -534,7 +532,7 @@ Public Class frmProductTypes
             If (e.RowIndex <> -1) Then
                 ' Column 0 is the ID column. A blank or duplicate ID cancels validation, which
                 ' keeps focus in the cell until it is corrected.
-                If e.ColumnIndex = 0 Then
+                If e.ColumnIndex = miConst_grdColProductTypeId Then
                     If (Convert.ToString(Me.grdProductTypes.CurrentCell.Value).Trim() <> "") Then
                         If Not Me.IsProductTypeIdPresnt(e.RowIndex) Then
 
@@ -780,15 +778,15 @@ Public Class frmProductTypes
                 btnAccept.Enabled = True
                 ' The default column is editable unless the list is read-only, because its
                 ' ReadOnly setting follows the permission level.
-                If e.ColumnIndex = 2 Then
+                If e.ColumnIndex = miConst_grdColIsDefault Then
                     ' Only one row may be the default. Ticking one clears the tick on every other
                     ' row and flags those rows as changed so the cleared value is saved too.
                     If Me.grdProductTypes.CurrentCell.EditedFormattedValue = True Then
                         For Each oRow As DataGridViewRow In Me.grdProductTypes.Rows
                             If oRow.Index <> e.RowIndex Then
-                                If oRow.Cells(2).EditedFormattedValue = True Or oRow.Cells(2).Value = True Then
-                                    oRow.Cells(2).Value = False
-                                    oRow.Cells(4).Value = "1"
+                                If oRow.Cells(miConst_grdColIsDefault).EditedFormattedValue = True Or oRow.Cells(miConst_grdColIsDefault).Value = True Then
+                                    oRow.Cells(miConst_grdColIsDefault).Value = False
+                                    oRow.Cells(miConst_grdColIsChanged).Value = "1"
                                     Me.ToolStripButtonStatus(False, False)
                                 End If
                             End If
