@@ -222,9 +222,9 @@ Partial Public Class frmMissingFeeds
                     For i = 0 To .NoOfMisMatchingFeeds - 1
                         'Add in the grid
                         grdFeedLibrary.Rows.Add()
-                        grdFeedLibrary.Rows(i).Cells(1).Value = .FeedSourceID(i, False)
-                        grdFeedLibrary.Rows(i).Cells(2).Value = .FeedMillID(i)
-                        grdFeedLibrary.Rows(i).Cells(0).Value = .FeedName(i, False)
+                        grdFeedLibrary.Rows(i).Cells(miCol_ImpSourceID).Value = .FeedSourceID(i, False)
+                        grdFeedLibrary.Rows(i).Cells(miCol_ImpPlantCode).Value = .FeedMillID(i)
+                        grdFeedLibrary.Rows(i).Cells(miCol_ImpFeedName).Value = .FeedName(i, False)
                         ' The row keeps the import's own feed index, and IsInvalidToSave uses it
                         ' to address the import data. The grid row number is only the position in
                         ' the mismatch list.
@@ -232,9 +232,9 @@ Partial Public Class frmMissingFeeds
                         iIndex = .FeedIndexAssignedToMisMatchCol(i)
                         'get values from master and update the grid
                         If iIndex <> -1 Then
-                            grdFeedLibrary.Rows(i).Cells(3).Value = moMasterFeeds.FeedName(iIndex)
-                            grdFeedLibrary.Rows(i).Cells(4).Value = moMasterFeeds.FeedSourceID(iIndex)
-                            grdFeedLibrary.Rows(i).Cells(5).Value = moMasterFeeds.FeedMillID(iIndex)
+                            grdFeedLibrary.Rows(i).Cells(miCol_FeedName).Value = moMasterFeeds.FeedName(iIndex)
+                            grdFeedLibrary.Rows(i).Cells(miCol_SourceID).Value = moMasterFeeds.FeedSourceID(iIndex)
+                            grdFeedLibrary.Rows(i).Cells(miCol_MillID).Value = moMasterFeeds.FeedMillID(iIndex)
                         End If
                     Next
 
@@ -343,7 +343,7 @@ Partial Public Class frmMissingFeeds
                         ' Assignments are written to the import data row by row while the check
                         ' runs. Rows mapped before an unmapped one stay written, whatever the
                         ' result.
-                        moImportData.FeedSourceID(iRowIndex, False) = CStr(grdFeedLibrary.Rows(i).Cells(1).Value)
+                        moImportData.FeedSourceID(iRowIndex, False) = CStr(grdFeedLibrary.Rows(i).Cells(miCol_ImpSourceID).Value)
                         ' The FeedIndex value picked from the lookup is used here as a position in
                         ' moMasterFeeds.
                         moImportData.PlantCode(iRowIndex, False) = moMasterFeeds.FeedMillID(iIndex)
@@ -413,7 +413,7 @@ Partial Public Class frmMissingFeeds
                                 grdFeedLibrary.Rows(e.RowIndex).Cells(msCol_FeedName).Value = .SelectedDataSet.Tables(0).Rows(0).Item(0)
                                 grdFeedLibrary.Rows(e.RowIndex).Cells(msCol_MillID).Value = .SelectedDataSet.Tables(0).Rows(0).Item(1)
                                 grdFeedLibrary.Rows(e.RowIndex).Cells(msCol_SourceId).Value = .SelectedDataSet.Tables(0).Rows(0).Item(2)
-                                grdFeedLibrary.Rows(e.RowIndex).Cells(7).Value = .SelectedDataSet.Tables(0).Rows(0).Item(3)
+                                grdFeedLibrary.Rows(e.RowIndex).Cells(miCol3_Index).Value = .SelectedDataSet.Tables(0).Rows(0).Item(3)
                                 mbChangesMade = True
                                 btnAccept.Enabled = True
                             End If
