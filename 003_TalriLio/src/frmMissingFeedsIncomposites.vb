@@ -450,7 +450,7 @@ Public Class frmMissingFeedsIncomposites
                                 grdFeedLibrary.Rows(e.RowIndex).Cells(msCol_SourceId).Value = .SelectedDataSet.Tables(0).Rows(0).Item(2) 'SourceID
                                 ' Cells(7) is the hidden FeedIndex column (miCol3_Index). It holds
                                 ' the chosen master feed index that IsInvalidToSave reads back.
-                                grdFeedLibrary.Rows(e.RowIndex).Cells(7).Value = .SelectedDataSet.Tables(0).Rows(0).Item(3) 'FeedIndex
+                                grdFeedLibrary.Rows(e.RowIndex).Cells(miCol3_Index).Value = .SelectedDataSet.Tables(0).Rows(0).Item(3) 'FeedIndex
                                 ' Setting this flag makes closing the form ask whether to save.
                                 mbChangesMade = True
                                 btnAccept.Enabled = True
@@ -637,16 +637,16 @@ Public Class frmMissingFeedsIncomposites
                     iFeedIndexInMissingFeeds = CInt(grdFeedLibrary.Rows(iCount).Tag)
 
                     ' If the cell value has Changed or if the cell value is not empty (Checking prev mappings)
-                    If grdFeedLibrary.Rows(iCount).Cells(7).EditedFormattedValue <> "" Or grdFeedLibrary.Rows(iCount).Cells(7).FormattedValue <> "" Then
+                    If grdFeedLibrary.Rows(iCount).Cells(miCol3_Index).EditedFormattedValue <> "" Or grdFeedLibrary.Rows(iCount).Cells(miCol3_Index).FormattedValue <> "" Then
 
                         ' Retrieve the index of the cell
-                        iFeedIndexValueFromGrid = grdFeedLibrary.Rows(iCount).Cells(7).EditedFormattedValue
+                        iFeedIndexValueFromGrid = grdFeedLibrary.Rows(iCount).Cells(miCol3_Index).EditedFormattedValue
 
                         ' If the cell value is empty dispose previous mapping
                         If iFeedIndexValueFromGrid.ToString = "" Then
 
                             ' Retrieve the index of the cell (Previous mapping)
-                            iFeedIndexValueFromGrid = grdFeedLibrary.Rows(iCount).Cells(7).FormattedValue
+                            iFeedIndexValueFromGrid = grdFeedLibrary.Rows(iCount).Cells(miCol3_Index).FormattedValue
                         End If
 
                         ' Set Properties for the missing feed from Master Feed Properties 
