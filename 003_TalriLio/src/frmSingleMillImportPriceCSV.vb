@@ -745,10 +745,10 @@ PROC_EXIT:
                 ' Column 3 is the mill checkbox column. EditedFormattedValue is read so that a
                 ' tick still in edit is counted. Row 0 is the select-all row, which is why the
                 ' loop starts at 1.
-                If grdFeedPriceImported.Rows(lIndex).Cells(3).EditedFormattedValue = True Then
+                If grdFeedPriceImported.Rows(lIndex).Cells(miCol_SelectedMill).EditedFormattedValue = True Then
                     ' The header of the mill column holds the mill ID taken from cboMills.Text. It
                     ' is passed to SaveFeedPrice as the mill to match.
-                    sColumnHeader = "" & grdFeedPriceImported.Columns(3).HeaderText
+                    sColumnHeader = "" & grdFeedPriceImported.Columns(miCol_SelectedMill).HeaderText
                     sFeedName = "" & grdFeedPriceImported.Rows(lIndex).Cells(msCol_FeedName).Value.ToString.Trim
 
                     Dim oNFInfo As Globalization.NumberFormatInfo = Globalization.CultureInfo.CurrentCulture.NumberFormat
@@ -1096,7 +1096,7 @@ PROC_EXIT:
 
         ' Four columns means the mill column already sits beside the three from AddColumnsToGrid.
         If grdFeedPriceImported.ColumnCount = 4 Then
-            grdFeedPriceImported.Columns(3).HeaderText = cboMills.Text
+            grdFeedPriceImported.Columns(miCol_SelectedMill).HeaderText = cboMills.Text
         Else
             Call grdFeedPriceImported.Columns.Add(oColumn)
         End If
@@ -1134,7 +1134,7 @@ PROC_EXIT:
                 If nColumnIndex = miCol_SelectedMill Then
                     ' EditedFormattedValue gives the state after this click, before the cell value
                     ' is committed.
-                    If grdFeedPriceImported.Rows(0).Cells(3).EditedFormattedValue = True Then
+                    If grdFeedPriceImported.Rows(0).Cells(miCol_SelectedMill).EditedFormattedValue = True Then
                         For lCount = miCol_SelectedMill To grdFeedPriceImported.Columns.Count - 1
                             grdFeedPriceImported.Rows(0).Cells(lCount).Value = True
                             For lRowCount = 0 To grdFeedPriceImported.Rows.Count - 1
@@ -1155,7 +1155,7 @@ PROC_EXIT:
             Else
                 nColumnIndex = e.ColumnIndex
                 If nColumnIndex = miCol_SelectedMill Then
-                    If grdFeedPriceImported.Rows(e.RowIndex).Cells(3).EditedFormattedValue = True Then
+                    If grdFeedPriceImported.Rows(e.RowIndex).Cells(miCol_SelectedMill).EditedFormattedValue = True Then
                         SetButtonStatus(True, False, True, True)
                     Else
                         ' Row 0 is left out of the count, so Accept is disabled only when every
