@@ -1306,14 +1306,14 @@ Public Class frmImportData
                         ' "NM", and Accept uses that tag to send the row as unmatched.
                         If CheckIsMisMatchFeedAdded(moImportData.FeedSourceID(icurrentRowIndex, False), grdrowindex) = False Then
                             grdrowindex = Me.grdFeedsImported.Rows.Add()
-                            grdFeedsImported.Rows(grdrowindex).Cells(0).Value = moImportData.FeedSourceID(icurrentRowIndex, False)
+                            grdFeedsImported.Rows(grdrowindex).Cells(miCol1_SourceId).Value = moImportData.FeedSourceID(icurrentRowIndex, False)
                             grdFeedsImported.Rows(grdrowindex).Tag = "NM" 'No Match
                         End If
-                        grdFeedsImported.Rows(grdrowindex).Cells(1).Value = moImportData.PlantCode(icurrentRowIndex, False)
-                        grdFeedsImported.Rows(grdrowindex).Cells(2).Value = moImportData.FeedName(icurrentRowIndex, False)
+                        grdFeedsImported.Rows(grdrowindex).Cells(miCol2_Plant).Value = moImportData.PlantCode(icurrentRowIndex, False)
+                        grdFeedsImported.Rows(grdrowindex).Cells(miCol3_FeedName).Value = moImportData.FeedName(icurrentRowIndex, False)
                         ' Column 4 receives FeedIndex from the importer, not the row-based value
                         ' that Load writes.
-                        grdFeedsImported.Rows(grdrowindex).Cells(4).Value = moImportData.FeedIndex(icurrentRowIndex, False)
+                        grdFeedsImported.Rows(grdrowindex).Cells(miCol3_Index).Value = moImportData.FeedIndex(icurrentRowIndex, False)
                     End If
                 Next
             End If
@@ -1348,7 +1348,7 @@ Public Class frmImportData
             ' The loop starts at 1 to skip the header row. iGrdIndex is left unchanged when
             ' nothing matches.
             For iRowIndex = 1 To Me.grdFeedsImported.RowCount - 1
-                If Convert.ToString(Me.grdFeedsImported.Rows(iRowIndex).Cells(0).Value) = sSourceId Then
+                If Convert.ToString(Me.grdFeedsImported.Rows(iRowIndex).Cells(miCol1_SourceId).Value) = sSourceId Then
                     bFlag = True
                     iGrdIndex = iRowIndex
                     Exit For
@@ -2091,7 +2091,7 @@ Public Class frmImportData
                                                 '' adding data grids
                                                 grdFeedsImported.Rows(nGridRowInex).Cells(msCol_SourceID).Value() = "" & sSourceId
                                                 'This columns is static and added at designer
-                                                grdFeedsImported.Rows(nGridRowInex).Cells(3).Value() = "" & moDT_CSVData.Rows(nRowsCount).Item(msCol_ImportPriceCSV)
+                                                grdFeedsImported.Rows(nGridRowInex).Cells(miCol2_PriceCSV).Value() = "" & moDT_CSVData.Rows(nRowsCount).Item(msCol_ImportPriceCSV)
                                                 moDR = moDT_SourceIDDetails.NewRow
                                                 moDR.Item("SourceId") = sSourceId
                                                 moDR.Item("RowIndex") = nGridRowInex
@@ -2284,7 +2284,7 @@ Public Class frmImportData
                             ' The mill comes from the column header text and the source ID from
                             ' column 0. Because SaveFeedPrice looks up that pair, the header must
                             ' equal the mill ID exactly.
-                            sFeedSourceId = "" & Me.grdFeedsImported.Rows.Item(nRowIndex).Cells(0).Value
+                            sFeedSourceId = "" & Me.grdFeedsImported.Rows.Item(nRowIndex).Cells(miCol1_SourceId).Value
                             With System.Globalization.CultureInfo.CurrentCulture.NumberFormat
 
                                 Dim sSeperator As String = .NumberDecimalSeparator
@@ -2292,9 +2292,9 @@ Public Class frmImportData
                                 ' current culture uses a comma as its decimal separator, dots are
                                 ' turned into commas first, so "12.50" becomes "12,50".
                                 If sSeperator = "." Then
-                                    dPrice = moGlobalGen.CDbl1("" & grdFeedsImported.Rows.Item(nRowIndex).Cells(3).Value)
+                                    dPrice = moGlobalGen.CDbl1("" & grdFeedsImported.Rows.Item(nRowIndex).Cells(miCol2_PriceCSV).Value)
                                 ElseIf sSeperator = "," Then
-                                    dPrice = moGlobalGen.CDbl1("" & grdFeedsImported.Rows.Item(nRowIndex).Cells(3).Value.ToString.Replace(".", ","))
+                                    dPrice = moGlobalGen.CDbl1("" & grdFeedsImported.Rows.Item(nRowIndex).Cells(miCol2_PriceCSV).Value.ToString.Replace(".", ","))
                                 End If
 
                             End With
@@ -2799,7 +2799,7 @@ Public Class frmImportData
                                                 '' adding data grids
                                                 grdFeedsImported.Rows.Item(nGridRowInex).Cells(msCol_SourceID).Value = "" & sSourceId
                                                 'This column is static and added at designer
-                                                grdFeedsImported.Rows(nGridRowInex).Cells(3).Value() = "" & moDT_CSVData.Rows(nRowsCount).Item(msCol_ImportPriceCSV)
+                                                grdFeedsImported.Rows(nGridRowInex).Cells(miCol2_PriceCSV).Value() = "" & moDT_CSVData.Rows(nRowsCount).Item(msCol_ImportPriceCSV)
                                                 moDR = moDT_SourceIDDetails.NewRow
                                                 moDR.Item("SourceId") = sSourceId
                                                 moDR.Item("RowIndex") = nGridRowInex
