@@ -822,25 +822,25 @@ Public Class frmUserSecurity
   ''' to 18 under Masterfeedbank. It throws on a grid with fewer than 18 rows.
   ''' </summary>
   Private Sub AssignAccessToFeedbank(ByVal iSecurityId As Int32)
-    If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(13).Cells(4).Value)) > iSecurityId Then
-      grdUserSecurity.Rows(13).Cells(3).Value = iSecurityId.ToString
-      grdUserSecurity.Rows(13).Cells(4).Value = iSecurityId
+    If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(13).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+      grdUserSecurity.Rows(13).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+      grdUserSecurity.Rows(13).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
     End If
-    If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(14).Cells(4).Value)) > iSecurityId Then
-      grdUserSecurity.Rows(14).Cells(3).Value = iSecurityId.ToString
-      grdUserSecurity.Rows(14).Cells(4).Value = iSecurityId
+    If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(14).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+      grdUserSecurity.Rows(14).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+      grdUserSecurity.Rows(14).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
     End If
-    If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(15).Cells(4).Value)) > iSecurityId Then
-      grdUserSecurity.Rows(15).Cells(3).Value = iSecurityId.ToString
-      grdUserSecurity.Rows(15).Cells(4).Value = iSecurityId
+    If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(15).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+      grdUserSecurity.Rows(15).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+      grdUserSecurity.Rows(15).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
     End If
-    If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(16).Cells(4).Value)) > iSecurityId Then
-      grdUserSecurity.Rows(16).Cells(3).Value = iSecurityId.ToString
-      grdUserSecurity.Rows(16).Cells(4).Value = iSecurityId
+    If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(16).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+      grdUserSecurity.Rows(16).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+      grdUserSecurity.Rows(16).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
     End If
-    If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(17).Cells(4).Value)) > iSecurityId Then
-      grdUserSecurity.Rows(17).Cells(3).Value = iSecurityId.ToString
-      grdUserSecurity.Rows(17).Cells(4).Value = iSecurityId
+    If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(17).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+      grdUserSecurity.Rows(17).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+      grdUserSecurity.Rows(17).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
     End If
   End Sub
   ''' <summary>
@@ -850,45 +850,45 @@ Public Class frmUserSecurity
   ''' </summary>
   Private Sub AssignAccessToSettings(ByVal iSecurityId As Int32)
     Try
-      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(2).Cells(4).Value)) > iSecurityId Then
-        grdUserSecurity.Rows(2).Cells(3).Value = iSecurityId.ToString
-        grdUserSecurity.Rows(2).Cells(4).Value = iSecurityId
+      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(2).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+        grdUserSecurity.Rows(2).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+        grdUserSecurity.Rows(2).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
       End If
-      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(3).Cells(4).Value)) > iSecurityId Then
-        grdUserSecurity.Rows(3).Cells(3).Value = iSecurityId.ToString
-        grdUserSecurity.Rows(3).Cells(4).Value = iSecurityId
+      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(3).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+        grdUserSecurity.Rows(3).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+        grdUserSecurity.Rows(3).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
       End If
-      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(4).Cells(4).Value)) > iSecurityId Then
-        grdUserSecurity.Rows(4).Cells(3).Value = iSecurityId.ToString
-        grdUserSecurity.Rows(4).Cells(4).Value = iSecurityId
+      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(4).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+        grdUserSecurity.Rows(4).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+        grdUserSecurity.Rows(4).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
       End If
-      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(5).Cells(4).Value)) > iSecurityId Then
-        grdUserSecurity.Rows(5).Cells(3).Value = iSecurityId.ToString
-        grdUserSecurity.Rows(5).Cells(4).Value = iSecurityId
+      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(5).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+        grdUserSecurity.Rows(5).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+        grdUserSecurity.Rows(5).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
       End If
-      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(6).Cells(4).Value)) > iSecurityId Then
-        grdUserSecurity.Rows(6).Cells(3).Value = iSecurityId.ToString
-        grdUserSecurity.Rows(6).Cells(4).Value = iSecurityId
+      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(6).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+        grdUserSecurity.Rows(6).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+        grdUserSecurity.Rows(6).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
       End If
-      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(7).Cells(4).Value)) > iSecurityId Then
-        grdUserSecurity.Rows(7).Cells(3).Value = iSecurityId.ToString
-        grdUserSecurity.Rows(7).Cells(4).Value = iSecurityId
+      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(7).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+        grdUserSecurity.Rows(7).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+        grdUserSecurity.Rows(7).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
       End If
-      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(8).Cells(4).Value)) > iSecurityId Then
-        grdUserSecurity.Rows(8).Cells(3).Value = iSecurityId.ToString
-        grdUserSecurity.Rows(8).Cells(4).Value = iSecurityId
+      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(8).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+        grdUserSecurity.Rows(8).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+        grdUserSecurity.Rows(8).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
       End If
-      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(9).Cells(4).Value)) > iSecurityId Then
-        grdUserSecurity.Rows(9).Cells(3).Value = iSecurityId.ToString
-        grdUserSecurity.Rows(9).Cells(4).Value = iSecurityId
+      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(9).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+        grdUserSecurity.Rows(9).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+        grdUserSecurity.Rows(9).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
       End If
-      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(10).Cells(4).Value)) > iSecurityId Then
-        grdUserSecurity.Rows(10).Cells(3).Value = iSecurityId.ToString
-        grdUserSecurity.Rows(10).Cells(4).Value = iSecurityId
+      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(10).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+        grdUserSecurity.Rows(10).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+        grdUserSecurity.Rows(10).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
       End If
-      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(34).Cells(4).Value)) > iSecurityId Then
-        grdUserSecurity.Rows(34).Cells(3).Value = iSecurityId.ToString
-        grdUserSecurity.Rows(34).Cells(4).Value = iSecurityId
+      If mocGlobalGen.CInt1(Convert.ToString(grdUserSecurity.Rows(34).Cells(miConst_GridColIdx_AccessPermId).Value)) > iSecurityId Then
+        grdUserSecurity.Rows(34).Cells(miConst_GridColIdx_AccessPerm).Value = iSecurityId.ToString
+        grdUserSecurity.Rows(34).Cells(miConst_GridColIdx_AccessPermId).Value = iSecurityId
       End If
 
     Catch ex As Exception
