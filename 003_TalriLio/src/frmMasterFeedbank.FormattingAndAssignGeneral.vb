@@ -72,41 +72,41 @@ Partial Public Class frmMasterFeedbank
     Private Sub GenerateListForWhichDoNotApplyFormatting()
         Try
 
-            muArrayList = New ArrayList
-            muArrayList.Add(msSelect)
-            muArrayList.Add(msFeedName)
-            muArrayList.Add(msSourceID)
-            muArrayList.Add(msMill_ID)
+            maUnformattedColumns = New ArrayList
+            maUnformattedColumns.Add(msSelect)
+            maUnformattedColumns.Add(msFeedName)
+            maUnformattedColumns.Add(msSourceID)
+            maUnformattedColumns.Add(msMill_ID)
 
-            muArrayList.Add(msFeedIndex)
-            muArrayList.Add(msFeedIWP)
-            muArrayList.Add(msFeedName)
-            muArrayList.Add(msFeedPWD)
-            muArrayList.Add(msFeedType)
-            muArrayList.Add(msFeedUnlockable)
-            muArrayList.Add(msFeedPurchase)
+            maUnformattedColumns.Add(msFeedIndex)
+            maUnformattedColumns.Add(msFeedIWP)
+            maUnformattedColumns.Add(msFeedName)
+            maUnformattedColumns.Add(msFeedPWD)
+            maUnformattedColumns.Add(msFeedType)
+            maUnformattedColumns.Add(msFeedUnlockable)
+            maUnformattedColumns.Add(msFeedPurchase)
 
 
-            muArrayList.Add(msChangedRow)
-            muArrayList.Add(msFeedNote)
-            muArrayList.Add(msFeedNoteDesc)
-            muArrayList.Add(msFeedLab)
-            muArrayList.Add(msFeedLabSampleID)
-            muArrayList.Add(msSampleSubmissionDate)
+            maUnformattedColumns.Add(msChangedRow)
+            maUnformattedColumns.Add(msFeedNote)
+            maUnformattedColumns.Add(msFeedNoteDesc)
+            maUnformattedColumns.Add(msFeedLab)
+            maUnformattedColumns.Add(msFeedLabSampleID)
+            maUnformattedColumns.Add(msSampleSubmissionDate)
 
-            muArrayList.Add(msSampleSubmissionDates)
-            muArrayList.Add(msTAG_ID)
-            muArrayList.Add(msALT_ID_1)
-            muArrayList.Add(msALT_ID_2)
-            muArrayList.Add(msALT_ID_3)
-            muArrayList.Add(msALT_ID_4)
-            muArrayList.Add(msDisplayNutrientSpecs)
+            maUnformattedColumns.Add(msSampleSubmissionDates)
+            maUnformattedColumns.Add(msTAG_ID)
+            maUnformattedColumns.Add(msALT_ID_1)
+            maUnformattedColumns.Add(msALT_ID_2)
+            maUnformattedColumns.Add(msALT_ID_3)
+            maUnformattedColumns.Add(msALT_ID_4)
+            maUnformattedColumns.Add(msDisplayNutrientSpecs)
 
             ' Sorting is required because IsApplyFormatForColumn uses BinarySearch, which gives
             ' meaningless results on an unsorted list. Sort and BinarySearch both use the default
             ' comparer, so their orders agree. The duplicate feed name entry does not change a
             ' membership test.
-            muArrayList.Sort()
+            maUnformattedColumns.Sort()
 
         Catch ex As Exception
 
@@ -116,7 +116,7 @@ Partial Public Class frmMasterFeedbank
     End Sub
 
     ''' <summary>
-    ''' Returns True for columns that should be formatted. Names found in muArrayList return False,
+    ''' Returns True for columns that should be formatted. Names found in maUnformattedColumns return False,
     ''' and any error, such as a bad index or an unbuilt list, also returns False so the column is
     ''' left unformatted.
     ''' </summary>
@@ -126,7 +126,7 @@ Partial Public Class frmMasterFeedbank
         Try
 
             sColName = Me.grdMasterFeeds.Columns(iColIndex).Name
-            If muArrayList.BinarySearch(sColName) >= 0 Then
+            If maUnformattedColumns.BinarySearch(sColName) >= 0 Then
                 bReturnFlag = False
             End If
 

@@ -72,7 +72,7 @@ Partial Public Class frmMasterFeedbank
     ''' Grid column names that IsApplyFormatForColumn leaves without numeric formatting; filled by
     ''' GenerateListForWhichDoNotApplyFormatting.
     ''' </summary>
-    Private muArrayList As ArrayList
+    Private maUnformattedColumns As ArrayList
     Private Const msFeedPWD As String = "PWD"
 
 #End Region
