@@ -375,41 +375,41 @@ Public Class frmFeeedList
 
                 ' These labels map back to the internal type names. The pairs must stay in step
                 ' with FillFeedTypes, or a type shown in the list will not match here.
-                If cboFeedTypes.Text.ToString.Equals(GetLangString(813)) Then
+                If cboFeedTypes.Text.Equals(GetLangString(813)) Then
                     oRow(0) = "COMPOSITE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(870)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(870)) Then
                     oRow(0) = "ADDITIVE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(871)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(871)) Then
                     oRow(0) = "AMINO ACID"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(872)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(872)) Then
                     oRow(0) = "ANIMAL PROTEIN"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(885)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(885)) Then
                     oRow(0) = "CALF LIQUID FEED"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(873)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(873)) Then
                     oRow(0) = "COMMERCIAL FAT"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(874)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(874)) Then
                     oRow(0) = "COMMERCIAL MIN/VIT"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(875)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(875)) Then
                     oRow(0) = "COMMERCIAL PROTEIN"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(876)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(876)) Then
                     oRow(0) = "ENERGY"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(104)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(104)) Then
                     oRow(0) = "FAT"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(877)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(877)) Then
                     oRow(0) = "GRAIN TYPE FORAGE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(878)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(878)) Then
                     oRow(0) = "HAY CROP FORAGE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(879)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(879)) Then
                     oRow(0) = "MIN/VIT"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(880)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(880)) Then
                     oRow(0) = "PLANT PROTEIN"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(881)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(881)) Then
                     oRow(0) = "TROPICAL ENERGY"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(882)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(882)) Then
                     oRow(0) = "TROPICAL GRAIN FORAGE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(883)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(883)) Then
                     oRow(0) = "TROPICAL HAY CROP FORAGE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(GetLangString(884)) Then
+                ElseIf cboFeedTypes.Text.Equals(GetLangString(884)) Then
                     oRow(0) = "TROPICAL PROTEIN"
                 End If
 
