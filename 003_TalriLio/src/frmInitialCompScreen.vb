@@ -12,7 +12,7 @@ Public Class frmInitialCompScreen
     End Sub
 #End Region
 
-    Private Sub frmMillSettings_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmInitialCompScreen_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call InitializeCommonObjects()
         Try
             Call LoadLanguageSettings()

@@ -72,7 +72,7 @@ Public Class frmSampleSubmissionDate
 
     End Function
 
-    Private Sub frmFeedNotes_FormClosing(ByVal sender As System.Object, _
+    Private Sub frmSampleSubmissionDate_FormClosing(ByVal sender As System.Object, _
         ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             'perform central destroy
@@ -84,7 +84,7 @@ Public Class frmSampleSubmissionDate
 
     End Sub
 
-    Private Sub frmFeedNotes_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSampleSubmissionDate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         InitializeCommonObjects()
         ' 060813: to set Submission Date and also to update ChangeMade flag as True
         Try
