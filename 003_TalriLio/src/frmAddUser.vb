@@ -135,7 +135,7 @@ Public Class frmAddUser
     ''' Blocks the typed apostrophe, double quote, minus and comma. Pasted text skips this handler,
     ''' so TextChanged checks separately for apostrophes and dashes.
     ''' </summary>
-    Private Sub txtInputValue_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtUserName.KeyDown
+    Private Sub txtUserName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtUserName.KeyDown
         If e.Shift Then
             If e.KeyCode = Keys.OemQuotes Then e.SuppressKeyPress = True : Exit Sub
         Else

@@ -243,7 +243,7 @@ Public Class frmEmailFeedbank
         End Try
     End Sub
     '-------------------------------------------------------------------------------------------- 
-    Private Sub mocSendMail_DisplayMessage(ByVal sMessage As String) Handles mocSendMail.DisplayProgress
+    Private Sub mocSendMail_DisplayProgress(ByVal sMessage As String) Handles mocSendMail.DisplayProgress
         Try
             lblStatusDisplay.Text = sMessage
             oStatusStrip.Refresh()

@@ -104,7 +104,7 @@ Public Class frmFeedNotes
         End Try
     End Sub
 
-    Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtNotes.TextChanged
+    Private Sub txtNotes_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtNotes.TextChanged
         Try
             btnAccept.Enabled = True
             mbChangeDone = True

@@ -917,7 +917,7 @@ Public Class frmImportComposites
     ''' <summary>
     ''' Only the unit selector is toggled. The checkbox value itself is read at import time.
     ''' </summary>
-    Private Sub chkImportPrices_CheckedChanged1(sender As System.Object, e As System.EventArgs) Handles chkImportPrices.CheckedChanged
+    Private Sub chkImportPrices_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkImportPrices.CheckedChanged
         If Me.chkImportPrices.Checked Then
             Me.cboPriceUnit.Enabled = True
         Else
