@@ -464,31 +464,31 @@ Public Class frmFeedPasswords
     ''' first and index 1 stays valid. Returns Nothing when nothing is selected or an exception is
     ''' handled.
     ''' </summary>
-    Private Function CreateDeleteMillDataTable() As DataTable
-        Dim oDT_DeleteMill As DataTable = Nothing
+    Private Function CreateDeletePasswordDataTable() As DataTable
+        Dim oDT_DeletePassword As DataTable = Nothing
         Dim oDRow As DataRow
         Dim DT_Final As DataTable = Nothing
         Dim iIndexRow As Integer = Nothing
         Try
-            oDT_DeleteMill = New DataTable
-            oDT_DeleteMill.Columns.Add("PasswordLabel")
-            oDT_DeleteMill.Columns.Add("Password")
-            oDT_DeleteMill.Columns.Add("RowIndex", System.Type.GetType("System.Int32"))
+            oDT_DeletePassword = New DataTable
+            oDT_DeletePassword.Columns.Add("PasswordLabel")
+            oDT_DeletePassword.Columns.Add("Password")
+            oDT_DeletePassword.Columns.Add("RowIndex", System.Type.GetType("System.Int32"))
             If grdFeedPassword.SelectedRows.Count > 0 Then
                 For iIndexRow = grdFeedPassword.SelectedRows.Count - 1 To 0 Step -1
-                    oDRow = oDT_DeleteMill.NewRow()
+                    oDRow = oDT_DeletePassword.NewRow()
                     oDRow("PasswordLabel") = grdFeedPassword.SelectedRows(iIndexRow).Cells(miConst_grdColPwdLabel).Value
                     oDRow("Password") = grdFeedPassword.SelectedRows(iIndexRow).Cells(miConst_grdColPassword).Value
                     oDRow("RowIndex") = grdFeedPassword.SelectedRows(iIndexRow).Index
-                    oDT_DeleteMill.Rows.Add(oDRow)
+                    oDT_DeletePassword.Rows.Add(oDRow)
                 Next
-                oDT_DeleteMill.DefaultView.Sort = "RowIndex DESC"
-                DT_Final = oDT_DeleteMill.DefaultView.ToTable
+                oDT_DeletePassword.DefaultView.Sort = "RowIndex DESC"
+                DT_Final = oDT_DeletePassword.DefaultView.ToTable
             End If
         Catch ex As Exception
             moexception.HandleException(ex)
         Finally
-            CreateDeleteMillDataTable = DT_Final
+            CreateDeletePasswordDataTable = DT_Final
         End Try
     End Function
 
@@ -520,20 +520,20 @@ Public Class frmFeedPasswords
     Private Sub DeleteSelectedPasswords()
         Dim pResult As DialogResult
         Dim iIndexRow As Integer
-        Dim Dt_FinalMills As DataTable
+        Dim Dt_FinalPasswords As DataTable
         Try
             If grdFeedPassword.SelectedRows.Count > 0 Then
                 ' MsgBox returns MsgBoxResult, compared here with DialogResult.Yes; both use the
                 ' value 6. Only Yes deletes; No and Cancel only clear the selection.
                 pResult = (MsgBox(mGlobal.GetLangString(377), MsgBoxStyle.YesNoCancel, mGlobal.gsMessageBox_Title))
                 If pResult = DialogResult.Yes Then
-                    Dt_FinalMills = CreateDeleteMillDataTable()
-                    If Not Dt_FinalMills Is Nothing Then
-                        If Dt_FinalMills.Rows.Count > 0 Then
-                            For iIndexRow = 0 To Dt_FinalMills.Rows.Count - 1
+                    Dt_FinalPasswords = CreateDeletePasswordDataTable()
+                    If Not Dt_FinalPasswords Is Nothing Then
+                        If Dt_FinalPasswords.Rows.Count > 0 Then
+                            For iIndexRow = 0 To Dt_FinalPasswords.Rows.Count - 1
                                 ' Each failure shows its own message and the loop carries on with
                                 ' the remaining rows.
-                                If DeletePassword(grdFeedPassword.Rows(Dt_FinalMills.Rows(iIndexRow).Item("RowIndex"))) = True Then
+                                If DeletePassword(grdFeedPassword.Rows(Dt_FinalPasswords.Rows(iIndexRow).Item("RowIndex"))) = True Then
                                 Else
                                     MsgBox(msErrorMsg, MsgBoxStyle.Critical, mGlobal.gsMessageBox_Title)
                                 End If
