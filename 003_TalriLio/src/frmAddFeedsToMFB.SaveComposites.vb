@@ -65,21 +65,21 @@ Partial Public Class frmAddFeedsToMFB
                                     bSaveComposite = True
                                 Else
                                     If oFindRows(0).Item("IsCompSaved") = "N" Then
-                                        bSaveComposite = True   'GenFe #4166
+                                        bSaveComposite = True
                                     Else
-                                        bSaveComposite = False  'GenFe #4166
+                                        bSaveComposite = False
                                     End If
                                 End If
                             End If
                         End If
                     Else
-                        bSaveComposite = True   'GenFe #4160
+                        bSaveComposite = True
                     End If
 
                     If bSaveComposite Then
                         oComposites = New LanriVex.cComposite_Master
                         AddHandler oComposites.ShowMessage, AddressOf DisplayStatus
-                        oComposites.SaveFeedsToMasterFeedbank = False 'FB-22
+                        oComposites.SaveFeedsToMasterFeedbank = False
                         oComposites.JALNENEXLibraryPath = Me.lblSelectFeeLibrary.Text
                         oComposites.CompositeDataToGetComposites = oCompositeDataToGet
                         oComposites.IncludeCompositeWithinComposites = True
@@ -89,7 +89,6 @@ Partial Public Class frmAddFeedsToMFB
                         'import all composites that are not in MFB in MFB.
                         If bIsCompExits Then
                             For Each drCompositeToGetAddToFBM As DataRow In oCompositeDataToGet.Rows
-                                'GenFe #5524
                                 'check If duplicate Composite found in Composite library,
                                 'don't import the composites in MFB and mark database row to skip the composite while saving it into MFb.
                                 If drCompositeToGetAddToFBM.Item("WrongComposite") = "T" Or drCompositeToGetAddToFBM.Item("WrongComposite") = "X" Then
@@ -139,7 +138,7 @@ Partial Public Class frmAddFeedsToMFB
                         oNewComposite = New LanriVex.cComposite_Master
                         AddHandler oNewComposite.ShowMessage, AddressOf DisplayStatus
                         oNewComposite.CompositeDataToGetComposites = oCompositeToImportFBM
-                        oNewComposite.GetComposites(False)   'Genfe #4160
+                        oNewComposite.GetComposites(False)
                         With oComposites
                             ' Set once before the loop with nComp still 0, so it shows the first
                             ' library composite's name.
@@ -155,8 +154,7 @@ Partial Public Class frmAddFeedsToMFB
                                 & " AND IsCompSaved = 'N'"
                                 oFindRows = moDT_CompositeToExport.Select(sFilterExpression)
 
-                                'gsaes #123543
-                                'Issue: Repeated composite from imported listview were giving duplicate entry to masterdatabase.
+                                'Repeated composite from imported listview were giving duplicate entry to masterdatabase.
                                 'Error caused as the code was counting the repeated composites against same row index of imported listview.
 
                                 If oFindRows.Length > 0 Then
@@ -205,7 +203,7 @@ Partial Public Class frmAddFeedsToMFB
                                 If bIsDupComp = True Then
                                     'change to deal with the possibility of the same function being called multiple times and calling for the addition of the same duplicate composite
                                     bIsDuplicateExitComp = False
-                                    For nComp = 0 To .NoOfCompositesInMasterFeedbank - 1  'GenFe #5524
+                                    For nComp = 0 To .NoOfCompositesInMasterFeedbank - 1
                                         If .CompositeName(nComp) = drCompositeToGetAddToFBM.Item("Name") And .CompositeSourceID(nComp) = drCompositeToGetAddToFBM.Item(msCol_SourceID) Then
                                             nDupCompIdx = nComp
                                             bIsDuplicateExitComp = True
@@ -225,7 +223,7 @@ Partial Public Class frmAddFeedsToMFB
                                         ' flag in opposite senses (cFeed_Master reads the Unlockable
                                         ' column into it as it is, cComposite_UserFeedbank writes its
                                         ' inverse), and cFeed_UserFeedbank inverts the copy the other way.
-                                        oNewComposite.IsCompositeLocked(nCompIdxToSave) = Not .IsCompositeLocked(nComp) 'GenFe #5513
+                                        oNewComposite.IsCompositeLocked(nCompIdxToSave) = Not .IsCompositeLocked(nComp)
                                         oNewComposite.IsWorkingPriceSet(nCompIdxToSave) = .IsWorkingPriceSet(nComp)
 
                                         oNewComposite.CompositeNotes(nCompIdxToSave) = .CompositeNotes(nComp)
@@ -292,7 +290,6 @@ Partial Public Class frmAddFeedsToMFB
                                         End If
 
                                         For nFeedIdx = 0 To .NoOfFeedsInComposites(nComp) - 1
-                                            'Gsfe #5532
                                             'convert Amt_name and create date of mix-in-mix feed from library if mix-in-mix feed exists in mfb.
                                             nComID = oNewComposite.CompositeMillID(nCompIdxToSave)
 
@@ -320,7 +317,6 @@ Partial Public Class frmAddFeedsToMFB
                                             ' composite and nFeedIdx the one in the library
                                             ' composite.
                                             oNewComposite.AddFeedInComposite(nCompIdxToSave, nFeedIndex, .FeedDetails(nComp).FeedName(nFeedIdx), nComID, .FeedDetails(nComp).FeedSourceID(nFeedIdx))
-                                            'Genfe #5532
 
                                             oNewComposite.FeedPercentageValue_DM(nCompIdxToSave, nFeedIndex) = .FeedPercentageValue_DM(nComp, nFeedIdx)
                                             oNewComposite.FeedDetails(nCompIdxToSave).IsFeedAsComposite(nFeedIndex) = .FeedDetails(nComp).IsFeedAsComposite(nFeedIdx)
@@ -337,17 +333,16 @@ Partial Public Class frmAddFeedsToMFB
                                                 ' Density, display formula and the IWP flag need
                                                 ' version 16 and sit inside the version 13 check, so
                                                 ' they are never written below 13.
-                                                If mnFeedbankVersion >= 16 Then    'Gsfe #378
+                                                If mnFeedbankVersion >= 16 Then
                                                     oNewComposite.FeedDetails(nCompIdxToSave).Density(nFeedIndex) = .FeedDetails(nComp).Density(nFeedIdx)
                                                     oNewComposite.FeedDetails(nCompIdxToSave).Display_Formula(nFeedIndex) = .FeedDetails(nComp).Display_Formula(nFeedIdx)
                                                     oNewComposite.FeedDetails(nCompIdxToSave).IWPCompositeFeed(nFeedIndex) = .FeedDetails(nComp).IWPCompositeFeed(nFeedIdx)
                                                 End If
                                             End If
-                                            'copy JALNENEX Values if mix-in-Mix feed exists. GenFe #540
+                                            'copy JALNENEX Values if mix-in-Mix feed exists.
                                             oNewComposite.FeedDetails(nCompIdxToSave).AMTSID(nFeedIndex) = sAMTSID
                                             oNewComposite.FeedDetails(nCompIdxToSave).JALNENEX_Name(nFeedIndex) = sJALNENEXName
                                             oNewComposite.FeedDetails(nCompIdxToSave).JALNENEX_CreateDate(nFeedIndex) = dJALNENEXCreatedDate
-                                            'start GenFe #5529
 
                                             If .FeedDetails(nComp).IsFeedAsComposite(nFeedIdx) Then
                                                 'save the Composite feed if Mix-in-mix formula found.
@@ -438,11 +433,9 @@ Partial Public Class frmAddFeedsToMFB
 
                                             End If
 
-                                            'end GenFe #5529
                                         Next
-                                        'Genfe #5085
                                         bDupCompExits = SaveFeedsInComposite(oComposites.FeedsInCompositeFromLibrary, nCompIdxToSave, oNewComposite)
-                                        oNewComposite.TotalCompositeAmount_FED = cProgramSettings.DefaultBatchWeight 'Genfe #5146 'per composite is done on screen and is saved without saving the right pane
+                                        oNewComposite.TotalCompositeAmount_FED = cProgramSettings.DefaultBatchWeight 'per composite is done on screen and is saved without saving the right pane
                                         oNewComposite.ImportMixInMix = mbMixInMix
                                         oNewComposite.SourceOFComposite = LanriVex.mGlobal.SourceForFeed.FromFeedLibrary
                                         oNewComposite.JALNENEXLibraryPath = Me.lblSelectFeeLibrary.Text
