@@ -84,7 +84,6 @@ Partial Public Module mGlobal
     Public gsDatabaseType As String
     Public guUserSelectedDatabase As DataSourceType
 
-    'As per Task 1032
     <STAThread()>
     Public Sub main()
         Dim bStartup As Boolean = True
@@ -97,7 +96,6 @@ Partial Public Module mGlobal
         'perform check automatically
         CheckAppConfigFile()
 
-        'ZSD# 1845
         If Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).Length > 1 Then
             sMsg = "JALNENEX Feedbank Manager is already running and probably minimized." & vbCrLf & "Please check taskbar."
             ' With bStartup False every later block is skipped and control falls through to the
@@ -227,7 +225,6 @@ Partial Public Module mGlobal
             ' repeated on each pass.
             Call PriroZo.cColorSetting.GetColorSettings()
             Call GetTotalBatchWeight()
-            'ZSD Bug ID 464
             'Code has been written to check the Nutrient.Dat file is deleted or Modified
             CheckNutrientMaxValueDatFile()
             ' Each pass repeats database validation, every upgrade step, and then company setup or
@@ -259,12 +256,10 @@ Partial Public Module mGlobal
                                                                                     If UpdateDHAAndEPAValuesToPerTFA0(sMsg) = True Then
 
                                                                                         If UpdateMasterFeedbank_IDFAs_Values(sMsg) = True Then
-                                                                                            ' bug 1762
                                                                                             If UpdateDefaultValuesToNewNutrient(sMsg) = True Then
-                                                                                                ' path function for bug no 1676
                                                                                                 If UpdateOtherLipidValues(sMsg) = True Then
                                                                                                     If UpdateStringColumnsAllowZeroLength(sMsg) = True Then
-                                                                                                        'Task #879 To Update Plant_Code With Parent_Mill_Code
+                                                                                                        'To Update Plant_Code With Parent_Mill_Code
                                                                                                         If UpdatePlantCodeWithMillID(sMsg) = True Then
                                                                                                             If UpdateStringColumnsDisAllowNullSQL(sMsg) = True Then
                                                                                                                 If UpdateDisplayFormulaInCompositeFeedsData(sMsg) = True Then
@@ -529,9 +524,7 @@ Partial Public Module mGlobal
     
 
 
-    'Changes as per Task 1194
     Private Sub BackupMaster(ByVal sMyDocumentsPath As String)
-        'end for task 1194
         Dim bStartup As Boolean
         ' Copies the database file named by LanriVex.cInit.Database.MDBPath into a Backup
         ' folder under the given path, with the current time in the file name. Errors are logged
@@ -547,10 +540,8 @@ Partial Public Module mGlobal
         Try
             ' Only Nothing is tested here; main always passes the path it built from My Documents.
             If sMyDocumentsPath IsNot Nothing Then
-                'Changes as per Task 1194
                 sBackupDirectory = sMyDocumentsPath & "\Backup"
                 _Directory_Info = New IO.DirectoryInfo(sBackupDirectory)
-                'end for task 1194
                 If _Directory_Info.Exists Then
                 Else
                     ' Create also builds any missing parent folders of the backup path.
