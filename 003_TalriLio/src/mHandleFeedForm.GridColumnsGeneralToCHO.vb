@@ -21,8 +21,7 @@ Partial Module mHandleFeedForm
         Try
             dgvFeeds = oGridView
 
-            'ssue #1876. Turning this on cause a problem in the view grid.
-            'Issue #1838
+            'Turning this on cause a problem in the view grid.
             dgvFeeds.AllowUserToResizeColumns = True
             ' Rebuilt on every call so the stored group ranges match the column layout being built
             ' now rather than an earlier one.
@@ -124,7 +123,6 @@ Partial Module mHandleFeedForm
             dgvFeeds.Columns.Add(oTextBoxColumn)
             oTextBoxColumn = Nothing
 
-            'JALNENEX-869 
             oTextBoxColumn = New DataGridViewTextBoxColumn
             oTextBoxColumn.Name = msPriceLastUpdateDate
             oTextBoxColumn.ReadOnly = True
@@ -165,7 +163,6 @@ Partial Module mHandleFeedForm
             dgvFeeds.Columns.Add(oCheckBoxColumn)
             oCheckBoxColumn = Nothing
 
-            'JALNENEX-1453 ssue adding my.
             oTextBoxColumn = New DataGridViewTextBoxColumn
             ' This and the next column are text columns, not checkboxes, so whatever text is
             ' stored is shown centred.
@@ -179,7 +176,6 @@ Partial Module mHandleFeedForm
             dgvFeeds.Columns.Add(oTextBoxColumn)
             oTextBoxColumn = Nothing
 
-            'JALNENEX-1453 ssue adding my.
             oTextBoxColumn = New DataGridViewTextBoxColumn
             oTextBoxColumn.Name = msDisplayNutrientSpecs
             oTextBoxColumn.HeaderText = GetLangString(806)
@@ -190,7 +186,6 @@ Partial Module mHandleFeedForm
             oTextBoxColumn.Tag = GetLangString(100)
             dgvFeeds.Columns.Add(oTextBoxColumn)
             oTextBoxColumn = Nothing
-            'End JALNENEX-1453 code.
 
             'Lab
             oTextBoxColumn = New DataGridViewTextBoxColumn
@@ -305,7 +300,6 @@ Partial Module mHandleFeedForm
 
             'Feed Password 
             If mbForUserFeedbankScrren Then
-                'issue 991
                 oTextBoxColumn = New DataGridViewTextBoxColumn
                 oTextBoxColumn.Name = msFeedPWD
                 oTextBoxColumn.ReadOnly = bColumnReadOnly
@@ -373,12 +367,10 @@ Partial Module mHandleFeedForm
             End If
 
             If bRet Then
-                'as part of JALNENEX-201
                 bRet = AddColumnsForOptimizeGroup(bColumnReadOnly)
             End If
 
             If bRet Then
-                'as part of JALNENEX-201
                 bRet = AddColumnsForMycotoxinGroup(bColumnReadOnly)
             End If
 
@@ -615,7 +607,7 @@ Partial Module mHandleFeedForm
                         '735
                         'The peNDF is a variable dependant on language will pick up the text for this componnet from language variables.
                         'For English it will peNDF for French it will be peNDFb. 
-                        'This is only for peNDf in the CHO group. The change was required for ticket 735.
+                        'This is only for peNDf in the CHO group.
                         'And it does not care about the database column name or the source name of the Nutrient Components.
                         'just what the component name is in the NutrientComponents table in the database.
                         'Also note that the NonPhysicalEffecptiveNDF (NDFS_PE) componnet is in the CHO group in the table but does not get used
