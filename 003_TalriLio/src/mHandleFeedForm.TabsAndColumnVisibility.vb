@@ -15,8 +15,8 @@ Partial Module mHandleFeedForm
     ''' <returns>True/False</returns>
     '''Test Scenario:
     '''1.Verify it adds tab with all columns.
-    ''' Modified on Oct 05, 2013 for v4.1.2.32 for task#201310041 to add new Tabpage as "Mycotoxin"
-    ''' Modified on Nov 06 2013 for task#201311061 to move the position of Additive tabpage.
+    ''' Modified on Oct 05, 2013 for v4.1.2.32 to add new Tabpage as "Mycotoxin"
+    ''' Modified on Nov 06 2013 to move the position of Additive tabpage.
     Friend Function AddTabsToFeedTabs(ByRef oFeedTab As TabControl) As Boolean
         ' The tbPage fields set here are later matched by reference in HandleTabPageChanged. Tabs
         ' appear in the order they are added.
@@ -135,7 +135,7 @@ Partial Module mHandleFeedForm
                         ShowColumnsAsPerGroup(miBioAvails_TabIndex)
                     ElseIf tabFeeds.SelectedTab Is tbPage_Optimize Then
                         ShowColumnsAsPerGroup(miOprtimzes_TabIndex)
-                        'Added in V4.1.2.32 for task#201310041
+                        'Added in V4.1.2.32
                     ElseIf tabFeeds.SelectedTab Is tbPage_Mycotoxin Then
                         ShowColumnsAsPerGroup(miMycotoxin_TabIndex)
                     End If
