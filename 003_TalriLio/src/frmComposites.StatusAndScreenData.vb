@@ -335,7 +335,7 @@ Partial Public Class frmComposites
                         If chkIsLocked.Checked = True Then
                             .CompositePasswordLable(miCompIndex) = GetFeedPassword()
                         Else
-                            ' JALNENEX-222  Istead of blank use space for flag of change password
+                            ' Istead of blank use space for flag of change password
                             .CompositePasswordLable(miCompIndex) = " "
                         End If
                         .CompositeProductType(miCompIndex) = cboProductTypes.Text
