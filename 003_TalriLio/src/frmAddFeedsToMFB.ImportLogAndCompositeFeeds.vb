@@ -215,7 +215,7 @@ Partial Public Class frmAddFeedsToMFB
         Dim bAddFeed As Boolean = False
         Dim bUpdateFeed As Boolean = False
         Dim oMill As cMill = Nothing
-        Dim dt() As DataRow = Nothing
+        Dim oMillRows() As DataRow = Nothing
         Dim dtMill As DataTable = Nothing
         Dim sFeedMillID As String = ""
         Dim bIsSkip As Boolean = False
@@ -257,9 +257,9 @@ Partial Public Class frmAddFeedsToMFB
                                 ' table. An unknown mill, or a mill table that failed to load,
                                 ' falls back to msDefaultMill. This means a feed is never saved
                                 ' under a mill missing from the table.
-                                dt = dtMill.Select("Mill_ID=" & moGlobalGen.QuotedString(oCompositeToAdd.CompositeMillID(iCompIndex), False))
+                                oMillRows = dtMill.Select("Mill_ID=" & moGlobalGen.QuotedString(oCompositeToAdd.CompositeMillID(iCompIndex), False))
 
-                                If dt.Length > 0 Then
+                                If oMillRows.Length > 0 Then
                                     sFeedMillID = oCompositeToAdd.CompositeMillID(iCompIndex)
                                 Else
                                     sFeedMillID = msDefaultMill
