@@ -27,22 +27,22 @@ Partial Public Class frmComposites
     Private Function IsAnotherRowSelected() As Boolean
 
         Dim i As Integer = 0
-        Dim s As Boolean = False
+        Dim bRowSelected As Boolean = False
         Try
             For i = 0 To grdMasterFeedbank.RowCount - 1
                 ' EditedFormattedValue includes an edit not yet committed, so a box the user has
                 ' just clicked counts as ticked even before the cell leaves edit mode.
                 If grdMasterFeedbank.Rows(i).Cells(msGridCol_Select).EditedFormattedValue = True Then
-                    s = True
+                    bRowSelected = True
                     Exit For
                 End If
             Next
         Catch ex As Exception
-            s = False
+            bRowSelected = False
             moException.HandleException(ex)
         Finally
             ' The result is set in Finally, so an exception during the scan returns False.
-            IsAnotherRowSelected = s
+            IsAnotherRowSelected = bRowSelected
         End Try
     End Function
 
