@@ -31,7 +31,7 @@ Partial Public Module mGlobal
         Dim sDatabasePath As String = ""
         Dim bOpened As Boolean = False
         Dim rstGenericTable As DataTable = Nothing
-        Dim empcol() As DataRow = Nothing
+        Dim oKeyRows() As DataRow = Nothing
         Dim newrow As DataRow
         Dim sSELECTString As String = ""
         Try
@@ -42,19 +42,19 @@ Partial Public Module mGlobal
                     rstGenericTable = oDatabase.GetDataTableUsingDataReader("Select * FROM DBInfo", "DBInfo")
                     If Not rstGenericTable Is Nothing Then
                         sSELECTString = "DBKey=" & moGlobalGen.QuotedString("DB_Date", False)
-                        empcol = rstGenericTable.Select(sSELECTString)
-                        If Not empcol Is Nothing Then
-                            If empcol.Length > 0 Then
+                        oKeyRows = rstGenericTable.Select(sSELECTString)
+                        If Not oKeyRows Is Nothing Then
+                            If oKeyRows.Length > 0 Then
                                 ' This removal reaches the database only through the save below,
                                 ' which runs only when no DBDate row exists.
-                                empcol(0).Delete()
+                                oKeyRows(0).Delete()
                             End If
                         End If
 
                         sSELECTString = "DBKey=" & moGlobalGen.QuotedString("DBDate", False)
-                        empcol = rstGenericTable.Select(sSELECTString)
-                        If Not empcol Is Nothing Then
-                            If empcol.Length = 0 Then
+                        oKeyRows = rstGenericTable.Select(sSELECTString)
+                        If Not oKeyRows Is Nothing Then
+                            If oKeyRows.Length = 0 Then
                                 newrow = rstGenericTable.NewRow()
                                 ' Values are set by column position, so DBInfo must have the key
                                 ' column first and the value column second.
