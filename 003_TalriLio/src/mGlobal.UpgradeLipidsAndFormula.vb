@@ -483,11 +483,11 @@ Partial Public Module mGlobal
                         ' Success does not depend on how many columns accepted the property. Only
                         ' the DBInfo save below can still fail the step.
                         bRetValue = True
-                        Dim database1 As PriroZo.cDatabase = Nothing
-                        database1 = cInit.Database
+                        Dim oDatabase As PriroZo.cDatabase = Nothing
+                        oDatabase = cInit.Database
                         If bRetValue = True Then
                             sSqlStmt = "SELECT * FROM DBInfo"
-                            dtInfo = database1.GetDataTableUsingDataReader(sSqlStmt, "DBInfo")
+                            dtInfo = oDatabase.GetDataTableUsingDataReader(sSqlStmt, "DBInfo")
                             If dtInfo IsNot Nothing Then
                                 If dtInfo.Rows.Count > 0 Then
                                     drw = dtInfo.Select("DBKey=" & moGlobalGen.QuotedString("DBDate", False))
@@ -505,17 +505,17 @@ Partial Public Module mGlobal
                                 dtInfo.Rows.Add(dr)
                                 dr = Nothing
                             End If
-                            database1.Save_To_Database(dtInfo.GetChanges, sSqlStmt)
-                            If database1.ErrorMsg = "" Then
+                            oDatabase.Save_To_Database(dtInfo.GetChanges, sSqlStmt)
+                            If oDatabase.ErrorMsg = "" Then
                                 bRetValue = True
                             Else
                                 bRetValue = False
-                                sErrorMsg = database1.ErrorMsg
+                                sErrorMsg = oDatabase.ErrorMsg
                             End If
                         End If
-                        database1.CloseConnection()
+                        oDatabase.CloseConnection()
                         Database.CloseConnection()
-                        database1 = Nothing
+                        oDatabase = Nothing
                     Else
                         bRetValue = True
                         Database.CloseConnection()
