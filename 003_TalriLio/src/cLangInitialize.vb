@@ -162,8 +162,7 @@ Public Class cLangInitialize
                 .ProgramID = "AMTSAPP"
                 .LanguageID = msLangId
                 If Not moLangDefFormIcon Is Nothing Then
-                    ClsLangMaint.FormIcon() = CType(moLangDefFormIcon,
-                                               System.Windows.Forms.Form)
+                    ClsLangMaint.FormIcon() = moLangDefFormIcon
                 End If
                 ClsLangMaint.HideAddLangButton = mbHideAddLangButton
                 .LanguageSetup()
@@ -205,8 +204,7 @@ Public Class cLangInitialize
                 .ProgramID = "AMTSAPP"
                 .LanguageID = msLangId
                 If Not moLangDefFormIcon Is Nothing Then
-                    ClsLangMaint.FormIcon() = CType(moLangDefFormIcon,
-                                                System.Windows.Forms.Form)
+                    ClsLangMaint.FormIcon() = moLangDefFormIcon
                 End If
                 .LanguageSelection()
                 ' Only the language id is compared here, so a font change alone leaves
