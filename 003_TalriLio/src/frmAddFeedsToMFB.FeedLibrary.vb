@@ -123,7 +123,7 @@ Partial Public Class frmAddFeedsToMFB
                             ' value of 2, rows 0, 1 and 2 are added, three feeds in all. A value
                             ' of 0 still adds one feed.
                             For nLoop = 0 To .NoOfFeedsInMasterFeedBank
-                                Call AssignFeedToGrd(CInt(nLoop))
+                                Call AssignFeedToGrd(nLoop)
                             Next
                         Else
                             grdFeedLibrary.Rows.Clear()
