@@ -89,7 +89,7 @@ Partial Public Class frmComposites
             mbDataloading = True
 
             ' Permission 26 at 1 hides the analysis report.
-            If gsPermissions(26) = 1 Then
+            If gsPermissions(JALNENEXUserSecurity.Menu_CompositeAnalysisReport) = DBSecurity.USER_NONE Then
                 mnuCompositeAnalysisRpt.Visible = False
             Else
                 mnuCompositeAnalysisRpt.Visible = True
@@ -97,13 +97,13 @@ Partial Public Class frmComposites
 
 
             ' Delete is shown only when permission 24 is 4; at 2, New and Import are hidden.
-            If gsPermissions(24) = 4 Then
+            If gsPermissions(JALNENEXUserSecurity.Menu_Composites) = 4 Then
                 mnuDelete.Visible = True
             Else
                 mnuDelete.Visible = False
 
             End If
-            If gsPermissions(24) = 2 Then
+            If gsPermissions(JALNENEXUserSecurity.Menu_Composites) = 2 Then
                 mnuNewComposite.Visible = False
                 mnuImport.Visible = False
             Else
@@ -169,7 +169,7 @@ Partial Public Class frmComposites
     Private Sub EnableDisableControls(ByVal bFlag As Boolean)
         Try
 
-            If gsPermissions(24) = 2 Then
+            If gsPermissions(JALNENEXUserSecurity.Menu_Composites) = 2 Then
                 bFlag = False
                 tabFeed.SelectedTab = tabFeed.TabPages(1)
             End If
