@@ -223,7 +223,7 @@ Partial Public Class frmUserFeedbank
                             AddHandler grdMasterFeeds.CellContentClick, AddressOf mHandleFeedForm.HandleGridCellContenctClick
                             ' When permission entry 22 holds 2, the select column and
                             ' selection panel are hidden, so no master feed can be picked.
-                            If gsPermissions(22) = 2 Then
+                            If gsPermissions(JALNENEXUserSecurity.Menu_UpdateJALNENEXUserFeedbank) = 2 Then
                                 grdMasterFeeds.Columns(msSelect).Visible = False
                                 pnlFeedSelection.Visible = False
                             End If
@@ -684,7 +684,7 @@ Partial Public Class frmUserFeedbank
     ''' </summary>
     Private Sub SetFeedbankSecurity()
         Try
-            If gsPermissions(22) = 2 Then
+            If gsPermissions(JALNENEXUserSecurity.Menu_UpdateJALNENEXUserFeedbank) = 2 Then
                 btnDeleteFeedbank.Visible = False
                 btnSave.Visible = False
             End If

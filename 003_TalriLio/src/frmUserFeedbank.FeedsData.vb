@@ -217,7 +217,7 @@ Partial Public Class frmUserFeedbank
         Try
 
             ''Allow delete as there may be change of threshold - Pilot
-            If gsPermissions(22) = 4 Then
+            If gsPermissions(JALNENEXUserSecurity.Menu_UpdateJALNENEXUserFeedbank) = 4 Then
                 mbAllowToDelete = True
             Else
                 mbAllowToDelete = False
