@@ -337,7 +337,7 @@ Partial Public Class frmComposites
         End If
     End Sub
 
-    Private Sub Label1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblProductType.Click
+    Private Sub lblProductType_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblProductType.Click
 
     End Sub
 End Class

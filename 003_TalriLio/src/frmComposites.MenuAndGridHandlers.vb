@@ -45,11 +45,11 @@ Partial Public Class frmComposites
     End Sub
 
     ''' <summary>
-    ''' Handles the SelectedIndexChanged event of the TabControl1 control.
+    ''' Handles the SelectedIndexChanged event of the tabFeed control.
     ''' </summary>
     ''' <param name="sender">The source of the event.</param>
     ''' <param name="e">The <see cref="EventArgs"/> instance containing the event data.</param>
-    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tabFeed.SelectedIndexChanged
+    Private Sub tabFeed_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tabFeed.SelectedIndexChanged
 
 
         If grdFeedDetails.RowCount() > 2 Then Exit Sub
