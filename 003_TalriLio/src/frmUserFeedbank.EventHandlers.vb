@@ -185,7 +185,7 @@ Partial Public Class frmUserFeedbank
 
 #Region "Form Load"
 
-    Private Sub frmJALNENEXFeedbank_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmUserFeedbank_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' This is called outside the Try, so an exception here is not handled by this method's
         ' Catch.
         InitializeCommonObjects()
