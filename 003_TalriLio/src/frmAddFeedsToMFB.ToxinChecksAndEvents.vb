@@ -482,7 +482,7 @@ Partial Public Class frmAddFeedsToMFB
 
     End Sub
 
-    Private Sub btnAccept_Click(sender As Object, e As EventArgs) Handles btnImport.Click
+    Private Sub btnImport_Click(sender As Object, e As EventArgs) Handles btnImport.Click
 
         Dim oDT_ImportedComposites As DataTable = Nothing
         Dim oDT_CompositeErrors As DataTable = Nothing
