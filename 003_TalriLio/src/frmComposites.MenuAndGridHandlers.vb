@@ -74,11 +74,11 @@ Partial Public Class frmComposites
     End Sub
 
     ''' <summary>
-    ''' Handles the Click event of the mnuNewIngredeint control.
+    ''' Handles the Click event of the mnuNewComposite control.
     ''' </summary>
     ''' <param name="sender">The source of the event.</param>
     ''' <param name="e">The <see cref="EventArgs"/> instance containing the event data.</param>
-    Private Sub mnuNewIngredeint_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuNewComposite.Click
+    Private Sub mnuNewComposite_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuNewComposite.Click
         Dim strNewCode As String
 
         ' The form is reset before asking, so cancelling the dialog leaves it in its default
