@@ -39,7 +39,7 @@ Partial Public Class frmAddFeedsToMFB
             .HeaderText = GetLangString(259)
             ' Fill weights are relative among visible columns: 60 + 260 + 120 + 120 = 560, so
             ' FeedName gets 260/560, about 46% of the width. The hidden columns take no width.
-            .FillWeight = 60
+            .FillWeight = miWidth_SelectRemove
             lCol = grdSelectedFeeds.Columns.Add(column1)
 
             .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
@@ -65,7 +65,7 @@ Partial Public Class frmAddFeedsToMFB
          With TextCol
             .HeaderText = GetLangString(8)
             .Name = msCol_FeedName
-            .FillWeight = 260
+            .FillWeight = miWidth_Feedname
             ' Matches txtSearchFor.MaxLength below, so search text cannot be longer than a stored
             ' name.
             .MaxInputLength = 255
@@ -81,7 +81,7 @@ Partial Public Class frmAddFeedsToMFB
          With TextCol
             .HeaderText = GetLangString(9)
             .Name = msCol_SourceID
-            .FillWeight = 120
+            .FillWeight = miWidth_SourceID
             .MaxInputLength = 255
             .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
          End With
@@ -95,7 +95,7 @@ Partial Public Class frmAddFeedsToMFB
          With ComboCol
             .HeaderText = GetLangString(93)
             .Name = msCol_MillID
-            .FillWeight = 120
+            .FillWeight = miWidth_FeedTypeMillID
             ' The column takes the moMillsData reference at this point, so the mills must be
             ' loaded before this runs. Mill_ID is both shown and stored, so a cell value must be
             ' one of those IDs.
