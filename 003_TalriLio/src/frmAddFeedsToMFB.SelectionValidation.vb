@@ -493,13 +493,13 @@ Partial Public Class frmAddFeedsToMFB
 
                     Select Case sColName
                         Case msCol_FeedName
-                            grdToSetColWidth.Columns(iCol).Width = 260 + (260 * nWidthCorrection)
+                            grdToSetColWidth.Columns(iCol).Width = miWidth_Feedname + (miWidth_Feedname * nWidthCorrection)
                         Case msCol_FeedType, msCol_MillID
-                            grdToSetColWidth.Columns(iCol).Width = 120 + (120 * nWidthCorrection)
+                            grdToSetColWidth.Columns(iCol).Width = miWidth_FeedTypeMillID + (miWidth_FeedTypeMillID * nWidthCorrection)
                         Case msCol_SourceID
-                            grdToSetColWidth.Columns(iCol).Width = 120 + (120 * nWidthCorrection)
+                            grdToSetColWidth.Columns(iCol).Width = miWidth_SourceID + (miWidth_SourceID * nWidthCorrection)
                         Case msCol_Remove, msCol_Select
-                            grdToSetColWidth.Columns(iCol).Width = 60 + (60 * nWidthCorrection)
+                            grdToSetColWidth.Columns(iCol).Width = miWidth_SelectRemove + (miWidth_SelectRemove * nWidthCorrection)
                     End Select
                 Next
             End If
