@@ -205,7 +205,7 @@ Partial Module mHandleFeedForm
             oTextBoxColumn.Name = msFeedLabSampleID
             oTextBoxColumn.ReadOnly = bColumnReadOnly
             oTextBoxColumn.HeaderText = GetLangString(774)
-            oTextBoxColumn.MaxInputLength = 9
+            oTextBoxColumn.MaxInputLength = miLabSampleIDLength
             oTextBoxColumn.Tag = GetLangString(100)
             oTextBoxColumn.ValueType = Type.GetType("System.String")
             dgvFeeds.Columns.Add(oTextBoxColumn)
