@@ -18,7 +18,7 @@ Partial Public Class frmAddFeedsToMFB
         ' attempted and stays False when nothing is saved.
         Dim bIsCompExits As Boolean
         Dim oComposites As LanriVex.cComposite_Master = Nothing
-        Dim oNewComposite As LanriVex.cComposite_Master = Nothing  'Genfe 5091
+        Dim oNewComposite As LanriVex.cComposite_Master = Nothing
         Dim nComp As Integer = 0
         Dim nFeedIndex As Integer = 0
         Dim sFilterExpression As String
@@ -85,7 +85,6 @@ Partial Public Class frmAddFeedsToMFB
                         oComposites.IncludeCompositeWithinComposites = True
                         oComposites.GetCompositesFromFeedLibrary(bIsCompExits)
 
-                        'GenFe 5091
                         'import all composites that are not in MFB in MFB.
                         If bIsCompExits Then
                             For Each drCompositeToGetAddToFBM As DataRow In oCompositeDataToGet.Rows
