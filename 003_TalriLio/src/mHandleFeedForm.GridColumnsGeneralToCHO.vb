@@ -212,7 +212,7 @@ Partial Module mHandleFeedForm
             oTextBoxColumn = Nothing
 
 
-            '735 - need to add the two submission columns
+            'need to add the two submission columns
             If mbForUserFeedbankScrren = False Then
                 'Submission Dates
                 oButtonColumn = New DataGridViewButtonColumn
@@ -453,7 +453,7 @@ Partial Module mHandleFeedForm
             ' values and is still registered.
             oTabPagedetails.StartColIndex = dgvFeeds.ColumnCount
 
-            '736 - add note
+            'add note
             If mbForUserFeedbankScrren = False Then
                 oBColumn = New DataGridViewButtonColumn
                 oBColumn.Name = msFeedNote
@@ -604,7 +604,6 @@ Partial Module mHandleFeedForm
                     ' The test is on ComponentName, but the column gets the language string. Code
                     ' that later looks up this column has to use GetLangString(712), not "peNDF".
                     If CHO_ChemicalComponents(nColIndex).ComponentName = "peNDF" Then
-                        '735
                         'The peNDF is a variable dependant on language will pick up the text for this componnet from language variables.
                         'For English it will peNDF for French it will be peNDFb. 
                         'This is only for peNDf in the CHO group.
