@@ -313,13 +313,13 @@ Partial Public Class frmAddFeedsToMFB
     Private Sub SetFeedDataForMasterFeedbank(ByVal iMasterFeedIndex As Integer,
                                              ByVal iGrdRowIndex As Integer,
                                              ByVal oFeedFromLibrary As LanriVex.cFeed_Master)
-        Dim IOFeedCount As Integer = 0
+        Dim iLibraryFeedIndex As Integer = 0
         Dim iFeedIndex As Integer = 0
         Try
             With grdSelectedFeeds.Rows(iGrdRowIndex)
                 ' This loads the grid row's feed into slot 0 of the library object. Every read
                 ' below uses slot 0, not the grid's feed index.
-                oFeedFromLibrary.AddFeed(IOFeedCount,
+                oFeedFromLibrary.AddFeed(iLibraryFeedIndex,
                                          .Cells(msCol_FeedName).Tag,
                                          .Cells(msCol_SourceID).Tag,
                                          .Cells(msCol_MillID).Tag)
@@ -331,19 +331,19 @@ Partial Public Class frmAddFeedsToMFB
                 ' Master prices are kept in English units, so prices are converted in any other
                 ' unit setting. Both branches stamp today's date on the price.
                 If cProgramSettings.CurrentUnit = LanriVex.mGlobal.Units.English_Label Then
-                    moFeedFromMaster.FeedPrice(iMasterFeedIndex) = oFeedFromLibrary.FeedPrice(IOFeedCount)
+                    moFeedFromMaster.FeedPrice(iMasterFeedIndex) = oFeedFromLibrary.FeedPrice(iLibraryFeedIndex)
                     moFeedFromMaster.PriceLastEditedOn(iMasterFeedIndex) = Now.Date
                 Else
                     'Convert to english unit since master feed details are in english units
                     moFeedFromMaster.FeedPrice(iMasterFeedIndex) =
                                  oFeedFromLibrary.ConvertValueToEnglishUnit(
-                                                oFeedFromLibrary.FeedPrice(IOFeedCount),
+                                                oFeedFromLibrary.FeedPrice(iLibraryFeedIndex),
                                                 LanriVex.mGlobal.ConverionFor.ForPrice)
                     moFeedFromMaster.PriceLastEditedOn(iMasterFeedIndex) = Now.Date
                 End If
                 moFeedFromMaster.LastEditedOn(iMasterFeedIndex) = Now.Date
 
-                moFeedFromMaster.FeedType(iMasterFeedIndex) = oFeedFromLibrary.FeedType(IOFeedCount)
+                moFeedFromMaster.FeedType(iMasterFeedIndex) = oFeedFromLibrary.FeedType(iLibraryFeedIndex)
                 ' Settings are fetched only if not already loaded. ValidateSelectedGrids fetches
                 ' them before calling this.
                 If cFeedbankSettings.IsDefaultFeedbankSettingsFetched = False Then
@@ -357,28 +357,28 @@ Partial Public Class frmAddFeedsToMFB
                 Else
                     moFeedFromMaster.IsFeedLockedForEditing(iMasterFeedIndex) = True
                 End If
-                moFeedFromMaster.IsFeedPurchased(iMasterFeedIndex) = oFeedFromLibrary.IsFeedPurchased(IOFeedCount)
+                moFeedFromMaster.IsFeedPurchased(iMasterFeedIndex) = oFeedFromLibrary.IsFeedPurchased(iLibraryFeedIndex)
                 ' A blank or whitespace-only note is stored as a single space rather than an empty
                 ' string.
-                If oFeedFromLibrary.FeedNote(IOFeedCount).Trim() = "" Then
+                If oFeedFromLibrary.FeedNote(iLibraryFeedIndex).Trim() = "" Then
                     moFeedFromMaster.FeedNote(iMasterFeedIndex) = Space(1)
                 Else
-                    moFeedFromMaster.FeedNote(iMasterFeedIndex) = oFeedFromLibrary.FeedNote(IOFeedCount)
+                    moFeedFromMaster.FeedNote(iMasterFeedIndex) = oFeedFromLibrary.FeedNote(iLibraryFeedIndex)
                 End If
-                moFeedFromMaster.AMTSID(iMasterFeedIndex) = oFeedFromLibrary.AMTSID(IOFeedCount)
-                moFeedFromMaster.FeedLab(iMasterFeedIndex) = oFeedFromLibrary.FeedLab(IOFeedCount)
-                moFeedFromMaster.FeedLabSampleID(iMasterFeedIndex) = oFeedFromLibrary.FeedLabSampleID(IOFeedCount)
-                moFeedFromMaster.SampleSubmissionDate(iMasterFeedIndex) = oFeedFromLibrary.SampleSubmissionDate(IOFeedCount)
-                moFeedFromMaster.TAG_ID(iMasterFeedIndex) = oFeedFromLibrary.TAG_ID(IOFeedCount)
-                moFeedFromMaster.ALT_ID_1(iMasterFeedIndex) = oFeedFromLibrary.ALT_ID_1(IOFeedCount)
-                moFeedFromMaster.ALT_ID_2(iMasterFeedIndex) = oFeedFromLibrary.ALT_ID_2(IOFeedCount)
-                moFeedFromMaster.ALT_ID_3(iMasterFeedIndex) = oFeedFromLibrary.ALT_ID_3(IOFeedCount)
-                moFeedFromMaster.ALT_ID_4(iMasterFeedIndex) = oFeedFromLibrary.ALT_ID_4(IOFeedCount)
-                moFeedFromMaster.ALT_ID_4(iMasterFeedIndex) = oFeedFromLibrary.ALT_ID_4(IOFeedCount)
-                moFeedFromMaster.ProductType(iMasterFeedIndex) = oFeedFromLibrary.ProductType(IOFeedCount)
-                moFeedFromMaster.JALNENEX_Name(iMasterFeedIndex) = oFeedFromLibrary.JALNENEX_Name(IOFeedCount)
-                moFeedFromMaster.JALNENEX_CreateDate(iMasterFeedIndex) = oFeedFromLibrary.JALNENEX_CreateDate(IOFeedCount)
-                moFeedFromMaster.FeedChemicalComponent(iMasterFeedIndex) = oFeedFromLibrary.FeedChemicalComponent(IOFeedCount)
+                moFeedFromMaster.AMTSID(iMasterFeedIndex) = oFeedFromLibrary.AMTSID(iLibraryFeedIndex)
+                moFeedFromMaster.FeedLab(iMasterFeedIndex) = oFeedFromLibrary.FeedLab(iLibraryFeedIndex)
+                moFeedFromMaster.FeedLabSampleID(iMasterFeedIndex) = oFeedFromLibrary.FeedLabSampleID(iLibraryFeedIndex)
+                moFeedFromMaster.SampleSubmissionDate(iMasterFeedIndex) = oFeedFromLibrary.SampleSubmissionDate(iLibraryFeedIndex)
+                moFeedFromMaster.TAG_ID(iMasterFeedIndex) = oFeedFromLibrary.TAG_ID(iLibraryFeedIndex)
+                moFeedFromMaster.ALT_ID_1(iMasterFeedIndex) = oFeedFromLibrary.ALT_ID_1(iLibraryFeedIndex)
+                moFeedFromMaster.ALT_ID_2(iMasterFeedIndex) = oFeedFromLibrary.ALT_ID_2(iLibraryFeedIndex)
+                moFeedFromMaster.ALT_ID_3(iMasterFeedIndex) = oFeedFromLibrary.ALT_ID_3(iLibraryFeedIndex)
+                moFeedFromMaster.ALT_ID_4(iMasterFeedIndex) = oFeedFromLibrary.ALT_ID_4(iLibraryFeedIndex)
+                moFeedFromMaster.ALT_ID_4(iMasterFeedIndex) = oFeedFromLibrary.ALT_ID_4(iLibraryFeedIndex)
+                moFeedFromMaster.ProductType(iMasterFeedIndex) = oFeedFromLibrary.ProductType(iLibraryFeedIndex)
+                moFeedFromMaster.JALNENEX_Name(iMasterFeedIndex) = oFeedFromLibrary.JALNENEX_Name(iLibraryFeedIndex)
+                moFeedFromMaster.JALNENEX_CreateDate(iMasterFeedIndex) = oFeedFromLibrary.JALNENEX_CreateDate(iLibraryFeedIndex)
+                moFeedFromMaster.FeedChemicalComponent(iMasterFeedIndex) = oFeedFromLibrary.FeedChemicalComponent(iLibraryFeedIndex)
 
             End With
         Catch ex As Exception
