@@ -144,11 +144,11 @@ Partial Module mHandleFeedForm
 
 #Region "Functions/Subs for this class"
 
-    Friend Sub FillSearchInDBCheckListBox(ByRef oChkedList As ComboBox, ByRef txtSerchInDB As TextBox, ByRef grpSearchInGrid As GroupBox)
+    Friend Sub FillSearchInDBCheckListBox(ByRef cmbSearchIn As ComboBox, ByRef txtSerchInDB As TextBox, ByRef grpSearchInGrid As GroupBox)
         Try
             ' Assigning the WithEvents fields attaches this module's Handles-bound handlers to the
             ' passed controls.
-            moCmb_DBSearchList = oChkedList
+            moCmb_DBSearchList = cmbSearchIn
             motxt_DBSearchText = txtSerchInDB
             moCmb_DBSearchList.Items.Clear()
             moCmb_DBSearchList.Items.Add(mGlobal.GetLangString(8))
@@ -167,10 +167,10 @@ Partial Module mHandleFeedForm
     ''' Grid search offers only the Name column. Index 0 is selected so the combo never starts
     ''' blank. Both search buttons start disabled.
     ''' </summary>
-    Friend Sub FillSearchInGrdCheckListBox(ByRef oChkedList As ComboBox, ByRef txtSerchInDB As TextBox, ByRef btnSearch As Button, ByRef btnNext As Button)
+    Friend Sub FillSearchInGrdCheckListBox(ByRef cmbSearchInForGrid As ComboBox, ByRef txtSearchForInGrid As TextBox, ByRef btnSearch As Button, ByRef btnNext As Button)
         Try
-            moCmb_GridSearchList = oChkedList
-            motxt_GridSearchText = txtSerchInDB
+            moCmb_GridSearchList = cmbSearchInForGrid
+            motxt_GridSearchText = txtSearchForInGrid
             moCmb_GridSearchList.Items.Clear()
             ' msFeedName is the column name "Name", which is used both as the display item and as
             ' the column searched.
