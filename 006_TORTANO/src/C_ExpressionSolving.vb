@@ -422,7 +422,7 @@ Partial Public Class C_ExpressionSolving
             ' Slot 0 is the empty string for a name with no opening character. Slots 1 to 4 hold
             ' the same characters as msOpeningVarNameChars, and 4 is the upper bound named by
             ' miUB_VAROPEN_CHARS.
-            ReDim msaVarNameOpeningChars(4) 'Bug number 582
+            ReDim msaVarNameOpeningChars(4)
             msaVarNameOpeningChars(4) = "$"
             msaVarNameOpeningChars(3) = "#"
             msaVarNameOpeningChars(0) = ""
