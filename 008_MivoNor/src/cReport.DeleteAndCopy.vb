@@ -93,9 +93,8 @@ Partial Public Class cReport
                 oRow("DetailAlign") = GetAlignmentForDB(oColumn.DetailAlignment)
                 oRow("DetailColor") = oColumn.DetailFontColor.ToArgb
                 oRow("OrderNo") = oColumn.OrderNo
-                'Issue 5315: Remove the card/row-oriented format and add a proper row label column.
+                'Remove the card/row-oriented format and add a proper row label column.
                 oRow("DetailWidth") = oColumn.DetailWidth
-                'End Issue 5315
                 oRow.EndEdit()
                 SaveColumn = moDatabase.Save_To_Database(oData.Tables("tblReportDetails"), sSql)
                 If SaveColumn = False Then
@@ -437,7 +436,7 @@ Partial Public Class cReport
                 If moDatabase.ErrorMsg <> "" Then
                     Throw New Exception("Error occurred while copying report")
                 End If
-                ''-- 2004/02/18 Added for Bug Id-22
+                ''-- 2004/02/18 Added
                 'Copy tblPositions
                 sSql = "SELECT " & newReportId & " AS ReportId,SectionId,PositionOnReport" & _
                        " FROM tblPositions WHERE ReportId=" & oldReportId

@@ -66,7 +66,7 @@ Partial Public Class cReport
             ' one count per column.
             lRowIndex = oTable.RowGroups(0, lColEnd).Position
 
-            '30th June 2004 - Fix 6870 - Now there can be multiple values,
+            '30th June 2004 - Now there can be multiple values,
             'we need to remember to use them
             lLastRowIndex = oTable.RowGroups(0, lColEnd).LastPosition
 
@@ -254,7 +254,6 @@ Partial Public Class cReport
             If TypeOf moCurrentRender Is cSection Then
 
                 If Not (DirectCast(moCurrentRender, cSection)).RenderComplete Then
-                    'Fix 9535 - Defect 1652
                     Dim i As Integer
 
                     For i = 0 To DirectCast(moCurrentRender, cSection).HeaderObjects.Count - 1

@@ -480,7 +480,7 @@ Partial Public Class frmReportSetup
         Dim oPaperSizeList As New ArrayList
         Try
             With cboPaperSize
-                'Fixed Bug #566. Paper size options 'Letter or Legal' should translatable. 
+                'Paper size options 'Letter or Legal' should translatable. 
                 oPaperSizeList.Add(GetLangString(280))
                 oPaperSizeList.Add(GetLangString(281))
                 .DataSource = oPaperSizeList

@@ -2,23 +2,23 @@
 'Version 1.0.0.1	    08/31/2007
 'Version 1.0.0.2		09/14/2007
 'Version 1.0.0.3		09/22/2007
-'Version 1.0.0.4	    09/12/2007	    BR.06015	    Added validation on Form Save button for Columns.
+'Version 1.0.0.4	    09/12/2007	    Added validation on Form Save button for Columns.
 '***********************************************************************************
 '* Version History (SQL Server 2005 Migration)
 '***********************************************************************************
 '* Version :              v1.0.0.5
 '* Date                   Reason
-'* 10/04/2007             Code Review Comments: S0001.BR-6348_21-21
+'* 10/04/2007             Code Review Comments
 '*                        FxCop warning resolution changes.
 '***********************************************************************************
 '* Version :              v1.0.0.6
 '* Date                   Reason
-'* 10/20/2007             Code Review comments S0001.BR-6029_001_020
+'* 10/20/2007             Code Review comments
 '*                        Updated the code regading chkHeaderRepeatTop
 '***********************************************************************************
 '* Version :              v1.0.0.7
 '* Date                   Reason
-'* 02/19/2009             BR 8661: The summarization of report 
+'* 02/19/2009             The summarization of report 
 '*                        columns is taking place even if the
 '*                        "Summarize at:" listbox is disabled
 '***********************************************************************************
@@ -28,12 +28,12 @@
 '***********************************************************************************
 '* Version            :   v1.0.0.9
 '* Date               :   03/27/2009
-'* Reason             :   BR 8661: The summarization of columns is taking place even
+'* Reason             :   The summarization of columns is taking place even
 '*                      if the "Summarize at:" listbox is Disabled. Enable "Summarize at:" listbox
 '***********************************************************************************
 '* Version            :   v1.0.0.10
 '* Date               :   08/15/2012
-'* Reason             :   BR-13583: It throwing object reference not set to an 
+'* Reason             :   It throwing object reference not set to an 
 '                        instance of an object exception.
 '***********************************************************************************
 
@@ -196,10 +196,8 @@ Partial Public Class frmReportSetup
                 Return bSuccess
             End If
 
-            'BR.06015-------------------------------------------------------------------------------------------------------------
             'Modified the following code
 
-            'BR.06015 S0001 Code Added
             If (mbForProgramerUse And mocReport.MasterTemplate) Or mbNewReport Then
                 If grdDetails.RowCount > 1 Then
                     nGridLastRow = grdDetails.RowCount - 2
@@ -210,7 +208,6 @@ Partial Public Class frmReportSetup
             Else
                 nGridLastRow = grdDetails.RowCount - 1
             End If
-            'BR.06015-------------------------------------------------------------------------------------------------------------
 
 
             If nGridLastRow >= oSection.Columns.Count Then
@@ -491,7 +488,6 @@ Partial Public Class frmReportSetup
             ' or an auto-added new row, is left over.
             grdDetails.Rows.Clear()
             grdDetails.Refresh()
-            'End BR.6015
             If mocReport.MasterTemplate And mbForProgramerUse Or mbNewReport Then
                 ' And binds tighter than Or, so this reads (MasterTemplate And mbForProgramerUse)
                 ' Or mbNewReport, the same test SaveSection uses to decide whether the last row is
