@@ -650,7 +650,7 @@ Partial Public Class frmReportSetup
         Dim oPaperSizeList As New ArrayList
         Try
             With cboPaperSize
-                'Fixed Bug #566. Paper size options 'Letter or Legal' should translatable. 
+                'Paper size options 'Letter or Legal' should translatable. 
                 oPaperSizeList.Add(GetLangString(280))
                 oPaperSizeList.Add(GetLangString(281))
                 ' The other sizes follow in EnumPaperSize order, because the list is selected by
