@@ -10,14 +10,14 @@ Partial Class frmReportSetup
     Private Sub AddValidation_EventHandler(ByVal Container As Control)
 
         Dim Con As Control
-        Dim blah As New KeyEventHandler(AddressOf Validation_KeyDown)
-        Dim Blah2 As New KeyPressEventHandler(AddressOf Validation_KeyPress)
+        Dim event_KeyDown As New KeyEventHandler(AddressOf Validation_KeyDown)
+        Dim event_KeyPress As New KeyPressEventHandler(AddressOf Validation_KeyPress)
 
         Try
             For Each Con In Container.Controls
                 If TypeOf Con Is TextBox Then
-                    AddHandler Con.KeyDown, blah
-                    AddHandler Con.KeyPress, Blah2
+                    AddHandler Con.KeyDown, event_KeyDown
+                    AddHandler Con.KeyPress, event_KeyPress
                 End If
                 ' Count is used as a Boolean here: any nonzero count descends into that control's
                 ' children.
