@@ -626,7 +626,7 @@ Partial Public Class cReport
         Dim dtPos As DataTable
         Dim rPos As DataRow
         Dim other As DataRow()
-        Dim eImp() As mEnumerations.EnumPosOnReport
+        Dim aPos() As mEnumerations.EnumPosOnReport
         Dim sqlQuery As String
 
         Try
@@ -643,18 +643,18 @@ Partial Public Class cReport
                 If dtPos IsNot Nothing Then
                     ' When the section lists no available positions, its single PositionOnReport
                     ' is stored instead.
-                    eImp = oSection.AvailablePositionOnReport
-                    If eImp IsNot Nothing Then
+                    aPos = oSection.AvailablePositionOnReport
+                    If aPos IsNot Nothing Then
 
                     Else
-                        ReDim eImp(0)
-                        eImp(0) = oSection.PositionOnReport
+                        ReDim aPos(0)
+                        aPos(0) = oSection.PositionOnReport
                     End If
 
-                    For j As Integer = 0 To eImp.Length - 1
+                    For j As Integer = 0 To aPos.Length - 1
                         bFound = False
 
-                        Select Case eImp(j)
+                        Select Case aPos(j)
                             Case mEnumerations.EnumPosOnReport.ReportHeader
                                 sPosOnReport = "RH"
                             Case mEnumerations.EnumPosOnReport.PageHeader
