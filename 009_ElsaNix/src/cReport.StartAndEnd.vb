@@ -460,7 +460,7 @@ Partial Public Class cReport
         Dim lCont As Integer
         Dim lContH As Integer
         Dim sStatus As String
-        Dim rogpht As C1.C1Preview.RenderImage
+        Dim rimg As C1.C1Preview.RenderImage
         Dim contador As Integer
 
         Try
@@ -511,18 +511,18 @@ Partial Public Class cReport
                 If Not moChartImageArray Is Nothing Then
                     If ProcessReport = True Then
                         For contador = 0 To moChartImageArray.Length - 1
-                            rogpht = New C1.C1Preview.RenderImage(moDocument)
+                            rimg = New C1.C1Preview.RenderImage(moDocument)
                             ' Empty entries in the chart array are skipped rather than failing the
                             ' report.
                             If moChartImageArray(contador) IsNot Nothing Then
-                                rogpht.Image = moChartImageArray(contador)
-                                rogpht.Height = moChartImageArray(contador).Height
-                                rogpht.Width = moChartImageArray(contador).Width
+                                rimg.Image = moChartImageArray(contador)
+                                rimg.Height = moChartImageArray(contador).Height
+                                rimg.Width = moChartImageArray(contador).Width
 
-                                If rogpht.Image IsNot Nothing Then
+                                If rimg.Image IsNot Nothing Then
                                     ' Each chart spans the full client width, with its height
                                     ' taken from the image's own Height value.
-                                    moDocument.RenderBlockImage(rogpht.Image, mnClientAreaWidth, moChartImageArray(contador).Height, ImagePrint)
+                                    moDocument.RenderBlockImage(rimg.Image, mnClientAreaWidth, moChartImageArray(contador).Height, ImagePrint)
                                 End If
                             End If
 
