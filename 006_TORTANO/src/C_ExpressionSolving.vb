@@ -690,7 +690,7 @@ Partial Public Class C_ExpressionSolving
                 nReturnValue = Math.Round(nReturnValue, lPrecision)
             End If
 
-            Return CType(nReturnValue, Single)
+            Return nReturnValue
         Catch ex As Exception
             moException.ShowMessage = True
             moException.HandleException(ex)
