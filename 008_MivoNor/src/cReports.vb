@@ -569,7 +569,7 @@ Partial Public Class cReport
             oTable = New RenderTable(moDocument)
             oVector = oTable.Cols(nCol)
             oVector.SizingMode = TableSizingModeEnum.Fixed
-            oTable.Cols(nCol).Width = CSng(mnClientAreaWidth)
+            oTable.Cols(nCol).Width = mnClientAreaWidth
 
             'Set the output font for the general notes
             bResult = moPageFooter.Font.GetFont(oTextFont)

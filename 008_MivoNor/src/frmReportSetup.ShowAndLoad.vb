@@ -291,7 +291,7 @@ Partial Public Class frmReportSetup
             Else
                 lStyle = EnumFontStyle.Regular
             End If
-            Return CType(lStyle, EnumFontStyle)
+            Return lStyle
         Catch ex As Exception
             moException.HandleException(ex)
         End Try
