@@ -674,15 +674,15 @@ Public Class ClsLangMaint
             col = config.AppSettings.Settings
 
             If iLangTotal >= 0 Then   ' If found, update
-              col(msLANGIDKEY & CStr(iLangCnt)).Value = CStr(msLangId)
-              col(msLANGNAMEKEY & CStr(iLangCnt)).Value = CStr(msLangName)
-              col(msFONTNAMEKEY & CStr(iLangCnt)).Value = CStr(msSysFont)
+              col(msLANGIDKEY & CStr(iLangCnt)).Value = msLangId
+              col(msLANGNAMEKEY & CStr(iLangCnt)).Value = msLangName
+              col(msFONTNAMEKEY & CStr(iLangCnt)).Value = msSysFont
               col(msFONTSIZEKEY & CStr(iLangCnt)).Value = CStr(mnFontSize)
               col(msFONTCHARSETKEY & CStr(iLangCnt)).Value = CStr(mnFontChar)
             Else  ' If not found, add key and value
-              col.Add(msLANGIDKEY & CStr(iLangCnt), CStr(msLangId))
-              col.Add(msLANGNAMEKEY & CStr(iLangCnt), CStr(msLangName))
-              col.Add(msFONTNAMEKEY & CStr(iLangCnt), CStr(msSysFont))
+              col.Add(msLANGIDKEY & CStr(iLangCnt), msLangId)
+              col.Add(msLANGNAMEKEY & CStr(iLangCnt), msLangName)
+              col.Add(msFONTNAMEKEY & CStr(iLangCnt), msSysFont)
               col.Add(msFONTSIZEKEY & CStr(iLangCnt), CStr(mnFontSize))
               col.Add(msFONTCHARSETKEY & CStr(iLangCnt), CStr(mnFontChar))
             End If
