@@ -449,7 +449,7 @@ Partial Public Class frmReportSetup
             oColumn.DetailAlignment = grdDetails(miColDetailAlign, iRowIndex).Value
             ' Column 16 is the detail colour cell, between detail alignment (15) and detail width
             ' (17).
-            oColumn.DetailFontColor = grdDetails.Rows(iRowIndex).Cells(16).Style.BackColor
+            oColumn.DetailFontColor = grdDetails.Rows(iRowIndex).Cells(miColDetailColor).Style.BackColor
             oColumn.DetailWidth = grdDetails(miColDetailWidth, iRowIndex).Value
             SaveColumn = True
         Catch ex As Exception

@@ -74,7 +74,7 @@ Partial Public Class frmReportSetup
             AddColumnStyle(miColDetailSize, msSize, grdDetails, "TextBox")
             AddColumnStyle(miColDetailStyle, msStyle, grdDetails, "StyleComboBox")
             AddColumnStyle(miColDetailAlign, msAlign, grdDetails, "AlignComboBox")
-            AddColumnStyle(16, msColor, grdDetails, "Button")
+            AddColumnStyle(miColDetailColor, msColor, grdDetails, "Button")
             AddColumnStyle(miColDetailWidth, msWidth, grdDetails, "TextBox")
             grdDetails.Columns(miColDetailSize).ReadOnly = True
             ' This centres the Select checkbox in column 3.

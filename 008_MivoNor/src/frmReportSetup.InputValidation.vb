@@ -508,7 +508,7 @@ Partial Class frmReportSetup
                 .Item(miColDetailSize, iRowIndex).Value = f.Size
                 .Item(miColDetailStyle, iRowIndex).Value = EnumFontStyle.Regular
                 .Item(miColDetailAlign, iRowIndex).Value = Alignments.LeftAlign
-                .Item(16, iRowIndex).Style.BackColor = System.Drawing.Color.Black
+                .Item(miColDetailColor, iRowIndex).Style.BackColor = System.Drawing.Color.Black
             End With
 
         Catch ex As Exception

@@ -547,9 +547,9 @@ Partial Public Class frmReportSetup
                 If mocReport.Sections.Item(iSectionIndex).Columns(RowLength).DetailFontColor.ToArgb = 0 Then
                     ' Index 16 is the detail font color cell, between miColDetailAlign (15) and
                     ' miColDetailWidth (17).
-                    grdDetails.Rows(RowLength).Cells(16).Style.BackColor = Color.Black
+                    grdDetails.Rows(RowLength).Cells(miColDetailColor).Style.BackColor = Color.Black
                 Else
-                    grdDetails.Rows(RowLength).Cells(16).Style.BackColor = mocReport.Sections.Item(iSectionIndex).Columns.Item(RowLength).DetailFontColor   'fontcolor
+                    grdDetails.Rows(RowLength).Cells(miColDetailColor).Style.BackColor = mocReport.Sections.Item(iSectionIndex).Columns.Item(RowLength).DetailFontColor   'fontcolor
                 End If
 
                 grdDetails.Item(miColDetailWidth, RowLength).Value = mocReport.Sections.Item(iSectionIndex).Columns.Item(RowLength).DetailWidth 'Width
