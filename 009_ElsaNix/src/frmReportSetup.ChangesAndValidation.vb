@@ -629,7 +629,7 @@ Partial Public Class frmReportSetup
                 .Item(miColDetailSize, iRowIndex).Value = fontReg.Size
                 .Item(miColDetailStyle, iRowIndex).Value = EnumFontStyle.Regular
                 .Item(miColDetailAlign, iRowIndex).Value = Alignments.CenterAlign
-                .Item(16, iRowIndex).Style.BackColor = System.Drawing.Color.Black
+                .Item(miColDetailColor, iRowIndex).Style.BackColor = System.Drawing.Color.Black
             End With
         Catch ex As System.Exception
             moException.HandleException(ex)

@@ -218,7 +218,7 @@ Partial Public Class frmReportSetup
 				oColumn.DetailFont.Italic = False
 			End If
 			oColumn.DetailAlignment = grdDetails(miColDetailAlign, iRowIndex).Value
-			oColumn.DetailFontColor = grdDetails.Rows(iRowIndex).Cells(16).Style.BackColor
+			oColumn.DetailFontColor = grdDetails.Rows(iRowIndex).Cells(miColDetailColor).Style.BackColor
 			oColumn.DetailWidth = grdDetails(miColDetailWidth, iRowIndex).Value
 
 			SaveColumn = True

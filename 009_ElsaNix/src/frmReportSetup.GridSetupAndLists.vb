@@ -155,7 +155,7 @@ Partial Public Class frmReportSetup
       AddColumnStyle(miColDetailSize, msSize, grdDetails, "TextBox")
       AddColumnStyle(miColDetailStyle, msStyle, grdDetails, "StyleComboBox")
       AddColumnStyle(miColDetailAlign, msAlign, grdDetails, "AlignComboBox")
-      AddColumnStyle(16, msColor, grdDetails, "Button")
+      AddColumnStyle(miColDetailColor, msColor, grdDetails, "Button")
       AddColumnStyle(miColDetailWidth, msWidth, grdDetails, "TextBox")
 
       grdDetails.Columns.Item(miColDetailSize).ReadOnly = True

@@ -576,12 +576,11 @@ Partial Public Class frmReportSetup
                 grdDetails.Item(miColDetailAlign, miRowCount).Value = mocReport.Sections.Item(iSectionIndex).Columns.Item(miRowCount).DetailAlignment
 
                 If mocReport.Sections.Item(iSectionIndex).Columns.Item(miRowCount).DetailFontColor.ToArgb = 0 Then
-                    ' 16 is the detail colour column. This literal must move with the grid's
-                    ' column layout.
-                    grdDetails.Rows.Item(miRowCount).Cells.Item(16).Style.BackColor = Color.Black
+                    ' 16 is the detail colour column.
+                    grdDetails.Rows.Item(miRowCount).Cells.Item(miColDetailColor).Style.BackColor = Color.Black
                 Else
 
-                    grdDetails.Rows.Item(miRowCount).Cells.Item(16).Style.BackColor = mocReport.Sections.Item(iSectionIndex).Columns.Item(miRowCount).DetailFontColor
+                    grdDetails.Rows.Item(miRowCount).Cells.Item(miColDetailColor).Style.BackColor = mocReport.Sections.Item(iSectionIndex).Columns.Item(miRowCount).DetailFontColor
                 End If
 
                 grdDetails.Item(miColDetailWidth, miRowCount).Value = mocReport.Sections.Item(iSectionIndex).Columns.Item(miRowCount).DetailWidth
