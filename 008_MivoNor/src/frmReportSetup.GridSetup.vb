@@ -313,7 +313,7 @@ Partial Public Class frmReportSetup
                 .SetToolTip(btnCopyReport, GetLangString(228))
                 .SetToolTip(btnSave, GetLangString(125))
                 .SetToolTip(btnDelete, GetLangString(127))
-                .SetToolTip(btnCancel, GetLangString(miColHeadColor))
+                .SetToolTip(btnCancel, GetLangString(11))
                 .SetToolTip(btnGraFile, msBrowseGraphicsFile)
                 .SetToolTip(btnGraFile2, msBrowseGraphicsFile)
                 .SetToolTip(btnTitleColor, GetLangString(168))
