@@ -421,7 +421,7 @@ Partial Public Class frmReportSetup
       mocToolTip.SetToolTip(Me.btnCopyReport, GetLangString(228))
       mocToolTip.SetToolTip(Me.btnSave, GetLangString(125))
       mocToolTip.SetToolTip(Me.btnDelete, GetLangString(127))
-      mocToolTip.SetToolTip(Me.btnCancel, GetLangString(miColHeadColor))
+      mocToolTip.SetToolTip(Me.btnCancel, GetLangString(11))
 
       mocToolTip.SetToolTip(Me.btnGraFile, msBrowseGraphicsFile)
       mocToolTip.SetToolTip(Me.btnGraFile2, msBrowseGraphicsFile)
