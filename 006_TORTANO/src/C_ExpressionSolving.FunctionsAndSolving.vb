@@ -429,7 +429,7 @@ ExitLabel:
             ' The bound is fixed at 0 to 5, so msaReservedWords needs at least six entries. If it
             ' has fewer, the index error is handled and False is returned. The comparison ignores
             ' letter case because of Option Compare Text.
-            For i = 0 To 5
+            For i = 0 To mi_RESERVED_WORDS
                 If sString = msaReservedWords(i) Then
                     bIsReservedWord = True
                     Exit For

@@ -26,7 +26,7 @@ Partial Public Class C_ExpressionSolving
         iReqValue = 0
         Try
 
-            For i = 0 To 4 'Checks for all the math operators
+            For i = 0 To mi_MATH_OPERATORS 'Checks for all the math operators
                 ' Under Option Compare Text operators match without regard to case. Only slots
                 ' 0 to 4 are searched.
                 If sOperator = muaMathsOperators(i).sOperator Then
@@ -54,7 +54,7 @@ Partial Public Class C_ExpressionSolving
 
             ' Only slots 0 to 2 are searched. A string not found returns 0, the same as the
             ' first operator.
-            For i = 0 To 2 'Checks for all the logical operators
+            For i = 0 To mi_LOGICAL_OPERATORS 'Checks for all the logical operators
                 If sOperator = muaLogicalOperators(i).sOperator Then
                     iReqValue = i
                     Exit For
@@ -78,7 +78,7 @@ Partial Public Class C_ExpressionSolving
 
             ' Only slots 0 to 5 are searched. A string not found returns 0, the same as the
             ' first operator.
-            For i = 0 To 5 'Checks for all the relation operators
+            For i = 0 To mi_RELATION_OPERATORS 'Checks for all the relation operators
                 If sOperator = muaRelationalOperators(i).sOperator Then
                     iReqValue = i
                     Exit For

@@ -422,7 +422,7 @@ Partial Public Class C_ExpressionSolving
             ' Slot 0 is the empty string for a name with no opening character. Slots 1 to 4 hold
             ' the same characters as msOpeningVarNameChars, and 4 is the upper bound named by
             ' miUB_VAROPEN_CHARS.
-            ReDim msaVarNameOpeningChars(4)
+            ReDim msaVarNameOpeningChars(miUB_VAROPEN_CHARS)
             msaVarNameOpeningChars(4) = "$"
             msaVarNameOpeningChars(3) = "#"
             msaVarNameOpeningChars(0) = ""
@@ -461,7 +461,7 @@ Partial Public Class C_ExpressionSolving
     Private Sub FillMathOperatorsArray()
         Try
 
-            ReDim muaMathsOperators(4)
+            ReDim muaMathsOperators(mi_MATH_OPERATORS)
             ' Priority 1 for + and -, 2 for * and /, and 3 for ^ means, for example, that 2+3*4^2
             ' is read as 2+(3*(4^2)) = 50.
             muaMathsOperators(0).sOperator = "+"
@@ -484,7 +484,7 @@ Partial Public Class C_ExpressionSolving
 #Region "Fills Relational Operators Array"
     Private Sub FillRelationalOperatorsArray()
         Try
-            ReDim muaRelationalOperators(5)
+            ReDim muaRelationalOperators(mi_RELATION_OPERATORS)
             ' Every relational operator has the same priority, so none of them binds more tightly
             ' than another.
             muaRelationalOperators(0).sOperator = "<"
@@ -509,7 +509,7 @@ Partial Public Class C_ExpressionSolving
 #Region "Fills Logical Operators Array"
     Private Sub FillLogicalOperatorsArray()
         Try
-            ReDim muaLogicalOperators(2)
+            ReDim muaLogicalOperators(mi_LOGICAL_OPERATORS)
             muaLogicalOperators(0).sOperator = "AND"
             muaLogicalOperators(0).iPriority = 1
             muaLogicalOperators(1).sOperator = "OR"
@@ -530,7 +530,7 @@ Partial Public Class C_ExpressionSolving
         Try
             ' Function names are listed here together with the logical operators, so that none of
             ' these words is taken as a variable name.
-            ReDim msaReservedWords(5)
+            ReDim msaReservedWords(mi_RESERVED_WORDS)
             msaReservedWords(0) = "AND"
             msaReservedWords(1) = "OR"
             msaReservedWords(2) = "NOT"
