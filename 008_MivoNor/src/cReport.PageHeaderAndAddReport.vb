@@ -307,14 +307,14 @@ Partial Public Class cReport
 
             With oTable
                 Select Case uLineSpacing
-                    Case 0
-                    Case 4
+                    Case EnumLineSpacing.Spacing_Default
+                    Case EnumLineSpacing.Spacing_Custom
                         .Style.LineSpacing = nCustomSpacing * 100
-                    Case 2
+                    Case EnumLineSpacing.Spacing_Double
                         .Style.LineSpacing = .Style.LineSpacing * 2
-                    Case 1
+                    Case EnumLineSpacing.Spacing_Half
                         .Style.LineSpacing = .Style.LineSpacing / 2
-                    Case 3
+                    Case EnumLineSpacing.Spacing_OneAndHalf
                         .Style.LineSpacing = .Style.LineSpacing * 1.5
                 End Select
             End With
@@ -501,9 +501,9 @@ Partial Public Class cReport
             sLocation = ""
 
             Select Case uLocation
-                Case 1
+                Case EnumDateLocation.Header
                     sLocation = sFooter
-                Case 0
+                Case EnumDateLocation.None
                     sLocation = sHeader
             End Select
 
@@ -538,11 +538,11 @@ Partial Public Class cReport
             sLocation = ""
 
             Select Case uLocatoion
-                Case 2
+                Case EnumPageNoLocation.Footer
                     sLocation = sBoth
-                Case 1
+                Case EnumPageNoLocation.Header
                     sLocation = sFooter
-                Case 0
+                Case EnumPageNoLocation.None
                     sLocation = sHeader
             End Select
 

@@ -268,7 +268,7 @@ Partial Public Class cReport
 
           ' Position codes are 1 report header, 2 page header, 3 detail data, 4 page footer, 5
           ' report footer.
-          Case 1   'posReportHeader
+          Case EnumPosOnReport.ReportHeader   'posReportHeader
             For iReportHeaderCounter = 0 To moReportHeaderRenderObjects.Count - 1
               ' DirectCast throws if one of these lists holds anything but a cSection. The
               ' exception is caught below and the method returns False.
@@ -282,7 +282,7 @@ Partial Public Class cReport
               moReportHeaderRenderObjects.Add(moCurrentSection.Clone())
             End If
 
-          Case 2  'posPageHeader
+          Case EnumPosOnReport.PageHeader  'posPageHeader
 
             ' Header and footer sections are matched by name and added only once, so starting the
             ' same section again for every data row does not repeat it. Detail sections below are
@@ -298,11 +298,11 @@ Partial Public Class cReport
               moPageHeaderRenderObjects.Add(moCurrentSection.Clone())
             End If
 
-          Case 3  'posDetailData
+          Case EnumPosOnReport.ReportDetail  'posDetailData
 
             moRenderObjects.Add(moCurrentSection.Clone())
 
-          Case 4   'posPageFooter
+          Case EnumPosOnReport.PageFooter   'posPageFooter
 
             For iPageFooterCounter = 0 To moPageFooterRenderObjects.Count - 1
               oEndSection = DirectCast(moPageFooterRenderObjects(iPageFooterCounter), cSection)
@@ -315,7 +315,7 @@ Partial Public Class cReport
               moPageFooterRenderObjects.Add(moCurrentSection.Clone())
             End If
 
-          Case 5  'posReportFooter
+          Case EnumPosOnReport.ReportFooter  'posReportFooter
 
             For iReportFooterCounter = 0 To moReportFooterRenderObjects.Count - 1
               oEndSection = DirectCast(moReportFooterRenderObjects(iReportFooterCounter), cSection)
