@@ -568,12 +568,12 @@ Partial Public Class cReport
             ' Uses the same 1, 2, 3 codes as DisplayText, shifted down by one for AlignHorz. Any
             ' other code keeps the default alignment.
             Select Case oGraphics.Alignment
-                Case 2
-                    ImagePrint.AlignHorz = 1
-                Case 1
-                    ImagePrint.AlignHorz = 0
-                Case 3
-                    ImagePrint.AlignHorz = 2
+                Case PriroZo.mCommonGlobals.Alignments.CenterAlign
+                    ImagePrint.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Center
+                Case PriroZo.mCommonGlobals.Alignments.LeftAlign
+                    ImagePrint.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Left
+                Case PriroZo.mCommonGlobals.Alignments.RightAlign
+                    ImagePrint.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Right
             End Select
             loRenderImgH.Height = oGraphics.Height
             loRenderImgH.Width = oGraphics.Width
@@ -618,11 +618,11 @@ Partial Public Class cReport
             If DisplayText = True Then
                 loRenderText.Style.Font = loFont
                 Select Case oText.Align
-                    Case 2
+                    Case PriroZo.mCommonGlobals.Alignments.CenterAlign
                         loRenderText.Style.TextAlignHorz = C1.C1Preview.AlignHorzEnum.Center
-                    Case 1
+                    Case PriroZo.mCommonGlobals.Alignments.LeftAlign
                         loRenderText.Style.TextAlignHorz = C1.C1Preview.AlignHorzEnum.Left
-                    Case 3
+                    Case PriroZo.mCommonGlobals.Alignments.RightAlign
                         loRenderText.Style.TextAlignHorz = C1.C1Preview.AlignHorzEnum.Right
                 End Select
                 loRenderText.Style.TextColor = oText.Color
