@@ -486,15 +486,15 @@ Partial Public Class cReport
     '-------------------------------------------------------------------------
     'Date and Page Number1 can only be used in the report header and footer
     Private Function GetLocationInStringFormat(ByVal uLocation As EnumDateLocation) As String
+        Dim sNone As String
         Dim sHeader As String
-        Dim sFooter As String
         Dim sLocation As String
         Dim sReturn As String
 
         sReturn = ""
 
-        sHeader = GetLangString(282)
-        sFooter = GetLangString(48)
+        sNone = GetLangString(282)
+        sHeader = GetLangString(48)
 
         Try
             'Initialize local variables
@@ -502,9 +502,9 @@ Partial Public Class cReport
 
             Select Case uLocation
                 Case EnumDateLocation.Header
-                    sLocation = sFooter
-                Case EnumDateLocation.None
                     sLocation = sHeader
+                Case EnumDateLocation.None
+                    sLocation = sNone
             End Select
 
             sReturn = sLocation
@@ -521,17 +521,17 @@ Partial Public Class cReport
     '-------------------------------------------------------------------------
     'Date and Page Number1 can only be used in the report header and footer
     Private Function GetLocationInStringFormat(ByVal uLocatoion As EnumPageNoLocation) As String
+        Dim sNone As String
         Dim sHeader As String
         Dim sFooter As String
-        Dim sBoth As String
         Dim sLocation As String
         Dim sReturn As String
 
         sReturn = ""
 
-        sHeader = GetLangString(282)
-        sFooter = GetLangString(48)
-        sBoth = GetLangString(49)
+        sNone = GetLangString(282)
+        sHeader = GetLangString(48)
+        sFooter = GetLangString(49)
 
         Try
             'Initialize local variables
@@ -539,11 +539,11 @@ Partial Public Class cReport
 
             Select Case uLocatoion
                 Case EnumPageNoLocation.Footer
-                    sLocation = sBoth
-                Case EnumPageNoLocation.Header
                     sLocation = sFooter
-                Case EnumPageNoLocation.None
+                Case EnumPageNoLocation.Header
                     sLocation = sHeader
+                Case EnumPageNoLocation.None
+                    sLocation = sNone
             End Select
 
             sReturn = sLocation
