@@ -85,7 +85,7 @@ Public Class cTextElement
 
 #Region "Methods"
     Private Sub setDefaults()
-        muAlign = 1
+        muAlign = Alignments.LeftAlign
         moColor = Color.Black
         mbSkipLineAfter = False
         moFont = New cFont
