@@ -462,7 +462,7 @@ Partial Public Class cReport
         Dim sItalic As String = ""
         Dim sText As String = ""
         Dim sFontName As String = ""
-        Dim iFileName As String = ""
+        Dim sShortFileName As String = ""
         Dim sPaperSize As String = ""
         oName = Nothing
 
@@ -511,8 +511,8 @@ Partial Public Class cReport
                 ' the application's startup folder. If that file is also absent, the logo gets an
                 ' empty file name.
                 If Not File.Exists(sFileName) Then
-                    iFileName = ExtractFileName(sFileName)
-                    sFileName = System.Windows.Forms.Application.StartupPath & "\" & iFileName
+                    sShortFileName = ExtractFileName(sFileName)
+                    sFileName = System.Windows.Forms.Application.StartupPath & "\" & sShortFileName
                     If Not File.Exists(sFileName) Then
                         sFileName = ""
                     End If
