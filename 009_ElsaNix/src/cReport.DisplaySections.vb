@@ -34,7 +34,7 @@ Partial Public Class cReport
         Dim aySortedColumns() As Single
         Dim Col As cColumn
         Dim dicColumns As Dictionary(Of Single, Integer)
-        Dim bBorderStyle As New LineDef
+        Dim oLineDef As New LineDef
         Dim oTable As C1.C1Preview.RenderTable
         Dim tcColumn As TableCol
         Dim mcRowCol As TableRow
