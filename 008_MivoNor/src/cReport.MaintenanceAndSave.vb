@@ -625,7 +625,7 @@ Partial Public Class cReport
         Dim bFound As Boolean
         Dim dtPos As DataTable
         Dim rPos As DataRow
-        Dim other As DataRow()
+        Dim drExisting As DataRow()
         Dim aPos() As mEnumerations.EnumPosOnReport
         Dim sqlQuery As String
 
@@ -673,9 +673,9 @@ Partial Public Class cReport
 
 
                         'See if we need to add it
-                        other = dtPos.Select("PositionOnReport=" + moGlobalGen.QuotedString(sPosOnReport, False))
-                        If other IsNot Nothing Then
-                            If other.Length > 0 Then
+                        drExisting = dtPos.Select("PositionOnReport=" + moGlobalGen.QuotedString(sPosOnReport, False))
+                        If drExisting IsNot Nothing Then
+                            If drExisting.Length > 0 Then
                                 bFound = True
                             End If
                         End If
