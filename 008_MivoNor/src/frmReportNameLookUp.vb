@@ -44,7 +44,7 @@ Public Class frmReportNameLookUp
   Private Sub ShowReportList()
 
     Dim lCount As Integer
-    Dim iXYZ As Integer
+    Dim iRow As Integer
 
     Try
 
@@ -66,9 +66,9 @@ Public Class frmReportNameLookUp
 
         Me.grdReports.RowCount = lCount
 
-        For iXYZ = 0 To lCount - 1
-          Me.grdReports(miReportNameCol, iXYZ).Value = mocReport.ReportList(iXYZ).ReportName
-        Next iXYZ
+        For iRow = 0 To lCount - 1
+          Me.grdReports(miReportNameCol, iRow).Value = mocReport.ReportList(iRow).ReportName
+        Next iRow
 
       Else
 
