@@ -269,7 +269,7 @@ Partial Public Class frmReportSetup
     Dim oCheckBoxColumn As New DataGridViewCheckBoxColumn
     Dim oColComboBox As New DataGridViewComboBoxColumn
     Dim oColTextBox As New DataGridViewTextBoxColumn
-    Dim arQs As New ArrayList
+    Dim oList As New ArrayList
 
     Try
 
@@ -291,11 +291,11 @@ Partial Public Class frmReportSetup
             .CellTemplate = New DataGridViewComboBoxCell
             ' The per-layout width arrays later override this width.
             .Width = 90
-            arQs.Add(New cFontStyle(msRegular, EnumFontStyle.Regular))
-            arQs.Add(New cFontStyle(msItalic, EnumFontStyle.Italic))
-            arQs.Add(New cFontStyle(msBold, EnumFontStyle.Bold))
-            arQs.Add(New cFontStyle(msBoldItalic, EnumFontStyle.BoldItalic))
-            .DataSource = arQs
+            oList.Add(New cFontStyle(msRegular, EnumFontStyle.Regular))
+            oList.Add(New cFontStyle(msItalic, EnumFontStyle.Italic))
+            oList.Add(New cFontStyle(msBold, EnumFontStyle.Bold))
+            oList.Add(New cFontStyle(msBoldItalic, EnumFontStyle.BoldItalic))
+            .DataSource = oList
             .DisplayMember = "FontStyleText"
             .ValueMember = "FontStyle"
             ' With DisplayStyle Nothing, the drop-down button appears only while a cell is being
@@ -311,10 +311,10 @@ Partial Public Class frmReportSetup
             .HeaderText = sHeaderText
             .CellTemplate = New DataGridViewComboBoxCell
             .Width = 90
-            arQs.Add(New cAlignItem(msLeft, Alignments.LeftAlign))
-            arQs.Add(New cAlignItem(msCenter, Alignments.CenterAlign))
-            arQs.Add(New cAlignItem(msRight, Alignments.RightAlign))
-            .DataSource = arQs
+            oList.Add(New cAlignItem(msLeft, Alignments.LeftAlign))
+            oList.Add(New cAlignItem(msCenter, Alignments.CenterAlign))
+            oList.Add(New cAlignItem(msRight, Alignments.RightAlign))
+            .DataSource = oList
             .DisplayMember = "AlignText"
             .ValueMember = "Align"
             .DisplayStyle = DataGridViewComboBoxDisplayStyle.Nothing
@@ -332,24 +332,24 @@ Partial Public Class frmReportSetup
             .HeaderText = sHeaderText
             .CellTemplate = New DataGridViewComboBoxCell
             .Width = 90
-            arQs.Add(GetLangString(273))
-            arQs.Add("#0")
-            arQs.Add("#0.0")
-            arQs.Add("#0.00")
-            arQs.Add("#0.000")
-            arQs.Add("#0.0000")
-            arQs.Add("$#0")
-            arQs.Add("$#0.0")
-            arQs.Add("$#0.00")
-            arQs.Add("$#0.000")
-            arQs.Add("$#0.0000")
-            arQs.Add(GetLangString(7))
-            .DataSource = arQs
+            oList.Add(GetLangString(273))
+            oList.Add("#0")
+            oList.Add("#0.0")
+            oList.Add("#0.00")
+            oList.Add("#0.000")
+            oList.Add("#0.0000")
+            oList.Add("$#0")
+            oList.Add("$#0.0")
+            oList.Add("$#0.00")
+            oList.Add("$#0.000")
+            oList.Add("$#0.0000")
+            oList.Add(GetLangString(7))
+            .DataSource = oList
           End With
 
           grdName.Columns.Insert(iColIndex, oColComboBox)
           oColComboBox = Nothing
-          arQs = Nothing
+          oList = Nothing
 
         Case "CheckBox"
           With oCheckBoxColumn
