@@ -554,8 +554,7 @@ Partial Public Class cReport
                 If moDatabase.ExecuteQuery(CommandType.ExecuteNonQuery, sqlQuery) > 0 Then
                     If InsertIntoTable_Sections(oSection) Then
                         For i As Integer = 0 To oSection.Columns.Count - 1
-                            Dim blnretval As Boolean = InsertIntoTable_ReportDetails(oSection.Columns.Item(i), oSection.Id)
-                            If blnretval Then SaveSection = True
+                            If InsertIntoTable_ReportDetails(oSection.Columns.Item(i), oSection.Id) Then SaveSection = True
                         Next
                     End If
                 End If
