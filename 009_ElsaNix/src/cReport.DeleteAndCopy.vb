@@ -182,8 +182,7 @@ Partial Public Class cReport
         Finally
             ' The status message is always cleared and the cursor restored, even after an
             ' exception.
-            Dim sEndMsg As String = ""
-            RaiseEvent ShowStatus(sEndMsg)
+            RaiseEvent ShowStatus("")
             System.Windows.Forms.Cursor.Current = Cursors.Default
         End Try
     End Function

@@ -726,8 +726,7 @@ Partial Public Class cReport
             moException.HandleException(ex)
         Finally
             Cursor.Current = Cursors.Default
-            Dim lsMessage As String = ""
-            RaiseEvent ShowStatus(lsMessage)
+            RaiseEvent ShowStatus("")
         End Try
     End Function
 
@@ -795,8 +794,7 @@ Partial Public Class cReport
             End If
             moException.HandleException(ex)
         Finally
-            Dim lsMessage As String = ""
-            RaiseEvent ShowStatus(lsMessage)
+            RaiseEvent ShowStatus("")
             Cursor.Current = Cursors.Default
         End Try
     End Function
@@ -844,8 +842,7 @@ Partial Public Class cReport
             End If
             moException.HandleException(ex)
         Finally
-            Dim lsMessage As String = ""
-            RaiseEvent ShowStatus(lsMessage)
+            RaiseEvent ShowStatus("")
             Cursor.Current = Cursors.Default
         End Try
     End Function
@@ -920,8 +917,7 @@ Partial Public Class cReport
             ' OpenConnection returned False.
             moDatabase.CloseConnection()
 
-            Dim lsMessage As String = ""
-            RaiseEvent ShowStatus(lsMessage)
+            RaiseEvent ShowStatus("")
 
             Cursor.Current = Cursors.Default
             ' The result is assigned in Finally, so the caller always gets False after any

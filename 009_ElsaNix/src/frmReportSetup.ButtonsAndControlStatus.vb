@@ -182,9 +182,7 @@ Partial Public Class frmReportSetup
                 ' refreshed so the user can correct it.
                 If ValidateReportData() Then
                     mbFromSave = True
-                    Dim blnReturn As Boolean = mocReport.AddReport()
-
-                    If blnReturn Then
+                    If mocReport.AddReport() Then
                         btnSave.Enabled = False
                         txtReportType.Enabled = False
                         ' Once the report is added it is no longer new, so later saves go through
