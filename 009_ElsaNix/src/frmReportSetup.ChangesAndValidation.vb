@@ -619,13 +619,13 @@ Partial Public Class frmReportSetup
                 ' The colour columns are set through the cell Style.BackColor, not through Value,
                 ' so readers of these cells must look at the style.
                 .Item(3, iRowIndex).Value = True
-                .Item(7, iRowIndex).Value = CStr(fontReg.Name)
+                .Item(7, iRowIndex).Value = fontReg.Name
                 .Item(8, iRowIndex).Value = fontReg.Size
                 .Item(5, iRowIndex).Value = GetLangString(273)
                 .Item(9, iRowIndex).Value = EnumFontStyle.Regular
                 .Item(miColHeadAlign, iRowIndex).Value = Alignments.CenterAlign
                 .Item(miColHeadColor, iRowIndex).Style.BackColor = System.Drawing.Color.Black
-                .Item(miColDetailFont, iRowIndex).Value = CStr(fontReg.Name)
+                .Item(miColDetailFont, iRowIndex).Value = fontReg.Name
                 .Item(miColDetailSize, iRowIndex).Value = fontReg.Size
                 .Item(miColDetailStyle, iRowIndex).Value = EnumFontStyle.Regular
                 .Item(miColDetailAlign, iRowIndex).Value = Alignments.CenterAlign
@@ -642,7 +642,7 @@ Partial Public Class frmReportSetup
         Try
             oFont.GetFont(fontReg)
             optValueOnNextRow.Checked = True
-            lblSectionDefaultFont.Text = CStr(fontReg.Name)
+            lblSectionDefaultFont.Text = fontReg.Name
             lblSectionTitleFontSizeDisp.Text = CStr(fontReg.Size)
             lblSectionTitleColorValue.BackColor = System.Drawing.Color.Black
             chkSectionTitleFontBold.Checked = True
