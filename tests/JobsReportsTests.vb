@@ -198,7 +198,7 @@ Public Class JobsReportsTests
                                                                       Field(f, "grdLookup")(Field(f, "miSelect"), 0).Value = True
                                                                       Invoke(f, "btnAccept_Click")
                                                                   End Sub)
-        Answer(Sub() Invoke(oForm, "btnAccept_Click"), AddressOf Export)
+        Answer(Sub() Invoke(oForm, "btnShowReport_Click"), AddressOf Export)
         Assert.Contains("Mix", File.ReadAllText(msFile))
         oForm.Dispose()
     End Sub

@@ -1163,7 +1163,7 @@ Public Class frmCompositeAnalysisRpt
     ''' <summary>
     ''' Handles the Show Report button.
     ''' </summary>
-    Private Sub btnAccept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowReport.Click
+    Private Sub btnShowReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowReport.Click
         Try
             ' Makes GenerateReport create the report with ViewReport set to True.
             mbShowReport = True
