@@ -55,7 +55,7 @@ Public Class cFeedbankSettings
 
         Catch ex As Exception
             ValidateData = False
-            msErrorMessage = GetLangString(Numbers.CNT10)
+            msErrorMessage = GetLangString(Numbers.InvalidData)
             moException.HandleException(ex)
         End Try
     End Function
@@ -95,7 +95,7 @@ Public Class cFeedbankSettings
         Catch ex As Exception
             GetDefaultSettings = False
             moException.HandleException(ex)
-            msErrorMessage = GetLangString(Numbers.CNT42)
+            msErrorMessage = GetLangString(Numbers.GetDefaultSettingsFailed)
         Finally
             ' Only reached with the flag set when an exception happened after the connection was
             ' opened.
@@ -155,7 +155,7 @@ Public Class cFeedbankSettings
             End If
         Catch ex As Exception
             bRow_Found = False
-            msErrorMessage = GetLangString(Numbers.CNT43)
+            msErrorMessage = GetLangString(Numbers.AddDefaultSettingsFailed)
             'pass error up to calling procedure
             moException.HandleException(ex)
         Finally
@@ -200,7 +200,7 @@ Public Class cFeedbankSettings
                                 cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
                             Else
                                 bSuccess = False
-                                msErrorMessage = GetLangString(Numbers.CMT44)
+                                msErrorMessage = GetLangString(Numbers.SaveDefaultSettingsFailed)
                             End If
                             .CloseConnection()
                             bConnectionOpened = False
@@ -212,7 +212,7 @@ Public Class cFeedbankSettings
                 End If
             End If
         Catch ex As Exception
-            msErrorMessage = GetLangString(Numbers.CMT44)
+            msErrorMessage = GetLangString(Numbers.SaveDefaultSettingsFailed)
             bSuccess = False
             'Send this error up the stream
             moException.HandleException(ex)

@@ -84,10 +84,10 @@ Public Module mGlobal
     End Enum
 
     Public Enum Numbers
-        CNT10 = 10
-        CNT42 = 42
-        CNT43 = 43
-        CMT44 = 44
+        InvalidData = 10
+        GetDefaultSettingsFailed = 42
+        AddDefaultSettingsFailed = 43
+        SaveDefaultSettingsFailed = 44
     End Enum
 
     Public Enum cChemicalCompGroupIDs
