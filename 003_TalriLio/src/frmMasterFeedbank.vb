@@ -142,8 +142,8 @@ Partial Public Class frmMasterFeedbank
                             ' exist, so no event fires against a half-built form.
                             GenerateListForWhichDoNotApplyFormatting()
                             mHandleFeedForm.SetButtons(btnSelectAll, btnUnSelectall, btnSearch)
-                            mHandleFeedForm.FillSearchInDBCheckListBox(cmbSearchIn, txtSearchFor, grpSearchInGrid)
-                            mHandleFeedForm.FillSearchInGrdCheckListBox(cmbSearchInForGrid, txtSearchForInGrid, btnSearchInGrid, btnNext)
+                            mHandleFeedForm.FillSearchInDBComboBox(cmbSearchIn, txtSearchFor, grpSearchInGrid)
+                            mHandleFeedForm.FillSearchInGrdComboBox(cmbSearchInForGrid, txtSearchForInGrid, btnSearchInGrid, btnNext)
                             SetButtonStatus(False)
                             SetSaveStatus(False)
                             mHandleFeedForm.AddHandlers()

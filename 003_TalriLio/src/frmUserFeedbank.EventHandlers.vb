@@ -202,8 +202,8 @@ Partial Public Class frmUserFeedbank
                         mHandleFeedForm.Feedbank_Version_UserFeedbank = 0
                         If mHandleFeedForm.AddColumnsToGrid(grdMasterFeeds, True) Then
                             mHandleFeedForm.SetButtons(btnSelectAll, btnUnSelectAll, btnSearch)
-                            mHandleFeedForm.FillSearchInDBCheckListBox(cmbSearchIn, txtSearchFor, grpSearchInGrid)
-                            mHandleFeedForm.FillSearchInGrdCheckListBox(cmbSearchInForGrid, txtSearchForInGrid, btnSearchInGrid, btnNext)
+                            mHandleFeedForm.FillSearchInDBComboBox(cmbSearchIn, txtSearchFor, grpSearchInGrid)
+                            mHandleFeedForm.FillSearchInGrdComboBox(cmbSearchInForGrid, txtSearchForInGrid, btnSearchInGrid, btnNext)
                             FillFeedbank()
                             AddColumnsToUserFeeedbankFeeds()
                             'Disabling Feedbank Security

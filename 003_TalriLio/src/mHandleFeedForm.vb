@@ -144,7 +144,7 @@ Partial Module mHandleFeedForm
 
 #Region "Functions/Subs for this class"
 
-    Friend Sub FillSearchInDBCheckListBox(ByRef cmbSearchIn As ComboBox, ByRef txtSerchInDB As TextBox, ByRef grpSearchInGrid As GroupBox)
+    Friend Sub FillSearchInDBComboBox(ByRef cmbSearchIn As ComboBox, ByRef txtSerchInDB As TextBox, ByRef grpSearchInGrid As GroupBox)
         Try
             ' Assigning the WithEvents fields attaches this module's Handles-bound handlers to the
             ' passed controls.
@@ -167,7 +167,7 @@ Partial Module mHandleFeedForm
     ''' Grid search offers only the Name column. Index 0 is selected so the combo never starts
     ''' blank. Both search buttons start disabled.
     ''' </summary>
-    Friend Sub FillSearchInGrdCheckListBox(ByRef cmbSearchInForGrid As ComboBox, ByRef txtSearchForInGrid As TextBox, ByRef btnSearch As Button, ByRef btnNext As Button)
+    Friend Sub FillSearchInGrdComboBox(ByRef cmbSearchInForGrid As ComboBox, ByRef txtSearchForInGrid As TextBox, ByRef btnSearch As Button, ByRef btnNext As Button)
         Try
             moCmb_GridSearchList = cmbSearchInForGrid
             motxt_GridSearchText = txtSearchForInGrid
