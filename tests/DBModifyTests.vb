@@ -51,7 +51,7 @@ Public Class DBModifyTests
         Assert.DoesNotContain("Customer,Old", sLog)
     End Sub
 
-    ' Issue 42: versions compare part by part, so a script line of version 2.10 is applied to a database at 2.9.
+    ' Versions compare part by part, so a script line of version 2.10 is applied to a database at 2.9.
     <Fact>
     Public Sub Script_LineOfVersionTwoTen_AppliedToDatabaseAtTwoNine()
         Dim sMdb As String = Path.Combine(msDir, "v.mdb")

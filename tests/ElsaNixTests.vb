@@ -191,7 +191,7 @@ Public Class ElsaNixTests
         oDb.CloseConnection()
     End Sub
 
-    ' Issue 42: copying a template whose source name no template of the type has fails and adds none.
+    ' Copying a template whose source name no template of the type has fails and adds none.
     <Fact>
     Public Sub TemplateCopiedFromMissingSource_Fails()
         Dim sDb As String = NewDb("nosrc.mdb")
@@ -203,7 +203,7 @@ Public Class ElsaNixTests
         oDb.CloseConnection()
     End Sub
 
-    ' Issue 42: in the customer settings dialog, a logo picker cancelled keeps the saved logo, and Accept saves it again.
+    ' In the customer settings dialog, a logo picker cancelled keeps the saved logo, and Accept saves it again.
     <Fact>
     Public Sub CustomerSettings_LogoPickCancelledKeepsTheSavedLogo()
         Dim sDb As String = NewDb("cust.mdb")
@@ -227,7 +227,7 @@ Public Class ElsaNixTests
         oDb.CloseConnection()
     End Sub
 
-    ' Issue 42: a same-row section ended before any value was written to it (the grid still its 1x1 placeholder)
+    ' A same-row section ended before any value was written to it (the grid still its 1x1 placeholder)
     ' is rendered with its headers and empty values.
     <Fact>
     Public Sub SameRowSectionWithoutValues_ExportsItsHeaders()

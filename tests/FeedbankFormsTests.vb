@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issue 19: the analysis import and the user feedbank through their forms (the master feed's edit is in MasterFeedbankFormTests), on JobSetup's start-up, with a mill M1
+' The analysis import and the user feedbank through their forms (the master feed's edit is in MasterFeedbankFormTests), on JobSetup's start-up, with a mill M1
 ' and two feeds (DM 90, CP 10) added through cMill and cFeed_Master.
 Public Class FeedbankFormsTests
     Public Sub New()

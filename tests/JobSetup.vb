@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Xunit
 Imports LanriVex
 
-' Shared set-up of the main window's jobs (issue 20): Sub main's steps after the licence check on a copy of the
+' Shared set-up of the main window's jobs: Sub main's steps after the licence check on a copy of the
 ' sample master, a company "TST" and a user with every permission (4), logged in; and helpers to drive a form.
 Friend Module JobSetup
     Friend Const AnyMember As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issue 20, jobs 6 and 8 (library feeds added to the master, feed lists, user feedbank settings), each through
+' Library feeds added to the master, feed lists and user feedbank settings, each through
 ' its form on JobSetup's start-up, with a default mill M1 and a master feed Corn added through cMill and cFeed_Master.
 Public Class JobsFeedbankTests
     Private ReadOnly msDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "jb" & Guid.NewGuid().ToString("N"))).FullName
@@ -25,7 +25,7 @@ Public Class JobsFeedbankTests
         Return oFeedbank.FeedbankPath(i - 1)
     End Function
 
-    ' Job 6: a library feedbank holding feed Barley is picked, Barley selected and added to the master.
+    ' A library feedbank holding feed Barley is picked, Barley selected and added to the master.
     <Fact>
     Public Sub AddFeedsToMaster_FromLibraryFeedbank()
         Dim sLibrary As String = MakeFeedbank("Lib" & Guid.NewGuid().ToString("N").Substring(0, 6)), i As Integer
@@ -51,7 +51,7 @@ Public Class JobsFeedbankTests
         Assert.Equal({"M1", "12"}, {CStr(Query("SELECT Mill_ID FROM Feeds WHERE Name='Barley'")), CStr(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Barley'"))})
     End Sub
 
-    ' Job 8a: a new feed list of master feed Corn made and saved to a .dat file.
+    ' A new feed list of master feed Corn made and saved to a .dat file.
     <Fact>
     Public Sub FeedList_MadeAndSaved()
         Dim sList As String = Path.Combine(msDir, "list.dat")
@@ -68,7 +68,7 @@ Public Class JobsFeedbankTests
         Assert.Equal({"Corn,C1,M1", ""}, File.ReadAllLines(sList)) ' the list ends with a blank line, as SaveFeedList writes it
     End Sub
 
-    ' Job 8b: a user feedbank's settings (read-only, valid for 30 days, a feed list) edited and saved.
+    ' A user feedbank's settings (read-only, valid for 30 days, a feed list) edited and saved.
     <Fact>
     Public Sub FeedbankSettings_EditedAndSaved()
         Dim sBank As String = MakeFeedbank("Set" & Guid.NewGuid().ToString("N").Substring(0, 6)), sList As String = Path.Combine(msDir, "farm.dat")

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issue 20, jobs 9 and 10 (e-mail, composites), each through its form on JobSetup's start-up,
+' E-mail and composites, each through its form on JobSetup's start-up,
 ' with a mill M1 and two feeds added through cMill and cFeed_Master.
 Public Class JobsFeedsTests
     Private ReadOnly msFeedbank As String = "FB" & Guid.NewGuid().ToString("N").Substring(0, 8)
@@ -95,7 +95,7 @@ Public Class JobsFeedsTests
         Return sFile
     End Function
 
-    ' Job 10: a composite of both feeds made and saved, exported to XF1, XML and TAGS, then deleted.
+    ' A composite of both feeds made and saved, exported to XF1, XML and TAGS, then deleted.
     <Fact>
     Public Sub Composites_MadeExportedAndDeleted()
         Using oForm As New TalriLio.frmComposites
@@ -110,7 +110,7 @@ Public Class JobsFeedsTests
         End Using
     End Sub
 
-    ' Job 10: the composite opened again through its lookup, an amount changed and saved.
+    ' The composite opened again through its lookup, an amount changed and saved.
     <Fact>
     Public Sub Composites_EditedAndSaved()
         Using oForm As New TalriLio.frmComposites
@@ -129,7 +129,7 @@ Public Class JobsFeedsTests
         Assert.Equal(30.0F, Composites().FeedDetails(0).FeedPercentageValue_AsFed(0), 3)
     End Sub
 
-    ' Job 10: the composite exported to XML by frmExportComposite, then imported through frmImportComposites
+    ' The composite exported to XML by frmExportComposite, then imported through frmImportComposites
     ' with one feed (Soy) renamed to one the master lacks, which frmMissingFeedsIncomposites maps to Soy.
     <Fact>
     Public Sub Composites_Imported()
@@ -160,7 +160,7 @@ Public Class JobsFeedsTests
         Assert.Equal({"Corn", "Oat"}, {oComposites.FeedDetails(0).FeedName(0), oComposites.FeedDetails(0).FeedName(1)})
     End Sub
 
-    ' Job 10: with no default mill, a file's feed with no mill that mills M1 and M2 both hold gets, in
+    ' With no default mill, a file's feed with no mill that mills M1 and M2 both hold gets, in
     ' frmMatchingFeeds, the mill the user picks (M2), which the imported composite keeps.
     <Fact>
     Public Sub Composites_ImportedWithMatchingFeed()
@@ -200,7 +200,7 @@ Public Class JobsFeedsTests
         Invoke(oLookup, "btnAccept_Click")
     End Sub
 
-    ' Job 9: a user feedbank e-mailed through the Outlook stand-in, which leaves the mail in its Outbox.
+    ' A user feedbank e-mailed through the Outlook stand-in, which leaves the mail in its Outbox.
     <Fact>
     Public Sub EmailFeedbank_SendsMailWithFeedbank()
         Dim oFeedbank As New cFeedbank, i As Integer
@@ -217,7 +217,7 @@ Public Class JobsFeedsTests
         Assert.Contains("filename=" & msFeedbank & ".jalnenex_feedbank", sMail)
     End Sub
 
-    ' Job 10: a file of two composites, the grid sorted by name (descending) and only the first row (Beta)
+    ' A file of two composites, the grid sorted by name (descending) and only the first row (Beta)
     ' ticked: Beta is imported with its own feed, and Alpha is not.
     <Fact>
     Public Sub Composites_ImportedFromSortedGrid()
@@ -242,7 +242,7 @@ Public Class JobsFeedsTests
         Assert.Equal(1, oComposites.NoOfCompositesInMasterFeedbank)
         Assert.Equal({"Beta", "Soy"}, {oComposites.CompositeName(0), oComposites.FeedDetails(0).FeedName(0)})
     End Sub
-    ' Job 10: a changed composite's close answered Cancel (by its caption: Mono's No button also carries DialogResult
+    ' A changed composite's close answered Cancel (by its caption: Mono's No button also carries DialogResult
     ' Cancel) keeps the form open with its feeds; No then closes it.
     <Fact>
     Public Sub Composites_CancelledCloseKeepsChanges()

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issue 20, job 7: feed data and prices imported through frmImportData (unmatched feeds through frmMissingFeeds)
+' Feed data and prices imported through frmImportData (unmatched feeds through frmMissingFeeds)
 ' and one mill's prices through frmSingleMillImportPriceCSV, on JobSetup's start-up with a default mill M1 and
 ' master feeds Corn (source SCorn, price 100) and Soy (SSoy).
 Public Class JobsImportTests
@@ -37,7 +37,7 @@ Public Class JobsImportTests
         Click(AddMillM1.Rows(1).Cells(6))
     End Function
 
-    ' Job 7: an XML file of Corn (matching master Corn by its code) and Wheat (matching none) imported at mill M1
+    ' An XML file of Corn (matching master Corn by its code) and Wheat (matching none) imported at mill M1
     ' with a mapping CP = 2 x the file's CP; Wheat is given Soy's values in frmMissingFeeds and added as a new feed.
     <Fact>
     Public Sub FeedData_ImportedFromXMLWithMissingFeed()
@@ -69,7 +69,7 @@ Public Class JobsImportTests
         Assert.Equal({"Corn 12", "Soy 10", "Wheat 14"}, Enumerable.Range(0, 3).Select(Function(i) oMaster(i) & " " & oMaster.FeedChemicalComponent(i).Protine_CP))
     End Sub
 
-    ' Job 7: prices alone from an XF1 price file (no feed file): Corn's 0.25 per kg saved as 250 per tonne.
+    ' Prices alone from an XF1 price file (no feed file): Corn's 0.25 per kg saved as 250 per tonne.
     <Fact>
     Public Sub Prices_ImportedFromXF1PriceFile()
         File.WriteAllText(Path.Combine(msDir, "price.TXT"), "IPM1      SCorn" & "0.25".PadLeft(12) & "0".PadLeft(12) & "Y" & "0".PadLeft(12))
@@ -86,7 +86,7 @@ Public Class JobsImportTests
         Assert.Equal(250.0F, Master().FeedPrice(0))
     End Sub
 
-    ' Job 7: a price for Corn at the default mill M1 read from a CSV (feed name, price per tonne) and saved.
+    ' A price for Corn at the default mill M1 read from a CSV (feed name, price per tonne) and saved.
     <Fact>
     Public Sub SingleMillPrices_ImportedFromCSV()
         File.WriteAllLines(Path.Combine(msDir, "prices.csv"), {"Corn,250", "Wheat,90"})

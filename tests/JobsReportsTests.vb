@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issue 20, jobs 11-15 (reports, log, database settings, colours and language, backup), each through its form
+' Reports, log, database settings, colours and language, and backup, each through its form
 ' on JobSetup's start-up.
 Public Class JobsReportsTests
     Private ReadOnly msFile As String = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName, "Report.pdf")
@@ -23,7 +23,7 @@ Public Class JobsReportsTests
         oForm.Close()
     End Sub
 
-    ' Job 12: the session's log row is archived on the user's OK, then the archive is cleared.
+    ' The session's log row is archived on the user's OK, then the archive is cleared.
     <Fact>
     Public Sub UserLog_ArchivedAndCleared()
         StartJobs()
@@ -39,8 +39,8 @@ Public Class JobsReportsTests
         oClear.Dispose()
     End Sub
 
-    ' Job 11: the user log report is shown and saved from its preview as PDF (the stand-in writes text), with the
-    ' company's name as header and the date as footer chosen in Report Settings (issue 36).
+    ' The user log report is shown and saved from its preview as PDF (the stand-in writes text), with the
+    ' company's name as header and the date as footer chosen in Report Settings.
     <Fact>
     Public Sub UserLogReport_Exported()
         StartJobs()
@@ -59,7 +59,7 @@ Public Class JobsReportsTests
         oForm.Dispose()
     End Sub
 
-    ' Job 15: the master is backed up at login; an older master is upgraded by DBModifyNet's script on the user's Yes.
+    ' The master is backed up at login; an older master is upgraded by DBModifyNet's script on the user's Yes.
     <Fact>
     Public Sub Master_BackedUpAndUpgraded()
         Dim sMaster As String = StartJobs(), sDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
@@ -77,7 +77,7 @@ Public Class JobsReportsTests
         oDb.CloseConnection()
     End Sub
 
-    ' Job 13: another Access master is chosen in the file dialog, then a new one is made from the template.
+    ' Another Access master is chosen in the file dialog, then a new one is made from the template.
     <Fact>
     Public Sub DatabaseSettings_OtherMasterChosenAndNewMade()
         StartJobs()
@@ -101,7 +101,7 @@ Public Class JobsReportsTests
         oForm.Dispose()
     End Sub
 
-    ' Job 14: a colour changed in the colour editor is saved and read back.
+    ' A colour changed in the colour editor is saved and read back.
     <Fact>
     Public Sub Colours_ChangedAndSaved()
         StartJobs()
@@ -116,7 +116,7 @@ Public Class JobsReportsTests
         PriroZo.cColorSetting.SaveColorSettings()
     End Sub
 
-    ' Job 14: French is set up in language setup, then chosen in language selection (its files copied from English).
+    ' French is set up in language setup, then chosen in language selection (its files copied from English).
     <Fact>
     Public Sub Language_SetUpAndChosen()
         StartJobs()
@@ -139,7 +139,7 @@ Public Class JobsReportsTests
         Assert.Equal("ENG", TalriLio.cLangInitialize.LanguageId)
     End Sub
 
-    ' Job 11: in report maintenance (main menu) the feedbank report's template is looked up, copied, retitled and
+    ' In report maintenance (main menu) the feedbank report's template is looked up, copied, retitled and
     ' saved as the default (on a copy of the report database).
     <Fact>
     Public Sub ReportTemplate_EditedInMaintenance()
@@ -176,7 +176,7 @@ Public Class JobsReportsTests
         End Try
     End Sub
 
-    ' Job 11: a saved composite picked in the lookup, its analysis report saved from the preview as PDF.
+    ' A saved composite picked in the lookup, its analysis report saved from the preview as PDF.
     <Fact>
     Public Sub CompositeAnalysisReport_Exported()
         StartJobs()
@@ -203,7 +203,7 @@ Public Class JobsReportsTests
         oForm.Dispose()
     End Sub
 
-    ' Job 11: a report format made and saved to its .RFT file, then the feedbank report of a user feedbank's feed
+    ' A report format made and saved to its .RFT file, then the feedbank report of a user feedbank's feed
     ' saved from the preview as PDF.
     <Fact>
     Public Sub FeedbankReport_FormatSavedAndExported()
@@ -234,7 +234,7 @@ Public Class JobsReportsTests
         oForm.Dispose()
     End Sub
 
-    ' Issue 40, cUserLog: a session logged in at 23:30 on the chosen end date lies in the range and is archived.
+    ' cUserLog: a session logged in at 23:30 on the chosen end date lies in the range and is archived.
     <Fact>
     Public Sub UserLog_LateSessionOnEndDateArchived()
         StartJobs()

@@ -1,10 +1,10 @@
 Imports Xunit
 Imports LanriVex
 
-' Jobs 1-5 of the main window (issue 20): settings, lists, users and component mapping, each through its form.
+' The main window's settings, lists, users and component mapping, each through its form.
 Public Class JobsSettingsTests
 
-    ' Job 1: an edited company address and e-mail are saved; a bad e-mail is refused with a message.
+    ' An edited company address and e-mail are saved; a bad e-mail is refused with a message.
     <Fact>
     Public Sub Company_EditedAndSaved()
         StartJobs()
@@ -21,7 +21,7 @@ Public Class JobsSettingsTests
         oForm.Dispose()
     End Sub
 
-    ' Job 2: units and currency, default feedbank expiry, the default mill and the report header are saved.
+    ' Units and currency, default feedbank expiry, the default mill and the report header are saved.
     <Fact>
     Public Sub Settings_Saved()
         StartJobs()
@@ -49,7 +49,7 @@ Public Class JobsSettingsTests
         Assert.True(oSaved.IsMillSetAsDefault(oMills.Items.Count - 1))
     End Sub
 
-    ' Job 3: mills added through the input box, one renamed, one deleted on the user's Yes.
+    ' Mills added through the input box, one renamed, one deleted on the user's Yes.
     <Fact>
     Public Sub Mills_AddedEditedDeleted()
         StartJobs()
@@ -73,7 +73,7 @@ Public Class JobsSettingsTests
         oForm.Dispose()
     End Sub
 
-    ' Job 3: a product type added and named, another deleted; feed password labels added and one deleted.
+    ' A product type added and named, another deleted; feed password labels added and one deleted.
     <Fact>
     Public Sub ProductTypesAndPasswordLabels_AddedAndDeleted()
         StartJobs()
@@ -105,7 +105,7 @@ Public Class JobsSettingsTests
         oPasswords.Dispose()
     End Sub
 
-    ' Job 4: a user added, given a new password, set to no access on company information (which the main
+    ' A user added, given a new password, set to no access on company information (which the main
     ' window's menu then disables), and deleted.
     <Fact>
     Public Sub Users_AddedEditedSecuredDeleted()
@@ -148,7 +148,7 @@ Public Class JobsSettingsTests
         oForm.Dispose()
     End Sub
 
-    ' Job 5: an XML component mapping typed in, a formula on an unknown code refused, the mapping saved to a
+    ' An XML component mapping typed in, a formula on an unknown code refused, the mapping saved to a
     ' file and printed through the report preview.
     <Fact>
     Public Sub ComponentMapping_MadeCheckedSavedPrinted()
@@ -177,7 +177,7 @@ Public Class JobsSettingsTests
         oForm.Dispose()
     End Sub
 
-    ' Job 5: a save whose file dialog is cancelled leaves the typed mapping unsaved, so closing still asks about it.
+    ' A save whose file dialog is cancelled leaves the typed mapping unsaved, so closing still asks about it.
     <Fact>
     Public Sub ComponentMapping_CancelledSaveKeepsEdits()
         StartJobs()
@@ -193,7 +193,7 @@ Public Class JobsSettingsTests
         oForm.Dispose()
     End Sub
 
-    ' Job 4: a user with full access to User's Feedbank but none to creating one; Read Only picked on another of
+    ' A user with full access to User's Feedbank but none to creating one; Read Only picked on another of
     ' its sub-menus stays, since the parent's level (not the next grid row's) bounds the choice.
     <Fact>
     Public Sub UserSecurity_ChildLevelBoundByItsParent()
@@ -232,7 +232,7 @@ Public Class JobsSettingsTests
         Return oSecurity
     End Function
 
-    ' Job 4: the administrator's delete is refused with message 138; deleting another user after that asks only
+    ' The administrator's delete is refused with message 138; deleting another user after that asks only
     ' its question, with no error left over from the refused delete.
     <Fact>
     Public Sub Users_DeleteAfterARefusedDeleteShowsNoOldError()

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports ZenroMex
 
-' Issue 30: the language editor used by a caller as README's example has it, on a copy of the shipped
+' The language editor used by a caller as README's example has it, on a copy of the shipped
 ' AMTSAPPENG.LANG.
 Public Class LanguageEditorTests
 

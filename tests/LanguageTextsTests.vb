@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Issue 31: a message built from language texts with other words around it reads right.
+' A message built from language texts with other words around it reads right.
 Public Class LanguageTextsTests
 
     ' frmFeedbankReport's New refuses a format name already in its list with texts 538 and 537 around the name; the

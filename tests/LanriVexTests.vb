@@ -195,7 +195,7 @@ Public Class LanriVexTests
         Assert.Equal(oSaved.IsCompositeLocked(0), oRead.IsCompositeLocked(0))
     End Sub
 
-    ' Issue 40: a feed read back from a user feedbank has its CHO C and protein A rates and its C14:0
+    ' A feed read back from a user feedbank has its CHO C and protein A rates and its C14:0
     ' digestibility each from its own column.
     <Fact>
     Public Sub UserFeedbank_FeedReadBackWithItsOwnRates()

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issue 26: the master feedbank form (frmMasterFeedbank) worked as a user does under Mono, on JobSetup's start-up with
+' The master feedbank form (frmMasterFeedbank) worked as a user does under Mono, on JobSetup's start-up with
 ' three feeds at the default mill M1 (DM 90, CP 10) of the types library feeds carry, saved with no price date.
 Public Class MasterFeedbankFormTests
     Private Shared Sub Press(ByVal oForm As Form, ByVal sButton As String)

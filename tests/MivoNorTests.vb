@@ -115,7 +115,7 @@ Public Class MivoNorTests
         Assert.False(oCheck.ValidReportDataVersion("1.1"))
     End Sub
 
-    ' Issue 42: a same-row section in the page header keeps each whole-number OrderNo group there;
+    ' A same-row section in the page header keeps each whole-number OrderNo group there;
     ' the first group went into the body, which the document clears when it starts.
     <Fact>
     Public Sub SameRowSectionInPageHeader_KeepsEveryGroup()
@@ -136,7 +136,7 @@ Public Class MivoNorTests
                      File.ReadAllLines(Path.Combine(msDir, "Tpl.PDF")).Select(Function(s) s.Replace(ControlChars.Tab, "|")).Where(Function(s) s.StartsWith("Head") OrElse s = "Feed report"))
     End Sub
 
-    ' Issue 42: a template added where decimals are written with a comma keeps its fractional
+    ' A template added where decimals are written with a comma keeps its fractional
     ' margins and column widths.
     <Fact>
     Public Sub TemplateAddedUnderCommaDecimals_KeepsItsFractions()

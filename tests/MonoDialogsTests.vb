@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issue 24, on the main window as main shows it (JobSetup's start-up behind the licence check): the exe's config
+' On the main window as main shows it (JobSetup's start-up behind the licence check): the exe's config
 ' keeps its keys while grid forms apply their colours, and a modal dialog that ends leaves its opener usable.
 Public Class MonoDialogsTests
 

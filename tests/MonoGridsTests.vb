@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issue 25: frmLookup's check box clicked by a user under Mono, in the lookup of frmMissingFeeds (an import's feed
+' frmLookup's check box clicked by a user under Mono, in the lookup of frmMissingFeeds (an import's feed
 ' that no master feed matches), on JobSetup's start-up with a default mill M1 and master feeds Corn and Soy.
 Public Class MonoGridsTests
     <Fact>

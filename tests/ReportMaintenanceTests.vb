@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports PriroZo
 
-' Issue 29: report maintenance in each report library, on a copy of the shipped report database: a user's template
+' Report maintenance in each report library, on a copy of the shipped report database: a user's template
 ' (copied from the feedbank report) picked by Lookup, its title, paper, a margin and a section's title changed through
 ' the form's controls, saved, the form closed, and the changes read back from the database file.
 Public Class ReportMaintenanceTests
@@ -86,7 +86,7 @@ Public Class ReportMaintenanceTests
         Assert.Equal("9.0", Run("SELECT DBValue FROM DBInfo WHERE DBKey = 'DBVersion'"))
     End Sub
 
-    ' Issue 42: a new report's section sequence number (ElsaNix) left with text that is no number is refused with
+    ' A new report's section sequence number (ElsaNix) left with text that is no number is refused with
     ' the form's message; a number is taken.
     <Fact>
     Public Sub ElsaNix_SequenceNumberOfNewReportChecked()

@@ -2,7 +2,7 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issue 32: four small faults, each through the program's own code: a mapping formula written with blanks in the
+' Four small faults, each through the program's own code: a mapping formula written with blanks in the
 ' feed import (006's solver), ExportXF1's path (001), the analysis import's message (002), the preview's Print (stubs/C1).
 Public Class SmallFaultsTests
     Private ReadOnly msDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "sf" & Guid.NewGuid().ToString("N"))).FullName

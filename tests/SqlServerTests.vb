@@ -3,7 +3,7 @@ Imports Mono.Data.Sqlite
 Imports Xunit
 Imports LanriVex
 
-' Issue 33: SQL Server as the master's store, on the SqlClient stand-in (stubs/SqlClient), which keeps each
+' SQL Server as the master's store, on the SqlClient stand-in (stubs/SqlClient), which keeps each
 ' database as a SQLite file in one folder, whatever the server.
 Public Class SqlServerTests
     Private Shared ReadOnly msFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "SqlServer")
@@ -97,7 +97,7 @@ Public Class SqlServerTests
         End Try
     End Sub
 
-    ' Issue 37, fault 1: on a new SQL Server master the master feedbank's type list offers the Access templates' 18
+    ' On a new SQL Server master the master feedbank's type list offers the Access templates' 18
     ' feed types between All and Other, and an Energy feed at mill M1 is found by its search.
     <Fact>
     Public Sub SqlServer_MasterFeedbankOffersTemplatesFeedTypes()
@@ -128,7 +128,7 @@ Public Class SqlServerTests
         End Try
     End Sub
 
-    ' Issue 37, fault 2: on a new SQL Server master, Log Handling archives and Clear Log clears a date range's log
+    ' On a new SQL Server master, Log Handling archives and Clear Log clears a date range's log
     ' rows (the session's) and leaves the 2020 rows of both tables.
     <Fact>
     Public Sub SqlServer_UserLogDateRangeArchivedAndCleared()
@@ -161,7 +161,7 @@ Public Class SqlServerTests
         End Try
     End Sub
 
-    ' Issue 37, fault 3: on a new SQL Server master, Feedbank Reports > New with a name makes the format (no "already in
+    ' On a new SQL Server master, Feedbank Reports > New with a name makes the format (no "already in
     ' use"), and it is saved with its .RFT path.
     <Fact>
     Public Sub SqlServer_NewReportFormatSaved()

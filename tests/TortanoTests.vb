@@ -42,7 +42,7 @@ Public Class TortanoTests
         Assert.False(moSolver.IsValidExpression("MG+1)"))
     End Sub
 
-    ' Issue 42: in a condition, a product whose right operand is a parenthesized sum is solved as a whole
+    ' In a condition, a product whose right operand is a parenthesized sum is solved as a whole
     ' (2*(3+1) = 8) before the relation decides whether the expression is solved.
     <Fact>
     Public Sub Condition_ParenthesizedRightOperand_SolvedBeforeRelation()

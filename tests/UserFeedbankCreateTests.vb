@@ -2,14 +2,14 @@ Imports System.IO
 Imports Xunit
 Imports LanriVex
 
-' Issues 27 and 28: a user feedbank created from the main menu, and one filled from its saved feed list, each
+' A user feedbank created from the main menu, and one filled from its saved feed list, each
 ' through its forms on JobSetup's start-up.
 Public Class UserFeedbankCreateTests
     Public Sub New()
         StartJobs()
     End Sub
 
-    ' Issue 27: "Create JALNENEX User's Feedbank" asks for a name, creates the feedbank and opens frmUserFeedbank;
+    ' "Create JALNENEX User's Feedbank" asks for a name, creates the feedbank and opens frmUserFeedbank;
     ' a name that exists is refused with the class's message.
     <Fact>
     Public Sub CreateUserFeedbank_FromMainMenu()
@@ -37,7 +37,7 @@ Public Class UserFeedbankCreateTests
         Next
     End Sub
 
-    ' Issue 28: a feed list of two master feeds made in frmFeeedList, set on a feedbank in its settings (from
+    ' A feed list of two master feeds made in frmFeeedList, set on a feedbank in its settings (from
     ' frmUserFeedbank's settings button), then the feedbank filled from it ("Saved Feed List", Save).
     <Fact>
     Public Sub UserFeedbank_FilledFromSavedFeedList()
