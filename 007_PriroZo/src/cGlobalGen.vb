@@ -359,7 +359,7 @@ Public Class cGlobalGen
                     Exit Function
                 End If
 
-                ' Avoid the trimming value for QuotedString function - task #2011092604
+                ' Avoid the trimming value for QuotedString function
 
                 If bDoNotStrip = False Then 'By default trim spaces
                     sStr = sStr.Trim()
