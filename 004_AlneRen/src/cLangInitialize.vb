@@ -216,7 +216,7 @@ Friend Class cLangInitialize
             If moLangDefFormIcon Is Nothing = False Then
                 ' FormIcon and HideAddLangButton are set on the type itself, so they apply to
                 ' every ClsLangMaint.
-                ZenroMex.ClsLangMaint.FormIcon = DirectCast(moLangDefFormIcon, Form)
+                ZenroMex.ClsLangMaint.FormIcon = moLangDefFormIcon
             End If
 
             ZenroMex.ClsLangMaint.HideAddLangButton = mbHideAddLangButton
@@ -266,7 +266,7 @@ Friend Class cLangInitialize
             mobjLang.ProgramID = "AMTSUSERFBAPP"
             mobjLang.LanguageID = msLangId
             If moLangDefFormIcon Is Nothing = False Then
-                ZenroMex.ClsLangMaint.FormIcon = DirectCast(moLangDefFormIcon, Form)
+                ZenroMex.ClsLangMaint.FormIcon = moLangDefFormIcon
             End If
 
             With oClass
