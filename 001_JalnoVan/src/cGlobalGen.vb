@@ -30,11 +30,11 @@ Friend Class cGlobalGen
     ''' </summary>
     Public Function CInt1(ByVal vTemp As Object) As Integer
         If vTemp Is Nothing Then
-            CInt1 = CInt(0)
+            CInt1 = 0
         ElseIf vTemp.ToString = "" Then
-            CInt1 = CInt(0)
+            CInt1 = 0
         ElseIf Not IsNumeric(vTemp) Then
-            CInt1 = CInt(0)
+            CInt1 = 0
         Else
             CInt1 = CInt(vTemp)
         End If
