@@ -1058,91 +1058,91 @@ Public Class cIngredientImportExport
 
     Public Function ExportXML(ByVal sFileFullPath As String) As Boolean
         Dim bReturn As Boolean = False
-        Dim iWriter As Xml.XmlWriter = Nothing
+        Dim oXmlWriter As Xml.XmlWriter = Nothing
         Try
 
-            iWriter = Xml.XmlWriter.Create(sFileFullPath)
-            iWriter.WriteStartDocument()
+            oXmlWriter = Xml.XmlWriter.Create(sFileFullPath)
+            oXmlWriter.WriteStartDocument()
             ' The element nesting matches msConst_Xpath, so an exported file can be imported
             ' again.
-            iWriter.WriteStartElement(msConst_FormulationML)
-            iWriter.WriteStartElement(msConst_IngredientList)
+            oXmlWriter.WriteStartElement(msConst_FormulationML)
+            oXmlWriter.WriteStartElement(msConst_IngredientList)
 
             For iIngIndex As Integer = 0 To miNoOfIngredients - 1
 
-                iWriter.WriteStartElement(msConst_Ingredient)
+                oXmlWriter.WriteStartElement(msConst_Ingredient)
 
-                iWriter.WriteStartElement(msConst_IngredientCode)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientCode).Trim)
-                iWriter.WriteEndElement()
-                iWriter.WriteStartElement(msConst_IngredientDescription)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientName).Trim)
-                iWriter.WriteEndElement()
-                iWriter.WriteStartElement(msConst_PlantCode)
+                oXmlWriter.WriteStartElement(msConst_IngredientCode)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientCode).Trim)
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_IngredientDescription)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientName).Trim)
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_PlantCode)
 
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sPlantCode).Trim)
-                iWriter.WriteEndElement()
-                iWriter.WriteStartElement(msConst_MinimumWeighingQuantity)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sProductionMinimum).Trim)
-                iWriter.WriteEndElement()
-                iWriter.WriteStartElement(msConst_RoundingFactor)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sRoundingFactor).Trim)
-                iWriter.WriteEndElement()
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sPlantCode).Trim)
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_MinimumWeighingQuantity)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sProductionMinimum).Trim)
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_RoundingFactor)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sRoundingFactor).Trim)
+                oXmlWriter.WriteEndElement()
                 ' The single stored date is written as both DateCreated and DateUpdated.
-                iWriter.WriteStartElement(msConst_DateCreated)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientDate).Trim)
-                iWriter.WriteEndElement()
-                iWriter.WriteStartElement(msConst_DateUpdated)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientDate).Trim)
-                iWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_DateCreated)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientDate).Trim)
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_DateUpdated)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientDate).Trim)
+                oXmlWriter.WriteEndElement()
                 '---- Export ingredient price item under condition.
                 If mbExportPrice = True Then
-                    iWriter.WriteStartElement(msConst_IngredientPrice)
-                    iWriter.WriteValue(("" & muIngredients(iIngIndex).sIngPrice).Trim)
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteStartElement(msConst_IngredientPrice)
+                    oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sIngPrice).Trim)
+                    oXmlWriter.WriteEndElement()
                 End If
 
-                iWriter.WriteStartElement(msConst_NutrientAnalysisList)
+                oXmlWriter.WriteStartElement(msConst_NutrientAnalysisList)
                 For iNutIndex As Integer = 0 To (muIngredients(iIngIndex).sNoOfNutrients) - 1
-                    iWriter.WriteStartElement(msConst_NutrientAnalysis)
-                    iWriter.WriteAttributeString(msConst_itemNumber, muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientNo.Trim)
+                    oXmlWriter.WriteStartElement(msConst_NutrientAnalysis)
+                    oXmlWriter.WriteAttributeString(msConst_itemNumber, muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientNo.Trim)
 
-                    iWriter.WriteStartElement(msConst_NutrientCode)
-                    iWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientCode).Trim)
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteStartElement(msConst_NutrientCode)
+                    oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientCode).Trim)
+                    oXmlWriter.WriteEndElement()
 
 
-                    iWriter.WriteStartElement(msConst_NutAnalysis)
-                    iWriter.WriteStartElement(msConst_NutAnalysisValue)
-                    iWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientVal).Trim)
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteStartElement(msConst_NutAnalysis)
+                    oXmlWriter.WriteStartElement(msConst_NutAnalysisValue)
+                    oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientVal).Trim)
+                    oXmlWriter.WriteEndElement()
 
-                    iWriter.WriteStartElement(msConst_NutAnalysisUnits)
-                    iWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientUnit).Trim)
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteStartElement(msConst_NutAnalysisUnits)
+                    oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientUnit).Trim)
+                    oXmlWriter.WriteEndElement()
                     ' This closes NutAnalysis, and the next call closes NutrientAnalysis.
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteEndElement()
 
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteEndElement()
 
                 Next
                 ' These close NutrientAnalysisList and then Ingredient.
-                iWriter.WriteEndElement()
-                iWriter.WriteEndElement()
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteEndElement()
             Next
-            iWriter.WriteEndElement()
-            iWriter.WriteEndElement()
-            iWriter.WriteEndDocument()
-            iWriter.Flush()
-            iWriter.Close()
+            oXmlWriter.WriteEndElement()
+            oXmlWriter.WriteEndElement()
+            oXmlWriter.WriteEndDocument()
+            oXmlWriter.Flush()
+            oXmlWriter.Close()
             bReturn = True
 
         Catch ex As Exception
             moException.HandleException(ex)
         Finally
-            If Not iWriter Is Nothing Then
+            If Not oXmlWriter Is Nothing Then
                 Try
-                    iWriter.Close()
+                    oXmlWriter.Close()
                 Catch exClose As Exception
                     moException.HandleException(exClose)
                 End Try
