@@ -463,28 +463,28 @@ Public Class cDBCommands
         bFlagCheck = False
 
         Dim ipos As New Int32
-        Dim mystr As String = ""
+        Dim sColumnName As String = ""
 
         Try
             sSqlQuery = "SELECT * FROM " & sDBTableName & " WHERE 1=0"
             objDataSet = New DataSet
             objDataSet = cInit.Database.GetDataSet(sSqlQuery, sDBTableName)
 
-            mystr = sField
+            sColumnName = sField
             ipos = InStr(sField, "[")
             If ipos > 0 Then
-                mystr = Mid(sField, ipos + 1)
+                sColumnName = Mid(sField, ipos + 1)
             End If
-            ipos = InStr(mystr, "]")
+            ipos = InStr(sColumnName, "]")
             If ipos > 0 Then
-                mystr = Left(mystr, ipos - 1)
+                sColumnName = Left(sColumnName, ipos - 1)
             End If
 
             If Not objDataSet Is Nothing Then
                 If objDataSet.Tables.Count <> 0 Then
                     If objDataSet.Tables(0).Columns.Count <> 0 Then
                         For iFieldCount As Int32 = 0 To objDataSet.Tables(0).Columns.Count - 1 Step 1
-                            If String.Compare(UCase$(objDataSet.Tables(0).Columns(iFieldCount).ColumnName), UCase$(mystr)) = 0 Then
+                            If String.Compare(UCase$(objDataSet.Tables(0).Columns(iFieldCount).ColumnName), UCase$(sColumnName)) = 0 Then
                                 bFlagCheck = True
                                 Exit For
                             End If

@@ -1891,7 +1891,7 @@ Public Class cModifyDatabase
     ' Returns:Boolean
     Private Function ValidateDatabaseInfo() As Boolean
         Dim bStatus As Boolean
-        Dim sMore As String = ""
+        Dim sDBVersion As String = ""
         Dim sDBType As String = ""
         Dim bDBConn As Boolean = False
 
@@ -1928,7 +1928,7 @@ Public Class cModifyDatabase
                             bStatus = True
 
                             sDBType = GetLangString(3)
-                            GetDBVersion(sMore)
+                            GetDBVersion(sDBVersion)
 
                         Else
 
@@ -1965,7 +1965,7 @@ Public Class cModifyDatabase
                         bStatus = True
 
                         sDBType = GetLangString(4)
-                        GetDBVersion(sMore)
+                        GetDBVersion(sDBVersion)
 
                     Else
 
