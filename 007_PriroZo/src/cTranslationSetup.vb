@@ -389,7 +389,7 @@ Imports System.IO
     Public Function ReadDatafromTranslationFile() As Boolean
 
         Dim bFunctionPassed As Boolean = False
-        Dim nStreamReader As StreamReader = Nothing
+        Dim oStreamReader As StreamReader = Nothing
         Dim sReadDataLine As String = ""
         Dim msTransValues() As String
         Dim nDataRow As DataRow = Nothing
@@ -413,13 +413,13 @@ Imports System.IO
                 SetStructureOfTransDataTable()
 
                 If bCheckFileExist = True Then
-                    nStreamReader = New StreamReader(msTranslationFile)
+                    oStreamReader = New StreamReader(msTranslationFile)
 
-                    While Not nStreamReader.Peek() = -1
+                    While Not oStreamReader.Peek() = -1
 
                         RaiseEvent DisplayProcessing(GetLangString(188))
 
-                        sReadDataLine = nStreamReader.ReadLine()
+                        sReadDataLine = oStreamReader.ReadLine()
                         'Check blank record in data file
                         'If blank record found then skip that record
                         If sReadDataLine.StartsWith(msSeperatorCharater) Then
@@ -471,8 +471,8 @@ Imports System.IO
                     End While
                     RaiseEvent DisplayProcessing(GetLangString(189))
 
-                    nStreamReader.Close()
-                    nStreamReader.Dispose()
+                    oStreamReader.Close()
+                    oStreamReader.Dispose()
 
                     ' This is True only when at least one row was added from the file.
                     If bFunctionPassed = True Then
@@ -568,8 +568,8 @@ Imports System.IO
     Public Function SaveDataInTranslationFile() As Boolean
 
         Dim sDestinationData As String = ""
-        Dim nStreamWriter As StreamWriter = Nothing
-        Dim bStreamWriter As FileStream = Nothing
+        Dim oStreamWriter As StreamWriter = Nothing
+        Dim oFileStream As FileStream = Nothing
         Dim bFunctionPassed As Boolean = False
         Dim bFileWritable As Boolean = False
         Dim nRowIndex As Integer = 0
@@ -629,8 +629,8 @@ Imports System.IO
                             ' FileMode.Create creates the file or empties it. StreamWriter writes
                             ' UTF-8 by default, and the reader used for loading also defaults to
                             ' UTF-8.
-                            bStreamWriter = New FileStream(sTranslationFile, FileMode.Create, FileAccess.Write)
-                            nStreamWriter = New StreamWriter(bStreamWriter)
+                            oFileStream = New FileStream(sTranslationFile, FileMode.Create, FileAccess.Write)
+                            oStreamWriter = New StreamWriter(oFileStream)
                             For nRowIndex = 0 To moTranslationDatatable.Rows.Count - 1
                                 RaiseEvent DisplayProcessing(GetLangString(190))
 
@@ -649,7 +649,7 @@ Imports System.IO
                                 End If
 
                                 sData = sData
-                                nStreamWriter.WriteLine(sData)
+                                oStreamWriter.WriteLine(sData)
                                 ' This is True only when at least one row was written.
                                 bFunctionPassed = True
                             Next nRowIndex
@@ -658,10 +658,10 @@ Imports System.IO
                             ' Callers read it after either outcome.
                             RaiseEvent DisplayProcessing(GetLangString(191))
 
-                            nStreamWriter.Close()
-                            bStreamWriter.Close()
-                            nStreamWriter.Dispose()
-                            bStreamWriter.Dispose()
+                            oStreamWriter.Close()
+                            oFileStream.Close()
+                            oStreamWriter.Dispose()
+                            oFileStream.Dispose()
 
                             '//message displayed if save successfully
                             msErrorMessage = GetLangString(147) & Space(1) & sTranslationFile & Space(1) & GetLangString(148)
@@ -675,13 +675,13 @@ Imports System.IO
             moException.HandleException(excep)
         Finally
             Try
-                If Not (nStreamWriter Is Nothing) Then nStreamWriter.Dispose()
-                If Not (bStreamWriter Is Nothing) Then bStreamWriter.Dispose()
+                If Not (oStreamWriter Is Nothing) Then oStreamWriter.Dispose()
+                If Not (oFileStream Is Nothing) Then oFileStream.Dispose()
             Catch excepClose As Exception
                 moException.HandleException(excepClose)
             End Try
-            nStreamWriter = Nothing
-            bStreamWriter = Nothing
+            oStreamWriter = Nothing
+            oFileStream = Nothing
             SaveDataInTranslationFile = bFunctionPassed
         End Try
     End Function
