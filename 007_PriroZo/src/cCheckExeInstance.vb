@@ -137,7 +137,7 @@ Imports System.Management
         Dim bOkToCont As Boolean = True
         Dim oMgtHlpr As ManagementScope
         Dim oConnOptsHlpr As ConnectionOptions
-        Dim moOneObj As ManagementObject
+        Dim oProcess As ManagementObject
         Dim aArgs(1) As String
         Dim sQuery As String = ""
 
@@ -184,7 +184,7 @@ Imports System.Management
             If (Not oProcNameFound.Count = 0) Then
 
                 'try to get every object's owner
-                For Each moOneObj In oProcNameFound
+                For Each oProcess In oProcNameFound
 
                     ' Return is a String Array.
                     ReDim aArgs(1)
@@ -192,7 +192,7 @@ Imports System.Management
                     ' GetOwner fills aArgs(0) with the user and aArgs(1) with the domain. The
                     ' domain is not compared. If no owner is returned, aArgs(0) stays Nothing
                     ' and that process is not counted.
-                    moOneObj.InvokeMethod("GetOwner", aArgs)
+                    oProcess.InvokeMethod("GetOwner", aArgs)
 
                     If (aArgs(0) IsNot Nothing AndAlso aArgs(0).ToString() = muUserOfCurrentProc) Then
 
@@ -207,7 +207,7 @@ Imports System.Management
 
                     End If
 
-                    moOneObj.Dispose()
+                    oProcess.Dispose()
 
                 Next
 
@@ -226,7 +226,7 @@ Imports System.Management
 
         Finally
 
-            If moOneObj IsNot Nothing Then moOneObj.Dispose()
+            If oProcess IsNot Nothing Then oProcess.Dispose()
             If oProcNameFound IsNot Nothing Then oProcNameFound.Dispose()
             If oProcQ IsNot Nothing Then oProcQ.Dispose()
 

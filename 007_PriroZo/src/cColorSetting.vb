@@ -584,7 +584,7 @@ Public Class cColorSetting
         ' These are seed ARGB values, one per colour position, used for both the default and the
         ' actual key when that key is missing. On first run the two sets therefore start equal,
         ' and 28 keys are written. Keys already present in the file keep their stored values.
-        Dim plcolor() As Integer = {-1, -1053218, _
+        Dim aiSeedColors() As Integer = {-1, -1053218, _
                         -1, -13538619, _
                         -16777216, -52, _
                         -1, -1053218, _
@@ -622,7 +622,7 @@ Public Class cColorSetting
                         ' That works because no default key name equals an actual key name.
                         liIndexInConfigFile = Array.BinarySearch(lsSortedKeyCopy, msDefaultColorKey(liCount))
                         If liIndexInConfigFile < 0 Then
-                            poColorSettingsCollection.Add(msDefaultColorKey(liCount), CStr(plcolor(liCount)))
+                            poColorSettingsCollection.Add(msDefaultColorKey(liCount), CStr(aiSeedColors(liCount)))
                         End If
                     Next
 
@@ -631,7 +631,7 @@ Public Class cColorSetting
                     For liCount = 0 To miTotalColor - 1
                         liIndexInConfigFile = Array.BinarySearch(lsSortedKeyCopy, msColorKey(liCount))
                         If liIndexInConfigFile < 0 Then
-                            poColorSettingsCollection.Add(msColorKey(liCount), CStr(plcolor(liCount)))
+                            poColorSettingsCollection.Add(msColorKey(liCount), CStr(aiSeedColors(liCount)))
                         End If
                     Next
 

@@ -1424,7 +1424,7 @@ Imports System.Globalization
 
     Public Sub FastExport(ByVal sFileNameWithPath As String, ByVal oArray As Object, ByVal iStartRowIndex As Integer)
         Dim bFileCreated As Boolean
-        Dim nCow As Integer
+        Dim nCol As Integer
         Dim nRowCount As Integer
         Dim oFileStream As System.IO.FileStream
         Dim oStreamWriter As System.IO.StreamWriter = Nothing
@@ -1442,10 +1442,10 @@ Imports System.Globalization
                 oStreamWriter = New System.IO.StreamWriter(oFileStream)
                 bFileCreated = True
                 ' write the column name in the file 
-                For nCow = 0 To oArray.GetUpperBound(1)
+                For nCol = 0 To oArray.GetUpperBound(1)
                     ' Row 0 of the array is written first as the column-name line. Every field,
                     ' including the last one, is followed by a tab.
-                    sData &= oArray(0, nCow).ToString & vbTab
+                    sData &= oArray(0, nCol).ToString & vbTab
                 Next
                 oStreamWriter.WriteLine(sData)
 
@@ -1456,11 +1456,11 @@ Imports System.Globalization
                 ' at row 1, and 1 becomes 0, so no data rows are written.
                 If iStartRowIndex >= 1 Then
                     For nRowCount = iStartRowIndex To oArray.GetUpperBound(0)
-                        For nCow = 0 To oArray.GetUpperBound(1)
+                        For nCol = 0 To oArray.GetUpperBound(1)
                             ' An element that is Nothing makes ToString fail. The catch then
                             ' reports it, and Finally still closes the file, leaving the lines
                             ' written so far.
-                            sData &= oArray(nRowCount, nCow).ToString & vbTab
+                            sData &= oArray(nRowCount, nCol).ToString & vbTab
                         Next
                         oStreamWriter.WriteLine(sData)
                         sData = ""

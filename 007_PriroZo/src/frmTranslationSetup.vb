@@ -1077,7 +1077,7 @@ Partial Class frmTranslationSetup
     Private Sub grdTransSetup_TextChanged(ByVal sener As Object, ByVal e As System.EventArgs)
 
         Dim sOriginal As String = ""
-        Dim sNet As String = ""
+        Dim sEdited As String = ""
         Dim oGrid As DataGridView
 
         Try
@@ -1090,28 +1090,28 @@ Partial Class frmTranslationSetup
 
                     If oGrid.CurrentCell.ColumnIndex = 0 Then
                         sOriginal = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_Source).Value
-                        sNet = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_Source).EditedFormattedValue
+                        sEdited = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_Source).EditedFormattedValue
                         ' The committed cell value is compared with the text being edited. The ""
                         ' & turns Nothing into an empty string, so an empty new cell compares
                         ' equal to an empty edit. Once a row is marked "Y", it stays marked even
                         ' if the text is typed back to the original.
-                        If Not sOriginal = sNet Then
+                        If Not sOriginal = sEdited Then
                             mbChangeMade = True
                             oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_IsRowEdited).Value = "Y"
                         End If
                     End If
                     If oGrid.CurrentCell.ColumnIndex = 2 Then
                         sOriginal = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_Destination).Value
-                        sNet = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_Destination).EditedFormattedValue
-                        If Not sOriginal = sNet Then
+                        sEdited = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_Destination).EditedFormattedValue
+                        If Not sOriginal = sEdited Then
                             mbChangeMade = True
                             oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_IsRowEdited).Value = "Y"
                         End If
                     End If
                     If oGrid.CurrentCell.ColumnIndex = 3 Then
                         sOriginal = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_ExtraColumn).Value
-                        sNet = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_ExtraColumn).EditedFormattedValue
-                        If Not sOriginal = sNet Then
+                        sEdited = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_ExtraColumn).EditedFormattedValue
+                        If Not sOriginal = sEdited Then
                             mbChangeMade = True
                             oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_IsRowEdited).Value = "Y"
                         End If
