@@ -1167,7 +1167,7 @@ Public Class cIngredientImportExport
             ' Lines shorter than 2 characters make Substring throw, and the line is reported
             ' through moException. Record types other than BI, OI, IN and EI are ignored without a
             ' log entry.
-            sInputFileType = sLine.Substring(0, 2)
+            sInputFileType = sLine.Substring(0, miConst_RecIdLength)
             sRecType = sInputFileType
 
             Select Case sInputFileType
@@ -1426,12 +1426,12 @@ Public Class cIngredientImportExport
             sLine.Append(muIngredients(iIngIndex).sPlantCode)
             sLine.Append(muIngredients(iIngIndex).sIngredientCode)
             sLine.Append(muIngredients(iIngIndex).sIngredientName)
-            sLine.Append(Space(1))
+            sLine.Append(Space(miConst_IsOverLayLength))
             sLine.Append(muIngredients(iIngIndex).sRoundingFactor)
             sLine.Append(muIngredients(iIngIndex).sProductionMinimum)
             sLine.Append(muIngredients(iIngIndex).sNoOfNutrients)
             ' The 8 spaces fill the premix columns that ValidateIngredientHeader skips on import.
-            sLine.Append(Space(8))
+            sLine.Append(Space(miConst_PremixCodeLength))
             sLine.Append(muIngredients(iIngIndex).sIngredientDate)
             sLine.Append(muIngredients(iIngIndex).sIngredientVersion)
             '--- Write Ingredient Price if in Export setting it is set.
@@ -1440,7 +1440,7 @@ Public Class cIngredientImportExport
             End If
             ' This trailing space is the final flag column. Without a price the line is 96
             ' characters; with a 10-character price it is 106.
-            sLine.Append(Space(1))
+            sLine.Append(Space(miConst_IncludeFlagLength))
 
             bReturn = True
         Catch ex As Exception
