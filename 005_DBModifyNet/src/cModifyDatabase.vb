@@ -931,8 +931,7 @@ Public Class cModifyDatabase
                 msLogFileName = Application.StartupPath & "\" & msLogFile
                 ' The empty file is created so that OpenLogFile has a file on disk to call SetAttr
                 ' on. Without it, SetAttr would throw for a path that does not exist yet.
-                Dim fs As FileStream = File.Create(msLogFileName)
-                fs.Close()
+                File.Create(msLogFileName).Close()
 
                 If msLogFileName <> "" Then
                     ' start a new log file
