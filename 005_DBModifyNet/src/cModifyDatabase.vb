@@ -2310,7 +2310,7 @@ Public Class cModifyDatabase
                 ' not; any other code is not checked. Example: "Name,Text,50" passes, "Name,Text"
                 ' fails and "Notes,Memo,50" fails.
                 Select Case iFType
-                    Case 202        'Text
+                    Case cDBCommands.FldOleDb_VarWChar        'Text
                         If iFldWidth = 0 Then CheckFldWidth = False
                     Case 2, 3, 4, 5, 6, 7, 11, 14, 17, 50, 203, 205
                         If Not iFldWidth = 0 Then CheckFldWidth = False
