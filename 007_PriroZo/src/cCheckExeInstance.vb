@@ -130,8 +130,8 @@ Imports System.Management
     Private Function IsMultiple_InstanceForUsers() As RunningType
 
         Dim oProcQ As ManagementObjectSearcher
-        Dim muProcCheck As ObjectQuery
-        Dim muLocalSvrName, muProcQNameCheck, muUserOfCurrentProc As String
+        Dim oProcessQuery As ObjectQuery
+        Dim sLocalServerName, sProcessFileName, sCurrentUser As String
         Dim oProcNameFound As ManagementObjectCollection
         Dim iProcCount As Integer = 0
         Dim bOkToCont As Boolean = True
@@ -146,17 +146,17 @@ Imports System.Management
             ' Set first so that any exception below leaves the result at NotRunning.
             IsMultiple_InstanceForUsers = RunningType.NotRunning
 
-            muLocalSvrName = Environment.MachineName
+            sLocalServerName = Environment.MachineName
 
             ' Win32_Process.Name carries the extension, unlike Process.GetProcessesByName.
-            muProcQNameCheck = msProcessName & ".exe"
+            sProcessFileName = msProcessName & ".exe"
 
             'automatically find the current user name if not specified
             If (msUserName = "") Then
                 ' An empty UserName means the user running this process.
-                muUserOfCurrentProc = Environment.UserName
+                sCurrentUser = Environment.UserName
             Else
-                muUserOfCurrentProc = msUserName
+                sCurrentUser = msUserName
             End If
 
             'always impersonate when querying processess on client machines
@@ -170,13 +170,13 @@ Imports System.Management
             End With
 
             'create helper objects for the process query
-            oMgtHlpr = New ManagementScope("\\" & muLocalSvrName & "\root\cimv2", oConnOptsHlpr)
+            oMgtHlpr = New ManagementScope("\\" & sLocalServerName & "\root\cimv2", oConnOptsHlpr)
 
-            sQuery = "SELECT * FROM Win32_Process WHERE Name=" & moGlobalGen.QuotedString(muProcQNameCheck, False)
+            sQuery = "SELECT * FROM Win32_Process WHERE Name=" & moGlobalGen.QuotedString(sProcessFileName, False)
 
-            muProcCheck = New ObjectQuery(sQuery)
+            oProcessQuery = New ObjectQuery(sQuery)
 
-            oProcQ = New ManagementObjectSearcher(oMgtHlpr, muProcCheck)
+            oProcQ = New ManagementObjectSearcher(oMgtHlpr, oProcessQuery)
 
             oProcNameFound = oProcQ.Get
 
@@ -194,7 +194,7 @@ Imports System.Management
                     ' and that process is not counted.
                     oProcess.InvokeMethod("GetOwner", aArgs)
 
-                    If (aArgs(0) IsNot Nothing AndAlso aArgs(0).ToString() = muUserOfCurrentProc) Then
+                    If (aArgs(0) IsNot Nothing AndAlso aArgs(0).ToString() = sCurrentUser) Then
 
                         iProcCount = iProcCount + 1
 
