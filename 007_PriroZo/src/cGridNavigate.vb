@@ -20,16 +20,16 @@ Public Class cGridNavigate
     ''' <summary>
     ''' Both fields are Shared, so every instance reads and clears the same search state.
     ''' </summary>
-    Private Shared moSelectedRowIndex As Integer
+    Private Shared miSelectedRowIndex As Integer
     Private Shared mbSearch As Boolean
     Private muMoveStep As MoveStep
 
     Friend Shared Property SelectedRowIndex() As Integer
         Get
-            Return moSelectedRowIndex
+            Return miSelectedRowIndex
         End Get
         Set(value As Integer)
-            moSelectedRowIndex = value
+            miSelectedRowIndex = value
         End Set
     End Property
 
@@ -76,8 +76,8 @@ Public Class cGridNavigate
                     ' cell, stepping starts from that row. The flag is cleared here, so only the
                     ' first move after a search uses it.
                     If mbSearch Then
-                        If moSelectedRowIndex <> .CurrentCell.RowIndex Then
-                            iRow = moSelectedRowIndex
+                        If miSelectedRowIndex <> .CurrentCell.RowIndex Then
+                            iRow = miSelectedRowIndex
                         Else
                             iRow = .CurrentCell.RowIndex
                         End If
@@ -110,8 +110,8 @@ Public Class cGridNavigate
                 ' A grid with a single row never moves.
                 If .Rows.Count > 1 Then
                     If mbSearch Then
-                        If moSelectedRowIndex <> .CurrentCell.RowIndex Then
-                            iRow = moSelectedRowIndex
+                        If miSelectedRowIndex <> .CurrentCell.RowIndex Then
+                            iRow = miSelectedRowIndex
                         Else
                             iRow = .CurrentCell.RowIndex
                         End If
