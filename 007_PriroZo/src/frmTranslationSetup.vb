@@ -712,7 +712,7 @@ Partial Class frmTranslationSetup
                     For iRow = 0 To grdTransSetup.RowCount - 1
                         ' Cells(4) is the IsRowEdited column. Only rows marked "Y" are checked for
                         ' blanks, so rows loaded from the file and never edited are not.
-                        If grdTransSetup.Rows(iRow).Cells(4).EditedFormattedValue = "Y" Then
+                        If grdTransSetup.Rows(iRow).Cells(miGrdColIndex_IsRowEdited).EditedFormattedValue = "Y" Then
                             If grdTransSetup.Rows(iRow).Cells(miGrdColIndex_Destination).EditedFormattedValue = "" Then
                                 bOK = False
                                 MessageBox.Show(msDestinationColumnCaption & Space(1) & GetLangString(173), msMessageBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -731,7 +731,7 @@ Partial Class frmTranslationSetup
                     ' compared with every other row, edited or not. Example: destinations A, B, A
                     ' with row 2 edited fail on row 2, while the same values with no edits pass.
                     For iRow = 0 To grdTransSetup.RowCount - 1
-                        If grdTransSetup.Rows(iRow).Cells(4).EditedFormattedValue = "Y" Then
+                        If grdTransSetup.Rows(iRow).Cells(miGrdColIndex_IsRowEdited).EditedFormattedValue = "Y" Then
                             If Not grdTransSetup.Rows(iRow).Cells(miGrdColIndex_Destination).EditedFormattedValue = "" Then
                                 sCellValue = grdTransSetup.Rows(iRow).Cells(miGrdColIndex_Destination).EditedFormattedValue
                                 For iSecondRow = 0 To grdTransSetup.RowCount - 1
@@ -799,7 +799,7 @@ Partial Class frmTranslationSetup
             End If
             If bOK = True Then
                 For iRow = 0 To grdTransSetup.RowCount - 1
-                    If grdTransSetup.Rows(iRow).Cells(4).EditedFormattedValue = "Y" Then
+                    If grdTransSetup.Rows(iRow).Cells(miGrdColIndex_IsRowEdited).EditedFormattedValue = "Y" Then
                         If grdTransSetup.Rows(iRow).Cells(miGrdColIndex_Source).EditedFormattedValue = "" Then
                             bOK = False
                             MessageBox.Show(msSourceColumnCaption & Space(1) & GetLangString(173), msMessageBoxTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -812,7 +812,7 @@ Partial Class frmTranslationSetup
             End If
             If bOK = True Then
                 For iRow = 0 To grdTransSetup.RowCount - 1
-                    If grdTransSetup.Rows(iRow).Cells(4).EditedFormattedValue = "Y" Then
+                    If grdTransSetup.Rows(iRow).Cells(miGrdColIndex_IsRowEdited).EditedFormattedValue = "Y" Then
                         If Not grdTransSetup.Rows(iRow).Cells(miGrdColIndex_Source).EditedFormattedValue = "" Then
                             sCellValue = grdTransSetup.Rows(iRow).Cells(miGrdColIndex_Source).EditedFormattedValue
                             For iSecondRow = 0 To grdTransSetup.RowCount - 1
@@ -944,7 +944,7 @@ Partial Class frmTranslationSetup
             ' System.Double columns, only digits, Backspace and one culture decimal separator are
             ' accepted, so a minus sign cannot be typed. The character set through
             ' SeperatorCharater is refused in every column, whatever its type.
-            If grdTransSetup.CurrentCell.ColumnIndex = 0 Then
+            If grdTransSetup.CurrentCell.ColumnIndex = miGrdColIndex_Source Then
                 'to validate the source data value
                 'and allow only numeric values for a numeric column
                 If moSourceDataType.FullName = "System.Double" Then
@@ -981,7 +981,7 @@ Partial Class frmTranslationSetup
                     End If
                 End If
             End If
-            If grdTransSetup.CurrentCell.ColumnIndex = 2 Then
+            If grdTransSetup.CurrentCell.ColumnIndex = miGrdColIndex_Destination Then
                 'to validate the destination data value
                 'and allow only numeric values for a numeric column
                 If moDestinationDataType.FullName = "System.Double" Then
@@ -1018,7 +1018,7 @@ Partial Class frmTranslationSetup
                 End If
 
             End If
-            If grdTransSetup.CurrentCell.ColumnIndex = 3 Then
+            If grdTransSetup.CurrentCell.ColumnIndex = miGrdColIndex_ExtraColumn Then
                 If Not moExtraColumnDataType Is Nothing AndAlso moExtraColumnDataType.FullName = "System.Double" Then
                     If IsNumeric(e.KeyChar) Then
                         mbKeyPressed = True
@@ -1088,7 +1088,7 @@ Partial Class frmTranslationSetup
                 oGrid = grdTransSetup
                 If Not oGrid.CurrentRow.Index < 0 Then
 
-                    If oGrid.CurrentCell.ColumnIndex = 0 Then
+                    If oGrid.CurrentCell.ColumnIndex = miGrdColIndex_Source Then
                         sOriginal = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_Source).Value
                         sEdited = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_Source).EditedFormattedValue
                         ' The committed cell value is compared with the text being edited. The ""
@@ -1100,7 +1100,7 @@ Partial Class frmTranslationSetup
                             oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_IsRowEdited).Value = "Y"
                         End If
                     End If
-                    If oGrid.CurrentCell.ColumnIndex = 2 Then
+                    If oGrid.CurrentCell.ColumnIndex = miGrdColIndex_Destination Then
                         sOriginal = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_Destination).Value
                         sEdited = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_Destination).EditedFormattedValue
                         If Not sOriginal = sEdited Then
@@ -1108,7 +1108,7 @@ Partial Class frmTranslationSetup
                             oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_IsRowEdited).Value = "Y"
                         End If
                     End If
-                    If oGrid.CurrentCell.ColumnIndex = 3 Then
+                    If oGrid.CurrentCell.ColumnIndex = miGrdColIndex_ExtraColumn Then
                         sOriginal = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_ExtraColumn).Value
                         sEdited = "" & oGrid.Rows(oGrid.CurrentRow.Index).Cells(miGrdColIndex_ExtraColumn).EditedFormattedValue
                         If Not sOriginal = sEdited Then
@@ -1400,10 +1400,10 @@ Partial Class frmTranslationSetup
             ' survives the load.
             If mbShowSourceLookup = True Then
                 optExport.Checked = True
-                grdTransSetup.Columns(1).Visible = True
+                grdTransSetup.Columns(miGrdColIndex_SourceLookup).Visible = True
             Else
                 optImport.Checked = True
-                grdTransSetup.Columns(1).Visible = False
+                grdTransSetup.Columns(miGrdColIndex_SourceLookup).Visible = False
             End If
 
             FillDataInGrid()
@@ -1440,7 +1440,7 @@ Partial Class frmTranslationSetup
             ' column. A value already present in any source cell, including the empty new row, is
             ' skipped. Each value written marks its row "Y", so the save checks treat it as
             ' edited.
-            If e.ColumnIndex = 1 Then
+            If e.ColumnIndex = miGrdColIndex_SourceLookup Then
                 iRowIndexSelected = e.RowIndex
                 ' Each lookup starts from a fresh copy of the data captured when LookUpObect was
                 ' set. Anything the lookup does to its DataSet is therefore not carried into the
@@ -1486,7 +1486,7 @@ Partial Class frmTranslationSetup
                                                             If iRowIndexSelected = grdTransSetup.RowCount() - 1 Then
 
                                                                 grdTransSetup.Rows.Insert(iRowIndexSelected, 1)
-                                                                grdTransSetup.CurrentCell = grdTransSetup.Rows(iRowIndexSelected).Cells(1)
+                                                                grdTransSetup.CurrentCell = grdTransSetup.Rows(iRowIndexSelected).Cells(miGrdColIndex_SourceLookup)
                                                             End If
 
                                                             grdTransSetup.Rows(iRowIndexSelected).Cells(miGrdColIndex_Source).Value = "" & moLookupObject.SelectedDataSet.Tables(0).Rows(iIndex).Item(0)
@@ -1580,7 +1580,7 @@ Partial Class frmTranslationSetup
                                                     If iRowIndexSelected = grdTransSetup.RowCount() - 1 Then
 
                                                         grdTransSetup.Rows.Insert(iRowIndexSelected, 1)
-                                                        grdTransSetup.CurrentCell = grdTransSetup.Rows(iRowIndexSelected).Cells(1)
+                                                        grdTransSetup.CurrentCell = grdTransSetup.Rows(iRowIndexSelected).Cells(miGrdColIndex_SourceLookup)
                                                     End If
 
                                                     grdTransSetup.Rows(iRowIndexSelected).Cells(miGrdColIndex_Source).Value = "" & moLookupObject.SelectedDataSet.Tables(0).Rows(iIndex).Item(0)
@@ -1724,7 +1724,7 @@ Partial Class frmTranslationSetup
             If mbShowSourceLookup = True Then
 
                 If grdTransSetup.Rows.Count > 0 And oImageList.Images.Count > 0 Then
-                    oAddCell = CType(grdTransSetup.Rows(e.RowIndex).Cells(1), DataGridViewImageCell)
+                    oAddCell = CType(grdTransSetup.Rows(e.RowIndex).Cells(miGrdColIndex_SourceLookup), DataGridViewImageCell)
                     oAddCell.Value = oImageList.Images(0)
                     oAddCell.ToolTipText = GetLangString(166)
                     oAddCell = Nothing
@@ -1892,7 +1892,7 @@ Partial Class frmTranslationSetup
                     ' Delete is enabled only for a whole selected row that has a source or a
                     ' destination. VB treats a Nothing cell value as equal to "", so the blank new
                     ' row leaves Delete disabled.
-                    If grdTransSetup.SelectedRows(0).Cells(0).Value <> "" Or grdTransSetup.SelectedRows(0).Cells(2).Value <> "" Then
+                    If grdTransSetup.SelectedRows(0).Cells(miGrdColIndex_Source).Value <> "" Or grdTransSetup.SelectedRows(0).Cells(miGrdColIndex_Destination).Value <> "" Then
                         SetDeleteButtonStatus(True)
                     Else
                         SetDeleteButtonStatus(False)
@@ -1941,7 +1941,7 @@ Partial Class frmTranslationSetup
             If grdTransSetup.SelectedRows.Count > 0 Then
 
                 ' Rows with both source and destination blank cannot be deleted this way.
-                If grdTransSetup.SelectedRows(0).Cells(0).Value <> "" Or grdTransSetup.SelectedRows(0).Cells(2).Value <> "" Then
+                If grdTransSetup.SelectedRows(0).Cells(miGrdColIndex_Source).Value <> "" Or grdTransSetup.SelectedRows(0).Cells(miGrdColIndex_Destination).Value <> "" Then
                     If MessageBox.Show(GetLangString(181), msMessageBoxTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
 
                         grdTransSetup.Rows.Remove(grdTransSetup.SelectedRows(0))
@@ -1965,14 +1965,14 @@ Partial Class frmTranslationSetup
             If mbDataLoaded = True Then
                 If optExport.Checked = True Then
                     If mbShowSourceLookup = True Then
-                        grdTransSetup.Columns(1).Visible = True
+                        grdTransSetup.Columns(miGrdColIndex_SourceLookup).Visible = True
                     Else
-                        grdTransSetup.Columns(1).Visible = False
+                        grdTransSetup.Columns(miGrdColIndex_SourceLookup).Visible = False
                     End If
 
                     mbValidateSource = True
                 Else
-                    grdTransSetup.Columns(1).Visible = False
+                    grdTransSetup.Columns(miGrdColIndex_SourceLookup).Visible = False
                     mbValidateSource = False
                 End If
             End If
