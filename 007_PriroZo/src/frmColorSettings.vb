@@ -185,9 +185,9 @@ Public Class frmColorSettings
                 If .ColumnCount > 0 Then
                     ' Example for a width of 333: 333/5 = 66.6 becomes 67, and 333/1.7 = 195.9
                     ' becomes 196. The three columns total 330, about 99% of the grid.
-                    .Columns(0).Width = .Width / 5
-                    .Columns(1).Width = .Width / 1.7
-                    .Columns(2).Width = .Width / 5
+                    .Columns(miSrNo).Width = .Width / 5
+                    .Columns(miElement).Width = .Width / 1.7
+                    .Columns(miColor).Width = .Width / 5
                 End If
             End With
         Catch exc As Exception
