@@ -32,7 +32,7 @@ Public Class cDBCommands
     ''' </summary>
     Friend Structure PropertiesOfFld
         Dim sPropertyName As String
-        Dim iPropertyValue As String
+        Dim sPropertyValue As String
     End Structure
 
     ''' <summary>
@@ -990,7 +990,7 @@ Public Class cDBCommands
     ''' </summary>
     Private Shared Function SetProperty(ByVal PropertiesOfFldArray() As PropertiesOfFld) As String
 
-        Dim bReturn As String
+        Dim sReturn As String
         Dim iCount As Int32
         Dim sReturnProperty As String = ""
         Dim bIdentityFld As Boolean = False
@@ -1014,17 +1014,17 @@ Public Class cDBCommands
                     ' the comma and the closing one, so the entries must come in the order
                     ' IDENTITY, IDENTITY SEED, IDENTITY INCREMENT.
                     Case "IDENTITY SEED"
-                        sReturnProperty &= " (" & PropertiesOfFldArray(iCount).iPropertyValue
+                        sReturnProperty &= " (" & PropertiesOfFldArray(iCount).sPropertyValue
 
                     Case "IDENTITY INCREMENT"
                         bIdentityIncrement = True
-                        sReturnProperty &= "," & PropertiesOfFldArray(iCount).iPropertyValue & ")"
+                        sReturnProperty &= "," & PropertiesOfFldArray(iCount).sPropertyValue & ")"
 
                     Case "NULL", "NOT NULL"
                         sReturnProperty &= PropertiesOfFldArray(iCount).sPropertyName
 
                     Case "DEFAULT"
-                        sReturnProperty &= " DEFAULT " & PropertiesOfFldArray(iCount).iPropertyValue & " "
+                        sReturnProperty &= " DEFAULT " & PropertiesOfFldArray(iCount).sPropertyValue & " "
 
                     ' Under Access, mbUnique also makes AddNewField or ModifyField create a
                     ' separate unique index through SettingUniqueProperty once the column
@@ -1040,10 +1040,10 @@ Public Class cDBCommands
         Catch exc As Exception
             Call moException.HandleException(exc)
         Finally
-            bReturn = sReturnProperty
+            sReturn = sReturnProperty
         End Try
 
-        Return bReturn
+        Return sReturn
 
     End Function
     ''' <summary>

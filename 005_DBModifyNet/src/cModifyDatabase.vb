@@ -577,7 +577,7 @@ Public Class cModifyDatabase
         msErrMsg = ""
         Dim bErrorStatus As Boolean
         Dim sDbName As String = ""
-        Dim iValidDb As String = ""
+        Dim sDbFileName As String = ""
 
         Try
             bErrorStatus = False
@@ -621,9 +621,9 @@ Public Class cModifyDatabase
                                 End If
                             ElseIf muDatabaseType = EnumDatabaseType.SqlServer Then
                                 sDbName = "BRLTFORMMODIFY_SQL"
-                                iValidDb = System.IO.Path.GetFileNameWithoutExtension(sFilePath).ToString.ToLower
+                                sDbFileName = System.IO.Path.GetFileNameWithoutExtension(sFilePath).ToString.ToLower
 
-                                If Not iValidDb.StartsWith(sDbName.ToLower) Then
+                                If Not sDbFileName.StartsWith(sDbName.ToLower) Then
                                     bErrorStatus = False
                                     msErrMsg = mGlobal.GetLangString(137)
                                 Else
@@ -1713,7 +1713,7 @@ Public Class cModifyDatabase
         Try
             ' The value is taken from mArrLine as written, so a default keeps its original case,
             ' while the property name stored beside it has been upper-cased.
-            cDBCommands.muPropertyFldArray(iCntProp).iPropertyValue = mArrLine(iCntArr)
+            cDBCommands.muPropertyFldArray(iCntProp).sPropertyValue = mArrLine(iCntArr)
             iCntProp = iCntProp + 1
             sNextTok = ""
             bChkVal = False
