@@ -839,11 +839,11 @@ Public Class cIngredientImportExport
                 Dim aRootNode As Xml.XmlNode = xmlDoc.FirstChild.NextSibling
                 ' Only Ingredient elements at this exact path are read; elements elsewhere in the
                 ' document are ignored.
-                Dim nIngredientList As Xml.XmlNodeList = xmlDoc.SelectNodes(msConst_Xpath)
-                If nIngredientList.Count > 0 Then
-                    For iCtr = 0 To nIngredientList.Count - 1
+                Dim oIngredientList As Xml.XmlNodeList = xmlDoc.SelectNodes(msConst_Xpath)
+                If oIngredientList.Count > 0 Then
+                    For iCtr = 0 To oIngredientList.Count - 1
                         muTempIngredientHeader = Nothing
-                        If ValidateIngredientXMLHeader(nIngredientList.Item(iCtr)) Then
+                        If ValidateIngredientXMLHeader(oIngredientList.Item(iCtr)) Then
                             bDataStart = True
                             If AddIngredient() = True Then
 

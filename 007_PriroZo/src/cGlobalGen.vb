@@ -67,19 +67,19 @@ Public Class cGlobalGen
     ''' </summary>
     Public Sub SetFontForAllControls(ByRef Control As Control, ByVal sFontName As String, ByVal nFontChar As Single, ByVal nFontSize As Single)
 
-        Dim iControl As Control
-        Dim iFont As Font
+        Dim oControl As Control
+        Dim oFont As Font
 
         Try
 
-            For Each iControl In Control.Controls
-                If iControl.Font.Bold Then
-                    iFont = New Font(sFontName, nFontSize, FontStyle.Bold, GraphicsUnit.Point, CByte(nFontChar))
+            For Each oControl In Control.Controls
+                If oControl.Font.Bold Then
+                    oFont = New Font(sFontName, nFontSize, FontStyle.Bold, GraphicsUnit.Point, CByte(nFontChar))
                 Else
-                    iFont = New Font(sFontName, nFontSize, FontStyle.Regular, GraphicsUnit.Point, CByte(nFontChar))
+                    oFont = New Font(sFontName, nFontSize, FontStyle.Regular, GraphicsUnit.Point, CByte(nFontChar))
                 End If
-                iControl.Font = iFont
-                If iControl.Controls.Count > 0 Then SetFontForAllControls(iControl, sFontName, nFontChar, nFontSize)
+                oControl.Font = oFont
+                If oControl.Controls.Count > 0 Then SetFontForAllControls(oControl, sFontName, nFontChar, nFontSize)
             Next
 
         Catch ex As Exception

@@ -392,7 +392,7 @@ Imports System.IO
         Dim oStreamReader As StreamReader = Nothing
         Dim sReadDataLine As String = ""
         Dim msTransValues() As String
-        Dim nDataRow As DataRow = Nothing
+        Dim oDataRow As DataRow = Nothing
         Dim bCheckFileExist As Boolean = True
         Try
 
@@ -447,20 +447,20 @@ Imports System.IO
                                     ' DataTable string comparison is case-insensitive by default,
                                     ' so values that differ only in case count as duplicates.
                                     If CheckDuplicateDataInFile(msTransValues(miDTColIndex_Source)) = True Then
-                                        nDataRow = moTranslationDatatable.NewRow()
-                                        nDataRow(msDTColName_Source) = msTransValues(miDTColIndex_Source)
-                                        nDataRow(msDTColName_Destination) = msTransValues(miDTColIndex_Destination)
+                                        oDataRow = moTranslationDatatable.NewRow()
+                                        oDataRow(msDTColName_Source) = msTransValues(miDTColIndex_Source)
+                                        oDataRow(msDTColName_Destination) = msTransValues(miDTColIndex_Destination)
 
                                         'Add extra column value after destination if needed to add in translation file
                                         If mbAddExtraColumn = True Then
                                             If msTransValues.Length > 2 Then
                                                 If Not (msTransValues(miDTColIndex_ExtraColumn) Is Nothing) Then
-                                                    nDataRow(msDTColName_ExtraColumn) = msTransValues(miDTColIndex_ExtraColumn)
+                                                    oDataRow(msDTColName_ExtraColumn) = msTransValues(miDTColIndex_ExtraColumn)
                                                 End If
                                             End If
                                         End If
 
-                                        moTranslationDatatable.Rows.Add(nDataRow)
+                                        moTranslationDatatable.Rows.Add(oDataRow)
                                         bFunctionPassed = True
 
                                     End If
