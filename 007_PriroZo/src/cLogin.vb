@@ -106,8 +106,8 @@ Public Class cLogin
     End Property
 
     Public WriteOnly Property Icon() As System.Drawing.Icon
-        Set(ByVal sIcon As System.Drawing.Icon)
-            moFormIcon = sIcon
+        Set(ByVal oIcon As System.Drawing.Icon)
+            moFormIcon = oIcon
         End Set
     End Property
 
