@@ -9,7 +9,7 @@ Friend Class cLangInitialize
     Private Shared mobjLang As ZenroMex.ClsLangMaint
 
     Private Shared msLangId As String
-    Private Shared moLangLoaded As Boolean
+    Private Shared mbLangLoaded As Boolean
     Private Shared msLanguageFilePath As String
     Private Shared msClientConfigPath As String
     Private Shared msFontName As String
@@ -42,7 +42,7 @@ Friend Class cLangInitialize
             ' Changing the id clears the loaded flag so the next GetLangString reloads. Setting
             ' the same id keeps the loaded file.
             If msLangId <> Value Then
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
             msLangId = Value
         End Set
@@ -95,10 +95,10 @@ Friend Class cLangInitialize
 
     Public Shared Property LanguageLoaded() As Boolean
         Get
-            LanguageLoaded = moLangLoaded
+            LanguageLoaded = mbLangLoaded
         End Get
         Set(ByVal Value As Boolean)
-            moLangLoaded = Value
+            mbLangLoaded = Value
         End Set
     End Property
 
@@ -144,9 +144,9 @@ Friend Class cLangInitialize
                 mnFontSize = mobjLang.FontSize
                 mnFontCharSet = mobjLang.FontCharSet
                 LoadLanguage = True
-                moLangLoaded = True
+                mbLangLoaded = True
             Else
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
         End If
     End Function
@@ -166,11 +166,11 @@ Friend Class cLangInitialize
 
         ' Loads the language lazily on first use. While loading keeps failing, the load is retried
         ' and a log entry is written on every call.
-        If moLangLoaded = False Then
+        If mbLangLoaded = False Then
             LoadLanguage()
         End If
 
-        If moLangLoaded = True Then
+        If mbLangLoaded = True Then
             GetLangString = mobjLang.GetLanguageString(sStr)
         Else
             'Log errors in the applications event log

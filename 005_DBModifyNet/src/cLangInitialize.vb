@@ -1,7 +1,7 @@
 Friend Class cLangInitialize
     Private Shared mobjLang As ZenroMex.ClsLangMaint
     Private Shared msLangId As String
-    Private Shared moLangLoaded As Boolean
+    Private Shared mbLangLoaded As Boolean
     Private Shared msLanguageFilePath As String
     Private Shared msClientConfigPath As String
     Private Shared msFontName As String
@@ -16,7 +16,7 @@ Friend Class cLangInitialize
             ' A different id clears the loaded flag so the next GetLangString reloads; assigning
             ' the same id keeps the current load.
             If msLangId <> value Then
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
             msLangId = value
         End Set
@@ -63,10 +63,10 @@ Friend Class cLangInitialize
     End Property
     Public Shared Property LanguageLoaded() As Boolean
         Get
-            Return moLangLoaded
+            Return mbLangLoaded
         End Get
         Set(ByVal value As Boolean)
-            moLangLoaded = value
+            mbLangLoaded = value
         End Set
     End Property
     ''' <summary>
@@ -97,9 +97,9 @@ Friend Class cLangInitialize
             mnFontCharSet = mobjLang.FontCharSet
 
             bSucceeded = True
-            moLangLoaded = True
+            mbLangLoaded = True
         Else
-            moLangLoaded = False
+            mbLangLoaded = False
         End If
 
         Return bSucceeded
@@ -108,11 +108,11 @@ Friend Class cLangInitialize
     Friend Shared Function GetLangString(ByVal sStr As String) As String
         ' While nothing is loaded, every call retries the load and writes one log entry per
         ' failure.
-        If Not moLangLoaded Then
+        If Not mbLangLoaded Then
             LoadLanguage()
         End If
 
-        If moLangLoaded Then
+        If mbLangLoaded Then
             Return mobjLang.GetLanguageString(sStr)
         Else
             My.Application.Log.WriteEntry("Unable to load language file for " & My.Application.Info.AssemblyName)

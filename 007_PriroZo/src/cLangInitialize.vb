@@ -8,7 +8,7 @@ Public Class cLangInitialize
 
     Private Shared mobjLang As ClsLangMaint
     Private Shared msLangId As String
-    Private Shared moLangLoaded As Boolean
+    Private Shared mbLangLoaded As Boolean
     Private Shared msLanguageFilePath As String
     Private Shared msClientConfigPath As String
     Private Shared msFontName As String
@@ -47,7 +47,7 @@ Public Class cLangInitialize
         End Get
         Set(ByVal sValue As String)
             ' A different id clears the loaded flag, so the next GetLangString reloads the file.
-            If msLangId <> sValue Then moLangLoaded = False
+            If msLangId <> sValue Then mbLangLoaded = False
             msLangId = sValue
         End Set
     End Property
@@ -99,10 +99,10 @@ Public Class cLangInitialize
 
     Public Shared Property LanguageLoaded() As Boolean
         Get
-            Return moLangLoaded
+            Return mbLangLoaded
         End Get
         Set(ByVal Value As Boolean)
-            moLangLoaded = Value
+            mbLangLoaded = Value
         End Set
     End Property
 
@@ -137,11 +137,11 @@ Public Class cLangInitialize
                 mnFontSize = mobjLang.FontSize
                 mnFontCharSet = mobjLang.FontCharSet
                 LoadLanguage = True
-                moLangLoaded = True
+                mbLangLoaded = True
 
             Else
                 msErrorMessage = mobjLang.ErrorMessage
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
         End If
 
@@ -150,9 +150,9 @@ Public Class cLangInitialize
     Friend Shared Function GetLangString(ByVal sStr As String) As String
 
         ' A failed load is retried and logged on every call.
-        If Not moLangLoaded Then LoadLanguage()
+        If Not mbLangLoaded Then LoadLanguage()
 
-        If moLangLoaded Then
+        If mbLangLoaded Then
             Return mobjLang.GetLanguageString(sStr)
         Else
             My.Application.Log.WriteEntry("Unable to load language file for " & My.Application.Info.AssemblyName)
@@ -184,7 +184,7 @@ Public Class cLangInitialize
                 .LoadLangDefinitions()
                 .LoadLanguageFileNewFormat()
                 ' bChanged is True only when the id or any font value differs; the new values are
-                ' copied here and moLangLoaded is left unchanged.
+                ' copied here and mbLangLoaded is left unchanged.
                 If .LanguageID <> msLangId Or .FontName <> msFontName Or
                     .FontSize <> mnFontSize Or .FontCharSet <> mnFontCharSet Then
                     bChanged = True
