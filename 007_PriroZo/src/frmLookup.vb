@@ -886,14 +886,14 @@ Public Class frmLookup
     End Function
 
     Private Sub GetMaxVersionData()
-        Dim aWork() As DataRow = Nothing
-        Dim aFilterWork() As DataRow = Nothing
+        Dim aKeyRows() As DataRow = Nothing
+        Dim aMaxVersionRows() As DataRow = Nothing
         Dim sFilter As String = ""
-        Dim oTemp_DataTable_1 As DataTable = Nothing
+        Dim oKeysTable As DataTable = Nothing
         Dim oRow As DataRow
         Dim oGen As New cGlobalGen
-        Dim oTemp_DataTable_2 As DataTable = Nothing
-        Dim oTemp_DataTable_3 As DataTable = Nothing
+        Dim oMaxVersionsTable As DataTable = Nothing
+        Dim oKeyRowsTable As DataTable = Nothing
         Dim oTemp_Row As DataRow = Nothing
 
         ' Reset before the work. If the work fails, an empty DataSet is left, and SetLookup, which
@@ -907,56 +907,56 @@ Public Class frmLookup
                 If moDataSet_AllVersions.Tables(0).Rows.Count > 0 Then
                     ' Distinct key values of the all-versions table, one row per key, in order of
                     ' first appearance.
-                    oTemp_DataTable_1 = moDataSet_AllVersions.Tables(0).DefaultView.ToTable(True, msKeyColumnNameToHandleMaxVersion)
+                    oKeysTable = moDataSet_AllVersions.Tables(0).DefaultView.ToTable(True, msKeyColumnNameToHandleMaxVersion)
                 End If
             End If
 
-            If Not oTemp_DataTable_1 Is Nothing Then
-                If oTemp_DataTable_1.Rows.Count > 0 Then
-                    oTemp_DataTable_2 = New DataTable
+            If Not oKeysTable Is Nothing Then
+                If oKeysTable.Rows.Count > 0 Then
+                    oMaxVersionsTable = New DataTable
                     ' Clone copies the schema without rows. The result gets one row per key and
                     ' includes the select column if the source has one.
-                    oTemp_DataTable_2 = moDataSet_AllVersions.Tables(0).Clone
-                    oTemp_DataTable_3 = oTemp_DataTable_2.Clone
+                    oMaxVersionsTable = moDataSet_AllVersions.Tables(0).Clone
+                    oKeyRowsTable = oMaxVersionsTable.Clone
 
-                    For iCount As Integer = 0 To oTemp_DataTable_1.Rows.Count - 1 Step 1
-                        aWork = Nothing
-                        aFilterWork = Nothing
+                    For iCount As Integer = 0 To oKeysTable.Rows.Count - 1 Step 1
+                        aKeyRows = Nothing
+                        aMaxVersionRows = Nothing
                         ' All rows of one key are fetched. A key with several rows goes through
                         ' the scratch table; a key with one row is copied directly.
-                        sFilter = "[" & msKeyColumnNameToHandleMaxVersion & "] = " & oGen.QuotedString(oTemp_DataTable_1.Rows(iCount)(msKeyColumnNameToHandleMaxVersion), False)
-                        aWork = moDataSet_AllVersions.Tables(0).Select(sFilter)
-                        If Not aWork Is Nothing Then
-                            If aWork.Length > 1 Then
+                        sFilter = "[" & msKeyColumnNameToHandleMaxVersion & "] = " & oGen.QuotedString(oKeysTable.Rows(iCount)(msKeyColumnNameToHandleMaxVersion), False)
+                        aKeyRows = moDataSet_AllVersions.Tables(0).Select(sFilter)
+                        If Not aKeyRows Is Nothing Then
+                            If aKeyRows.Length > 1 Then
                                 ' The scratch table is emptied for each key, so MAX is taken over
                                 ' that key's rows only.
-                                oTemp_DataTable_3.Rows.Clear()
-                                For Each oRow In aWork
-                                    oTemp_DataTable_3.ImportRow(oRow)
+                                oKeyRowsTable.Rows.Clear()
+                                For Each oRow In aKeyRows
+                                    oKeyRowsTable.ImportRow(oRow)
                                 Next
-                                aWork = Nothing
+                                aKeyRows = Nothing
                                 ' Select accepts the aggregate in the filter. For a key with
                                 ' versions 1, 2 and 3, only the row with version 3 matches. When
                                 ' several rows share the highest version, only the first is kept.
                                 sFilter = msVersionColumnName & "= MAX([" & msVersionColumnName & "])"
-                                aFilterWork = oTemp_DataTable_3.Select(sFilter)
-                                If Not aFilterWork Is Nothing Then
-                                    If aFilterWork.Length > 0 Then
-                                        oTemp_Row = oTemp_DataTable_2.NewRow
-                                        oTemp_Row = aFilterWork(0)
-                                        oTemp_DataTable_2.ImportRow(oTemp_Row)
+                                aMaxVersionRows = oKeyRowsTable.Select(sFilter)
+                                If Not aMaxVersionRows Is Nothing Then
+                                    If aMaxVersionRows.Length > 0 Then
+                                        oTemp_Row = oMaxVersionsTable.NewRow
+                                        oTemp_Row = aMaxVersionRows(0)
+                                        oMaxVersionsTable.ImportRow(oTemp_Row)
                                     End If
                                 End If
-                            ElseIf aWork.Length = 1 Then
-                                oTemp_Row = oTemp_DataTable_2.NewRow
-                                oTemp_Row = aWork(0)
-                                oTemp_DataTable_2.ImportRow(oTemp_Row)
+                            ElseIf aKeyRows.Length = 1 Then
+                                oTemp_Row = oMaxVersionsTable.NewRow
+                                oTemp_Row = aKeyRows(0)
+                                oMaxVersionsTable.ImportRow(oTemp_Row)
                             End If
                         End If
                     Next
 
                     moDataSet_MaxVersions = New DataSet
-                    moDataSet_MaxVersions.Tables.Add(oTemp_DataTable_2)
+                    moDataSet_MaxVersions.Tables.Add(oMaxVersionsTable)
                 End If
             End If
         Catch ex As Exception
