@@ -104,8 +104,8 @@ Public Class cModifyDatabase
     ''' Property kinds: T/EL marks a keyword that stands alone, and VAL marks a keyword whose value
     ''' is in the next field of the line.
     ''' </summary>
-    Friend Const msProperty_Val1 As String = "T/EL"
-    Friend Const msProperty_Val2 As String = "VAL"
+    Friend Const msPropertyKind_StandAlone As String = "T/EL"
+    Friend Const msPropertyKind_WithValue As String = "VAL"
 
     Friend Const msIdentity As String = "IDENTITY"
     Friend Const msIdentitySeed As String = "IDENTITY SEED"
@@ -693,31 +693,31 @@ Public Class cModifyDatabase
             ' and DEFAULT each take a value. The order of the rows does not matter, because the
             ' lookup checks every row for an exact match.
             mArrProperties(lIndex, 0) = msIdentity
-            mArrProperties(lIndex, 1) = msProperty_Val1
+            mArrProperties(lIndex, 1) = msPropertyKind_StandAlone
 
             lIndex = 1
             mArrProperties(lIndex, 0) = msIdentitySeed
-            mArrProperties(lIndex, 1) = msProperty_Val2
+            mArrProperties(lIndex, 1) = msPropertyKind_WithValue
 
             lIndex = 2
             mArrProperties(lIndex, 0) = msIdentityIncrement
-            mArrProperties(lIndex, 1) = msProperty_Val2
+            mArrProperties(lIndex, 1) = msPropertyKind_WithValue
 
             lIndex = 3
             mArrProperties(lIndex, 0) = msNotNull
-            mArrProperties(lIndex, 1) = msProperty_Val1
+            mArrProperties(lIndex, 1) = msPropertyKind_StandAlone
 
             lIndex = 4
             mArrProperties(lIndex, 0) = msNull
-            mArrProperties(lIndex, 1) = msProperty_Val1
+            mArrProperties(lIndex, 1) = msPropertyKind_StandAlone
 
             lIndex = 5
             mArrProperties(lIndex, 0) = msDefault
-            mArrProperties(lIndex, 1) = msProperty_Val2
+            mArrProperties(lIndex, 1) = msPropertyKind_WithValue
 
             lIndex = 6
             mArrProperties(lIndex, 0) = msUnique
-            mArrProperties(lIndex, 1) = msProperty_Val1
+            mArrProperties(lIndex, 1) = msPropertyKind_StandAlone
 
         Catch ex As Exception
             moException.HandleException(ex)
@@ -1675,7 +1675,7 @@ Public Class cModifyDatabase
                             Exit For
                         End If
 
-                    ElseIf sNextTok = msProperty_Val2 And bChkVal Then
+                    ElseIf sNextTok = msPropertyKind_WithValue And bChkVal Then
 
                         FillPropertyVal(iCntProp, iCntArr, sNextTok, bChkVal)
 
@@ -1743,12 +1743,12 @@ Public Class cModifyDatabase
             cDBCommands.muPropertyFldArray(iCntProp).sPropertyName = sChkProp
 
             Select Case sNextTok
-                Case msProperty_Val1
+                Case msPropertyKind_StandAlone
                     iCntProp = iCntProp + 1
                     sNextTok = ""
                     bChkVal = False
                     bChkFlag = False
-                Case msProperty_Val2
+                Case msPropertyKind_WithValue
                     bChkVal = True
                     bChkFlag = False
             End Select
