@@ -349,22 +349,18 @@ Public Class cIngredientImportExport
 
     Public Property IngredientStoredDate(ByVal iIngredientIndex As Integer) As Date
         Get
-            Dim ePrgDate As Date
             Try
                 If VerifyIngIndex(iIngredientIndex) = True Then
                     ' The stored date is parsed with the pattern of the current file format. Any
                     ' parse failure is swallowed and returns Date.MinValue.
                     If muIngredients(iIngredientIndex).sIngredientDate.Trim <> "" Then
                         If muFileFormat = FileFormatType.XF1 Then
-                            ePrgDate = Date.ParseExact(muIngredients(iIngredientIndex).sIngredientDate, msConst_DateFormat, Nothing)
-                            Return ePrgDate
+                            Return Date.ParseExact(muIngredients(iIngredientIndex).sIngredientDate, msConst_DateFormat, Nothing)
                         ElseIf muFileFormat = FileFormatType.XML Then
-                            ePrgDate = Date.ParseExact(muIngredients(iIngredientIndex).sIngredientDate, msConst_DateXMLFormat, Nothing)
-                            Return ePrgDate
+                            Return Date.ParseExact(muIngredients(iIngredientIndex).sIngredientDate, msConst_DateXMLFormat, Nothing)
                         End If
                     Else
-                        ePrgDate = moGlobalGen.cDate1(muIngredients(iIngredientIndex).sIngredientDate)
-                        Return ePrgDate
+                        Return moGlobalGen.cDate1(muIngredients(iIngredientIndex).sIngredientDate)
                     End If
                 Else
                 End If
