@@ -118,7 +118,6 @@ Module mGlobal
     End Sub
 
     Private Function InitMyLanguage() As Boolean
-        Dim bResult As Boolean = False
         Dim bRetValue As Boolean = False
 
         ' The language is loaded only once. Later calls succeed without reloading.
@@ -132,8 +131,7 @@ Module mGlobal
             bRetValue = True
         End If
 
-        bResult = bRetValue
-        Return bResult
+        Return bRetValue
     End Function
 
     Private Function SetComponentLanguage(ByRef sErrorMessage As String) As Boolean
