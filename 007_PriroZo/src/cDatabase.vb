@@ -367,8 +367,7 @@ Public Class cDatabase
                         ' on every call.
                         moDataAdapter.FillSchema(moDataSet.Tables(0), _
                                                  SchemaType.Mapped)
-                        moReturnDataSet = moDataSet
-                        Return moReturnDataSet
+                        Return moDataSet
                     End If
                 End If
             End If
@@ -387,8 +386,7 @@ Public Class cDatabase
                         moSqlDataAdapter.Fill(moDataSet, sTableName)
                         moSqlDataAdapter.FillSchema(moDataSet.Tables(0), _
                                                     SchemaType.Mapped)
-                        moReturnDataSet = moDataSet
-                        Return moReturnDataSet
+                        Return moDataSet
                     End If
                 End If
             End If
@@ -403,8 +401,7 @@ Public Class cDatabase
                         End If
                         moOracleDataAdapter.Fill(moDataSet, sTableName)
                         moOracleDataAdapter.FillSchema(moDataSet.Tables(0), SchemaType.Mapped)
-                        moReturnDataSet = moDataSet
-                        Return moReturnDataSet
+                        Return moDataSet
                     End If
 
                 End If
