@@ -612,12 +612,10 @@ Imports System.Globalization
 
 
     Private Function GetDefaultPixelPerInch() As Integer
-        Dim nPixelPerInch As Integer = 0
         Dim nPointPerInch As Integer
         ' InchesToPoints(1) returns 72 points, which is truncated to Integer.
         nPointPerInch = moExcelApp.InchesToPoints(1)
-        nPixelPerInch = nPointPerInch
-        Return nPixelPerInch
+        Return nPointPerInch
     End Function
 
     Public Sub SendDataToExcel(ByVal oArray As Object, ByVal nStartRowIndex As Single, ByVal iStartColIndex As Integer)
