@@ -1572,7 +1572,6 @@ Public Class cDatabase
         Dim moDataReader As OleDbDataReader
 
         Dim moDataTable As DataTable = Nothing
-        Dim moReturnDataTable As DataTable = Nothing
 
         Dim moOracleDataReader As OleDbDataReader = Nothing
         Dim moAccessDataReader As OleDbDataReader = Nothing
@@ -1603,9 +1602,7 @@ Public Class cDatabase
 
                         End If
 
-                        moReturnDataTable = moDataTable
-
-                        Return moReturnDataTable
+                        Return moDataTable
 
                     End If
 
@@ -1635,9 +1632,7 @@ Public Class cDatabase
 
                         End If
 
-                        moReturnDataTable = moDataTable
-
-                        Return moReturnDataTable
+                        Return moDataTable
 
                     End If
                 End If
@@ -1660,9 +1655,7 @@ Public Class cDatabase
 
                         End If
 
-                        moReturnDataTable = moDataTable
-
-                        Return moReturnDataTable
+                        Return moDataTable
 
                     End If
                 End If
