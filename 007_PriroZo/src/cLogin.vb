@@ -820,7 +820,7 @@ Public Class cLogin
 
     Private Function WriteSettingToConfig(ByVal sKey As String, ByVal sValue As String) As Boolean
         Dim oConfig As System.Configuration.Configuration
-        Dim Temp As Boolean = False
+        Dim bConfigWritable As Boolean = False
         Dim sMsg As String = ""
         Dim sConfig As String = ""
         Dim oError As New cException
@@ -829,14 +829,14 @@ Public Class cLogin
 
             If Not oConfig Is Nothing Then
                 sConfig = oConfig.FilePath
-                Temp = False
+                bConfigWritable = False
                 If System.IO.File.Exists(sConfig) Then
                     If Not (System.IO.File.GetAttributes(sConfig) And System.IO.FileAttributes.ReadOnly) = 0 Then
                         sMsg = GetLangString(116) & " " & sConfig & " " & GetLangString(117)
                         MsgBox(sMsg, MsgBoxStyle.OkOnly, msCaption)
-                        Temp = False
+                        bConfigWritable = False
                     Else
-                        Temp = True
+                        bConfigWritable = True
                     End If
                 End If
                 oConfig.AppSettings.Settings.Remove(sKey)
@@ -848,14 +848,14 @@ Public Class cLogin
             End If
 
         Catch ex As Exception
-            Temp = False
+            bConfigWritable = False
             oError.WriteToLog = True
             oError.ShowMessage = True
             oError.HandleException(ex)
         Finally
             oConfig = Nothing
             oError = Nothing
-            WriteSettingToConfig = Temp
+            WriteSettingToConfig = bConfigWritable
         End Try
     End Function
 
