@@ -7,7 +7,7 @@ Public Class AlneRenTests
     Private moDb As PriroZo.cDatabase
 
     ' Runs one statement on the master database; a query gives its first column, comma-joined.
-    Private Function Q(ByVal sSql As String) As String
+    Private Function RunSql(ByVal sSql As String) As String
         moDb.OpenConnection()
         Dim oTable As DataTable = moDb.GetDataTableUsingDataReader(sSql, "t")
         Assert.Equal("", moDb.ErrorMsg)
@@ -19,34 +19,34 @@ Public Class AlneRenTests
     Public Sub Feedbanks_ListSaveClear_AndFeedNamesLoseLeadingSpaces()
         File.WriteAllBytes(Path.Combine(msDir, "master.mdb"), {})
         moDb = New PriroZo.cDatabase With {.DatabaseType = PriroZo.DataSourceType.Access, .MDBPath = Path.Combine(msDir, "master.mdb"), .DatabaseName = "master.mdb"}
-        Q("CREATE TABLE UserFeedbankDetails (Feedbank_Id Long CONSTRAINT PK_UFB PRIMARY KEY, Feedbank_Name Text(50), Feedbank_Path Text(255), [Index] Long)")
-        Q("INSERT INTO UserFeedbankDetails VALUES (1, 'North', 'C:\FB\North.mdb', 1)")
-        Q("INSERT INTO UserFeedbankDetails VALUES (2, 'South', 'C:\FB\South.mdb', 2)")
+        RunSql("CREATE TABLE UserFeedbankDetails (Feedbank_Id Long CONSTRAINT PK_UFB PRIMARY KEY, Feedbank_Name Text(50), Feedbank_Path Text(255), [Index] Long)")
+        RunSql("INSERT INTO UserFeedbankDetails VALUES (1, 'North', 'C:\FB\North.mdb', 1)")
+        RunSql("INSERT INTO UserFeedbankDetails VALUES (2, 'South', 'C:\FB\South.mdb', 2)")
         For Each sTable As String In {"Feeds", "Feeds_Data_1", "Feeds_Data_2", "Feeds_Data_3", "Default_Jalnenex", "Composite_Feeds_Data"}
-            Q("CREATE TABLE " & sTable & " (Name Text(50), Mill_ID Text(10), SourceID Text(10), CONSTRAINT PK_" & sTable & " PRIMARY KEY (Name, Mill_ID, SourceID))")
+            RunSql("CREATE TABLE " & sTable & " (Name Text(50), Mill_ID Text(10), SourceID Text(10), CONSTRAINT PK_" & sTable & " PRIMARY KEY (Name, Mill_ID, SourceID))")
         Next
-        Q("CREATE TABLE Composite_Feeds (Name Text(50), FeedName Text(50), Mill_ID Text(10), SourceID Text(10), CONSTRAINT PK_CF PRIMARY KEY (Name, FeedName, Mill_ID, SourceID))")
+        RunSql("CREATE TABLE Composite_Feeds (Name Text(50), FeedName Text(50), Mill_ID Text(10), SourceID Text(10), CONSTRAINT PK_CF PRIMARY KEY (Name, FeedName, Mill_ID, SourceID))")
         For Each sFeed As String In {"  Corn", " Soy", "Wheat"}
-            Q("INSERT INTO Feeds VALUES ('" & sFeed & "', 'M1', 'S1')")
-            Q("INSERT INTO Feeds_Data_1 VALUES ('" & sFeed & "', 'M1', 'S1')")
+            RunSql("INSERT INTO Feeds VALUES ('" & sFeed & "', 'M1', 'S1')")
+            RunSql("INSERT INTO Feeds_Data_1 VALUES ('" & sFeed & "', 'M1', 'S1')")
         Next
-        Q("INSERT INTO Composite_Feeds VALUES ('  Corn', '  Corn', 'M1', 'S1')")
+        RunSql("INSERT INTO Composite_Feeds VALUES ('  Corn', '  Corn', 'M1', 'S1')")
 
         Dim o As New cJALNENEXUserFeedbankDetails With {.Database = moDb}
         Assert.True(o.GetJALNENEXUserFeedbanks())
         Assert.Equal({"North", "South"}, o.UserFeedbankData.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Feedbank_Name"))))
         o.UserFeedbankData.Rows(1)("Feedbank_Name") = "East"
         Assert.True(o.SaveJALNENEXUserFeedbanks())
-        Assert.Equal("East", Q("SELECT Feedbank_Name FROM UserFeedbankDetails WHERE Feedbank_Id = 2"))
+        Assert.Equal("East", RunSql("SELECT Feedbank_Name FROM UserFeedbankDetails WHERE Feedbank_Id = 2"))
         Assert.True(o.DeleteExistingJALNENEXUserFeedbankDetails())
         Assert.True(o.GetJALNENEXUserFeedbanks())
         Assert.Equal(0, o.UserFeedbankData.Rows.Count)
 
         Assert.True(o.UpdateFeedNamesWithLeadingSpace())
         For Each sTable As String In {"Feeds", "Feeds_Data_1"}
-            Assert.Equal("Corn,Soy,Wheat", Q("SELECT Name FROM " & sTable & " ORDER BY Name"))
+            Assert.Equal("Corn,Soy,Wheat", RunSql("SELECT Name FROM " & sTable & " ORDER BY Name"))
         Next
-        Assert.Equal("Corn", Q("SELECT FeedName FROM Composite_Feeds WHERE Name = 'Corn'"))
+        Assert.Equal("Corn", RunSql("SELECT FeedName FROM Composite_Feeds WHERE Name = 'Corn'"))
     End Sub
 
     <Fact>

@@ -7,13 +7,13 @@ Imports FrmFmt = JalnoVan.cFormulaImportExport.FileFormatType
 Public Class JalnoVanTests
     Private ReadOnly msDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "jv" & Guid.NewGuid().ToString("N"))).FullName
 
-    Private Function P(ByVal sName As String) As String
+    Private Function TempFile(ByVal sName As String) As String
         Return Path.Combine(msDir, sName)
     End Function
 
-    Private Function W(ByVal sName As String, ParamArray asLines() As String) As String
-        File.WriteAllLines(P(sName), asLines)
-        Return P(sName)
+    Private Function WriteTempFile(ByVal sName As String, ParamArray asLines() As String) As String
+        File.WriteAllLines(TempFile(sName), asLines)
+        Return TempFile(sName)
     End Function
 
     ' XF1 ingredient header, 96 characters (106 with a 10-character price).
@@ -30,17 +30,17 @@ Public Class JalnoVanTests
     End Function
 
     Private Function NewIng(ByVal sFile As String, ByVal uFmt As IngFmt) As cIngredientImportExport
-        Return New cIngredientImportExport With {.FilePath = msDir, .FileName = sFile, .FileFormat = uFmt, .LogFileName = P("ing.log")}
+        Return New cIngredientImportExport With {.FilePath = msDir, .FileName = sFile, .FileFormat = uFmt, .LogFileName = TempFile("ing.log")}
     End Function
 
     Private Function NewFrm(ByVal sFile As String, ByVal uFmt As FrmFmt) As cFormulaImportExport
-        Return New cFormulaImportExport With {.FilePath = msDir, .FileName = sFile, .FileFormat = uFmt, .LogFileName = P("frm.log")}
+        Return New cFormulaImportExport With {.FilePath = msDir, .FileName = sFile, .FileFormat = uFmt, .LogFileName = TempFile("frm.log")}
     End Function
 
     <Fact>
     Public Sub IngredientXF1_ImportDropsShortOne_ExportRewritesIt()
         Dim asGood() As String = {BI("ING1", 2), "IN  1     12.5000", "IN  2      7.2500", "EI"}
-        W("ing.xf1", asGood.Concat({BI("ING2", 3), "IN  1      1.0000", "EI"}).ToArray())
+        WriteTempFile("ing.xf1", asGood.Concat({BI("ING2", 3), "IN  1      1.0000", "EI"}).ToArray())
         Dim o = NewIng("ing.xf1", IngFmt.XF1)
         Assert.True(o.ImportFile())
         Assert.Equal({"ING1", "Corn"}, {o.IngredientCode(0).Trim, o.IngredientName(0).Trim})
@@ -48,21 +48,21 @@ Public Class JalnoVanTests
         Assert.Equal(New Date(2024, 1, 15), o.IngredientStoredDate(0))
         Assert.Equal({1, 3, 2, 2}, {o.NoOfIngredients, o.IngredientVersion(0), o.NoOfNutriennts(0), o.NutrientNo(0, 1)})
         Assert.Equal(7.25, o.NutrientValue(0, 1))
-        Assert.Contains("less then provided NutrientCount", File.ReadAllText(P("ing.log")))
-        o.FilePath = P("out.xf1")
+        Assert.Contains("less then provided NutrientCount", File.ReadAllText(TempFile("ing.log")))
+        o.FilePath = TempFile("out.xf1")
         Assert.True(o.ExportFile())
-        Assert.Equal(asGood, File.ReadAllLines(P("out.xf1")))
+        Assert.Equal(asGood, File.ReadAllLines(TempFile("out.xf1")))
     End Sub
 
     <Fact>
     Public Sub IngredientXML_ImportThenExportRoundTrips()
-        W("ing.xml", "<FormulationML><IngredientList><Ingredient><IngredientCode>ING9</IngredientCode>" &
+        WriteTempFile("ing.xml", "<FormulationML><IngredientList><Ingredient><IngredientCode>ING9</IngredientCode>" &
           "<PlantCode>P1</PlantCode><DateCreated>2024-01-15</DateCreated><NutrientAnalysisList>" &
           "<NutrientAnalysis itemNumber=""1""><NutrientCode>ME</NutrientCode><NutAnalysis><Value>3300</Value><Units>kcal</Units></NutAnalysis></NutrientAnalysis>" &
           "</NutrientAnalysisList></Ingredient></IngredientList></FormulationML>")
         Dim o = NewIng("ing.xml", IngFmt.XML)
         Assert.True(o.ImportFile())
-        Assert.True(o.ExportXML(P("out.xml")))
+        Assert.True(o.ExportXML(TempFile("out.xml")))
         Dim r = NewIng("out.xml", IngFmt.XML)
         Assert.True(r.ImportFile())
         For Each x In {o, r}
@@ -76,18 +76,18 @@ Public Class JalnoVanTests
     <Fact>
     Public Sub PriceFile_Reads_RejectsShortLine_MergesIntoImport()
         Dim sIP As String = "IP" & "P1   " & "    ING1" & "      2.5000" & "      2.0000" & "0" & "      0.1000"
-        Dim oP As New cIngPrice With {.PriceFileToRead = W("price.txt", sIP)}
+        Dim oP As New cIngPrice With {.PriceFileToRead = WriteTempFile("price.txt", sIP)}
         Assert.True(oP.ImportPriceFile())
         Assert.Equal({"1", "P1", "ING1", "2.5000", "2.0000", "0", "0.1000"}, {CStr(oP.NoOfIngredients), oP(0).Trim, oP.IngredientCode(0).Trim, oP.IngredientCurrentPrice(0).Trim, oP.IngredientOldPrice(0).Trim, oP.IngredientInStock(0), oP.IngredientAddOnPrice(0).Trim})
-        Dim oBad As New cIngPrice With {.PriceFileToRead = W("bad.txt", sIP, "IP  P1")}
+        Dim oBad As New cIngPrice With {.PriceFileToRead = WriteTempFile("bad.txt", sIP, "IP  P1")}
         Assert.False(oBad.ImportPriceFile())
         Assert.Contains("Invalid Price File", oBad.ErrorMessage)
         Assert.Equal({-1, 0}, {oBad.NoOfIngredients, oBad.IngredientCode(0).Length})
 
-        W("pr.xf1", BI("ING1", 1, "00099.0000"), "IN  1      1.0000", "EI")
+        WriteTempFile("pr.xf1", BI("ING1", 1, "00099.0000"), "IN  1      1.0000", "EI")
         Dim o = NewIng("pr.xf1", IngFmt.XF1)
         o.ImportPrice = True
-        o.PriceFileToRead = P("price.txt")
+        o.PriceFileToRead = TempFile("price.txt")
         Assert.True(o.ImportFile())
         Assert.Equal(2.5F, o(0))
     End Sub
@@ -95,28 +95,28 @@ Public Class JalnoVanTests
     <Fact>
     Public Sub FormulaXF1_ImportDropsOverfullOne_ExportRewritesIt()
         Dim asGood() As String = {FS("F001", 2), FI("ING1", "60.0000"), FI("ING2", "40.0000"), "EF"}
-        W("frm.xf1", asGood.Concat({FS("F002", 1), FI("ING1", "1.0000"), FI("ING2", "1.0000"), "EF"}).ToArray())
+        WriteTempFile("frm.xf1", asGood.Concat({FS("F002", 1), FI("ING1", "1.0000"), FI("ING2", "1.0000"), "EF"}).ToArray())
         Dim o = NewFrm("frm.xf1", FrmFmt.XF1)
         Assert.True(o.ImportFile())
         Assert.Equal({"F001", "Layer", "ING2"}, {o.FormulaCode(0).Trim, o.FormulaDescription(0).Trim, o.IngredientCode(0, 1).Trim})
         Assert.Equal(New Date(2024, 1, 15), o.StoredDate(0))
         Assert.Equal({10.5, 1000.0, 40.0}, {o.StoredCost(0), o.BatchSize(0), o.IngredientAmountValues(0, 1)})
         Assert.Equal({1, 1, 4, 2}, {o.NoOfFormulas, o.SpeciesCode(0), o.Version(0), o.NoOfIngredients(0)})
-        Assert.Contains("exceed then provided IngredientCOunt", File.ReadAllText(P("frm.log")))
-        o.FilePath = P("out.xf1")
+        Assert.Contains("exceed then provided IngredientCOunt", File.ReadAllText(TempFile("frm.log")))
+        o.FilePath = TempFile("out.xf1")
         Assert.True(o.ExportFile())
-        Assert.Equal(asGood, File.ReadAllLines(P("out.xf1")))
+        Assert.Equal(asGood, File.ReadAllLines(TempFile("out.xf1")))
     End Sub
 
     <Fact>
     Public Sub FormulaXML_ImportThenExportRoundTrips()
-        W("frm.xml", "<FormulationML><ProductRecipeList><ProductRecipe><RecipeCode>F9</RecipeCode><RecipePlant>P1</RecipePlant>" &
+        WriteTempFile("frm.xml", "<FormulationML><ProductRecipeList><ProductRecipe><RecipeCode>F9</RecipeCode><RecipePlant>P1</RecipePlant>" &
           "<RecipeVersion>2</RecipeVersion><Batch>500</Batch><DateCreated>2024-01-15</DateCreated><IngredientAmountList>" &
           "<IngredientAmount><IngredientCode>ING2</IngredientCode><IngAmount><Value>40</Value><Units>kg</Units></IngAmount></IngredientAmount>" &
           "</IngredientAmountList></ProductRecipe></ProductRecipeList></FormulationML>")
         Dim o = NewFrm("frm.xml", FrmFmt.XML)
         Assert.True(o.ImportFile())
-        Assert.True(o.ExportXML(P("out.xml")))
+        Assert.True(o.ExportXML(TempFile("out.xml")))
         Dim r = NewFrm("out.xml", FrmFmt.XML)
         Assert.True(r.ImportFile())
         For Each x In {o, r}
@@ -130,7 +130,7 @@ Public Class JalnoVanTests
     ' XML recipes carry no cost element; under a comma-decimal culture the header must still be copied whole.
     <Fact>
     Public Sub FormulaXML_ImportsUnderCommaDecimalCulture()
-        W("frm.xml", "<FormulationML><ProductRecipeList><ProductRecipe><RecipeCode>F9</RecipeCode><RecipePlant>P1</RecipePlant>" &
+        WriteTempFile("frm.xml", "<FormulationML><ProductRecipeList><ProductRecipe><RecipeCode>F9</RecipeCode><RecipePlant>P1</RecipePlant>" &
           "<RecipeVersion>2</RecipeVersion><Batch>500.5</Batch><DateCreated>2024-01-15</DateCreated><IngredientAmountList>" &
           "<IngredientAmount><IngredientCode>ING2</IngredientCode><IngAmount><Value>40</Value><Units>kg</Units></IngAmount></IngredientAmount>" &
           "</IngredientAmountList></ProductRecipe></ProductRecipeList></FormulationML>")
