@@ -1,6 +1,6 @@
 -- The report-setup databases Database\JALNENEXReportSetup.mdb and JALNENEXReportSetup_Master.mdb (ElsaNix),
 -- built by tools/MakeDb with - for the script: the 9.0 schema cDBCheck and cReport read (tblGeneral's
--- columns in the order of cReport.10.vb's positional INSERT), DBInfo at report data version 1.0, and one
+-- columns in the order of cReport.TableInserts.vb's positional INSERT), DBInfo at report data version 1.0, and one
 -- default system template (ReportName = ReportType) for each report type the program prints, holding
 -- the sections its callers look up. SectionType 1 = value on next row, 2 = value on same row.
 CREATE TABLE DBInfo (DBKey TEXT(30) PRIMARY KEY NOT NULL, DBValue TEXT(50))
