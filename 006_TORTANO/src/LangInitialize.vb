@@ -62,7 +62,7 @@ Friend Class cLangInitialize
     Private Shared mobjLang As ZenroMex.ClsLangMaint
 
     Private Shared msLangId As String
-    Private Shared moLangLoaded As Boolean
+    Private Shared mbLangLoaded As Boolean
     Private Shared msLanguageFilePath As String
     Private Shared msClientConfigPath As String
     Private Shared msFontName As String
@@ -85,7 +85,7 @@ Friend Class cLangInitialize
         Set(ByVal value As String)
             ' A different id clears the loaded flag so that the next GetLangString reloads.
             If msLangId <> value Then
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
             msLangId = value
         End Set
@@ -137,16 +137,16 @@ Friend Class cLangInitialize
 
     Public Shared Property LanguageLoaded() As Boolean
         Get
-            Return moLangLoaded
+            Return mbLangLoaded
         End Get
         Set(ByVal value As Boolean)
-            moLangLoaded = value
+            mbLangLoaded = value
         End Set
     End Property
 
     ''' <summary>
     ''' Returns True only when the file loaded. Otherwise it returns False and clears
-    ''' moLangLoaded. Each call creates a new ClsLangMaint.
+    ''' mbLangLoaded. Each call creates a new ClsLangMaint.
     ''' </summary>
     Public Shared Function LoadLanguage() As Boolean
         Dim bLoaded As Boolean
@@ -182,9 +182,9 @@ Friend Class cLangInitialize
                 mnFontCharSet = mobjLang.FontCharSet
 
                 LoadLanguage = True
-                moLangLoaded = True
+                mbLangLoaded = True
             Else
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
         End If
 
@@ -195,10 +195,10 @@ Friend Class cLangInitialize
     ''' time. On failure a numeric key returns "" and any other key is returned as its own text.
     ''' </summary>
     Friend Shared Function GetLangString(ByVal sStr As String) As String
-        If moLangLoaded = False Then
+        If mbLangLoaded = False Then
             LoadLanguage()
         End If
-        If moLangLoaded Then
+        If mbLangLoaded Then
             Return mobjLang.GetLanguageString(sStr)
         Else
             My.Application.Log.WriteEntry("Unable to load language file for " & My.Application.Info.AssemblyName)
