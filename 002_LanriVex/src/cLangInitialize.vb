@@ -8,7 +8,7 @@ Public Class cLangInitialize
 
     Private Shared mobjLang As ClsLangMaint
     Private Shared msLangId As String
-    Private Shared moLangLoaded As Boolean
+    Private Shared mbLangLoaded As Boolean
     Private Shared msLanguageFilePath As String
     Private Shared msClientConfigPath As String
     Private Shared msFontName As String
@@ -30,7 +30,7 @@ Public Class cLangInitialize
         End Get
         Set(ByVal Value As String)
             If msLangId <> Value Then
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
             msLangId = Value
         End Set
@@ -77,10 +77,10 @@ Public Class cLangInitialize
     End Property
     Public Shared Property LanguageLoaded() As Boolean
         Get
-            Return moLangLoaded
+            Return mbLangLoaded
         End Get
         Set(ByVal value As Boolean)
-            moLangLoaded = value
+            mbLangLoaded = value
         End Set
     End Property
     Public Shared Function LoadLanguage() As Boolean
@@ -104,19 +104,19 @@ Public Class cLangInitialize
                 mnFontSize = mobjLang.FontSize
                 mnFontCharSet = mobjLang.FontCharSet
                 LoadLanguage = True
-                moLangLoaded = True
+                mbLangLoaded = True
             Else
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
 
         End If
     End Function
 
     Friend Shared Function GetLangString(ByVal sStr As String) As String
-        If Not moLangLoaded Then
+        If Not mbLangLoaded Then
             LoadLanguage()
         End If
-        If moLangLoaded Then
+        If mbLangLoaded Then
             Return mobjLang.GetLanguageString(sStr)
         Else
             My.Application.Log.WriteEntry("Unable to load language file for " & My.Application.Info.AssemblyName)

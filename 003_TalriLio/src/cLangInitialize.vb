@@ -6,7 +6,7 @@ Imports ZenroMex
 Public Class cLangInitialize
     Private Shared mobjLang As ClsLangMaint
     Private Shared msLangId As String
-    Private Shared moLangLoaded As Boolean
+    Private Shared mbLangLoaded As Boolean
     Private Shared msLanguageFilePath As String
     Private Shared msClientConfigPath As String
     Private Shared msFontName As String
@@ -37,7 +37,7 @@ Public Class cLangInitialize
             ' Switching to a different id clears the loaded flag, so the next GetLangString
             ' reloads the file. Setting the same id keeps the current strings.
             If msLangId <> Value Then
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
             msLangId = Value
         End Set
@@ -84,10 +84,10 @@ Public Class cLangInitialize
     End Property
     Public Shared Property LanguageLoaded() As Boolean
         Get
-            LanguageLoaded = moLangLoaded
+            LanguageLoaded = mbLangLoaded
         End Get
         Set(ByVal Value As Boolean)
-            moLangLoaded = Value
+            mbLangLoaded = Value
         End Set
     End Property
 
@@ -123,18 +123,18 @@ Public Class cLangInitialize
                 mnFontSize = mobjLang.FontSize
                 mnFontCharSet = mobjLang.FontCharSet
                 LoadLanguage = True
-                moLangLoaded = True
+                mbLangLoaded = True
             Else
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
         End If
     End Function
     Friend Shared Function GetLangString(ByVal sStr As String) As  _
             String
-        If moLangLoaded = False Then
+        If mbLangLoaded = False Then
             LoadLanguage()
         End If
-        If moLangLoaded Then
+        If mbLangLoaded Then
             Return mobjLang.GetLanguageString(sStr)
         Else
             My.Application.Log.WriteEntry(("Unable to load language file" & " for " & My.Application.Info.AssemblyName))

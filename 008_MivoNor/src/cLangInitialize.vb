@@ -10,7 +10,7 @@ Public Class cLangInitialize
     ''' </summary>
     Private Shared mobjLang As ClsLangMaint
     Private Shared msLangId As String
-    Private Shared moLangLoaded As Boolean
+    Private Shared mbLangLoaded As Boolean
     Private Shared msLanguageFilePath As String
     Private Shared msClientConfigPath As String
     Private Shared msFontName As String
@@ -25,7 +25,7 @@ Public Class cLangInitialize
         Set(ByVal sLangId As String)
             If msLangId <> sLangId Then
                 ' Changing the id forces the next GetLangString call to reload the language file.
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
             msLangId = sLangId
         End Set
@@ -79,10 +79,10 @@ Public Class cLangInitialize
 
     Public Shared Property LanguageLoaded() As Boolean
         Get
-            Return moLangLoaded
+            Return mbLangLoaded
         End Get
         Set(ByVal Value As Boolean)
-            moLangLoaded = Value
+            mbLangLoaded = Value
         End Set
     End Property
 #End Region
@@ -124,9 +124,9 @@ Public Class cLangInitialize
                 mnFontSize = mobjLang.FontSize
                 mnFontCharSet = mobjLang.FontCharSet
                 LoadLanguage = True
-                moLangLoaded = True
+                mbLangLoaded = True
             Else
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
         End If
 
@@ -136,12 +136,12 @@ Public Class cLangInitialize
 
         ' Loading is lazy; while it keeps failing, every call retries the load and writes a log
         ' entry.
-        If moLangLoaded = False Then
+        If mbLangLoaded = False Then
             LoadLanguage()
         End If
 
         ' Check we loaded language 1st time
-        If moLangLoaded Then
+        If mbLangLoaded Then
             GetLangString = mobjLang.GetLanguageString(sStr)
         Else
             ' Really only get here if the language file location is invalid...

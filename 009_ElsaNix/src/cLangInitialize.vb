@@ -5,7 +5,7 @@
 Public Class cLangInitialize
     Private Shared mobjLang As ZenroMex.ClsLangMaint
     Private Shared msLangId As String
-    Private Shared moLangLoaded As Boolean
+    Private Shared mbLangLoaded As Boolean
     Private Shared msLanguageFilePath As String         'The path to the language
     Private Shared msClientConfigPath As String         'The path including the client id
     Private Shared msFontName As String                 'The Font Name
@@ -20,7 +20,7 @@ Public Class cLangInitialize
             ' Only a different id clears the loaded flag, so the next GetLangString reloads;
             ' assigning the same id keeps the strings already loaded.
             If msLangId <> value Then
-                moLangLoaded = False
+                mbLangLoaded = False
             End If
             msLangId = value
         End Set
@@ -74,10 +74,10 @@ Public Class cLangInitialize
 
     Public Shared Property LanguageLoaded() As Boolean
         Get
-            Return moLangLoaded
+            Return mbLangLoaded
         End Get
         Set(ByVal value As Boolean)
-            moLangLoaded = value
+            mbLangLoaded = value
         End Set
     End Property
 
@@ -104,9 +104,9 @@ Public Class cLangInitialize
             mnFontSize = mobjLang.FontSize
             mnFontCharSet = mobjLang.FontCharSet
             LoadLanguage = True
-            moLangLoaded = True
+            mbLangLoaded = True
         Else
-            moLangLoaded = False
+            mbLangLoaded = False
         End If
 
     End Function
@@ -119,10 +119,10 @@ Public Class cLangInitialize
 
         'The 1st time a language has to be used, need to load the requested language.
 
-        If moLangLoaded = False Then
+        If mbLangLoaded = False Then
             LoadLanguage()
         End If
-        If moLangLoaded Then
+        If mbLangLoaded Then
             GetLangString = mobjLang.GetLanguageString(sStr)
         Else
             My.Application.Log.WriteEntry("Unable to load language file for " & My.Application.Info.AssemblyName)
