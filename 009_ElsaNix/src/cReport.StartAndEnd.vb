@@ -506,8 +506,8 @@ Partial Public Class cReport
                     End If
                 End If
                 ' Chart images are always rendered after the report footer sections, one block
-                ' each, centered with the same AlignHorz value DisplayGraphics uses for code 2.
-                ImagePrint.AlignHorz = 1
+                ' each, centered as DisplayGraphics centers an image.
+                ImagePrint.AlignHorz = C1.C1Preview.ImageAlignHorzEnum.Center
                 If Not moChartImageArray Is Nothing Then
                     If ProcessReport = True Then
                         For contador = 0 To moChartImageArray.Length - 1
