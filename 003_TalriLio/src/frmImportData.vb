@@ -2555,16 +2555,16 @@ Public Class frmImportData
 
                         Else
                             bOK = False
-                            msErrorMsg = GetLangString(692) 'VLBL-2365
+                            msErrorMsg = GetLangString(692)
                         End If
 
                     Else
                         bOK = False
-                        msErrorMsg = GetLangString(727) 'VLBL-2363
+                        msErrorMsg = GetLangString(727)
                     End If
                 Else
                     bOK = False
-                    msErrorMsg = GetLangString(727) 'VLBL-2363
+                    msErrorMsg = GetLangString(727)
                 End If
             Else
                 bOK = False
