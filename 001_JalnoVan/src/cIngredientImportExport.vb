@@ -349,22 +349,18 @@ Public Class cIngredientImportExport
 
     Public Property IngredientStoredDate(ByVal iIngredientIndex As Integer) As Date
         Get
-            Dim ePrgDate As Date
             Try
                 If VerifyIngIndex(iIngredientIndex) = True Then
                     ' The stored date is parsed with the pattern of the current file format. Any
                     ' parse failure is swallowed and returns Date.MinValue.
                     If muIngredients(iIngredientIndex).sIngredientDate.Trim <> "" Then
                         If muFileFormat = FileFormatType.XF1 Then
-                            ePrgDate = Date.ParseExact(muIngredients(iIngredientIndex).sIngredientDate, msConst_DateFormat, Nothing)
-                            Return ePrgDate
+                            Return Date.ParseExact(muIngredients(iIngredientIndex).sIngredientDate, msConst_DateFormat, Nothing)
                         ElseIf muFileFormat = FileFormatType.XML Then
-                            ePrgDate = Date.ParseExact(muIngredients(iIngredientIndex).sIngredientDate, msConst_DateXMLFormat, Nothing)
-                            Return ePrgDate
+                            Return Date.ParseExact(muIngredients(iIngredientIndex).sIngredientDate, msConst_DateXMLFormat, Nothing)
                         End If
                     Else
-                        ePrgDate = moGlobalGen.cDate1(muIngredients(iIngredientIndex).sIngredientDate)
-                        Return ePrgDate
+                        Return moGlobalGen.cDate1(muIngredients(iIngredientIndex).sIngredientDate)
                     End If
                 Else
                 End If
@@ -839,11 +835,11 @@ Public Class cIngredientImportExport
                 Dim aRootNode As Xml.XmlNode = xmlDoc.FirstChild.NextSibling
                 ' Only Ingredient elements at this exact path are read; elements elsewhere in the
                 ' document are ignored.
-                Dim nIngredientList As Xml.XmlNodeList = xmlDoc.SelectNodes(msConst_Xpath)
-                If nIngredientList.Count > 0 Then
-                    For iCtr = 0 To nIngredientList.Count - 1
+                Dim oIngredientList As Xml.XmlNodeList = xmlDoc.SelectNodes(msConst_Xpath)
+                If oIngredientList.Count > 0 Then
+                    For iCtr = 0 To oIngredientList.Count - 1
                         muTempIngredientHeader = Nothing
-                        If ValidateIngredientXMLHeader(nIngredientList.Item(iCtr)) Then
+                        If ValidateIngredientXMLHeader(oIngredientList.Item(iCtr)) Then
                             bDataStart = True
                             If AddIngredient() = True Then
 
@@ -1058,91 +1054,91 @@ Public Class cIngredientImportExport
 
     Public Function ExportXML(ByVal sFileFullPath As String) As Boolean
         Dim bReturn As Boolean = False
-        Dim iWriter As Xml.XmlWriter = Nothing
+        Dim oXmlWriter As Xml.XmlWriter = Nothing
         Try
 
-            iWriter = Xml.XmlWriter.Create(sFileFullPath)
-            iWriter.WriteStartDocument()
+            oXmlWriter = Xml.XmlWriter.Create(sFileFullPath)
+            oXmlWriter.WriteStartDocument()
             ' The element nesting matches msConst_Xpath, so an exported file can be imported
             ' again.
-            iWriter.WriteStartElement(msConst_FormulationML)
-            iWriter.WriteStartElement(msConst_IngredientList)
+            oXmlWriter.WriteStartElement(msConst_FormulationML)
+            oXmlWriter.WriteStartElement(msConst_IngredientList)
 
             For iIngIndex As Integer = 0 To miNoOfIngredients - 1
 
-                iWriter.WriteStartElement(msConst_Ingredient)
+                oXmlWriter.WriteStartElement(msConst_Ingredient)
 
-                iWriter.WriteStartElement(msConst_IngredientCode)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientCode).Trim)
-                iWriter.WriteEndElement()
-                iWriter.WriteStartElement(msConst_IngredientDescription)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientName).Trim)
-                iWriter.WriteEndElement()
-                iWriter.WriteStartElement(msConst_PlantCode)
+                oXmlWriter.WriteStartElement(msConst_IngredientCode)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientCode).Trim)
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_IngredientDescription)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientName).Trim)
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_PlantCode)
 
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sPlantCode).Trim)
-                iWriter.WriteEndElement()
-                iWriter.WriteStartElement(msConst_MinimumWeighingQuantity)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sProductionMinimum).Trim)
-                iWriter.WriteEndElement()
-                iWriter.WriteStartElement(msConst_RoundingFactor)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sRoundingFactor).Trim)
-                iWriter.WriteEndElement()
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sPlantCode).Trim)
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_MinimumWeighingQuantity)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sProductionMinimum).Trim)
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_RoundingFactor)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sRoundingFactor).Trim)
+                oXmlWriter.WriteEndElement()
                 ' The single stored date is written as both DateCreated and DateUpdated.
-                iWriter.WriteStartElement(msConst_DateCreated)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientDate).Trim)
-                iWriter.WriteEndElement()
-                iWriter.WriteStartElement(msConst_DateUpdated)
-                iWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientDate).Trim)
-                iWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_DateCreated)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientDate).Trim)
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteStartElement(msConst_DateUpdated)
+                oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sIngredientDate).Trim)
+                oXmlWriter.WriteEndElement()
                 '---- Export ingredient price item under condition.
                 If mbExportPrice = True Then
-                    iWriter.WriteStartElement(msConst_IngredientPrice)
-                    iWriter.WriteValue(("" & muIngredients(iIngIndex).sIngPrice).Trim)
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteStartElement(msConst_IngredientPrice)
+                    oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).sIngPrice).Trim)
+                    oXmlWriter.WriteEndElement()
                 End If
 
-                iWriter.WriteStartElement(msConst_NutrientAnalysisList)
+                oXmlWriter.WriteStartElement(msConst_NutrientAnalysisList)
                 For iNutIndex As Integer = 0 To (muIngredients(iIngIndex).sNoOfNutrients) - 1
-                    iWriter.WriteStartElement(msConst_NutrientAnalysis)
-                    iWriter.WriteAttributeString(msConst_itemNumber, muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientNo.Trim)
+                    oXmlWriter.WriteStartElement(msConst_NutrientAnalysis)
+                    oXmlWriter.WriteAttributeString(msConst_itemNumber, muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientNo.Trim)
 
-                    iWriter.WriteStartElement(msConst_NutrientCode)
-                    iWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientCode).Trim)
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteStartElement(msConst_NutrientCode)
+                    oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientCode).Trim)
+                    oXmlWriter.WriteEndElement()
 
 
-                    iWriter.WriteStartElement(msConst_NutAnalysis)
-                    iWriter.WriteStartElement(msConst_NutAnalysisValue)
-                    iWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientVal).Trim)
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteStartElement(msConst_NutAnalysis)
+                    oXmlWriter.WriteStartElement(msConst_NutAnalysisValue)
+                    oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientVal).Trim)
+                    oXmlWriter.WriteEndElement()
 
-                    iWriter.WriteStartElement(msConst_NutAnalysisUnits)
-                    iWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientUnit).Trim)
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteStartElement(msConst_NutAnalysisUnits)
+                    oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientUnit).Trim)
+                    oXmlWriter.WriteEndElement()
                     ' This closes NutAnalysis, and the next call closes NutrientAnalysis.
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteEndElement()
 
-                    iWriter.WriteEndElement()
+                    oXmlWriter.WriteEndElement()
 
                 Next
                 ' These close NutrientAnalysisList and then Ingredient.
-                iWriter.WriteEndElement()
-                iWriter.WriteEndElement()
+                oXmlWriter.WriteEndElement()
+                oXmlWriter.WriteEndElement()
             Next
-            iWriter.WriteEndElement()
-            iWriter.WriteEndElement()
-            iWriter.WriteEndDocument()
-            iWriter.Flush()
-            iWriter.Close()
+            oXmlWriter.WriteEndElement()
+            oXmlWriter.WriteEndElement()
+            oXmlWriter.WriteEndDocument()
+            oXmlWriter.Flush()
+            oXmlWriter.Close()
             bReturn = True
 
         Catch ex As Exception
             moException.HandleException(ex)
         Finally
-            If Not iWriter Is Nothing Then
+            If Not oXmlWriter Is Nothing Then
                 Try
-                    iWriter.Close()
+                    oXmlWriter.Close()
                 Catch exClose As Exception
                     moException.HandleException(exClose)
                 End Try
@@ -1167,7 +1163,7 @@ Public Class cIngredientImportExport
             ' Lines shorter than 2 characters make Substring throw, and the line is reported
             ' through moException. Record types other than BI, OI, IN and EI are ignored without a
             ' log entry.
-            sInputFileType = sLine.Substring(0, 2)
+            sInputFileType = sLine.Substring(0, miConst_RecIdLength)
             sRecType = sInputFileType
 
             Select Case sInputFileType
@@ -1426,12 +1422,12 @@ Public Class cIngredientImportExport
             sLine.Append(muIngredients(iIngIndex).sPlantCode)
             sLine.Append(muIngredients(iIngIndex).sIngredientCode)
             sLine.Append(muIngredients(iIngIndex).sIngredientName)
-            sLine.Append(Space(1))
+            sLine.Append(Space(miConst_IsOverLayLength))
             sLine.Append(muIngredients(iIngIndex).sRoundingFactor)
             sLine.Append(muIngredients(iIngIndex).sProductionMinimum)
             sLine.Append(muIngredients(iIngIndex).sNoOfNutrients)
             ' The 8 spaces fill the premix columns that ValidateIngredientHeader skips on import.
-            sLine.Append(Space(8))
+            sLine.Append(Space(miConst_PremixCodeLength))
             sLine.Append(muIngredients(iIngIndex).sIngredientDate)
             sLine.Append(muIngredients(iIngIndex).sIngredientVersion)
             '--- Write Ingredient Price if in Export setting it is set.
@@ -1440,7 +1436,7 @@ Public Class cIngredientImportExport
             End If
             ' This trailing space is the final flag column. Without a price the line is 96
             ' characters; with a 10-character price it is 106.
-            sLine.Append(Space(1))
+            sLine.Append(Space(miConst_IncludeFlagLength))
 
             bReturn = True
         Catch ex As Exception

@@ -214,7 +214,7 @@ Public Class frmCompositeAnalysisRpt
 
                 ' These are set through the class, so they apply to every cReport, not only
                 ' moReport.
-                cReport.ReportIcon = DirectCast(frmMainScreen.Icon, System.Drawing.Icon)
+                cReport.ReportIcon = frmMainScreen.Icon
                 cReport.ReportCaption = GetLangString(167) 'Composite Analysis Report
                 If Not moMasterComposite Is Nothing Then
                     If moReport.ReadReport Then
@@ -1163,7 +1163,7 @@ Public Class frmCompositeAnalysisRpt
     ''' <summary>
     ''' Handles the Show Report button.
     ''' </summary>
-    Private Sub btnAccept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowReport.Click
+    Private Sub btnShowReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShowReport.Click
         Try
             ' Makes GenerateReport create the report with ViewReport set to True.
             mbShowReport = True

@@ -72,7 +72,7 @@ Partial Public Class frmMasterFeedbank
     ''' Grid column names that IsApplyFormatForColumn leaves without numeric formatting; filled by
     ''' GenerateListForWhichDoNotApplyFormatting.
     ''' </summary>
-    Private muArrayList As ArrayList
+    Private maUnformattedColumns As ArrayList
     Private Const msFeedPWD As String = "PWD"
 
 #End Region
@@ -142,8 +142,8 @@ Partial Public Class frmMasterFeedbank
                             ' exist, so no event fires against a half-built form.
                             GenerateListForWhichDoNotApplyFormatting()
                             mHandleFeedForm.SetButtons(btnSelectAll, btnUnSelectall, btnSearch)
-                            mHandleFeedForm.FillSearchInDBCheckListBox(cmbSearchIn, txtSearchFor, grpSearchInGrid)
-                            mHandleFeedForm.FillSearchInGrdCheckListBox(cmbSearchInForGrid, txtSearchForInGrid, btnSearchInGrid, btnNext)
+                            mHandleFeedForm.FillSearchInDBComboBox(cmbSearchIn, txtSearchFor, grpSearchInGrid)
+                            mHandleFeedForm.FillSearchInGrdComboBox(cmbSearchInForGrid, txtSearchForInGrid, btnSearchInGrid, btnNext)
                             SetButtonStatus(False)
                             SetSaveStatus(False)
                             mHandleFeedForm.AddHandlers()

@@ -104,8 +104,8 @@ Public Class cModifyDatabase
     ''' Property kinds: T/EL marks a keyword that stands alone, and VAL marks a keyword whose value
     ''' is in the next field of the line.
     ''' </summary>
-    Friend Const msProperty_Val1 As String = "T/EL"
-    Friend Const msProperty_Val2 As String = "VAL"
+    Friend Const msPropertyKind_StandAlone As String = "T/EL"
+    Friend Const msPropertyKind_WithValue As String = "VAL"
 
     Friend Const msIdentity As String = "IDENTITY"
     Friend Const msIdentitySeed As String = "IDENTITY SEED"
@@ -577,7 +577,7 @@ Public Class cModifyDatabase
         msErrMsg = ""
         Dim bErrorStatus As Boolean
         Dim sDbName As String = ""
-        Dim iValidDb As String = ""
+        Dim sDbFileName As String = ""
 
         Try
             bErrorStatus = False
@@ -621,9 +621,9 @@ Public Class cModifyDatabase
                                 End If
                             ElseIf muDatabaseType = EnumDatabaseType.SqlServer Then
                                 sDbName = "BRLTFORMMODIFY_SQL"
-                                iValidDb = System.IO.Path.GetFileNameWithoutExtension(sFilePath).ToString.ToLower
+                                sDbFileName = System.IO.Path.GetFileNameWithoutExtension(sFilePath).ToString.ToLower
 
-                                If Not iValidDb.StartsWith(sDbName.ToLower) Then
+                                If Not sDbFileName.StartsWith(sDbName.ToLower) Then
                                     bErrorStatus = False
                                     msErrMsg = mGlobal.GetLangString(137)
                                 Else
@@ -693,31 +693,31 @@ Public Class cModifyDatabase
             ' and DEFAULT each take a value. The order of the rows does not matter, because the
             ' lookup checks every row for an exact match.
             mArrProperties(lIndex, 0) = msIdentity
-            mArrProperties(lIndex, 1) = msProperty_Val1
+            mArrProperties(lIndex, 1) = msPropertyKind_StandAlone
 
             lIndex = 1
             mArrProperties(lIndex, 0) = msIdentitySeed
-            mArrProperties(lIndex, 1) = msProperty_Val2
+            mArrProperties(lIndex, 1) = msPropertyKind_WithValue
 
             lIndex = 2
             mArrProperties(lIndex, 0) = msIdentityIncrement
-            mArrProperties(lIndex, 1) = msProperty_Val2
+            mArrProperties(lIndex, 1) = msPropertyKind_WithValue
 
             lIndex = 3
             mArrProperties(lIndex, 0) = msNotNull
-            mArrProperties(lIndex, 1) = msProperty_Val1
+            mArrProperties(lIndex, 1) = msPropertyKind_StandAlone
 
             lIndex = 4
             mArrProperties(lIndex, 0) = msNull
-            mArrProperties(lIndex, 1) = msProperty_Val1
+            mArrProperties(lIndex, 1) = msPropertyKind_StandAlone
 
             lIndex = 5
             mArrProperties(lIndex, 0) = msDefault
-            mArrProperties(lIndex, 1) = msProperty_Val2
+            mArrProperties(lIndex, 1) = msPropertyKind_WithValue
 
             lIndex = 6
             mArrProperties(lIndex, 0) = msUnique
-            mArrProperties(lIndex, 1) = msProperty_Val1
+            mArrProperties(lIndex, 1) = msPropertyKind_StandAlone
 
         Catch ex As Exception
             moException.HandleException(ex)
@@ -931,8 +931,7 @@ Public Class cModifyDatabase
                 msLogFileName = Application.StartupPath & "\" & msLogFile
                 ' The empty file is created so that OpenLogFile has a file on disk to call SetAttr
                 ' on. Without it, SetAttr would throw for a path that does not exist yet.
-                Dim fs As FileStream = File.Create(msLogFileName)
-                fs.Close()
+                File.Create(msLogFileName).Close()
 
                 If msLogFileName <> "" Then
                     ' start a new log file
@@ -1676,7 +1675,7 @@ Public Class cModifyDatabase
                             Exit For
                         End If
 
-                    ElseIf sNextTok = msProperty_Val2 And bChkVal Then
+                    ElseIf sNextTok = msPropertyKind_WithValue And bChkVal Then
 
                         FillPropertyVal(iCntProp, iCntArr, sNextTok, bChkVal)
 
@@ -1714,7 +1713,7 @@ Public Class cModifyDatabase
         Try
             ' The value is taken from mArrLine as written, so a default keeps its original case,
             ' while the property name stored beside it has been upper-cased.
-            cDBCommands.muPropertyFldArray(iCntProp).iPropertyValue = mArrLine(iCntArr)
+            cDBCommands.muPropertyFldArray(iCntProp).sPropertyValue = mArrLine(iCntArr)
             iCntProp = iCntProp + 1
             sNextTok = ""
             bChkVal = False
@@ -1744,12 +1743,12 @@ Public Class cModifyDatabase
             cDBCommands.muPropertyFldArray(iCntProp).sPropertyName = sChkProp
 
             Select Case sNextTok
-                Case msProperty_Val1
+                Case msPropertyKind_StandAlone
                     iCntProp = iCntProp + 1
                     sNextTok = ""
                     bChkVal = False
                     bChkFlag = False
-                Case msProperty_Val2
+                Case msPropertyKind_WithValue
                     bChkVal = True
                     bChkFlag = False
             End Select
@@ -1891,7 +1890,7 @@ Public Class cModifyDatabase
     ' Returns:Boolean
     Private Function ValidateDatabaseInfo() As Boolean
         Dim bStatus As Boolean
-        Dim sMore As String = ""
+        Dim sDBVersion As String = ""
         Dim sDBType As String = ""
         Dim bDBConn As Boolean = False
 
@@ -1928,7 +1927,7 @@ Public Class cModifyDatabase
                             bStatus = True
 
                             sDBType = GetLangString(3)
-                            GetDBVersion(sMore)
+                            GetDBVersion(sDBVersion)
 
                         Else
 
@@ -1965,7 +1964,7 @@ Public Class cModifyDatabase
                         bStatus = True
 
                         sDBType = GetLangString(4)
-                        GetDBVersion(sMore)
+                        GetDBVersion(sDBVersion)
 
                     Else
 
@@ -2311,7 +2310,7 @@ Public Class cModifyDatabase
                 ' not; any other code is not checked. Example: "Name,Text,50" passes, "Name,Text"
                 ' fails and "Notes,Memo,50" fails.
                 Select Case iFType
-                    Case 202        'Text
+                    Case cDBCommands.FldOleDb_VarWChar        'Text
                         If iFldWidth = 0 Then CheckFldWidth = False
                     Case 2, 3, 4, 5, 6, 7, 11, 14, 17, 50, 203, 205
                         If Not iFldWidth = 0 Then CheckFldWidth = False

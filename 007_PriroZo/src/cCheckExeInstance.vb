@@ -130,14 +130,14 @@ Imports System.Management
     Private Function IsMultiple_InstanceForUsers() As RunningType
 
         Dim oProcQ As ManagementObjectSearcher
-        Dim muProcCheck As ObjectQuery
-        Dim muLocalSvrName, muProcQNameCheck, muUserOfCurrentProc As String
+        Dim oProcessQuery As ObjectQuery
+        Dim sLocalServerName, sProcessFileName, sCurrentUser As String
         Dim oProcNameFound As ManagementObjectCollection
         Dim iProcCount As Integer = 0
         Dim bOkToCont As Boolean = True
         Dim oMgtHlpr As ManagementScope
         Dim oConnOptsHlpr As ConnectionOptions
-        Dim moOneObj As ManagementObject
+        Dim oProcess As ManagementObject
         Dim aArgs(1) As String
         Dim sQuery As String = ""
 
@@ -146,17 +146,17 @@ Imports System.Management
             ' Set first so that any exception below leaves the result at NotRunning.
             IsMultiple_InstanceForUsers = RunningType.NotRunning
 
-            muLocalSvrName = Environment.MachineName
+            sLocalServerName = Environment.MachineName
 
             ' Win32_Process.Name carries the extension, unlike Process.GetProcessesByName.
-            muProcQNameCheck = msProcessName & ".exe"
+            sProcessFileName = msProcessName & ".exe"
 
             'automatically find the current user name if not specified
             If (msUserName = "") Then
                 ' An empty UserName means the user running this process.
-                muUserOfCurrentProc = Environment.UserName
+                sCurrentUser = Environment.UserName
             Else
-                muUserOfCurrentProc = msUserName
+                sCurrentUser = msUserName
             End If
 
             'always impersonate when querying processess on client machines
@@ -170,13 +170,13 @@ Imports System.Management
             End With
 
             'create helper objects for the process query
-            oMgtHlpr = New ManagementScope("\\" & muLocalSvrName & "\root\cimv2", oConnOptsHlpr)
+            oMgtHlpr = New ManagementScope("\\" & sLocalServerName & "\root\cimv2", oConnOptsHlpr)
 
-            sQuery = "SELECT * FROM Win32_Process WHERE Name=" & moGlobalGen.QuotedString(muProcQNameCheck, False)
+            sQuery = "SELECT * FROM Win32_Process WHERE Name=" & moGlobalGen.QuotedString(sProcessFileName, False)
 
-            muProcCheck = New ObjectQuery(sQuery)
+            oProcessQuery = New ObjectQuery(sQuery)
 
-            oProcQ = New ManagementObjectSearcher(oMgtHlpr, muProcCheck)
+            oProcQ = New ManagementObjectSearcher(oMgtHlpr, oProcessQuery)
 
             oProcNameFound = oProcQ.Get
 
@@ -184,7 +184,7 @@ Imports System.Management
             If (Not oProcNameFound.Count = 0) Then
 
                 'try to get every object's owner
-                For Each moOneObj In oProcNameFound
+                For Each oProcess In oProcNameFound
 
                     ' Return is a String Array.
                     ReDim aArgs(1)
@@ -192,9 +192,9 @@ Imports System.Management
                     ' GetOwner fills aArgs(0) with the user and aArgs(1) with the domain. The
                     ' domain is not compared. If no owner is returned, aArgs(0) stays Nothing
                     ' and that process is not counted.
-                    moOneObj.InvokeMethod("GetOwner", aArgs)
+                    oProcess.InvokeMethod("GetOwner", aArgs)
 
-                    If (aArgs(0) IsNot Nothing AndAlso aArgs(0).ToString() = muUserOfCurrentProc) Then
+                    If (aArgs(0) IsNot Nothing AndAlso aArgs(0).ToString() = sCurrentUser) Then
 
                         iProcCount = iProcCount + 1
 
@@ -207,7 +207,7 @@ Imports System.Management
 
                     End If
 
-                    moOneObj.Dispose()
+                    oProcess.Dispose()
 
                 Next
 
@@ -226,7 +226,7 @@ Imports System.Management
 
         Finally
 
-            If moOneObj IsNot Nothing Then moOneObj.Dispose()
+            If oProcess IsNot Nothing Then oProcess.Dispose()
             If oProcNameFound IsNot Nothing Then oProcNameFound.Dispose()
             If oProcQ IsNot Nothing Then oProcQ.Dispose()
 

@@ -367,8 +367,7 @@ Public Class cDatabase
                         ' on every call.
                         moDataAdapter.FillSchema(moDataSet.Tables(0), _
                                                  SchemaType.Mapped)
-                        moReturnDataSet = moDataSet
-                        Return moReturnDataSet
+                        Return moDataSet
                     End If
                 End If
             End If
@@ -387,8 +386,7 @@ Public Class cDatabase
                         moSqlDataAdapter.Fill(moDataSet, sTableName)
                         moSqlDataAdapter.FillSchema(moDataSet.Tables(0), _
                                                     SchemaType.Mapped)
-                        moReturnDataSet = moDataSet
-                        Return moReturnDataSet
+                        Return moDataSet
                     End If
                 End If
             End If
@@ -403,8 +401,7 @@ Public Class cDatabase
                         End If
                         moOracleDataAdapter.Fill(moDataSet, sTableName)
                         moOracleDataAdapter.FillSchema(moDataSet.Tables(0), SchemaType.Mapped)
-                        moReturnDataSet = moDataSet
-                        Return moReturnDataSet
+                        Return moDataSet
                     End If
 
                 End If
@@ -1575,7 +1572,6 @@ Public Class cDatabase
         Dim moDataReader As OleDbDataReader
 
         Dim moDataTable As DataTable = Nothing
-        Dim moReturnDataTable As DataTable = Nothing
 
         Dim moOracleDataReader As OleDbDataReader = Nothing
         Dim moAccessDataReader As OleDbDataReader = Nothing
@@ -1606,9 +1602,7 @@ Public Class cDatabase
 
                         End If
 
-                        moReturnDataTable = moDataTable
-
-                        Return moReturnDataTable
+                        Return moDataTable
 
                     End If
 
@@ -1638,9 +1632,7 @@ Public Class cDatabase
 
                         End If
 
-                        moReturnDataTable = moDataTable
-
-                        Return moReturnDataTable
+                        Return moDataTable
 
                     End If
                 End If
@@ -1663,9 +1655,7 @@ Public Class cDatabase
 
                         End If
 
-                        moReturnDataTable = moDataTable
-
-                        Return moReturnDataTable
+                        Return moDataTable
 
                     End If
                 End If
