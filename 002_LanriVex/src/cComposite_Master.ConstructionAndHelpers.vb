@@ -99,7 +99,7 @@ Partial Public Class cComposite_Master
     ''To get the default Product Type to Import Composite based on that Product Type
     Private Function GetDefaultProductType() As String
         Dim oDefaultProduct As cProductTypes 'ProductTypes Object Object initializing variable
-        Dim nFor As Integer '/For looping
+        Dim iProductTypeIndex As Integer '/For looping
         GetDefaultProductType = ""
 
         Try
@@ -108,10 +108,10 @@ Partial Public Class cComposite_Master
             If oDefaultProduct.GetProductTypes(True) Then
                 'Check if Product Type has been configured as default
                 'Finding out the default one and storing it as the default Product Type
-                For nFor = 0 To oDefaultProduct.NoOfProductTypes - 1
-                    If oDefaultProduct.IsProductTypeSetAsDefault(nFor) = True Then
+                For iProductTypeIndex = 0 To oDefaultProduct.NoOfProductTypes - 1
+                    If oDefaultProduct.IsProductTypeSetAsDefault(iProductTypeIndex) = True Then
                         '-Get what is configured as Default----
-                        msDefaultProductType = oDefaultProduct.ProductTypeID(nFor)
+                        msDefaultProductType = oDefaultProduct.ProductTypeID(iProductTypeIndex)
                         ''Exit once the default is found
                         Exit For
                     End If
