@@ -346,11 +346,11 @@ Public Class cCompany
     ''' </summary>
     Public Shared Function AddCompany(ByVal sCompanyId As String, ByVal sCompanyName As String) As Boolean
         Dim bSuccess As Boolean = False
-        Dim nNewRow As DataRow = Nothing
+        Dim oNewRow As DataRow = Nothing
         Try
             If moCompany Is Nothing Then moCompany = cInit.GetBlankDataTable(msTable_CompanyDetails, cInit.Database, "")
-            nNewRow = moCompany.NewRow()
-            With nNewRow
+            oNewRow = moCompany.NewRow()
+            With oNewRow
                 .Item(msField_CompanyId) = sCompanyId
                 .Item(msField_CompanyName) = sCompanyName
                 ' Empty strings instead of nulls keep every column filled for the insert.
@@ -364,7 +364,7 @@ Public Class cCompany
                 .Item(msField_CompanyFax) = ""
                 .Item(msField_CompanyEMail) = ""
             End With
-            moCompany.Rows.Add(nNewRow)
+            moCompany.Rows.Add(oNewRow)
             bSuccess = True
         Catch ex As Exception
             bSuccess = False

@@ -15,7 +15,7 @@ Partial Public Class cFeed_Master
     ''' </summary>
     Private Function AssignFeedLibraryDataToStructure() As Boolean
 
-        Dim nRtn As Boolean = False
+        Dim bRtn As Boolean = False
         Dim nTempCount As Integer = 0
         Dim rowHeader() As DataRow = Nothing
         Dim drHeader_Row As DataRow
@@ -142,10 +142,10 @@ Partial Public Class cFeed_Master
                     End If
                     If rowHeader IsNot Nothing Then
                         If rowHeader.Length > 0 Then
-                            nRtn = AssignChemicalComponents(rowHeader(0), drData, nTempCount)
+                            bRtn = AssignChemicalComponents(rowHeader(0), drData, nTempCount)
                         End If
-                        If nRtn AndAlso rowHeader.Length > 0 Then
-                            nRtn = AssignChemicalComponents_Optimizers(rowHeader(0), nTempCount)
+                        If bRtn AndAlso rowHeader.Length > 0 Then
+                            bRtn = AssignChemicalComponents_Optimizers(rowHeader(0), nTempCount)
                         End If
 
                         'note move data from other lipid to DHA if FBVersion < 16 BEFORE the moving is done, the chem component is already assigned from library
@@ -208,9 +208,9 @@ Partial Public Class cFeed_Master
         Finally
             ' The flag is cleared in Finally, so it is reset even after an exception.
             mbIsFeedAddedFromClass = False
-            ' nRtn is only set by the chemical-component calls, so it holds the result of the last
+            ' bRtn is only set by the chemical-component calls, so it holds the result of the last
             ' feed that reached them. It stays False for an empty header table.
-            AssignFeedLibraryDataToStructure = nRtn
+            AssignFeedLibraryDataToStructure = bRtn
         End Try
     End Function
 
