@@ -64,41 +64,41 @@ Partial Public Class frmAddFeedsToMFB
                     ' the same GetLangString entries to find the fixed type name the library uses.
                     ' If the text matches none of them, the row is still added with nothing in
                     ' column 0.
-                    If cmbFeedType.Text.ToString.Equals(GetLangString(813)) Then
+                    If cmbFeedType.Text.Equals(GetLangString(813)) Then
                         ldr.Item(0) = "COMPOSITE"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(870)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(870)) Then
                         ldr.Item(0) = "ADDITIVE"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(871)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(871)) Then
                         ldr.Item(0) = "AMINO ACID"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(872)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(872)) Then
                         ldr.Item(0) = "ANIMAL PROTEIN"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(885)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(885)) Then
                         ldr.Item(0) = "CALF LIQUID FEED"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(873)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(873)) Then
                         ldr.Item(0) = "COMMERCIAL FAT"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(874)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(874)) Then
                         ldr.Item(0) = "COMMERCIAL MIN/VIT"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(875)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(875)) Then
                         ldr.Item(0) = "COMMERCIAL PROTEIN"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(876)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(876)) Then
                         ldr.Item(0) = "ENERGY"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(104)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(104)) Then
                         ldr.Item(0) = "FAT"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(877)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(877)) Then
                         ldr.Item(0) = "GRAIN TYPE FORAGE"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(878)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(878)) Then
                         ldr.Item(0) = "HAY CROP FORAGE"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(879)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(879)) Then
                         ldr.Item(0) = "MIN/VIT"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(880)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(880)) Then
                         ldr.Item(0) = "PLANT PROTEIN"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(881)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(881)) Then
                         ldr.Item(0) = "TROPICAL ENERGY"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(882)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(882)) Then
                         ldr.Item(0) = "TROPICAL GRAIN FORAGE"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(883)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(883)) Then
                         ldr.Item(0) = "TROPICAL HAY CROP FORAGE"
-                    ElseIf cmbFeedType.Text.ToString.Equals(GetLangString(884)) Then
+                    ElseIf cmbFeedType.Text.Equals(GetLangString(884)) Then
                         ldr.Item(0) = "TROPICAL PROTEIN"
                     End If
                     dtImportFromLibrary.Rows.Add(ldr)

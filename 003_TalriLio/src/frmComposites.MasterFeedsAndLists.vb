@@ -30,41 +30,41 @@ Partial Public Class frmComposites
                 ' The combo shows translated text, so the selection is mapped back to the fixed
                 ' upper-case type key. This list must stay in step with FillFeedTypes. If nothing
                 ' matches, the row is still added, with a null value.
-                If cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(813)) Then
+                If cboFeedTypes.Text.Equals(mGlobal.GetLangString(813)) Then
                     oFirstRow(0) = "COMPOSITE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(870)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(870)) Then
                     oFirstRow(0) = "ADDITIVE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(871)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(871)) Then
                     oFirstRow(0) = "AMINO ACID"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(872)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(872)) Then
                     oFirstRow(0) = "ANIMAL PROTEIN"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(885)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(885)) Then
                     oFirstRow(0) = "CALF LIQUID FEED"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(873)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(873)) Then
                     oFirstRow(0) = "COMMERCIAL FAT"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(874)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(874)) Then
                     oFirstRow(0) = "COMMERCIAL MIN/VIT"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(875)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(875)) Then
                     oFirstRow(0) = "COMMERCIAL PROTEIN"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(876)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(876)) Then
                     oFirstRow(0) = "ENERGY"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(104)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(104)) Then
                     oFirstRow(0) = "FAT"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(877)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(877)) Then
                     oFirstRow(0) = "GRAIN TYPE FORAGE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(878)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(878)) Then
                     oFirstRow(0) = "HAY CROP FORAGE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(879)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(879)) Then
                     oFirstRow(0) = "MIN/VIT"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(880)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(880)) Then
                     oFirstRow(0) = "PLANT PROTEIN"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(881)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(881)) Then
                     oFirstRow(0) = "TROPICAL ENERGY"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(882)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(882)) Then
                     oFirstRow(0) = "TROPICAL GRAIN FORAGE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(883)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(883)) Then
                     oFirstRow(0) = "TROPICAL HAY CROP FORAGE"
-                ElseIf cboFeedTypes.Text.ToString.Equals(mGlobal.GetLangString(884)) Then
+                ElseIf cboFeedTypes.Text.Equals(mGlobal.GetLangString(884)) Then
                     oFirstRow(0) = "TROPICAL PROTEIN"
                 End If
                 oFeedTypeData.Rows.Add(oFirstRow)
