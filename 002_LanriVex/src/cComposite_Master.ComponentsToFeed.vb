@@ -1506,7 +1506,7 @@ Partial Public Class cComposite_Master
                 If Single.IsNaN(moGlobalGen.CSng1(.Mycotoxin_Citrinin.ToString())) Then
                     oFeedChemicalComponent.Mycotoxin_Citrinin = 0
                 Else
-                    oFeedChemicalComponent.Mycotoxin_Citrinin = moGlobalGen.CSng1(.Mycotoxin_Citrinin.ToString().ToString())
+                    oFeedChemicalComponent.Mycotoxin_Citrinin = moGlobalGen.CSng1(.Mycotoxin_Citrinin.ToString())
                 End If
 
 
