@@ -54,6 +54,16 @@ Public Class JalnoVanTests
         Assert.Equal(asGood, File.ReadAllLines(TempFile("out.xf1")))
     End Sub
 
+    ' A second ingredient dropped for a short IN line: its later IN lines must not land on the first ingredient.
+    <Fact>
+    Public Sub IngredientXF1_ShortNutrientLineLeavesPreviousIngredientAlone()
+        WriteTempFile("ing.xf1", BI("ING1", 2), "IN  1     12.5000", "IN  2      7.2500", "EI", BI("ING2", 3), "IN  1      1.0000", "IN  2", "IN  3      9.0000", "EI")
+        Dim o = NewIng("ing.xf1", IngFmt.XF1)
+        Assert.True(o.ImportFile())
+        Assert.Equal({1, 2, 2}, {o.NoOfIngredients, o.NoOfNutriennts(0), o.NutrientNo(0, 1)})
+        Assert.Equal(7.25, o.NutrientValue(0, 1))
+    End Sub
+
     <Fact>
     Public Sub IngredientXML_ImportThenExportRoundTrips()
         WriteTempFile("ing.xml", "<FormulationML><IngredientList><Ingredient><IngredientCode>ING9</IngredientCode>" &

@@ -138,8 +138,8 @@ Public Class cIngredientImportExport
     'verification variable for nutrient
     Private mbValidNutrient As Boolean
     ''' <summary>
-    ''' mbValidIngredient says the current header was added. mbValidNutrient says it is still
-    ''' counted and all of its nutrient lines have passed so far.
+    ''' mbValidIngredient says the current header was added and still takes IN lines.
+    ''' mbValidNutrient says it is still counted and all of its nutrient lines have passed so far.
     ''' </summary>
     Private mbValidIngredient As Boolean
     'To keep Pointer of Transfered Ingredients
@@ -1212,6 +1212,9 @@ Public Class cIngredientImportExport
                                     miNoOfIngredients -= 1
                                     mbValidNutrient = False
                                 End If
+                                ' The dropped ingredient takes no more IN lines, so they cannot
+                                ' fall on the previous one.
+                                mbValidIngredient = False
                                 WriteLog(mGlobal.GetLangString("Nutrient Values not Valid at Column #") & lColCtr, lLinenumber)
                                 bParse = False
                             End If
