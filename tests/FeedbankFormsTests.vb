@@ -69,6 +69,24 @@ Public Class FeedbankFormsTests
         Assert.Equal(0L, FeedsIn("Farm"))
     End Sub
 
+    ' Two composites of Corn saved to a user feedbank in one save, each committed on its own.
+    <Fact>
+    Public Sub UserFeedbank_TwoCompositesSaved()
+        Dim oFeedbank As New cFeedbank, oComposites As New cComposite_UserFeedbank, oBanks As New DataTable, i, iComp, iFeed As Integer
+        Assert.True(oFeedbank.CreateFeedbank(i, "Farm"), oFeedbank.ErrorMessage)
+        oBanks.Columns.Add("Feedbank")
+        oBanks.Rows.Add("Farm")
+        oComposites.FeedbanksToGetComposites = oBanks
+        For Each sMix As String In {"MixA", "MixB"}
+            Assert.True(oComposites.AddComposite(iComp, sMix, "M1", sMix & "1", cCompany.CompanyId), oComposites.ErrorMessage)
+            Assert.True(oComposites.AddFeedInComposite(iComp, iFeed, "Corn", "M1", "Corn1"), oComposites.ErrorMessage)
+            oComposites.CompositeChemicalComponent(iComp) = New cFeedChemicalComponent
+        Next
+        Assert.True(oComposites.SaveCompositeDetails(), oComposites.ErrorMessage)
+        cInit.Database.MDBPath = oFeedbank.FeedbankPath(i - 1)
+        Assert.Equal(2L, CLng(Query("SELECT COUNT(*) FROM CompositeFeeds")))
+    End Sub
+
     ' The number of feeds the user feedbank holds, as the program reads them.
     Private Shared Function FeedsIn(ByVal sFeedbank As String) As Long
         Dim oUserFeeds As New cFeed_UserFeedBank, oTable As New DataTable

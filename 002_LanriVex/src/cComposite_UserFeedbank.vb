@@ -538,8 +538,9 @@ Partial Public Class cComposite_UserFeedbank
             GetCompositesWithCriteria(oUserFeedbank)
             If oDatabase.OpenConnection Then
                 bTransFlag = True
-                ' All deletes and inserts for this feedbank run under this transaction and are
-                ' committed or rolled back below.
+                ' The first composite's deletes and inserts run under this transaction; each
+                ' later composite begins its own at the top of the loop. Each is committed or
+                ' rolled back below.
                 oDatabase.BeginTrans()
                 bCanCommitFlag = True
                 sSQL = "SELECT Feedbank_Version FROM Feedbank_Properties"
@@ -547,6 +548,7 @@ Partial Public Class cComposite_UserFeedbank
                 ' from failing the CSng1 conversion.
                 mnFeedBankVersion = moGlobalGen.CSng1("" & oDatabase.ExecuteQuery(CommandType.ExecuteScalar, sSQL))
                 For iComposite = 0 To mColUserFeedbankComposites.Count - 1
+                    If iComposite > 0 Then oDatabase.BeginTrans()
                     bAddCompositeFlag = False
                     bCompositeNumberSaved = False
                     ' Progress text names the composite and the first item of the feedbank.
