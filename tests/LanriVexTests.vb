@@ -104,6 +104,16 @@ Public Class LanriVexTests
         Assert.Equal({0, 0, 1}, {CInt(Query("SELECT COUNT(*) FROM Feeds WHERE Name='Corn'")), CInt(Query("SELECT COUNT(*) FROM Feeds_Data_3 WHERE Name='Corn'")), CInt(Query("SELECT COUNT(*) FROM Feeds"))})
     End Sub
 
+    ' A feed type that a feed holds is not deleted; one that no feed holds is.
+    <Fact>
+    Public Sub FeedType_DeletedOnlyWhenNoFeedHoldsIt()
+        Exec("INSERT INTO Feeds (Name, SourceID, Mill_ID, FeedType) VALUES ('Corn', 'SCorn', 'M1', 'Energy')")
+        Dim oTypes As New cFeedTypes
+        Assert.False(oTypes.DeleteFeedType("Energy"))
+        Assert.True(oTypes.DeleteFeedType("Fat"), oTypes.ErrorMessage)
+        Assert.Equal({1, 0}, {CInt(Query("SELECT COUNT(*) FROM FeedType WHERE FeedType='Energy'")), CInt(Query("SELECT COUNT(*) FROM FeedType WHERE FeedType='Fat'"))})
+    End Sub
+
     ' The composite form's steps: Mix is 60:40 on DM of Corn (DM 40) and Soy (DM 90), saved.
     Private Shared Function SaveMix() As cComposite_Master
         SaveFeeds()

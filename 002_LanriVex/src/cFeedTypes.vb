@@ -340,8 +340,8 @@ Public Class cFeedTypes
         Dim iCount As Integer = 0
 
         Try
-            ' Check it is used in FeedType_ID field of FeedType table.
-            sSQL = "SELECT COUNT(*) FROM FeedType WHERE FeedType_ID= " & moGlobalGen.QuotedString(sFeedTypeIDToCheck, False)
+            ' Check it is used in FeedType field of Feeds table.
+            sSQL = "SELECT COUNT(*) FROM Feeds WHERE FeedType= " & moGlobalGen.QuotedString(sFeedTypeIDToCheck, False)
             Dim oDatabase As PriroZo.cDatabase = LanriVex.cInit.Database
             If oDatabase.OpenConnection Then
                 iCount = moGlobalGen.CInt1("" & oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL))
