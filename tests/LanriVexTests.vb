@@ -104,6 +104,27 @@ Public Class LanriVexTests
         Assert.Equal({0, 0, 1}, {CInt(Query("SELECT COUNT(*) FROM Feeds WHERE Name='Corn'")), CInt(Query("SELECT COUNT(*) FROM Feeds_Data_3 WHERE Name='Corn'")), CInt(Query("SELECT COUNT(*) FROM Feeds"))})
     End Sub
 
+    ' Of two edited feeds, the one whose lab name is longer than the column takes fails to be set,
+    ' whether it comes after a saved feed or before one: the other is saved, and the failing one
+    ' keeps its stored rows and values.
+    <Fact>
+    Public Sub MasterFeeds_OneFailingToBeSetKeepsItsStoredRows()
+        SaveFeeds()
+        Dim oFeeds As New cFeed_Master With {.SourceToGetFeeds = mGlobal.SourceForFeed.FromMasterFeedbank}
+        Assert.True(oFeeds.GetFeedDetails(), oFeeds.ErrorMessage)
+        For Each iFailing As Integer In {1, 0}
+            oFeeds.FeedLab(iFailing) = New String("L"c, 300)
+            oFeeds.FeedLab(1 - iFailing) = "Lab A"
+            For i As Integer = 0 To 1
+                oFeeds.FeedChemicalComponent(i).Protine_CP += 1
+                oFeeds.IsFeedEdited(i) = True
+            Next
+            oFeeds.SaveFeedDetails()
+        Next
+        Assert.Equal({11.0, 22.0}, {CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Corn'")), CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Soy'"))})
+        Assert.Equal("Lab A Lab A", Query("SELECT Lab FROM Feeds WHERE Name='Corn'") & " " & Query("SELECT Lab FROM Feeds WHERE Name='Soy'"))
+    End Sub
+
     ' A feed type that a feed holds is not deleted; one that no feed holds is.
     <Fact>
     Public Sub FeedType_DeletedOnlyWhenNoFeedHoldsIt()

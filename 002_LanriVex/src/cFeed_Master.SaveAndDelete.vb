@@ -315,8 +315,8 @@ Partial Public Class cFeed_Master
                                 moMasterFeedChanged = moFeed_Header.Clone()
                             End If
                             ' Rows are attached to their tables only when AssignDataTo_Header
-                            ' succeeds. Otherwise the new rows built above are discarded and
-                            ' nothing is saved for this feed.
+                            ' succeeds. Otherwise the new rows built above are discarded, what
+                            ' was begun for this feed is rolled back and nothing is saved for it.
                             If AssignDataTo_Header(rowFeedHeaderDetails, iFeedCount) Then
                                 'This will update the details if feed data entered / changed in UI by the user
                                 bSaveSuccess = UpdateDataFromDatatable(rowFeedData1Details, rowFeedData2Details, _
@@ -340,6 +340,10 @@ Partial Public Class cFeed_Master
                                         moFeed_DefaultJalnenex.Rows.Add(rowFeedDefAmountDetails)
                                     End If
                                 End If
+                            Else
+                                bIsFeedDataSetForUpdate = False
+                                .RollbackTrans()
+                                moFeed_Header.RejectChanges()
                             End If
                         Else
                             bIsFeedDataSetForUpdate = False
