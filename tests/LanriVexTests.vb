@@ -202,6 +202,19 @@ Public Class LanriVexTests
         Assert.Equal(20.0, CDbl(Query("SELECT CP FROM Feeds_Chemical WHERE FeedName='Soy'")))
     End Sub
 
+    ' Emptying a user feedbank before its refill from the feed list commits its one transaction once.
+    <Fact>
+    Public Sub UserFeedbank_EmptiedWithOneCommit()
+        mGlobal.gnFeedbankVersion = 18
+        Dim oBank As New cFeedbank, iBank As Integer, oUser As New cFeed_UserFeedBank
+        cInit.DefaultUserFeedbankPath = Path.Combine(msDbDir, "SAMPLE Feedbank.jalnenex_feedbank")
+        Exec("UPDATE ProgramSettings SET SettingValue='" & msDir & "' WHERE SettingID=3")
+        Assert.True(oBank.CreateFeedbank(iBank, "Farm"), oBank.ErrorMessage)
+        Dim oFarm As cFeedbank = Invoke(oUser, "GetUserFeedbankPath", "Farm")
+        Assert.True(Invoke(oUser, "DeleteAllFeedsAndcompositeFromUserFeedbank", oFarm))
+        Assert.Equal("", oFarm.UserFeedbankConnectionObject(0).ErrorMsg)
+    End Sub
+
     ' An XF1 ingredient matching master Corn by its code (source ID), mapped by nutrient number 1 to CP
     ' through the formula "*2", is saved into Corn at mill M1.
     <Fact>

@@ -318,6 +318,9 @@ Partial Public Class cFeed_UserFeedBank
 
                                 End If
                             End If
+                            ' Clearing this flag stops the Finally block from ending the
+                            ' transaction a second time.
+                            bBeginTrans = False
 
                             .CloseConnection()
                             ' Clearing this flag stops the Finally block from closing the
