@@ -73,6 +73,15 @@ Public Class JobsSettingsTests
         oForm.Dispose()
     End Sub
 
+    ' A mill looked up by its ID and name loads that mill alone.
+    <Fact>
+    Public Sub Mill_LookedUpByIDAndName()
+        StartJobs()
+        AddDefaultMill("Central")
+        Dim oMill As New cMill With {.MillIDToGet = "M1", .MillNameToGet = "Central"}
+        Assert.True(oMill.GetMills(False) AndAlso oMill.NoOfMills = 1 AndAlso oMill.MillID(0) = "M1", oMill.ErrorMessage)
+    End Sub
+
     ' A product type added and named, another deleted; feed password labels added and one deleted.
     <Fact>
     Public Sub ProductTypesAndPasswordLabels_AddedAndDeleted()

@@ -194,6 +194,7 @@ Public Class cMill
             Else
                 If msMillNameToGet.ToString.Trim() = "" And msMillIDToGet.ToString.Trim() = "" Then
                     msErrorMessage = GetLangString(2)
+                Else
                     bFound = True
                 End If
                 If bFound = True Then
@@ -212,7 +213,7 @@ Public Class cMill
 
                 If bFound = True Then
                     If msMillIDToGet <> "" Then sWhereClause = sWhereClause & " AND Mill_ID =" & moGlobalGen.QuotedString(msMillIDToGet, False)
-                    If msMillNameToGet <> "" Then sWhereClause = sWhereClause & " AND Mill_Name =" & moGlobalGen.QuotedString(msMillNameToGet, False)
+                    If msMillNameToGet <> "" Then sWhereClause = sWhereClause & " AND Mill =" & moGlobalGen.QuotedString(msMillNameToGet, False)
                     sSQLCols = sSQLCols & sWhereClause
                 Else
                     ' An empty statement skips the database step below, so the call returns False.
