@@ -114,6 +114,18 @@ Public Class JobsSettingsTests
         oPasswords.Dispose()
     End Sub
 
+    ' A feed password label looked up by its label and password loads that label alone.
+    <Fact>
+    Public Sub PasswordLabel_LookedUpByLabelAndPassword()
+        StartJobs()
+        Dim oAdd As New cPasswordLabel, i As Integer
+        Assert.True(oAdd.GetPasswordLabels(True) AndAlso oAdd.AddPasswordLabel(i, "Lab A"))
+        oAdd.Password(oAdd.NoOfPasswordLabels - 1) = "pw"
+        Assert.True(oAdd.SavePassowrdLabel(), oAdd.ErrorMessage)
+        Dim oLabel As New cPasswordLabel With {.PasswordLabelToGet = "Lab A", .PasswordToGetLabel = oAdd.GetHashPassword("pw")}
+        Assert.True(oLabel.GetPasswordLabels(False) AndAlso oLabel.NoOfPasswordLabels = 1 AndAlso oLabel(0) = "Lab A", oLabel.ErrorMessage)
+    End Sub
+
     ' A user added, given a new password, set to no access on company information (which the main
     ' window's menu then disables), and deleted.
     <Fact>

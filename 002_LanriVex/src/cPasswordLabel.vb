@@ -187,16 +187,18 @@ Public Class cPasswordLabel
                 If msPasswdLabelToGet.ToString.Trim = "" And msPasswdToGetLabel.ToString.Trim = "" Then
                     msErrorMessage = GetLangString(14)
                     bResult = False
+                Else
+                    bResult = True
                 End If
 
-                If Not bResult Then
+                If bResult Then
                     If msPasswdLabelToGet.ToString.Trim = "" Then
                         msErrorMessage = GetLangString(15)
                         bResult = False
                     End If
                 End If
 
-                If Not bResult Then
+                If bResult Then
                     If msPasswdToGetLabel.ToString.Trim = "" Then
                         msErrorMessage = GetLangString(16)
                         bResult = False
