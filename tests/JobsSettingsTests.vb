@@ -278,4 +278,11 @@ Public Class JobsSettingsTests
         Assert.True(oUser.GetUsers(True) AndAlso oUser.NoOfUsers = 1 AndAlso oUser.UserName(0) = "tester")
         oForm.Dispose()
     End Sub
+
+    ' The administrator that StartJobs logs in is found before any users are loaded.
+    <Fact>
+    Public Sub AdminUser_FoundBeforeUsersLoaded()
+        StartJobs()
+        Assert.True(New cUser().CheckAdminUserExists())
+    End Sub
 End Class

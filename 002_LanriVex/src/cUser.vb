@@ -276,14 +276,14 @@ Public Class cUser
         Dim bReturn As Boolean = False
         Dim sSQL As String = ""
         Try
+            ' The branch below reads moUserData, so the users are loaded first when no table is.
+            If moUserData Is Nothing Then GetUsers(True)
 
             ' An administrator is a user whose UserType is "A".
             sSQL = " SELECT COUNT(*) FROM Users " & " WHERE UserType =" & moGlobalGen.QuotedString("A", False)
 
             With cInit.Database
                 If .OpenConnection Then
-                    ' This branch reads moUserData, so GetUsers must have loaded the table before
-                    ' this call when an administrator exists.
                     If .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL) > 0 Then
 
                         If .ErrorMsg = "" Then
