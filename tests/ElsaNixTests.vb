@@ -203,6 +203,24 @@ Public Class ElsaNixTests
         oDb.CloseConnection()
     End Sub
 
+    ' A template added keeps the alignments of the one it is made from.
+    <Fact>
+    Public Sub TemplateAdded_KeepsLeftAndRightAlignment()
+        Dim sDb As String = NewDb("align.mdb")
+        Dim oDb As cDatabase = Open("align.mdb")
+        Exec(oDb, "UPDATE tblReportDetails SET DetailAlign = 'Right'")
+        oDb.CloseConnection()
+        Dim oReport As cReport = NewReport(sDb)
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        oReport.ReportName = "Mine"
+        Assert.True(cReport.Database.OpenConnection())
+        Assert.True(oReport.AddReport(), oReport.ErrorMessage)
+        oDb = Open("align.mdb")
+        Assert.Equal("Left Right", Exec(oDb, "SELECT TitleAlign FROM tblGeneral WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar) & " " &
+                     Exec(oDb, "SELECT DetailAlign FROM tblReportDetails WHERE ReportId = 2 AND SectionId = 1 AND ColNumber = 1", mCommonGlobals.CommandType.ExecuteScalar))
+        oDb.CloseConnection()
+    End Sub
+
     ' In the customer settings dialog, a logo picker cancelled keeps the saved logo, and Accept saves it again.
     <Fact>
     Public Sub CustomerSettings_LogoPickCancelledKeepsTheSavedLogo()

@@ -162,6 +162,26 @@ Public Class MivoNorTests
         oDb.CloseConnection()
     End Sub
 
+    ' A template added keeps the alignments of the one it is made from.
+    <Fact>
+    Public Sub TemplateAdded_KeepsLeftAndRightAlignment()
+        cReport.Database.CloseConnection()
+        cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
+        cReport.Database.MDBPath = NewDb("align.mdb")
+        Dim oDb As cDatabase = Open("align.mdb")
+        Exec(oDb, "UPDATE tblReportDetails SET DetailAlign = 'Right'")
+        oDb.CloseConnection()
+        Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T"}
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        oReport.ReportName = "Mine"
+        Assert.True(cReport.Database.OpenConnection())
+        Assert.True(oReport.AddReport(), oReport.ErrorMessage)
+        oDb = Open("align.mdb")
+        Assert.Equal("Left Right", Exec(oDb, "SELECT TitleAlign FROM tblGeneral WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar) & " " &
+                     Exec(oDb, "SELECT DetailAlign FROM tblReportDetails WHERE ReportId = 2 AND SectionId = 1 AND ColNumber = 1", mCommonGlobals.CommandType.ExecuteScalar))
+        oDb.CloseConnection()
+    End Sub
+
     ' In maintenance of the saved template (programmer use), columns 2 and 4 of five are deleted and the last one's
     ' description is edited; the save keeps columns 1, 3 and 5, numbered 1 to 3. Each column
     ' is picked by its row header and deleted with the Delete key; the top margin typed is saved.

@@ -467,9 +467,9 @@ Partial Public Class cReport
                 Case Alignments.CenterAlign
                     sAlignment = "Center"
                 Case Alignments.LeftAlign
-                    sAlignment = "Right"
-                Case Alignments.RightAlign
                     sAlignment = "Left"
+                Case Alignments.RightAlign
+                    sAlignment = "Right"
             End Select
 
             sReturn = sAlignment

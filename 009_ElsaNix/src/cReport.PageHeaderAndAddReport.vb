@@ -571,9 +571,9 @@ Partial Public Class cReport
                 Case mCommonGlobals.Alignments.CenterAlign
                     sCenter = "Center"
                 Case mCommonGlobals.Alignments.LeftAlign
-                    sCenter = "Right"
-                Case mCommonGlobals.Alignments.RightAlign
                     sCenter = "Left"
+                Case mCommonGlobals.Alignments.RightAlign
+                    sCenter = "Right"
             End Select
             sResult = sCenter
         Catch err As Exception
