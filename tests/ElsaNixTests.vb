@@ -221,6 +221,24 @@ Public Class ElsaNixTests
         oDb.CloseConnection()
     End Sub
 
+    ' A template whose detail rows cannot all be written (the new id's first row is taken) is not
+    ' added, and none of its rows stay.
+    <Fact>
+    Public Sub TemplateAddFailingOnADetailRow_LeavesNothing()
+        Dim sDb As String = NewDb("half.mdb")
+        Dim oDb As cDatabase = Open("half.mdb")
+        Exec(oDb, "INSERT INTO tblReportDetails (ReportId, SectionId, ColNumber) VALUES (2, 1, 1)")
+        oDb.CloseConnection()
+        Dim oReport As cReport = NewReport(sDb)
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        oReport.ReportName = "Mine"
+        Assert.True(cReport.Database.OpenConnection())
+        Assert.False(oReport.AddReport())
+        oDb = Open("half.mdb")
+        Assert.Equal(0, CInt(Exec(oDb, "SELECT COUNT(*) FROM tblReportName WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar)))
+        oDb.CloseConnection()
+    End Sub
+
     ' In the customer settings dialog, a logo picker cancelled keeps the saved logo, and Accept saves it again.
     <Fact>
     Public Sub CustomerSettings_LogoPickCancelledKeepsTheSavedLogo()

@@ -182,6 +182,26 @@ Public Class MivoNorTests
         oDb.CloseConnection()
     End Sub
 
+    ' A template whose detail rows cannot all be written (the new id's first row is taken) is not
+    ' added, and none of its rows stay.
+    <Fact>
+    Public Sub TemplateAddFailingOnADetailRow_LeavesNothing()
+        cReport.Database.CloseConnection()
+        cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
+        cReport.Database.MDBPath = NewDb("half.mdb")
+        Dim oDb As cDatabase = Open("half.mdb")
+        Exec(oDb, "INSERT INTO tblReportDetails (ReportId, SectionId, ColNumber) VALUES (2, 1, 1)")
+        oDb.CloseConnection()
+        Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T"}
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        oReport.ReportName = "Mine"
+        Assert.True(cReport.Database.OpenConnection())
+        Assert.False(oReport.AddReport())
+        oDb = Open("half.mdb")
+        Assert.Equal(0, CInt(Exec(oDb, "SELECT COUNT(*) FROM tblReportName WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar)))
+        oDb.CloseConnection()
+    End Sub
+
     ' In maintenance of the saved template (programmer use), columns 2 and 4 of five are deleted and the last one's
     ' description is edited; the save keeps columns 1, 3 and 5, numbered 1 to 3. Each column
     ' is picked by its row header and deleted with the Delete key; the top margin typed is saved.

@@ -425,14 +425,20 @@ Partial Public Class cReport
                                 If bOK = True Then
                                     For lRptDetail = 0 To moSections(lSection).Columns.Count - 1
                                         bOK = InsertIntoTable_ReportDetails(moSections(lSection).Columns(lRptDetail), moSections(lSection).Id)
+                                        If Not bOK Then Exit For
                                     Next lRptDetail
                                 End If
+                                If Not bOK Then Exit For
                             Next lSection
                         End If
 
                         bInTrans = False
 
-                        moDatabase.CommitTrans()
+                        If bOK Then
+                            moDatabase.CommitTrans()
+                        Else
+                            moDatabase.RollbackTrans()
+                        End If
                         moDatabase.CloseConnection()
                     End If
                 Else

@@ -526,15 +526,21 @@ Partial Public Class cReport
                                             ' section's Id, so each section is inserted before its
                                             ' columns.
                                             bSuccess = InsertIntoTable_ReportDetails(moSections(nRow).Columns(nCol), moSections(nRow).Id)
+                                            If Not bSuccess Then Exit For
                                         Next nCol
                                     End If
+                                    If Not bSuccess Then Exit For
                                 Next nRow
                             End If
                         End If
 
-                        'end the transaction
+                        'end the transaction, undoing every insert if one failed
                         bInTrans = False
-                        moDatabase.CommitTrans()
+                        If bSuccess Then
+                            moDatabase.CommitTrans()
+                        Else
+                            moDatabase.RollbackTrans()
+                        End If
 
                         'close the database
                         moDatabase.CloseConnection()
