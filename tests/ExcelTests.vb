@@ -52,4 +52,17 @@ Public Class ExcelTests
         File.Delete(sXls)
         File.Delete(Path.Combine(Application.StartupPath, "LanguageImport.Log"))
     End Sub
+
+    ' Saving over an existing file that may not be overwritten fails and leaves the file as it was.
+    <Fact>
+    Public Sub SaveOverFileNotToBeOverwritten_KeepsTheFile()
+        Dim sXls As String = Path.Combine(Path.GetTempPath(), "keep" & Guid.NewGuid().ToString("N") & ".xls")
+        File.WriteAllText(sXls, "mine")
+        Dim oExcel As New cExcel With {.ExcelExportPath = sXls, .Overwrite = "False"}
+        Dim oSet As New DataSet
+        oSet.Tables.Add("t").Columns.Add("A")
+        Assert.False(oExcel.SendDataToExcel(oSet, 1, 1, cExcel.EnumExcelExportOptions.SaveOnly))
+        Assert.Equal("mine", File.ReadAllText(sXls))
+        File.Delete(sXls)
+    End Sub
 End Class

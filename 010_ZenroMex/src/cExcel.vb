@@ -365,8 +365,8 @@ Public Class cExcel
             ' release dataset
             oDataSet = Nothing
 
-            If (uExportOption = EnumExcelExportOptions.SaveOnly) Or _
-                (uExportOption = EnumExcelExportOptions.ShowAndSave) Then
+            If SendDataToExcel And ((uExportOption = EnumExcelExportOptions.SaveOnly) Or _
+                (uExportOption = EnumExcelExportOptions.ShowAndSave)) Then
                 ' The file is deleted first so that SaveAs writes a new file rather than relying
                 ' on Excel's overwrite handling.
                 If System.IO.File.Exists(msExcelExportPath) Then
