@@ -87,6 +87,30 @@ Public Class FeedbankFormsTests
         Assert.Equal(2L, CLng(Query("SELECT COUNT(*) FROM CompositeFeeds")))
     End Sub
 
+    ' A feedbank at version 9 with Biotin and Choline not yet scaled is checked while its composite table is missing,
+    ' so the upgrade's second update fails; checked again once the table is back, its Biotin 0.5 is scaled once.
+    <Fact>
+    Public Sub UserFeedbank_UpgradeRunAgainAfterFailure_ScalesBiotinOnce()
+        Dim oFeedbank As New cFeedbank, i As Integer
+        Assert.True(oFeedbank.CreateFeedbank(i, "Farm"), oFeedbank.ErrorMessage)
+        Dim oDb As New PriroZo.cDatabase With {.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access, .MDBPath = CStr(Query("SELECT Feedbank_Path FROM UserFeedbankDetails WHERE Feedbank_Name='Farm'")), .DatabasePassword = mGlobal.gsUserFeedbankPassword}
+        Dim Exec = Function(sSql As String) oDb.OpenConnection() AndAlso oDb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSql) Is Nothing AndAlso oDb.ErrorMsg = ""
+        Assert.True(Exec("DELETE FROM DBInfo WHERE DBKey IN ('Biotin Updated', 'Cholin Updated')") AndAlso Exec("DELETE FROM Feedbank_Properties") AndAlso Exec("INSERT INTO Feedbank_Properties (Feedbank_Version) VALUES (9)") AndAlso
+            Exec("INSERT INTO Feeds_Chemical (FeedName, Biotin) VALUES ('Corn', 0.5)") AndAlso Exec("ALTER TABLE CompositeFeeds_Chemical RENAME TO CompositeFeeds_Old"), oDb.ErrorMsg)
+        oDb.CloseConnection()
+        Using oForm As New TalriLio.frmUserFeedbank
+            oForm.Show()
+            Dim oBanks As CheckedListBox = CType(Field(oForm, "chkFeedbanks"), CheckedListBox)
+            Assert.Single(Answered(Sub() oBanks.SetItemChecked(oBanks.Items.IndexOf("Farm"), True)))
+            Assert.True(Exec("ALTER TABLE CompositeFeeds_Old RENAME TO CompositeFeeds_Chemical"), oDb.ErrorMsg)
+            oDb.CloseConnection()
+            Assert.Empty(Answered(Sub() oBanks.SetItemChecked(oBanks.Items.IndexOf("Farm"), True)))
+        End Using
+        Assert.True(oDb.OpenConnection(), oDb.ErrorMsg)
+        Assert.Equal(5000.0, CDbl(oDb.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, "SELECT Biotin FROM Feeds_Chemical WHERE FeedName = 'Corn'")))
+        oDb.CloseConnection()
+    End Sub
+
     ' The number of feeds the user feedbank holds, as the program reads them.
     Private Shared Function FeedsIn(ByVal sFeedbank As String) As Long
         Dim oUserFeeds As New cFeed_UserFeedBank, oTable As New DataTable

@@ -51,6 +51,9 @@ Partial Public Class frmUserFeedbank
                         ' does, no value is multiplied and only the version is raised in the
                         ' Else branch.
                         If UCase(sBiotinUpdatedStatus) <> "TRUE" And UCase(sCholinUpdatedStatus) <> "TRUE" Then
+                            ' The four updates, the version and the flags are kept or dropped
+                            ' together, so a failed step leaves no value multiplied.
+                            .BeginTrans()
                             'Updating Biotin Values
                             sQuery = "UPDATE Feeds_Chemical SET Biotin = Biotin * 10000"
                             .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
@@ -93,9 +96,8 @@ Partial Public Class frmUserFeedbank
                             ' Updating Feedbank_Version
                             If bDatabaseExits = True Then
                                 ' The version is raised before the flags are written. Once
-                                ' this succeeds, the early return for version 10 or above
-                                ' stops a later run from multiplying the values again, even if
-                                ' saving the flags fails.
+                                ' committed, the early return for version 10 or above stops a
+                                ' later run from multiplying the values again.
                                 sQuery = "UPDATE Feedbank_Properties SET Feedbank_Version = 10"
                                 .ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                                 If .ErrorMsg = "" Then
@@ -147,6 +149,11 @@ Partial Public Class frmUserFeedbank
                                     ' UPDATE returns False with sErrorMsg unchanged.
                                     sErrorMsg = .ErrorMsg
                                 End If
+                            End If
+                            If bDatabaseExits = True Then
+                                bDatabaseExits = .CommitTrans()
+                            Else
+                                .RollbackTrans()
                             End If
                         Else
                             ' if the update is already performed Then update the feedbank version to 10
