@@ -137,6 +137,21 @@ Public Class StartupTests
         Assert.Equal({"frmInitialCompScreen"}, Opened(Sub() Call New TalriLio.frmInitialCompScreen().ShowDialog()))
     End Sub
 
+    ' Start-up's Biotin and Choline step on a master whose Biotin marker reads False: the marker can't be added (DBKey
+    ' is the table's key) and the step fails; run again once that row is gone, Biotin 0.5 is scaled once, to 5000.
+    <Fact>
+    Public Sub BiotinCholineStep_RunAgainAfterFailedMarker_ScalesBiotinOnce()
+        StartOnCopy()
+        Dim aArgs() As Object = {""}
+        Query("DELETE FROM DBInfo WHERE DBKey = 'Cholin Updated'")
+        Query("UPDATE DBInfo SET DBValue = 'False' WHERE DBKey = 'Biotin Updated'")
+        Query("INSERT INTO Feeds_Data_2 (Name, SourceID, Mill_ID, Biotin) VALUES ('Corn', 'SCorn', 'M1', 0.5)")
+        Assert.False(CBool(Run(Nothing, "UpdateMasterFeedbank_Biotin_Choline_Values", aArgs)))
+        Query("DELETE FROM DBInfo WHERE DBKey = 'Biotin Updated'")
+        Assert.True(CBool(Run(Nothing, "UpdateMasterFeedbank_Biotin_Choline_Values", aArgs)), CStr(aArgs(0)))
+        Assert.Equal(5000.0, CDbl(Query("SELECT Biotin FROM Feeds_Data_2 WHERE Name = 'Corn'")))
+    End Sub
+
     ' The login refuses a wrong password, lets the user in, and the main window's menu follows the user's
     ' permissions; its Exit ends main's loop.
     <Fact>

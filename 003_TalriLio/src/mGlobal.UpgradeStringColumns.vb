@@ -360,6 +360,9 @@ Partial Public Module mGlobal
                 ' The step runs only while neither marker reads TRUE; if either one does, both
                 ' scalings are skipped and success is returned.
                 If UCase(sBiotin.Trim) <> "TRUE" And UCase(sCholin.Trim) <> "TRUE" Then
+                    ' Both scalings and the markers are kept or dropped together, so a failed step
+                    ' leaves no value scaled.
+                    oDatabase.BeginTrans()
                     ' The WHERE guard leaves values of 10000 or more alone, e.g. 0.25 becomes 2500
                     ' while 15000 stays 15000; the DBInfo markers, not this guard, keep a scaled
                     ' value below 10000 from being scaled twice.
@@ -373,9 +376,7 @@ Partial Public Module mGlobal
                         sErrorMsg &= vbNewLine & vbNewLine & GetLangString(731)
                     End If
                     If bReturnValue Then
-                        ' Runs only after Biotin succeeded. If this fails, Biotin stays scaled and
-                        ' no marker is saved, so the next run scales any Biotin value still under
-                        ' 10000 again.
+                        ' Runs only after Biotin succeeded.
                         sSQL = "UPDATE Feeds_Data_2 SET Choline = Choline * 10000 WHERE Choline<10000"
                         oDatabase.ExecuteQuery(mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                         If oDatabase.ErrorMsg = "" Then
@@ -419,6 +420,11 @@ Partial Public Module mGlobal
                             bReturnValue = False
                             sErrorMsg = oDatabase.ErrorMsg
                         End If
+                    End If
+                    If bReturnValue Then
+                        bReturnValue = oDatabase.CommitTrans()
+                    Else
+                        oDatabase.RollbackTrans()
                     End If
                     oDatabase.CloseConnection()
                 Else
