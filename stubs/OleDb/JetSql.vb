@@ -40,6 +40,8 @@ Namespace Global.System.Data.OleDb
                 sSql = Regex.Replace(sSql, "\bTrue\b", "-1", miOptions)
                 sSql = Regex.Replace(sSql, "\bFalse\b", "0", miOptions)
                 sSql = Regex.Replace(sSql, "^\s*DELETE\s+\*\s+FROM\b", "DELETE FROM", miOptions)
+                ' Jet divides as floating point; SQLite divides two whole numbers to a whole number.
+                sSql = sSql.Replace("/", "*1.0/")
             End If
             sSql = Regex.Replace(sSql, "@@IDENTITY", "last_insert_rowid()", miOptions)
             sSql = Regex.Replace(sSql, "\bLEFT\s*\(([^,()]+),", "substr($1, 1,", miOptions)
