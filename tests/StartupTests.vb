@@ -152,6 +152,21 @@ Public Class StartupTests
         Assert.Equal(5000.0, CDbl(Query("SELECT Biotin FROM Feeds_Data_2 WHERE Name = 'Corn'")))
     End Sub
 
+    ' The same for the DHA and EPA step: DHA 0.5 with TFA_EE 80 and EE 5 is converted once, to 12.5.
+    <Fact>
+    Public Sub DHAStep_RunAgainAfterFailedMarker_ConvertsDHAOnce()
+        StartOnCopy()
+        Dim aArgs() As Object = {""}
+        Query("DELETE FROM DBInfo WHERE DBKey IN ('2DHA Updated', '2EPA Updated')")
+        Query("INSERT INTO DBInfo (DBKey, DBValue) VALUES ('2DHA Updated', 'False')")
+        Query("INSERT INTO Feeds_Data_1 (Name, SourceID, Mill_ID, TFA_EE, EE) VALUES ('Corn', 'SCorn', 'M1', 80, 5)")
+        Query("INSERT INTO Feeds_Data_3 (Name, SourceID, Mill_ID, DHA) VALUES ('Corn', 'SCorn', 'M1', 0.5)")
+        Assert.False(CBool(Run(Nothing, "UpdateDHAAndEPAValuesToPerTFA", aArgs)))
+        Query("DELETE FROM DBInfo WHERE DBKey = '2DHA Updated'")
+        Assert.True(CBool(Run(Nothing, "UpdateDHAAndEPAValuesToPerTFA", aArgs)), CStr(aArgs(0)))
+        Assert.Equal(12.5, CDbl(Query("SELECT DHA FROM Feeds_Data_3 WHERE Name = 'Corn'")))
+    End Sub
+
     ' The login refuses a wrong password, lets the user in, and the main window's menu follows the user's
     ' permissions; its Exit ends main's loop.
     <Fact>

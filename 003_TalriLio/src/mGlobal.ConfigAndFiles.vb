@@ -619,8 +619,10 @@ Partial Public Module mGlobal
 
                 ' Runs the conversion only when neither DBInfo flag reads TRUE, ignoring case and
                 ' surrounding spaces. If either one does, nothing is changed and True is returned.
-                ' Running it again would divide the stored values a second time.
+                ' Running it again would divide the stored values a second time, so both updates
+                ' and the flags are kept or dropped together.
                 If Not UCase(bDHA_Updated.Trim()) = "TRUE" And Not UCase(bEPA_Updated.Trim()) = "TRUE" Then
+                    oDatabase.BeginTrans()
                     If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access Then
                         ' This SQL statement only applies for Access.
                         '- Convert DHA to %TFA basis by first dividing by %TFA then multiplying by EE (all divided by 100)
@@ -708,6 +710,11 @@ Partial Public Module mGlobal
                             bUpdated = False
                             sErrorMsg = oDatabase.ErrorMsg
                         End If
+                    End If
+                    If bUpdated Then
+                        bUpdated = oDatabase.CommitTrans()
+                    Else
+                        oDatabase.RollbackTrans()
                     End If
 
                 Else
