@@ -49,6 +49,22 @@ Public Class AlneRenTests
         Assert.Equal("Corn", RunSql("SELECT FeedName FROM Composite_Feeds WHERE Name = 'Corn'"))
     End Sub
 
+    ' " Corn" is to be trimmed but a feed Corn is already at its mill and source, so its reinsert fails: nothing is
+    ' deleted and False is returned.
+    <Fact>
+    Public Sub FeedNamesLeadingSpaces_TrimmedNameTaken_NothingLost()
+        File.WriteAllBytes(Path.Combine(msDir, "master.mdb"), {})
+        moDb = New PriroZo.cDatabase With {.DatabaseType = PriroZo.DataSourceType.Access, .MDBPath = Path.Combine(msDir, "master.mdb"), .DatabaseName = "master.mdb"}
+        For Each sTable As String In {"Feeds", "Feeds_Data_1"}
+            RunSql("CREATE TABLE " & sTable & " (Name Text(50), Mill_ID Text(10), SourceID Text(10), CONSTRAINT PK_" & sTable & " PRIMARY KEY (Name, Mill_ID, SourceID))")
+            RunSql("INSERT INTO " & sTable & " VALUES (' Corn', 'M1', 'S1')")
+        Next
+        RunSql("INSERT INTO Feeds VALUES ('Corn', 'M1', 'S1')")
+        Assert.False(New cJALNENEXUserFeedbankDetails With {.Database = moDb}.UpdateFeedNamesWithLeadingSpace())
+        Assert.Equal(" Corn,Corn", RunSql("SELECT Name FROM Feeds ORDER BY Name"))
+        Assert.Equal(" Corn", RunSql("SELECT Name FROM Feeds_Data_1"))
+    End Sub
+
     <Fact>
     Public Sub Start_WithoutMainProgramConfig_ReportsConfigNotFound()
         Dim oCheck = GetType(cJALNENEXUserFeedbankDetails).Assembly.GetType("AlneRen.mGlobal").GetMethod("CheckAMTSV2ConfigFilePresent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)

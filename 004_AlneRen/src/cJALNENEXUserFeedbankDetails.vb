@@ -162,10 +162,10 @@ Public Class cJALNENEXUserFeedbankDetails
     ''' <remarks></remarks>
     Private Function InsertWithoutLeadingSpace(ByVal oDataTable As DataTable, ByVal sTableName As String) As Boolean
         ' Writes every row of oDataTable back to sTableName with Name left-trimmed, and also
-        ' FeedName for Composite_Feeds. Rows are saved one at a time. The result reflects only the
-        ' last save and is False for an empty table.
+        ' FeedName for Composite_Feeds. Rows are saved one at a time. The result is False if any
+        ' save fails, and True for an empty table.
         Dim oDataRow As DataRow
-        Dim bInserted As Boolean = False
+        Dim bInserted As Boolean = True
         Dim oTempDatatable As DataTable = Nothing
         Dim oChangedTable As DataTable = Nothing
         Dim bDone As Boolean = False
@@ -204,7 +204,7 @@ Public Class cJALNENEXUserFeedbankDetails
                         oChangedTable = oTempDatatable.GetChanges
                         If oChangedTable IsNot Nothing Then
                             If oChangedTable.Rows.Count > 0 Then
-                                bInserted = .Save_To_Database(oChangedTable, "select * from " & sTableName)
+                                bInserted = .Save_To_Database(oChangedTable, "select * from " & sTableName) And bInserted
                                 oChangedTable.AcceptChanges()
                             End If
                         End If
@@ -327,12 +327,11 @@ Public Class cJALNENEXUserFeedbankDetails
     ''' <remarks></remarks>
     Private Function InsertInAllFeedsTables(ByVal sSql As String) As Object
         ' For each cached Feeds row, saves a left-trimmed copy to Feeds and then reinserts the
-        ' cached related rows. Returns the result of the last related-table insert, or False if
-        ' none ran.
+        ' cached related rows. Returns False if any of these saves fails.
         Dim oDataRow As DataRow
         Dim oChangedTable As DataTable = Nothing
         Dim oTempDatatable As DataTable = Nothing
-        Dim bSuccess As Boolean = False
+        Dim bSuccess As Boolean = True
         Dim bDone As Boolean = False
 
         Try
@@ -355,7 +354,7 @@ Public Class cJALNENEXUserFeedbankDetails
                         If oChangedTable.Rows.Count > 0 Then
                             ' The Feeds row is written before its related rows, the reverse of the
                             ' delete order.
-                            bDone = .Save_To_Database(oChangedTable, "select * from Feeds")
+                            bSuccess = .Save_To_Database(oChangedTable, "select * from Feeds") And bSuccess
                             oChangedTable.AcceptChanges()
                         End If
                     End If
@@ -366,27 +365,27 @@ Public Class cJALNENEXUserFeedbankDetails
 
                     If moData_Feeds_Data_1 IsNot Nothing Then
                         ' A related table that could not be read is Nothing and is skipped.
-                        bSuccess = InsertWithoutLeadingSpace(moData_Feeds_Data_1, ms_Feeds_Data_1)
+                        bSuccess = InsertWithoutLeadingSpace(moData_Feeds_Data_1, ms_Feeds_Data_1) And bSuccess
                     End If
 
                     If moData_Feeds_Data_2 IsNot Nothing Then
-                        bSuccess = InsertWithoutLeadingSpace(moData_Feeds_Data_2, ms_Feeds_Data_2)
+                        bSuccess = InsertWithoutLeadingSpace(moData_Feeds_Data_2, ms_Feeds_Data_2) And bSuccess
                     End If
 
                     If moData_Feeds_Data_3 IsNot Nothing Then
-                        bSuccess = InsertWithoutLeadingSpace(moData_Feeds_Data_3, ms_Feeds_Data_3)
+                        bSuccess = InsertWithoutLeadingSpace(moData_Feeds_Data_3, ms_Feeds_Data_3) And bSuccess
                     End If
 
                     If moData_Feeds_DefaultJalnenex IsNot Nothing Then
-                        bSuccess = InsertWithoutLeadingSpace(moData_Feeds_DefaultJalnenex, ms_Default_Jalnenex)
+                        bSuccess = InsertWithoutLeadingSpace(moData_Feeds_DefaultJalnenex, ms_Default_Jalnenex) And bSuccess
                     End If
 
                     If moData_Composite_Feeds IsNot Nothing Then
-                        bSuccess = InsertWithoutLeadingSpace(moData_Composite_Feeds, ms_Composite_Feeds)
+                        bSuccess = InsertWithoutLeadingSpace(moData_Composite_Feeds, ms_Composite_Feeds) And bSuccess
                     End If
 
                     If moData_Composite_Feeds_Data IsNot Nothing Then
-                        bSuccess = InsertWithoutLeadingSpace(moData_Composite_Feeds_Data, ms_Composite_Feeds_Data)
+                        bSuccess = InsertWithoutLeadingSpace(moData_Composite_Feeds_Data, ms_Composite_Feeds_Data) And bSuccess
                     End If
 
             End With
@@ -636,8 +635,9 @@ Public Class cJALNENEXUserFeedbankDetails
     ''' <remarks></remarks>
     Public Function UpdateFeedNamesWithLeadingSpace() As Boolean
         ' Trims leading spaces from feed names by deleting each affected feed and its related rows
-        ' and then inserting trimmed copies, all in one transaction. If no feed needs trimming or
-        ' the read fails, the transaction is rolled back and False is returned.
+        ' and then inserting trimmed copies, all in one transaction. If no feed needs trimming, the
+        ' read fails or a trimmed copy cannot be inserted, the transaction is rolled back and False
+        ' is returned.
         Dim sMsg As String = ""
         Dim bSuccess As Boolean = False
         Dim sSql As String = ""
@@ -661,8 +661,9 @@ Public Class cJALNENEXUserFeedbankDetails
                         bSuccess = GetAndDeleteFeedsData(sSql)
                         If bSuccess = True Then
                             bSuccess = InsertInAllFeedsTables(sSql)
+                        End If
+                        If bSuccess = True Then
                             .CommitTrans()
-                            bSuccess = True
                         Else
                             If bBeginTrans = True Then
                                 mocDatabase.RollbackTrans()
