@@ -82,6 +82,30 @@ Public Class SqlServerTests
         End Try
     End Sub
 
+    ' On a SQL Server master with a feed, the one-time step that sets the feeds' JALNENEX create date runs under a
+    ' day-first culture (de-DE): it succeeds and the date is 1 January 1900.
+    <Fact>
+    Public Sub SqlServer_CreateDateStepUnderGermanCulture_Sets1900()
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture, aArgs() As Object = {""}
+        Try
+            StartSqlServer()
+            AddDefaultMill()
+            Dim oFeeds As New cFeed_Master, i As Integer
+            oFeeds.AddFeed(i, "Corn", "Corn1", "M1")
+            oFeeds.FeedType(i) = "Energy"
+            oFeeds.IsFeedEdited(i) = True
+            Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+            Query("DELETE FROM DBInfo WHERE DBKey = 'UPDAMTSSourceID'")
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Assert.True(CBool(Invoke(Nothing, "UpdateJALNENEXSourceIDNameAndCreateDate", aArgs)), CStr(aArgs(0)))
+            Assert.Equal({CObj(#1/1/1900#), "True"}, ReadFile("SELECT JALNENEX_CreateDate, (SELECT DBValue FROM DBInfo WHERE DBKey = 'UPDAMTSSourceID') FROM Feeds"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCulture
+            Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
+            cInit.Database.CloseConnection()
+        End Try
+    End Sub
+
     ' The server's folder cannot be made (a file holds its name): Accept shows the program's own message.
     <Fact>
     Public Sub SqlServer_UnreachableFolder_GivesProgramsMessage()

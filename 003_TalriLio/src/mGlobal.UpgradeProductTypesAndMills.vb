@@ -61,7 +61,7 @@ Partial Public Module mGlobal
 							If .DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access Then
 								sSQL = "UPDATE Feeds SET JALNENEX_CreateDate = #1/1/1900#"
 							Else
-								sSQL = "UPDATE Feeds SET JALNENEX_CreateDate = " & Date.Parse("1/1/1900")
+								sSQL = "UPDATE Feeds SET JALNENEX_CreateDate = '1900-01-01T00:00:00'"
 							End If
 							.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
 							If .ErrorMsg = "" Then
