@@ -106,6 +106,33 @@ Public Class SqlServerTests
         End Try
     End Sub
 
+    ' On a SQL Server master, the one-time step that zeroes DHA and EPA where TFA or EE is 0 runs: Soy (TFA 0) gets 0,
+    ' Corn keeps its values.
+    <Fact>
+    Public Sub SqlServer_DHAAndEPAZeroStep_KeepsOtherFeedsValues()
+        Dim aArgs() As Object = {""}
+        Try
+            StartSqlServer()
+            AddDefaultMill()
+            Dim oFeeds As New cFeed_Master, i As Integer
+            For Each sFeed As String In {"Corn", "Soy"}
+                oFeeds.AddFeed(i, sFeed, sFeed & "1", "M1")
+                oFeeds.FeedType(i) = "Energy"
+                oFeeds.IsFeedEdited(i) = True
+            Next
+            Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+            Query("UPDATE Feeds_Data_1 SET TFA_EE = 50, EE = 4 WHERE Name = 'Corn'")
+            Query("UPDATE Feeds_Data_1 SET TFA_EE = 0, EE = 4 WHERE Name = 'Soy'")
+            Query("UPDATE Feeds_Data_3 SET DHA = 2, EPA = 3")
+            Query("DELETE FROM DBInfo WHERE DBKey IN ('2DHA Updated 0', '2EPA Updated 0')")
+            Assert.True(CBool(Invoke(Nothing, "UpdateDHAAndEPAValuesToPerTFA0", aArgs)), CStr(aArgs(0)))
+            Assert.Equal({"2.0,3.0", "0.0,0.0"}, ReadFile("SELECT (SELECT DHA || ',' || EPA FROM Feeds_Data_3 WHERE Name = 'Corn'), (SELECT DHA || ',' || EPA FROM Feeds_Data_3 WHERE Name = 'Soy')"))
+        Finally
+            Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
+            cInit.Database.CloseConnection()
+        End Try
+    End Sub
+
     ' The server's folder cannot be made (a file holds its name): Accept shows the program's own message.
     <Fact>
     Public Sub SqlServer_UnreachableFolder_GivesProgramsMessage()

@@ -124,7 +124,7 @@ Partial Public Module mGlobal
                                  " WHERE (Feeds_Data_1.TFA_EE = 0 OR Feeds_Data_3.DHA = 0 OR Feeds_Data_1.EE = 0)"
 
                         ElseIf LanriVex.cInit.Database.DatabaseType = DataSourceType.SQLServer Then
-                            sSQL = "UPDATE Feeds_Data_3 SET Feeds_Data_3.DHA =(select 0  from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID)" & _
+                            sSQL = "UPDATE Feeds_Data_3 SET Feeds_Data_3.DHA = 0 WHERE EXISTS (select 0  from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID)" & _
                                 " And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID)" & _
                                  " AND (Feeds_Data_3.Name = Feeds_Data_1.Name)" & _
                                  " and (Feeds_Data_1.TFA_EE = 0 OR Feeds_Data_3.DHA = 0 OR Feeds_Data_1.EE = 0)) "
@@ -153,7 +153,7 @@ Partial Public Module mGlobal
                                       " SET Feeds_Data_3.EPA = 0" & _
                                       " WHERE (Feeds_Data_1.TFA_EE = 0 OR Feeds_Data_3.EPA = 0 OR Feeds_Data_1.EE = 0)"
                             ElseIf LanriVex.cInit.Database.DatabaseType = DataSourceType.SQLServer Then
-                                sSQL = "UPDATE Feeds_Data_3 SET Feeds_Data_3.EPA =(select 0  from  Feeds_Data_1 " & _
+                                sSQL = "UPDATE Feeds_Data_3 SET Feeds_Data_3.EPA = 0 WHERE EXISTS (select 0  from  Feeds_Data_1 " & _
                                                     " where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID)" & _
                                                     " And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID)" & _
                                                     " AND (Feeds_Data_3.Name = Feeds_Data_1.Name)" & _
