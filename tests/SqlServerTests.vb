@@ -106,8 +106,8 @@ Public Class SqlServerTests
         End Try
     End Sub
 
-    ' On a SQL Server master, the one-time step that zeroes DHA and EPA where TFA or EE is 0 runs: Soy (TFA 0) gets 0,
-    ' Corn keeps its values.
+    ' On a SQL Server master, the one-time steps that turn DHA and EPA into %TFA and then zero them where TFA or EE is 0
+    ' run: Corn's DHA 2 becomes 100 and its EPA stays 0, Soy (TFA 0) gets 0.
     <Fact>
     Public Sub SqlServer_DHAAndEPAZeroStep_KeepsOtherFeedsValues()
         Dim aArgs() As Object = {""}
@@ -124,9 +124,11 @@ Public Class SqlServerTests
             Query("UPDATE Feeds_Data_1 SET TFA_EE = 50, EE = 4 WHERE Name = 'Corn'")
             Query("UPDATE Feeds_Data_1 SET TFA_EE = 0, EE = 4 WHERE Name = 'Soy'")
             Query("UPDATE Feeds_Data_3 SET DHA = 2, EPA = 3")
-            Query("DELETE FROM DBInfo WHERE DBKey IN ('2DHA Updated 0', '2EPA Updated 0')")
+            Query("UPDATE Feeds_Data_3 SET EPA = 0 WHERE Name = 'Corn'")
+            Query("DELETE FROM DBInfo WHERE DBKey IN ('2DHA Updated', '2EPA Updated', '2DHA Updated 0', '2EPA Updated 0')")
+            Assert.True(CBool(Invoke(Nothing, "UpdateDHAAndEPAValuesToPerTFA", aArgs)), CStr(aArgs(0)))
             Assert.True(CBool(Invoke(Nothing, "UpdateDHAAndEPAValuesToPerTFA0", aArgs)), CStr(aArgs(0)))
-            Assert.Equal({"2.0,3.0", "0.0,0.0"}, ReadFile("SELECT (SELECT DHA || ',' || EPA FROM Feeds_Data_3 WHERE Name = 'Corn'), (SELECT DHA || ',' || EPA FROM Feeds_Data_3 WHERE Name = 'Soy')"))
+            Assert.Equal({"100.0,0.0", "0.0,0.0"}, ReadFile("SELECT (SELECT DHA || ',' || EPA FROM Feeds_Data_3 WHERE Name = 'Corn'), (SELECT DHA || ',' || EPA FROM Feeds_Data_3 WHERE Name = 'Soy')"))
         Finally
             Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
             cInit.Database.CloseConnection()

@@ -632,8 +632,8 @@ Partial Public Module mGlobal
                             " SET Feeds_Data_3.DHA = ((Feeds_Data_3.DHA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100)" &
                             " WHERE (Feeds_Data_1.TFA_EE <> 0 AND Feeds_Data_3.DHA <> 0 AND Feeds_Data_1.EE <> 0)"
                     ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
-                        sQuery = "UPDATE Feeds_Data_3 SET Feeds_Data_3.DHA =(select ((Feeds_Data_3.DHA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100) " &
-                            " from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name) and (Feeds_Data_1.TFA_EE != 0 AND Feeds_Data_3.DHA != 0 AND Feeds_Data_1.EE != 0)) "
+                        sQuery = "UPDATE Feeds_Data_3 SET Feeds_Data_3.DHA = ((Feeds_Data_3.DHA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100) " &
+                            " from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name) and (Feeds_Data_1.TFA_EE != 0 AND Feeds_Data_3.DHA != 0 AND Feeds_Data_1.EE != 0) "
                     End If
                     ' Worked example: DHA 0.5 with TFA_EE 80 and EE 5 becomes 0.5 / ((80 / 100) *
                     ' 5) * 100 = 12.5. The non-zero conditions keep the divisor away from zero and
@@ -655,8 +655,8 @@ Partial Public Module mGlobal
                                " SET Feeds_Data_3.EPA = ((Feeds_Data_3.EPA /((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100)" &
                                " WHERE (Feeds_Data_1.TFA_EE <> 0 AND Feeds_Data_3.EPA <> 0 AND Feeds_Data_1.EE <> 0)"
                         ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
-                            sQuery = "UPDATE Feeds_Data_3 SET Feeds_Data_3.EPA =(select ((Feeds_Data_3.EPA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100) " &
-                        " from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name) and (Feeds_Data_1.TFA_EE != 0 AND Feeds_Data_3.EPA != 0 AND Feeds_Data_1.EE != 0)) "
+                            sQuery = "UPDATE Feeds_Data_3 SET Feeds_Data_3.EPA = ((Feeds_Data_3.EPA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100) " &
+                        " from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name) and (Feeds_Data_1.TFA_EE != 0 AND Feeds_Data_3.EPA != 0 AND Feeds_Data_1.EE != 0) "
                         End If
                         oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                         If oDatabase.ErrorMsg = "" Then
