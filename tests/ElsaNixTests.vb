@@ -203,6 +203,42 @@ Public Class ElsaNixTests
         oDb.CloseConnection()
     End Sub
 
+    ' A template added keeps the alignments of the one it is made from.
+    <Fact>
+    Public Sub TemplateAdded_KeepsLeftAndRightAlignment()
+        Dim sDb As String = NewDb("align.mdb")
+        Dim oDb As cDatabase = Open("align.mdb")
+        Exec(oDb, "UPDATE tblReportDetails SET DetailAlign = 'Right'")
+        oDb.CloseConnection()
+        Dim oReport As cReport = NewReport(sDb)
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        oReport.ReportName = "Mine"
+        Assert.True(cReport.Database.OpenConnection())
+        Assert.True(oReport.AddReport(), oReport.ErrorMessage)
+        oDb = Open("align.mdb")
+        Assert.Equal("Left Right", Exec(oDb, "SELECT TitleAlign FROM tblGeneral WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar) & " " &
+                     Exec(oDb, "SELECT DetailAlign FROM tblReportDetails WHERE ReportId = 2 AND SectionId = 1 AND ColNumber = 1", mCommonGlobals.CommandType.ExecuteScalar))
+        oDb.CloseConnection()
+    End Sub
+
+    ' A template whose detail rows cannot all be written (the new id's first row is taken) is not
+    ' added, and none of its rows stay.
+    <Fact>
+    Public Sub TemplateAddFailingOnADetailRow_LeavesNothing()
+        Dim sDb As String = NewDb("half.mdb")
+        Dim oDb As cDatabase = Open("half.mdb")
+        Exec(oDb, "INSERT INTO tblReportDetails (ReportId, SectionId, ColNumber) VALUES (2, 1, 1)")
+        oDb.CloseConnection()
+        Dim oReport As cReport = NewReport(sDb)
+        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
+        oReport.ReportName = "Mine"
+        Assert.True(cReport.Database.OpenConnection())
+        Assert.False(oReport.AddReport())
+        oDb = Open("half.mdb")
+        Assert.Equal(0, CInt(Exec(oDb, "SELECT COUNT(*) FROM tblReportName WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar)))
+        oDb.CloseConnection()
+    End Sub
+
     ' In the customer settings dialog, a logo picker cancelled keeps the saved logo, and Accept saves it again.
     <Fact>
     Public Sub CustomerSettings_LogoPickCancelledKeepsTheSavedLogo()

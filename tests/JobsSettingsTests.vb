@@ -73,6 +73,15 @@ Public Class JobsSettingsTests
         oForm.Dispose()
     End Sub
 
+    ' A mill looked up by its ID and name loads that mill alone.
+    <Fact>
+    Public Sub Mill_LookedUpByIDAndName()
+        StartJobs()
+        AddDefaultMill("Central")
+        Dim oMill As New cMill With {.MillIDToGet = "M1", .MillNameToGet = "Central"}
+        Assert.True(oMill.GetMills(False) AndAlso oMill.NoOfMills = 1 AndAlso oMill.MillID(0) = "M1", oMill.ErrorMessage)
+    End Sub
+
     ' A product type added and named, another deleted; feed password labels added and one deleted.
     <Fact>
     Public Sub ProductTypesAndPasswordLabels_AddedAndDeleted()
@@ -103,6 +112,18 @@ Public Class JobsSettingsTests
         Assert.Equal({"Lab B:" & oLabels.GetHashPassword("pw Lab B")}, Enumerable.Range(0, oLabels.NoOfPasswordLabels).Select(Function(i) oLabels.PasswordLabel(i) & ":" & oLabels.Password(i)))
         oTypes.Dispose()
         oPasswords.Dispose()
+    End Sub
+
+    ' A feed password label looked up by its label and password loads that label alone.
+    <Fact>
+    Public Sub PasswordLabel_LookedUpByLabelAndPassword()
+        StartJobs()
+        Dim oAdd As New cPasswordLabel, i As Integer
+        Assert.True(oAdd.GetPasswordLabels(True) AndAlso oAdd.AddPasswordLabel(i, "Lab A"))
+        oAdd.Password(oAdd.NoOfPasswordLabels - 1) = "pw"
+        Assert.True(oAdd.SavePassowrdLabel(), oAdd.ErrorMessage)
+        Dim oLabel As New cPasswordLabel With {.PasswordLabelToGet = "Lab A", .PasswordToGetLabel = oAdd.GetHashPassword("pw")}
+        Assert.True(oLabel.GetPasswordLabels(False) AndAlso oLabel.NoOfPasswordLabels = 1 AndAlso oLabel(0) = "Lab A", oLabel.ErrorMessage)
     End Sub
 
     ' A user added, given a new password, set to no access on company information (which the main
@@ -256,5 +277,12 @@ Public Class JobsSettingsTests
         Next
         Assert.True(oUser.GetUsers(True) AndAlso oUser.NoOfUsers = 1 AndAlso oUser.UserName(0) = "tester")
         oForm.Dispose()
+    End Sub
+
+    ' The administrator that StartJobs logs in is found before any users are loaded.
+    <Fact>
+    Public Sub AdminUser_FoundBeforeUsersLoaded()
+        StartJobs()
+        Assert.True(New cUser().CheckAdminUserExists())
     End Sub
 End Class

@@ -104,6 +104,37 @@ Public Class LanriVexTests
         Assert.Equal({0, 0, 1}, {CInt(Query("SELECT COUNT(*) FROM Feeds WHERE Name='Corn'")), CInt(Query("SELECT COUNT(*) FROM Feeds_Data_3 WHERE Name='Corn'")), CInt(Query("SELECT COUNT(*) FROM Feeds"))})
     End Sub
 
+    ' Of two edited feeds, the one whose lab name is longer than the column takes fails to be set,
+    ' whether it comes after a saved feed or before one: the other is saved, and the failing one
+    ' keeps its stored rows and values.
+    <Fact>
+    Public Sub MasterFeeds_OneFailingToBeSetKeepsItsStoredRows()
+        SaveFeeds()
+        Dim oFeeds As New cFeed_Master With {.SourceToGetFeeds = mGlobal.SourceForFeed.FromMasterFeedbank}
+        Assert.True(oFeeds.GetFeedDetails(), oFeeds.ErrorMessage)
+        For Each iFailing As Integer In {1, 0}
+            oFeeds.FeedLab(iFailing) = New String("L"c, 300)
+            oFeeds.FeedLab(1 - iFailing) = "Lab A"
+            For i As Integer = 0 To 1
+                oFeeds.FeedChemicalComponent(i).Protine_CP += 1
+                oFeeds.IsFeedEdited(i) = True
+            Next
+            oFeeds.SaveFeedDetails()
+        Next
+        Assert.Equal({11.0, 22.0}, {CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Corn'")), CDbl(Query("SELECT CP FROM Feeds_Data_1 WHERE Name='Soy'"))})
+        Assert.Equal("Lab A Lab A", Query("SELECT Lab FROM Feeds WHERE Name='Corn'") & " " & Query("SELECT Lab FROM Feeds WHERE Name='Soy'"))
+    End Sub
+
+    ' A feed type that a feed holds is not deleted; one that no feed holds is.
+    <Fact>
+    Public Sub FeedType_DeletedOnlyWhenNoFeedHoldsIt()
+        Exec("INSERT INTO Feeds (Name, SourceID, Mill_ID, FeedType) VALUES ('Corn', 'SCorn', 'M1', 'Energy')")
+        Dim oTypes As New cFeedTypes
+        Assert.False(oTypes.DeleteFeedType("Energy"))
+        Assert.True(oTypes.DeleteFeedType("Fat"), oTypes.ErrorMessage)
+        Assert.Equal({1, 0}, {CInt(Query("SELECT COUNT(*) FROM FeedType WHERE FeedType='Energy'")), CInt(Query("SELECT COUNT(*) FROM FeedType WHERE FeedType='Fat'"))})
+    End Sub
+
     ' The composite form's steps: Mix is 60:40 on DM of Corn (DM 40) and Soy (DM 90), saved.
     Private Shared Function SaveMix() As cComposite_Master
         SaveFeeds()
@@ -169,6 +200,19 @@ Public Class LanriVexTests
         cInit.Database.MDBPath = sBank
         Assert.Equal("Corn Soy", Query("SELECT group_concat(FeedName, ' ') FROM (SELECT FeedName FROM Feeds ORDER BY FeedName)"))
         Assert.Equal(20.0, CDbl(Query("SELECT CP FROM Feeds_Chemical WHERE FeedName='Soy'")))
+    End Sub
+
+    ' Emptying a user feedbank before its refill from the feed list commits its one transaction once.
+    <Fact>
+    Public Sub UserFeedbank_EmptiedWithOneCommit()
+        mGlobal.gnFeedbankVersion = 18
+        Dim oBank As New cFeedbank, iBank As Integer, oUser As New cFeed_UserFeedBank
+        cInit.DefaultUserFeedbankPath = Path.Combine(msDbDir, "SAMPLE Feedbank.jalnenex_feedbank")
+        Exec("UPDATE ProgramSettings SET SettingValue='" & msDir & "' WHERE SettingID=3")
+        Assert.True(oBank.CreateFeedbank(iBank, "Farm"), oBank.ErrorMessage)
+        Dim oFarm As cFeedbank = Invoke(oUser, "GetUserFeedbankPath", "Farm")
+        Assert.True(Invoke(oUser, "DeleteAllFeedsAndcompositeFromUserFeedbank", oFarm))
+        Assert.Equal("", oFarm.UserFeedbankConnectionObject(0).ErrorMsg)
     End Sub
 
     ' An XF1 ingredient matching master Corn by its code (source ID), mapped by nutrient number 1 to CP

@@ -82,6 +82,59 @@ Public Class SqlServerTests
         End Try
     End Sub
 
+    ' On a SQL Server master with a feed, the one-time step that sets the feeds' JALNENEX create date runs under a
+    ' day-first culture (de-DE): it succeeds and the date is 1 January 1900.
+    <Fact>
+    Public Sub SqlServer_CreateDateStepUnderGermanCulture_Sets1900()
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture, aArgs() As Object = {""}
+        Try
+            StartSqlServer()
+            AddDefaultMill()
+            Dim oFeeds As New cFeed_Master, i As Integer
+            oFeeds.AddFeed(i, "Corn", "Corn1", "M1")
+            oFeeds.FeedType(i) = "Energy"
+            oFeeds.IsFeedEdited(i) = True
+            Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+            Query("DELETE FROM DBInfo WHERE DBKey = 'UPDAMTSSourceID'")
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Assert.True(CBool(Invoke(Nothing, "UpdateJALNENEXSourceIDNameAndCreateDate", aArgs)), CStr(aArgs(0)))
+            Assert.Equal({CObj(#1/1/1900#), "True"}, ReadFile("SELECT JALNENEX_CreateDate, (SELECT DBValue FROM DBInfo WHERE DBKey = 'UPDAMTSSourceID') FROM Feeds"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCulture
+            Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
+            cInit.Database.CloseConnection()
+        End Try
+    End Sub
+
+    ' On a SQL Server master, the one-time steps that turn DHA and EPA into %TFA and then zero them where TFA or EE is 0
+    ' run: Corn's DHA 2 becomes 100 and its EPA stays 0, Soy (TFA 0) gets 0.
+    <Fact>
+    Public Sub SqlServer_DHAAndEPAZeroStep_KeepsOtherFeedsValues()
+        Dim aArgs() As Object = {""}
+        Try
+            StartSqlServer()
+            AddDefaultMill()
+            Dim oFeeds As New cFeed_Master, i As Integer
+            For Each sFeed As String In {"Corn", "Soy"}
+                oFeeds.AddFeed(i, sFeed, sFeed & "1", "M1")
+                oFeeds.FeedType(i) = "Energy"
+                oFeeds.IsFeedEdited(i) = True
+            Next
+            Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+            Query("UPDATE Feeds_Data_1 SET TFA_EE = 50, EE = 4 WHERE Name = 'Corn'")
+            Query("UPDATE Feeds_Data_1 SET TFA_EE = 0, EE = 4 WHERE Name = 'Soy'")
+            Query("UPDATE Feeds_Data_3 SET DHA = 2, EPA = 3")
+            Query("UPDATE Feeds_Data_3 SET EPA = 0 WHERE Name = 'Corn'")
+            Query("DELETE FROM DBInfo WHERE DBKey IN ('2DHA Updated', '2EPA Updated', '2DHA Updated 0', '2EPA Updated 0')")
+            Assert.True(CBool(Invoke(Nothing, "UpdateDHAAndEPAValuesToPerTFA", aArgs)), CStr(aArgs(0)))
+            Assert.True(CBool(Invoke(Nothing, "UpdateDHAAndEPAValuesToPerTFA0", aArgs)), CStr(aArgs(0)))
+            Assert.Equal({"100.0,0.0", "0.0,0.0"}, ReadFile("SELECT (SELECT DHA || ',' || EPA FROM Feeds_Data_3 WHERE Name = 'Corn'), (SELECT DHA || ',' || EPA FROM Feeds_Data_3 WHERE Name = 'Soy')"))
+        Finally
+            Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
+            cInit.Database.CloseConnection()
+        End Try
+    End Sub
+
     ' The server's folder cannot be made (a file holds its name): Accept shows the program's own message.
     <Fact>
     Public Sub SqlServer_UnreachableFolder_GivesProgramsMessage()

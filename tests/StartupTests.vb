@@ -137,6 +137,36 @@ Public Class StartupTests
         Assert.Equal({"frmInitialCompScreen"}, Opened(Sub() Call New TalriLio.frmInitialCompScreen().ShowDialog()))
     End Sub
 
+    ' Start-up's Biotin and Choline step on a master whose Biotin marker reads False: the marker can't be added (DBKey
+    ' is the table's key) and the step fails; run again once that row is gone, Biotin 0.5 is scaled once, to 5000.
+    <Fact>
+    Public Sub BiotinCholineStep_RunAgainAfterFailedMarker_ScalesBiotinOnce()
+        StartOnCopy()
+        Dim aArgs() As Object = {""}
+        Query("DELETE FROM DBInfo WHERE DBKey = 'Cholin Updated'")
+        Query("UPDATE DBInfo SET DBValue = 'False' WHERE DBKey = 'Biotin Updated'")
+        Query("INSERT INTO Feeds_Data_2 (Name, SourceID, Mill_ID, Biotin) VALUES ('Corn', 'SCorn', 'M1', 0.5)")
+        Assert.False(CBool(Run(Nothing, "UpdateMasterFeedbank_Biotin_Choline_Values", aArgs)))
+        Query("DELETE FROM DBInfo WHERE DBKey = 'Biotin Updated'")
+        Assert.True(CBool(Run(Nothing, "UpdateMasterFeedbank_Biotin_Choline_Values", aArgs)), CStr(aArgs(0)))
+        Assert.Equal(5000.0, CDbl(Query("SELECT Biotin FROM Feeds_Data_2 WHERE Name = 'Corn'")))
+    End Sub
+
+    ' The same for the DHA and EPA step: DHA 0.5 with TFA_EE 80 and EE 5 is converted once, to 12.5.
+    <Fact>
+    Public Sub DHAStep_RunAgainAfterFailedMarker_ConvertsDHAOnce()
+        StartOnCopy()
+        Dim aArgs() As Object = {""}
+        Query("DELETE FROM DBInfo WHERE DBKey IN ('2DHA Updated', '2EPA Updated')")
+        Query("INSERT INTO DBInfo (DBKey, DBValue) VALUES ('2DHA Updated', 'False')")
+        Query("INSERT INTO Feeds_Data_1 (Name, SourceID, Mill_ID, TFA_EE, EE) VALUES ('Corn', 'SCorn', 'M1', 80, 5)")
+        Query("INSERT INTO Feeds_Data_3 (Name, SourceID, Mill_ID, DHA) VALUES ('Corn', 'SCorn', 'M1', 0.5)")
+        Assert.False(CBool(Run(Nothing, "UpdateDHAAndEPAValuesToPerTFA", aArgs)))
+        Query("DELETE FROM DBInfo WHERE DBKey = '2DHA Updated'")
+        Assert.True(CBool(Run(Nothing, "UpdateDHAAndEPAValuesToPerTFA", aArgs)), CStr(aArgs(0)))
+        Assert.Equal(12.5, CDbl(Query("SELECT DHA FROM Feeds_Data_3 WHERE Name = 'Corn'")))
+    End Sub
+
     ' The login refuses a wrong password, lets the user in, and the main window's menu follows the user's
     ' permissions; its Exit ends main's loop.
     <Fact>

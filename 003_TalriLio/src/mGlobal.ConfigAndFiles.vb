@@ -619,8 +619,10 @@ Partial Public Module mGlobal
 
                 ' Runs the conversion only when neither DBInfo flag reads TRUE, ignoring case and
                 ' surrounding spaces. If either one does, nothing is changed and True is returned.
-                ' Running it again would divide the stored values a second time.
+                ' Running it again would divide the stored values a second time, so both updates
+                ' and the flags are kept or dropped together.
                 If Not UCase(bDHA_Updated.Trim()) = "TRUE" And Not UCase(bEPA_Updated.Trim()) = "TRUE" Then
+                    oDatabase.BeginTrans()
                     If cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.Access Then
                         ' This SQL statement only applies for Access.
                         '- Convert DHA to %TFA basis by first dividing by %TFA then multiplying by EE (all divided by 100)
@@ -630,8 +632,8 @@ Partial Public Module mGlobal
                             " SET Feeds_Data_3.DHA = ((Feeds_Data_3.DHA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100)" &
                             " WHERE (Feeds_Data_1.TFA_EE <> 0 AND Feeds_Data_3.DHA <> 0 AND Feeds_Data_1.EE <> 0)"
                     ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
-                        sQuery = "UPDATE Feeds_Data_3 SET Feeds_Data_3.DHA =(select ((Feeds_Data_3.DHA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100) " &
-                            " from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name) and (Feeds_Data_1.TFA_EE != 0 AND Feeds_Data_3.DHA != 0 AND Feeds_Data_1.EE != 0)) "
+                        sQuery = "UPDATE Feeds_Data_3 SET Feeds_Data_3.DHA = ((Feeds_Data_3.DHA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100) " &
+                            " from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name) and (Feeds_Data_1.TFA_EE != 0 AND Feeds_Data_3.DHA != 0 AND Feeds_Data_1.EE != 0) "
                     End If
                     ' Worked example: DHA 0.5 with TFA_EE 80 and EE 5 becomes 0.5 / ((80 / 100) *
                     ' 5) * 100 = 12.5. The non-zero conditions keep the divisor away from zero and
@@ -653,8 +655,8 @@ Partial Public Module mGlobal
                                " SET Feeds_Data_3.EPA = ((Feeds_Data_3.EPA /((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100)" &
                                " WHERE (Feeds_Data_1.TFA_EE <> 0 AND Feeds_Data_3.EPA <> 0 AND Feeds_Data_1.EE <> 0)"
                         ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
-                            sQuery = "UPDATE Feeds_Data_3 SET Feeds_Data_3.EPA =(select ((Feeds_Data_3.EPA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100) " &
-                        " from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name) and (Feeds_Data_1.TFA_EE != 0 AND Feeds_Data_3.EPA != 0 AND Feeds_Data_1.EE != 0)) "
+                            sQuery = "UPDATE Feeds_Data_3 SET Feeds_Data_3.EPA = ((Feeds_Data_3.EPA / ((Feeds_Data_1.TFA_EE / 100) * Feeds_Data_1.EE)) * 100) " &
+                        " from  Feeds_Data_1 where(Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) And (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name) and (Feeds_Data_1.TFA_EE != 0 AND Feeds_Data_3.EPA != 0 AND Feeds_Data_1.EE != 0) "
                         End If
                         oDatabase.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sQuery)
                         If oDatabase.ErrorMsg = "" Then
@@ -708,6 +710,11 @@ Partial Public Module mGlobal
                             bUpdated = False
                             sErrorMsg = oDatabase.ErrorMsg
                         End If
+                    End If
+                    If bUpdated Then
+                        bUpdated = oDatabase.CommitTrans()
+                    Else
+                        oDatabase.RollbackTrans()
                     End If
 
                 Else

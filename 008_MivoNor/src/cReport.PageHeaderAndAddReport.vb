@@ -425,14 +425,20 @@ Partial Public Class cReport
                                 If bOK = True Then
                                     For lRptDetail = 0 To moSections(lSection).Columns.Count - 1
                                         bOK = InsertIntoTable_ReportDetails(moSections(lSection).Columns(lRptDetail), moSections(lSection).Id)
+                                        If Not bOK Then Exit For
                                     Next lRptDetail
                                 End If
+                                If Not bOK Then Exit For
                             Next lSection
                         End If
 
                         bInTrans = False
 
-                        moDatabase.CommitTrans()
+                        If bOK Then
+                            moDatabase.CommitTrans()
+                        Else
+                            moDatabase.RollbackTrans()
+                        End If
                         moDatabase.CloseConnection()
                     End If
                 Else
@@ -467,9 +473,9 @@ Partial Public Class cReport
                 Case Alignments.CenterAlign
                     sAlignment = "Center"
                 Case Alignments.LeftAlign
-                    sAlignment = "Right"
-                Case Alignments.RightAlign
                     sAlignment = "Left"
+                Case Alignments.RightAlign
+                    sAlignment = "Right"
             End Select
 
             sReturn = sAlignment
