@@ -203,19 +203,25 @@ Public Class ElsaNixTests
         oDb.CloseConnection()
     End Sub
 
-    ' A template added keeps the alignments of the one it is made from.
-    <Fact>
-    Public Sub TemplateAdded_KeepsLeftAndRightAlignment()
-        Dim sDb As String = NewDb("align.mdb")
-        Dim oDb As cDatabase = Open("align.mdb")
-        Exec(oDb, "UPDATE tblReportDetails SET DetailAlign = 'Right'")
+    ' A new report database's template, changed by sSql, ready to be added again under the name Mine.
+    Private Function TemplateToAdd(ByVal sDbName As String, ByVal sSql As String) As cReport
+        Dim sDb As String = NewDb(sDbName)
+        Dim oDb As cDatabase = Open(sDbName)
+        Exec(oDb, sSql)
         oDb.CloseConnection()
         Dim oReport As cReport = NewReport(sDb)
         Assert.True(oReport.StartReport(), oReport.ErrorMessage)
         oReport.ReportName = "Mine"
         Assert.True(cReport.Database.OpenConnection())
+        Return oReport
+    End Function
+
+    ' A template added keeps the alignments of the one it is made from.
+    <Fact>
+    Public Sub TemplateAdded_KeepsLeftAndRightAlignment()
+        Dim oReport As cReport = TemplateToAdd("align.mdb", "UPDATE tblReportDetails SET DetailAlign = 'Right'")
         Assert.True(oReport.AddReport(), oReport.ErrorMessage)
-        oDb = Open("align.mdb")
+        Dim oDb As cDatabase = Open("align.mdb")
         Assert.Equal("Left Right", Exec(oDb, "SELECT TitleAlign FROM tblGeneral WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar) & " " &
                      Exec(oDb, "SELECT DetailAlign FROM tblReportDetails WHERE ReportId = 2 AND SectionId = 1 AND ColNumber = 1", mCommonGlobals.CommandType.ExecuteScalar))
         oDb.CloseConnection()
@@ -225,16 +231,9 @@ Public Class ElsaNixTests
     ' added, and none of its rows stay.
     <Fact>
     Public Sub TemplateAddFailingOnADetailRow_LeavesNothing()
-        Dim sDb As String = NewDb("half.mdb")
-        Dim oDb As cDatabase = Open("half.mdb")
-        Exec(oDb, "INSERT INTO tblReportDetails (ReportId, SectionId, ColNumber) VALUES (2, 1, 1)")
-        oDb.CloseConnection()
-        Dim oReport As cReport = NewReport(sDb)
-        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
-        oReport.ReportName = "Mine"
-        Assert.True(cReport.Database.OpenConnection())
+        Dim oReport As cReport = TemplateToAdd("half.mdb", "INSERT INTO tblReportDetails (ReportId, SectionId, ColNumber) VALUES (2, 1, 1)")
         Assert.False(oReport.AddReport())
-        oDb = Open("half.mdb")
+        Dim oDb As cDatabase = Open("half.mdb")
         Assert.Equal(0, CInt(Exec(oDb, "SELECT COUNT(*) FROM tblReportName WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar)))
         oDb.CloseConnection()
     End Sub

@@ -162,21 +162,27 @@ Public Class MivoNorTests
         oDb.CloseConnection()
     End Sub
 
-    ' A template added keeps the alignments of the one it is made from.
-    <Fact>
-    Public Sub TemplateAdded_KeepsLeftAndRightAlignment()
+    ' A new report database's template, changed by sSql, ready to be added again under the name Mine.
+    Private Function TemplateToAdd(ByVal sDbName As String, ByVal sSql As String) As cReport
         cReport.Database.CloseConnection()
         cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
-        cReport.Database.MDBPath = NewDb("align.mdb")
-        Dim oDb As cDatabase = Open("align.mdb")
-        Exec(oDb, "UPDATE tblReportDetails SET DetailAlign = 'Right'")
+        cReport.Database.MDBPath = NewDb(sDbName)
+        Dim oDb As cDatabase = Open(sDbName)
+        Exec(oDb, sSql)
         oDb.CloseConnection()
         Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T"}
         Assert.True(oReport.StartReport(), oReport.ErrorMessage)
         oReport.ReportName = "Mine"
         Assert.True(cReport.Database.OpenConnection())
+        Return oReport
+    End Function
+
+    ' A template added keeps the alignments of the one it is made from.
+    <Fact>
+    Public Sub TemplateAdded_KeepsLeftAndRightAlignment()
+        Dim oReport As cReport = TemplateToAdd("align.mdb", "UPDATE tblReportDetails SET DetailAlign = 'Right'")
         Assert.True(oReport.AddReport(), oReport.ErrorMessage)
-        oDb = Open("align.mdb")
+        Dim oDb As cDatabase = Open("align.mdb")
         Assert.Equal("Left Right", Exec(oDb, "SELECT TitleAlign FROM tblGeneral WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar) & " " &
                      Exec(oDb, "SELECT DetailAlign FROM tblReportDetails WHERE ReportId = 2 AND SectionId = 1 AND ColNumber = 1", mCommonGlobals.CommandType.ExecuteScalar))
         oDb.CloseConnection()
@@ -186,18 +192,9 @@ Public Class MivoNorTests
     ' added, and none of its rows stay.
     <Fact>
     Public Sub TemplateAddFailingOnADetailRow_LeavesNothing()
-        cReport.Database.CloseConnection()
-        cReport.Database.DatabaseType = mCommonGlobals.DataSourceType.Access
-        cReport.Database.MDBPath = NewDb("half.mdb")
-        Dim oDb As cDatabase = Open("half.mdb")
-        Exec(oDb, "INSERT INTO tblReportDetails (ReportId, SectionId, ColNumber) VALUES (2, 1, 1)")
-        oDb.CloseConnection()
-        Dim oReport As New cReport With {.ApplicationName = "JALNENEX", .ReportType = "T"}
-        Assert.True(oReport.StartReport(), oReport.ErrorMessage)
-        oReport.ReportName = "Mine"
-        Assert.True(cReport.Database.OpenConnection())
+        Dim oReport As cReport = TemplateToAdd("half.mdb", "INSERT INTO tblReportDetails (ReportId, SectionId, ColNumber) VALUES (2, 1, 1)")
         Assert.False(oReport.AddReport())
-        oDb = Open("half.mdb")
+        Dim oDb As cDatabase = Open("half.mdb")
         Assert.Equal(0, CInt(Exec(oDb, "SELECT COUNT(*) FROM tblReportName WHERE ReportId = 2", mCommonGlobals.CommandType.ExecuteScalar)))
         oDb.CloseConnection()
     End Sub

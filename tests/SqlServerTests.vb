@@ -88,13 +88,7 @@ Public Class SqlServerTests
     Public Sub SqlServer_CreateDateStepUnderGermanCulture_Sets1900()
         Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture, aArgs() As Object = {""}
         Try
-            StartSqlServer()
-            AddDefaultMill()
-            Dim oFeeds As New cFeed_Master, i As Integer
-            oFeeds.AddFeed(i, "Corn", "Corn1", "M1")
-            oFeeds.FeedType(i) = "Energy"
-            oFeeds.IsFeedEdited(i) = True
-            Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+            StartSqlServerWithFeeds("Corn")
             Query("DELETE FROM DBInfo WHERE DBKey = 'UPDAMTSSourceID'")
             Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
             Assert.True(CBool(Invoke(Nothing, "UpdateJALNENEXSourceIDNameAndCreateDate", aArgs)), CStr(aArgs(0)))
@@ -112,15 +106,7 @@ Public Class SqlServerTests
     Public Sub SqlServer_DHAAndEPAZeroStep_KeepsOtherFeedsValues()
         Dim aArgs() As Object = {""}
         Try
-            StartSqlServer()
-            AddDefaultMill()
-            Dim oFeeds As New cFeed_Master, i As Integer
-            For Each sFeed As String In {"Corn", "Soy"}
-                oFeeds.AddFeed(i, sFeed, sFeed & "1", "M1")
-                oFeeds.FeedType(i) = "Energy"
-                oFeeds.IsFeedEdited(i) = True
-            Next
-            Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+            StartSqlServerWithFeeds("Corn", "Soy")
             Query("UPDATE Feeds_Data_1 SET TFA_EE = 50, EE = 4 WHERE Name = 'Corn'")
             Query("UPDATE Feeds_Data_1 SET TFA_EE = 0, EE = 4 WHERE Name = 'Soy'")
             Query("UPDATE Feeds_Data_3 SET DHA = 2, EPA = 3")
@@ -150,18 +136,25 @@ Public Class SqlServerTests
         End Try
     End Sub
 
+    ' A new SQL Server master with mill M1 and an Energy feed of each name saved at it.
+    Private Sub StartSqlServerWithFeeds(ByVal ParamArray asFeeds() As String)
+        StartSqlServer()
+        AddDefaultMill()
+        Dim oFeeds As New cFeed_Master, i As Integer
+        For Each sFeed As String In asFeeds
+            oFeeds.AddFeed(i, sFeed, sFeed & "1", "M1")
+            oFeeds.FeedType(i) = "Energy"
+            oFeeds.IsFeedEdited(i) = True
+        Next
+        Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+    End Sub
+
     ' On a new SQL Server master the master feedbank's type list offers the Access templates' 18
     ' feed types between All and Other, and an Energy feed at mill M1 is found by its search.
     <Fact>
     Public Sub SqlServer_MasterFeedbankOffersTemplatesFeedTypes()
         Try
-            StartSqlServer()
-            AddDefaultMill()
-            Dim oFeeds As New cFeed_Master, i As Integer
-            oFeeds.AddFeed(i, "Corn", "Corn1", "M1")
-            oFeeds.FeedType(i) = "Energy"
-            oFeeds.IsFeedEdited(i) = True
-            Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+            StartSqlServerWithFeeds("Corn")
             Using oForm As New TalriLio.frmMasterFeedbank
                 oForm.Show()
                 Dim oMills As CheckedListBox = CType(Field(oForm, "chklistMill"), CheckedListBox), oTypes As CheckedListBox = CType(Field(oForm, "chklistFeedtype"), CheckedListBox)
