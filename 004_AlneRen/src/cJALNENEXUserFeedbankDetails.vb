@@ -332,7 +332,6 @@ Public Class cJALNENEXUserFeedbankDetails
         Dim oChangedTable As DataTable = Nothing
         Dim oTempDatatable As DataTable = Nothing
         Dim bSuccess As Boolean = True
-        Dim bDone As Boolean = False
 
         Try
             With mocDatabase
