@@ -103,4 +103,31 @@ Public Class JobsImportTests
         Dim oMaster As cFeed_Master = Master()
         Assert.Equal({250.0F, 100.0F}, {oMaster.FeedPrice(0), oMaster.FeedPrice(1)})
     End Sub
+
+    ' Wheat (no master match) given Soy in frmMissingFeeds, then the close answered Cancel: the form stays open;
+    ' No then closes it.
+    <Fact>
+    Public Sub MissingFeeds_CancelledCloseKeepsFormOpen()
+        File.WriteAllText(Path.Combine(msDir, "feeds.XML"), "<FormulationML><IngredientList><Ingredient><IngredientCode>SWheat</IngredientCode><IngredientDescription>Wheat</IngredientDescription><PlantCode>M1</PlantCode></Ingredient></IngredientList></FormulationML>")
+        File.WriteAllText(Path.Combine(msDir, "map.FBM"), "CP|CP|%|*2|" & mGlobal.GetLangString(29))
+        Using oImport As New TalriLio.frmImportData
+            oImport.Show()
+            Field(oImport, "optXML").Checked = True
+            Field(oImport, "lblSelectedFile").Text = Path.Combine(msDir, "feeds.XML")
+            Field(oImport, "lblMappingFile").Text = Path.Combine(msDir, "map.FBM")
+            Assert.Empty(Answered(Sub() Invoke(oImport, "btnLoad_Click")))
+            Using oForm As New TalriLio.frmMissingFeeds With {.ImportData = Field(oImport, "moImportData")}
+                oForm.Show()
+                Assert.Single(Answered(Sub() Invoke(oForm, "grdFeedLibrary_CellClick", Nothing, New DataGridViewCellEventArgs(6, 0)), Sub(f)
+                    Dim oLookup As DataGridView = Field(f, "grdLookup")
+                    oLookup(Field(f, "miSelect"), oLookup.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) "Soy".Equals(c.Value))).Index).Value = True
+                    Invoke(f, "btnAccept_Click")
+                End Sub))
+                Assert.Single(Answered(Sub() oForm.Close(), Sub(f) Reply(f, DialogResult.Cancel, Nothing, "Cancel")))
+                Assert.False(oForm.IsDisposed)
+                Assert.Single(Answered(Sub() oForm.Close(), Sub(f) Reply(f, DialogResult.No, Nothing, "No")))
+                Assert.True(oForm.IsDisposed)
+            End Using
+        End Using
+    End Sub
 End Class

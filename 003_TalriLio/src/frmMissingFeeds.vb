@@ -314,7 +314,7 @@ Partial Public Class frmMissingFeeds
                     DestroyCommonObjects()
                     e.Cancel = False
                 Else
-                    DestroyCommonObjects()
+                    e.Cancel = True
                 End If
             Else
                 e.Cancel = False
