@@ -638,6 +638,9 @@ Public Class cDBCheck
         Catch ex As Exception
             bReturn = False
         Finally
+            ' Still open only when the paths are invalid or an error came before the commit; closing
+            ' it undoes the uncommitted transaction.
+            If Not oSsiDbComm Is Nothing Then oSsiDbComm.CloseConnection()
             UpdateSSIReportDB = bReturn
         End Try
     End Function

@@ -765,6 +765,9 @@ ErrHandler:
             bSuccess = False
 
         Finally
+            ' Still open only when the paths are invalid or an error came before the commit; closing
+            ' it undoes the uncommitted transaction.
+            If Not oDatabase Is Nothing Then oDatabase.CloseConnection()
             UpdateBRASATECReportDB = bSuccess
 
 
