@@ -243,4 +243,18 @@ Public Class MivoNorTests
         Assert.Equal(2.5, CDbl(oDb.ExecuteQuery(mCommonGlobals.CommandType.ExecuteScalar, "SELECT MarginTop FROM tblGeneral WHERE ReportId = 1")))
         oDb.CloseConnection()
     End Sub
+
+    ' The schema check on a database without DBInfo: the table its transaction makes is committed
+    ' before the upgrade's own connections write the version into it.
+    <Fact>
+    Public Sub DBCheck_UpgradesDatabaseWithoutDBInfo()
+        Dim sClient As String = NewDb("noinfo.mdb", True)
+        Dim oDb As cDatabase = Open("noinfo.mdb")
+        Exec(oDb, "DROP TABLE DBInfo")
+        oDb.CloseConnection()
+        Assert.True(New cDBCheck With {.ClientDatabasePath = sClient, .MasterDatabasePath = sClient}.GetReportDataVersion(""))
+        oDb = Open("noinfo.mdb")
+        Assert.Equal("7.0", Exec(oDb, "SELECT DBValue FROM DBInfo WHERE DBKey = 'DBVersion'", mCommonGlobals.CommandType.ExecuteScalar))
+        oDb.CloseConnection()
+    End Sub
 End Class
