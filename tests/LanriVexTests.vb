@@ -265,4 +265,22 @@ Public Class LanriVexTests
             Assert.Equal({2.0F, 150.0F, 70.0F}, {.Rates_CHO_C_kd, .Rates_PRT_A_kd, .IDFA_C14_0})
         End With
     End Sub
+
+    ' The user feedbank's upgrade on a copy of the shipped sample feedbank, current but for the
+    ' step whose DBInfo key sKey is taken out; asSql run on it first. Gives ValidateDBVersion's
+    ' result, and its message in sMsg.
+    Private Function UpgradeUserFeedbank(ByRef sMsg As String, ByVal sKey As String, ParamArray asSql() As String) As Boolean
+        cInit.Database.MDBPath = Path.Combine(msDir, "Farm.jalnenex_feedbank")
+        File.Copy(Path.Combine(msDbDir, "SAMPLE Feedbank.jalnenex_feedbank"), cInit.Database.MDBPath)
+        Exec({"DELETE FROM DBInfo WHERE DBKey='" & sKey & "'"}.Concat(asSql).ToArray)
+        Return New cCheckDBVersion With {.DatabaseToValidate = cInit.Database, .ValidateForUserFeedbank = True}.ValidateDBVersion(sMsg)
+    End Function
+
+    ' A step that fails on the database ends the upgrade and is reported, not taken as current.
+    <Fact>
+    Public Sub UserFeedbankUpgrade_FailingStepReported()
+        Dim sMsg As String = ""
+        Assert.True(UpgradeUserFeedbank(sMsg, "AlterFeedsTbl")) ' its column is gone already
+        Assert.NotEqual("", sMsg)
+    End Sub
 End Class

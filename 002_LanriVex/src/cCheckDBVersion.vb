@@ -70,10 +70,10 @@ Public Class cCheckDBVersion
     End Property
 
     ''' <summary>
-    ''' Returns True only when the stored version is below the expected one and no automatic version
-    ''' update applied; sErrormsg then holds the message for the user. A stored version equal to or
-    ''' above the expected one returns False, and for the user library this also runs the upgrade
-    ''' chain.
+    ''' Returns True when the stored version is below the expected one and no automatic version
+    ''' update applied, or when a step of the user library's upgrade chain failed; sErrormsg then
+    ''' holds the message for the user. Otherwise a stored version equal to or above the expected
+    ''' one returns False, and for the user library this also runs the upgrade chain.
     ''' </summary>
     Private Function CheckDbVersion(ByRef sErrormsg As String) As Boolean
         Dim bReturnVal As Boolean = False
@@ -249,6 +249,12 @@ Public Class cCheckDBVersion
                                 End If
                             End If
                         End If
+                    End If
+                    ' A step that failed leaves its text in sStepErrorMsg. The database is then
+                    ' reported as not current, with that text.
+                    If sStepErrorMsg <> "" Then
+                        sErrormsg = sStepErrorMsg
+                        bReturnVal = True
                     End If
                     ' A step whose key is already set leaves the connection open, so it is closed here
                     ' once the chain has run.
@@ -2240,8 +2246,9 @@ Public Class cCheckDBVersion
     End Function
 
     ''' <summary>
-    ''' Public entry point. True means the database is older than expected and sErrorMsg explains
-    ''' why. False means the database is current or was handled, or that an exception occurred.
+    ''' Public entry point. True means the database is older than expected, or an upgrade step
+    ''' failed, and sErrorMsg explains why. False means the database is current or was handled, or
+    ''' that an exception occurred.
     ''' </summary>
     Public Function ValidateDBVersion(ByRef sErrorMsg As String) As Boolean
 
