@@ -378,6 +378,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             AlterFeedsTableMFFeed_JALNENEX_ID = bReturnVal
@@ -470,6 +471,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             AlterCompositeFeedsTableMFAMTS_ID = bReturnVal
@@ -565,6 +567,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             AlterFeedsTableMFDisplay_Nutrient_Specs = bReturnVal
@@ -756,6 +759,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDefaultJALNENEXSourceIDAndName = bReturnVal
@@ -861,6 +865,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDefaultCompositeFeedsJALNENEXSourceIDAndName = bReturnVal
@@ -940,6 +945,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDefaultTAGAndProductType = bReturnVal
@@ -1019,6 +1025,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDefaultProductTypeInFeeds = bReturnVal
@@ -1113,6 +1120,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateNewNutrientValues = bReturnVal
@@ -1252,6 +1260,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             AlterFeeds_Chemical_II = bReturnVal
@@ -1383,6 +1392,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             AlterCompositeFeeds_Chemical_II = bReturnVal
@@ -1524,6 +1534,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDHAAndEPAValuesToPerTFA = bReturnVal
@@ -1650,6 +1661,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDHAAndEPACompositeFeedsValues = bReturnVal
@@ -1778,6 +1790,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateMasterFeedbank_IDFAs_Values = bReturnVal
@@ -1911,6 +1924,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDefaultValuesToNewNutrient = bReturnVal
@@ -2040,6 +2054,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateOtherLipidValues = bReturnVal
@@ -2157,6 +2172,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateStringColumnsAllowZeroLength = bReturnVal
@@ -2239,6 +2255,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDisplayFormulaInCompositeFeeds = bReturnVal
