@@ -283,4 +283,14 @@ Public Class LanriVexTests
         Assert.True(UpgradeUserFeedbank(sMsg, "AlterFeedsTbl")) ' its column is gone already
         Assert.NotEqual("", sMsg)
     End Sub
+
+    ' With no feeds, the composites' DHA and EPA still reach CompositeFeeds_Chemical before their old columns go.
+    <Fact>
+    Public Sub UserFeedbankUpgrade_CompositeDHAAndEPAKeptWithNoFeeds()
+        Dim sMsg As String = "", sKeys As String = "'Src', 'S1', 'M1', 'Mix', 'FSrc', 'F1', 'Corn', 'M1'"
+        Assert.False(UpgradeUserFeedbank(sMsg, "AlterDHAEPAC", "ALTER TABLE CompositeFeeds_Chemical_II ADD COLUMN DHA Single", "ALTER TABLE CompositeFeeds_Chemical_II ADD COLUMN EPA Single",
+                                         "INSERT INTO CompositeFeeds_Chemical (Source, SourceID, Mill_ID, CompositeName, FeedSource, FeedSourceID, FeedName, FeedMill_ID) VALUES (" & sKeys & ")",
+                                         "INSERT INTO CompositeFeeds_Chemical_II (Source, SourceID, Mill_ID, CompositeName, FeedSource, FeedSourceID, FeedName, FeedMill_ID, DHA, EPA) VALUES (" & sKeys & ", 2, 3)"), sMsg)
+        Assert.Equal({2.0, 3.0}, {CDbl(Query("SELECT DHA FROM CompositeFeeds_Chemical")), CDbl(Query("SELECT EPA FROM CompositeFeeds_Chemical"))})
+    End Sub
 End Class

@@ -1289,11 +1289,11 @@ Public Class cCheckDBVersion
                     sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
-                        'Check if there are any records in the Feeds table and then update the values
+                        'Check if there are any records in the CompositeFeeds_Chemical_II table and then update the values
                         Dim nvCount As Integer
-                        sSelect = "SELECT COUNT(*) FROM Feeds"
-                        ' The gate counts Feeds, not CompositeFeeds. With Feeds empty, the
-                        ' composite values are not copied before the drop.
+                        sSelect = "SELECT COUNT(*) FROM CompositeFeeds_Chemical_II"
+                        ' With no composite rows, the copies are skipped and the columns are
+                        ' dropped straight away.
                         nvCount = moGlobalGen.CInt1(.ExecuteQuery(CommandType.ExecuteScalar, sSelect))
                         If nvCount > 0 Then
 
