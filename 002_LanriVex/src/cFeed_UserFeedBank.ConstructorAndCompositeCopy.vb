@@ -280,8 +280,10 @@ Partial Public Class cFeed_UserFeedBank
                             End If
 
                             ' Composite tables are cleared only after every feed table delete has
-                            ' succeeded.
+                            ' succeeded. The flag is cleared first, so that only a full run of the
+                            ' composite deletes sets it again.
                             If (bAllFeedsDeleted = True) Then
+                                bAllFeedsDeleted = False
                                 ' The same child-before-parent order is used for the composite
                                 ' tables.
                                 sQuery = "DELETE FROM CompositeFeeds_DefaultJalnenex"
