@@ -293,4 +293,27 @@ Public Class LanriVexTests
                                          "INSERT INTO CompositeFeeds_Chemical_II (Source, SourceID, Mill_ID, CompositeName, FeedSource, FeedSourceID, FeedName, FeedMill_ID, DHA, EPA) VALUES (" & sKeys & ", 2, 3)"), sMsg)
         Assert.Equal({2.0, 3.0}, {CDbl(Query("SELECT DHA FROM CompositeFeeds_Chemical")), CDbl(Query("SELECT EPA FROM CompositeFeeds_Chemical"))})
     End Sub
+
+    ' Emptying a user feedbank whose composite chemical III table is missing fails at that
+    ' delete: the feed deletes before it are rolled back and False is returned.
+    <Fact>
+    Public Sub UserFeedbank_NotEmptiedWhenACompositeTableDeleteFails()
+        mGlobal.gnFeedbankVersion = 18
+        Dim oBank As New cFeedbank, iBank As Integer, oUser As New cFeed_UserFeedBank
+        cInit.DefaultUserFeedbankPath = Path.Combine(msDbDir, "SAMPLE Feedbank.jalnenex_feedbank")
+        Exec("UPDATE ProgramSettings SET SettingValue='" & msDir & "' WHERE SettingID=3")
+        Assert.True(oBank.CreateFeedbank(iBank, "Farm"), oBank.ErrorMessage)
+        Dim oFarm As cFeedbank = Invoke(oUser, "GetUserFeedbankPath", "Farm")
+        With oFarm.UserFeedbankConnectionObject(0)
+            Assert.True(.OpenConnection(), .ErrorMsg)
+            .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, "INSERT INTO Feeds (FeedName, Source, SourceID, Mill_ID) VALUES ('Corn', 'TST', 'SCorn', 'M1')")
+            .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, "DROP TABLE CompositeFeeds_Chemical_III")
+            Assert.True(.ErrorMsg = "", .ErrorMsg)
+            .CloseConnection()
+            Assert.False(Invoke(oUser, "DeleteAllFeedsAndcompositeFromUserFeedbank", oFarm))
+            Assert.True(.OpenConnection(), .ErrorMsg)
+            Assert.Equal(1, CInt(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, "SELECT COUNT(*) FROM Feeds")))
+            .CloseConnection()
+        End With
+    End Sub
 End Class
