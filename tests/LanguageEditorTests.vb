@@ -55,4 +55,22 @@ Public Class LanguageEditorTests
         File.Delete(sXls)
         File.Delete(Path.Combine(Application.StartupPath, "LanguageImport.Log"))
     End Sub
+
+    ' In language setup a language with its own character set, only renamed and accepted, keeps that character set.
+    <Fact>
+    Public Sub LanguageSetup_RenameKeepsCharacterSet()
+        Dim sExe As String = Path.Combine(Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName, "app.exe")
+        File.WriteAllText(sExe, "")
+        File.WriteAllText(sExe & ".config", "<configuration><appSettings><add key=""LangId1"" value=""ENG""/><add key=""LangName1"" value=""English""/>" &
+            "<add key=""LangId2"" value=""RUS""/><add key=""LangName2"" value=""Russian""/><add key=""FontName2"" value=""Arial""/>" &
+            "<add key=""FontSize2"" value=""9""/><add key=""FontCharSet2"" value=""204""/></appSettings></configuration>")
+        Answered(Sub() Call New ClsLangMaint With {.ClientConfigPath = sExe}.LanguageSetup(), Sub(f)
+                                                                                                  Field(f, "cboLanguage").Text = "Russian"
+                                                                                                  Field(f, "txtLangName").Text = "Russisch"
+                                                                                                  CType(Field(f, "mnuAccept"), ToolStripItem).PerformClick()
+                                                                                              End Sub)
+        Dim sConfig As String = File.ReadAllText(sExe & ".config")
+        Assert.Contains("""LangName2"" value=""Russisch""", sConfig)
+        Assert.Contains("""FontCharSet2"" value=""204""", sConfig)
+    End Sub
 End Class

@@ -279,6 +279,7 @@ Public Class frmLangDefSetup
                             txtLangName.Text = .LanguageName(nIndex)
                             lblFontNameDisplay.Text = .FontName(nIndex)
                             lblFontSizeDisplay.Text = .FontSize(nIndex)
+                            lblFontCharSet.Text = .FontCharSet(nIndex)
                             Exit For
                         End If
                     Next
