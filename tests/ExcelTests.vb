@@ -65,4 +65,21 @@ Public Class ExcelTests
         Assert.Equal("mine", File.ReadAllText(sXls))
         File.Delete(sXls)
     End Sub
+
+    ' Saved with the default options (no data types applied) the export succeeds and the sheet holds the rows.
+    <Fact>
+    Public Sub SaveWithDefaultOptions_WritesTheRows()
+        Dim sXls As String = Path.Combine(Path.GetTempPath(), "def" & Guid.NewGuid().ToString("N") & ".xls")
+        Dim oExcel As New cExcel With {.ExcelExportPath = sXls}
+        oExcel.LangNames(0) = "English"
+        oExcel.LangNames(1) = ""
+        Dim oSet As New DataSet
+        oSet.Tables.Add("t").Columns.Add("ID")
+        oSet.Tables(0).Columns.Add("Message")
+        oSet.Tables(0).Rows.Add("1", "Open file")
+        Assert.True(oExcel.SendDataToExcel(oSet, 1, 1, cExcel.EnumExcelExportOptions.SaveOnly), oExcel.ErrorMessage)
+        Dim oSheet As Microsoft.Office.Interop.Excel.Worksheet = New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(sXls).Worksheets(1)
+        Assert.Equal("Open file", "" & oSheet.Cells(1, 2).Value)
+        File.Delete(sXls)
+    End Sub
 End Class

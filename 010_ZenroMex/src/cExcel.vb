@@ -304,6 +304,8 @@ Public Class cExcel
                     ' start row 1 and 10 rows, the range is "A1:D11", which leaves one row for the
                     ' header line.
                     sEndCellAddress = String.Format(sStartCellAddress & iStartRowIndex & ":{0}{1}", sCellAddress, oDataTable.Rows.Count + iStartRowIndex)
+                    ' The first row is bolded across this many columns below, with or without data types.
+                    iColCount = oDataTable.Columns.Count
 
                     If bApplyDataType Then
                         ' set DataType of cell to Text so that 0 is not omitted at the start of sting
