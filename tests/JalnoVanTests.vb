@@ -156,4 +156,25 @@ Public Class JalnoVanTests
             Threading.Thread.CurrentThread.CurrentCulture = oCulture
         End Try
     End Sub
+
+    ' A price and a nutrient value set under a comma-decimal culture keep their decimals in the 10- and 12-character
+    ' XF1 fields, written with "." so the file reads back under any culture.
+    <Fact>
+    Public Sub IngredientXF1_PriceAndNutrientSetUnderCommaDecimalCulture()
+        WriteTempFile("ing.xf1", BI("ING1", 1, "00099.0000"), "IN  1      1.0000", "EI")
+        Dim o = NewIng("ing.xf1", IngFmt.XF1), oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        o.ImportPrice = True
+        o.ExportPrice = True
+        Assert.True(o.ImportFile())
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            o(0) = 12.5F
+            o.NutrientValue(0, 0) = 7.25
+            Assert.True(o.ExportXF1(TempFile("out.xf1")))
+            Assert.Equal({12.5, 7.25}, {CDbl(o(0)), o.NutrientValue(0, 0)})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCulture
+        End Try
+        Assert.Equal({BI("ING1", 1, "00012.5000"), "IN  1      7.2500", "EI"}, File.ReadAllLines(TempFile("out.xf1")))
+    End Sub
 End Class

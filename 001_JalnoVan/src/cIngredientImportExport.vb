@@ -204,8 +204,9 @@ Public Class cIngredientImportExport
 #Region "Property of Ingredient Details "
     ''' <summary>
     ''' The price is kept as text in its file form. The getter and setter pick a format by the
-    ''' current culture's decimal separator; any separator other than "." or "," leaves the getter
-    ''' at 0 and the setter storing nothing.
+    ''' current culture's decimal separator; under both the setter writes a "." decimal point, which
+    ''' the getter reads back under either. Any other separator leaves the getter at 0 and the
+    ''' setter storing nothing.
     ''' </summary>
     Default Public Property IngredientPrice(ByVal iIngredientIndex As Integer) As Single
         Get
@@ -241,7 +242,7 @@ Public Class cIngredientImportExport
                 Case "."
                     muIngredients(iIngredientIndex).sIngPrice = Format$(value, msConst_PriceFormat)
                 Case ","
-                    muIngredients(iIngredientIndex).sIngPrice = Format$(value, msConst_PriceFormat_RegionalSetting)
+                    muIngredients(iIngredientIndex).sIngPrice = value.ToString(msConst_PriceFormat, Globalization.CultureInfo.InvariantCulture)
 
 
             End Select
@@ -497,10 +498,10 @@ Public Class cIngredientImportExport
                         End If
 
                     Case ","
-                        If Format$(value, msConst_RoundingFactorFormat_RegionalSetting).Length > miConst_NutrientValLength Then
-                            muIngredients(iIngredientIndex).uNutrients(iNutIndex).sNutrientVal = Format$(value, msConst_RoundingFactorFormat_RegionalSetting).Substring(0, miConst_NutrientValLength)
+                        If value.ToString(msConst_RoundingFactorFormat, Globalization.CultureInfo.InvariantCulture).Length > miConst_NutrientValLength Then
+                            muIngredients(iIngredientIndex).uNutrients(iNutIndex).sNutrientVal = value.ToString(msConst_RoundingFactorFormat, Globalization.CultureInfo.InvariantCulture).Substring(0, miConst_NutrientValLength)
                         Else
-                            muIngredients(iIngredientIndex).uNutrients(iNutIndex).sNutrientVal = Format$(value, msConst_RoundingFactorFormat_RegionalSetting).PadLeft(miConst_NutrientValLength)
+                            muIngredients(iIngredientIndex).uNutrients(iNutIndex).sNutrientVal = value.ToString(msConst_RoundingFactorFormat, Globalization.CultureInfo.InvariantCulture).PadLeft(miConst_NutrientValLength)
                         End If
 
 
