@@ -316,4 +316,13 @@ Public Class LanriVexTests
             .CloseConnection()
         End With
     End Sub
+
+    ' A feed type saved, then another added and saved, each stored once.
+    <Fact>
+    Public Sub FeedTypes_SavedOneAfterAnotherStoredOnce()
+        Dim oTypes As New cFeedTypes, i As Integer
+        Assert.True(oTypes.GetFeedTypes(True) AndAlso oTypes.AddFeedType(i, "Silage") AndAlso oTypes.SaveFeedTypes(), oTypes.ErrorMessage)
+        Assert.True(oTypes.AddFeedType(i, "Hay") AndAlso oTypes.SaveFeedTypes(), oTypes.ErrorMessage)
+        Assert.Equal({1, 1}, {CInt(Query("SELECT COUNT(*) FROM FeedType WHERE FeedType='Silage'")), CInt(Query("SELECT COUNT(*) FROM FeedType WHERE FeedType='Hay'"))})
+    End Sub
 End Class

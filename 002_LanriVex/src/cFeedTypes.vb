@@ -171,8 +171,9 @@ Public Class cFeedTypes
                         bOK = LanriVex.cInit.Database.Save_To_Database(oTableChanges, sSQL)
                         If LanriVex.cInit.Database.ErrorMsg = "" Then
                             bOK = True
-                            ' The master feedbank file is logged as changed only after a save
-                            ' without errors.
+                            ' Changes are accepted and the master feedbank file logged as
+                            ' changed only after a save without errors.
+                            moFeedTypeData.AcceptChanges()
                             LanriVex.cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
                         Else
                             bOK = False
