@@ -325,4 +325,19 @@ Public Class LanriVexTests
         Assert.True(oTypes.AddFeedType(i, "Hay") AndAlso oTypes.SaveFeedTypes(), oTypes.ErrorMessage)
         Assert.Equal({1, 1}, {CInt(Query("SELECT COUNT(*) FROM FeedType WHERE FeedType='Silage'")), CInt(Query("SELECT COUNT(*) FROM FeedType WHERE FeedType='Hay'"))})
     End Sub
+
+    ' A new feed that another save stored first fails and is reported so; a feed added after it
+    ' is then saved in all its tables.
+    <Fact>
+    Public Sub MasterFeeds_FailedSaveReportedAndNotResent()
+        Dim oFeeds As New cFeed_Master, i As Integer
+        Assert.True(oFeeds.AddFeed(i, "Corn", "SCorn", "M1"))
+        oFeeds.IsFeedEdited(i) = True
+        SaveFeeds()
+        Assert.False(oFeeds.SaveFeedDetails())
+        Assert.True(oFeeds.AddFeed(i, "Oats", "SOats", "M1"))
+        oFeeds.IsFeedEdited(i) = True
+        Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+        Assert.Equal(1, CInt(Query("SELECT COUNT(*) FROM Feeds_Data_3 WHERE Name='Oats'")))
+    End Sub
 End Class

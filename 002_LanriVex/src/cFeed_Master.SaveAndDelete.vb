@@ -10,8 +10,8 @@ Partial Public Class cFeed_Master
     ''' Saves every feed in muaMasterFeeds. New feeds get a header row and four detail rows. Edited
     ''' feeds have their detail rows replaced, unless only prices are imported. Unedited feeds with
     ''' a header row are not saved. Each feed commits or rolls back on its own, and composite tables
-    ''' are updated only after the loop. The return value reflects the last feed processed, and it
-    ''' is forced to True when no composite copy tables were built.
+    ''' are updated only after the loop. The return value reflects the last feed set to be saved,
+    ''' and is True when no feed was.
     ''' </summary>
     Public Function SaveFeedDetails() As Boolean
         Dim bSaveSuccess As Boolean = False
@@ -35,6 +35,7 @@ Partial Public Class cFeed_Master
         Dim bPerformRollback As Boolean = False
         Dim bIsDataEnteredinFeedForm As Boolean = False
         Dim bIsFeedDataSetForUpdate As Boolean = False
+        Dim bIsAnyFeedSetForSave As Boolean = False
         'Where condition to check if the record that user is trying to insert already exists
         Dim sWhereCondition As String = ""
         Dim oDataTableForCompositeTable As DataTable = Nothing
@@ -309,6 +310,7 @@ Partial Public Class cFeed_Master
                         End If
 
                         If bIsDataEnteredinFeedForm Then
+                            bIsAnyFeedSetForSave = True
                             If moMasterFeedChanged Is Nothing Then
                                 ' moMasterFeedChanged is created once per instance and keeps
                                 ' accumulating merged header changes across calls.
@@ -342,6 +344,7 @@ Partial Public Class cFeed_Master
                                 End If
                             Else
                                 bIsFeedDataSetForUpdate = False
+                                bSaveSuccess = False
                                 .RollbackTrans()
                                 moFeed_Header.RejectChanges()
                             End If
@@ -584,6 +587,7 @@ Partial Public Class cFeed_Master
                                 moFeed_Header.RejectChanges()
                                 moFeed_Data1.RejectChanges()
                                 moFeed_Data2.RejectChanges()
+                                moFeed_Data3.RejectChanges()
                                 moFeed_DefaultJalnenex.RejectChanges()
                             End If
                         End If
@@ -601,8 +605,9 @@ Partial Public Class cFeed_Master
                         'tables here as a parameter to save the Composites table correctly
                         SaveComposites(oDataTableForFeedComposites, oDataTableForCompositeTable, False)
                     Else
-                        'to avoid displaying message number failed transactions when failure occurs in composites
-                        bSaveSuccess = True
+                        ' Without composite copy tables the result stays the last saved feed's,
+                        ' and is True only when no feed was set to be saved.
+                        bSaveSuccess = bSaveSuccess OrElse Not bIsAnyFeedSetForSave
                     End If
                     .OpenConnection()
                     If (mbSaveFeedAsComposite) AndAlso (Not moCompositeAsFeed Is Nothing) Then
