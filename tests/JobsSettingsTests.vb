@@ -285,4 +285,20 @@ Public Class JobsSettingsTests
         StartJobs()
         Assert.True(New cUser().CheckAdminUserExists())
     End Sub
+
+    ' After a label is deleted, a label added takes the password set at the index it returns.
+    <Fact>
+    Public Sub PasswordLabel_AddedAfterADeleteTakesItsPassword()
+        StartJobs()
+        Dim oLabels As New cPasswordLabel, i As Integer
+        Assert.True(oLabels.GetPasswordLabels(True))
+        For Each sLabel As String In {"Lab A", "Lab B"}
+            Assert.True(oLabels.AddPasswordLabel(i, sLabel))
+            oLabels.Password(i) = "pw " & sLabel
+        Next
+        Assert.True(oLabels.SavePassowrdLabel() AndAlso oLabels.GetPasswordLabels(True) AndAlso oLabels.DeletePassword("Lab A") AndAlso oLabels.AddPasswordLabel(i, "Lab C"), oLabels.ErrorMessage)
+        oLabels.Password(i) = "pw"
+        Assert.True(oLabels.SavePassowrdLabel(), oLabels.ErrorMessage)
+        Assert.Equal(oLabels.GetHashPassword("pw"), Query("SELECT Password FROM FeedPasswordLabel WHERE PasswordLabel='Lab C'"))
+    End Sub
 End Class

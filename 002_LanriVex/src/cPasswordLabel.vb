@@ -259,7 +259,7 @@ Public Class cPasswordLabel
     ''' <summary>
     ''' GetPasswordLabels must have run first, because a table that is not loaded raises an
     ''' exception and returns False. A label that already exists returns False and sets iPwdIndex to
-    ''' that row's Index.
+    ''' that row's Index; a new label returns True and sets iPwdIndex to the new row's position.
     ''' </summary>
     Public Function AddPasswordLabel(ByRef iPwdIndex As Integer, ByVal sPwdLabel As String) As Boolean
         Dim oFoundRows() As DataRow = Nothing
@@ -294,8 +294,8 @@ Public Class cPasswordLabel
                 If oFoundRows IsNot Nothing Then
                     If oFoundRows.Length > 0 Then
                         iPwdIndex = moGlobalGen.CInt1("" & oFoundRows(0).Item(msIndex))
-                        ' The new row gets one above the highest Index, and iPwdIndex returns that
-                        ' value. With rows indexed 0 to 2, both become 3.
+                        ' The new row gets one above the highest Index. With rows indexed 0 to 2,
+                        ' it becomes 3.
                         iPwdIndex = iPwdIndex + 1
                     End If
                 End If
@@ -309,6 +309,9 @@ Public Class cPasswordLabel
 
                 'Add the new row to the table
                 moPasswdData.Rows.Add(oNewRow)
+                ' iPwdIndex returns the new row's position, which the accessors take; after a
+                ' delete it is below the Index just set.
+                iPwdIndex = moPasswdData.Rows.Count - 1
             End If
 
         Catch ex As Exception
