@@ -107,9 +107,11 @@ Public Class JobsSettingsTests
         oGrid.ClearSelection()
         oGrid.Rows(0).Selected = True
         Assert.Single(Answered(Sub() Invoke(oPasswords, "tsbDelete_Click"), Sub(f) Reply(f, DialogResult.Yes)))
+        TypeIn(oGrid, 0, 1, "pw B") ' the label left after the delete takes its new password
+        Assert.Empty(Answered(Sub() Invoke(oPasswords, "btnAccept_Click")))
         Dim oLabels As New cPasswordLabel
         Assert.True(oLabels.GetPasswordLabels(True))
-        Assert.Equal({"Lab B:" & oLabels.GetHashPassword("pw Lab B")}, Enumerable.Range(0, oLabels.NoOfPasswordLabels).Select(Function(i) oLabels.PasswordLabel(i) & ":" & oLabels.Password(i)))
+        Assert.Equal({"Lab B:" & oLabels.GetHashPassword("pw B")}, Enumerable.Range(0, oLabels.NoOfPasswordLabels).Select(Function(i) oLabels.PasswordLabel(i) & ":" & oLabels.Password(i)))
         oTypes.Dispose()
         oPasswords.Dispose()
     End Sub

@@ -500,11 +500,17 @@ Public Class frmFeedPasswords
         Dim bIsSuccessful As Boolean = False
         Dim sPasswordLabel As String
         Dim iRowIndex As Integer
+        Dim iDeletedIndex As Integer
         Try
             iRowIndex = dGridRow.Cells(0).RowIndex
             sPasswordLabel = dGridRow.Cells(miConst_grdColPwdLabel).Value
+            iDeletedIndex = moGlobalGen.CInt1(dGridRow.Cells(miConst_grdColIndex).Value)
             If mocFeedPassword.DeletePassword(sPasswordLabel) Then
                 grdFeedPassword.Rows.RemoveAt(iRowIndex)
+                ' The labels after it move down one position in mocFeedPassword, and their Index with them.
+                For Each oRow As DataGridViewRow In grdFeedPassword.Rows
+                    If moGlobalGen.CInt1(oRow.Cells(miConst_grdColIndex).Value) > iDeletedIndex Then oRow.Cells(miConst_grdColIndex).Value = moGlobalGen.CInt1(oRow.Cells(miConst_grdColIndex).Value) - 1
+                Next
                 bIsSuccessful = True
             Else
                 bIsSuccessful = False
