@@ -340,4 +340,19 @@ Public Class LanriVexTests
         Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
         Assert.Equal(1, CInt(Query("SELECT COUNT(*) FROM Feeds_Data_3 WHERE Name='Oats'")))
     End Sub
+
+    ' A second Mix under the saved Mix's name, mill and source ID is refused by the table's key: the
+    ' save is rolled back and reported as failed, and the rows it holds are written once the old Mix is gone.
+    <Fact>
+    Public Sub Composite_SaveRolledBack_ReportedAsFailed()
+        SaveMix()
+        Dim oMix As New cComposite_Master, iComp, iFeed As Integer
+        Assert.True(oMix.AddComposite(iComp, "Mix", "M1", "SMix") AndAlso oMix.AddFeedInComposite(iComp, iFeed, "Soy", "M1", "SSoy"), oMix.ErrorMessage)
+        oMix.FeedDetails(iComp).FeedPercentageValue_DM(iFeed) = 100
+        oMix.IsCompositeEdited(iComp) = True
+        Assert.False(oMix.SaveComposites())
+        Exec("DELETE FROM Composite_Feeds_Data")
+        Assert.True(oMix.SaveComposites(), oMix.ErrorMessage)
+        Assert.Equal("Soy", Query("SELECT group_concat(FeedName) FROM Composite_Feeds_Data WHERE Name='Mix'"))
+    End Sub
 End Class

@@ -34,7 +34,8 @@ Partial Public Class cComposite_Master
         ' Saves every edited composite with its ingredient rows, using one transaction per
         ' composite. It then recalculates as-fed and dry-matter values, components and prices for
         ' all composites, and stores composites as feeds when enabled. If no composite is edited,
-        ' or the connection cannot be opened, the result stays False and no recalculation is done.
+        ' the connection cannot be opened, or a composite's save is rolled back, the result stays
+        ' False and no recalculation is done.
         Dim bReturnValue As Boolean = False
         Dim sSelectQuery As String = ""
         Dim dtChangedComposites As DataTable = Nothing
@@ -333,20 +334,19 @@ Partial Public Class cComposite_Master
                                 mColMasterComposites(iCompIndex) = tSavedComposite
                             Else
                                 .RollbackTrans()
-                                ' After a rollback the result is set back to True. The remaining
-                                ' composites are still saved and the recalculation below still
-                                ' runs. The failed composite keeps bIsCompositeEdited set and is
-                                ' not marked bCompSaved here.
-                                bReturnValue = True
+                                ' After a rollback the result stays False. The failed composite
+                                ' keeps bIsCompositeEdited set and is not marked bCompSaved here.
                             End If
 
                             ' Reset after every commit or rollback so the Finally block acts only
                             ' on a transaction left open by an exception.
                             bTransBegin = False
-                            ' Accepting changes after each composite, whether it was committed or
-                            ' rolled back, keeps the next composite's GetChanges to its own rows.
-                            ' It also marks the rows of a rolled-back composite as unchanged, so
-                            ' GetChanges does not return them again until they are edited.
+                            ' A rolled-back composite ends the save: the composites after it are
+                            ' not saved, the recalculation below does not run, and its rows keep
+                            ' their changes, so the next save writes them again.
+                            If Not bReturnValue Then Exit For
+                            ' Accepting changes after each committed composite keeps the next
+                            ' composite's GetChanges to its own rows.
                             moCompositeData.AcceptChanges()
                         Else
                         End If
