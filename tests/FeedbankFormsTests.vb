@@ -87,6 +87,34 @@ Public Class FeedbankFormsTests
         Assert.Equal(2L, CLng(Query("SELECT COUNT(*) FROM CompositeFeeds")))
     End Sub
 
+    ' Of MixA's feeds, Corn fails to be saved to the first of two feedbanks (a Chemical_III row of it is
+    ' left there) and Soy does not: MixA is rolled back there while MixB is kept, and the save, which
+    ' goes on to the second feedbank, reports the failure.
+    <Fact>
+    Public Sub UserFeedbank_CompositeWithAFailingFeedRolledBack()
+        Dim oFeedbank As New cFeedbank, oComposites As New cComposite_UserFeedbank, oBanks As New DataTable, i, iComp, iFeed As Integer
+        oBanks.Columns.Add("Feedbank")
+        For Each sBank As String In {"Farm", "Farm2"}
+            Assert.True(oFeedbank.CreateFeedbank(i, sBank), oFeedbank.ErrorMessage)
+            oBanks.Rows.Add(sBank)
+        Next
+        oComposites.FeedbanksToGetComposites = oBanks
+        For Each sMix As String In {"MixA", "MixB"}
+            Assert.True(oComposites.AddComposite(iComp, sMix, "M1", sMix & "1", cCompany.CompanyId), oComposites.ErrorMessage)
+            For Each sFeed As String In If(sMix = "MixA", {"Corn", "Soy"}, {"Corn"})
+                Assert.True(oComposites.AddFeedInComposite(iComp, iFeed, sFeed, "M1", sFeed & "1"), oComposites.ErrorMessage)
+            Next
+            oComposites.CompositeChemicalComponent(iComp) = New cFeedChemicalComponent
+        Next
+        Dim sMaster As String = cInit.Database.MDBPath, sFarm As String = CStr(Query("SELECT Feedbank_Path FROM UserFeedbankDetails WHERE Feedbank_Name='Farm'"))
+        cInit.Database.MDBPath = sFarm
+        Query("INSERT INTO CompositeFeeds_Chemical_III VALUES ('" & cCompany.CompanyId & "', 'MixA1', 'M1', 'MixA', '" & cCompany.CompanyId & "', 'Corn1', 'Corn', 'M1')")
+        cInit.Database.MDBPath = sMaster
+        Assert.False(oComposites.SaveCompositeDetails())
+        cInit.Database.MDBPath = sFarm
+        Assert.Equal("MixB Corn", Query("SELECT group_concat(CompositeName || ' ' || FeedName) FROM CompositeFeeds"))
+    End Sub
+
     ' A feedbank at version 9 with Biotin and Choline not yet scaled is checked while its composite table is missing,
     ' so the upgrade's second update fails; checked again once the table is back, its Biotin 0.5 is scaled once.
     <Fact>

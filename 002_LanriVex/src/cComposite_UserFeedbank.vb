@@ -457,10 +457,13 @@ Partial Public Class cComposite_UserFeedbank
         Try
             msErrorMessage = ""
             If moFeedBanksToGetComposites.Rows.Count > 0 Then
+                ' A feedbank that fails leaves the result False; the feedbanks after it are still
+                ' saved.
+                bCompositeSaved = True
                 For iFeedIndex = 0 To moFeedBanksToGetComposites.Rows.Count - 1
                     ' Each row must have a "Feedbank" column identifying the user feedbank.
                     oFeedbank = GetUserFeedbankPath(moFeedBanksToGetComposites.Rows(iFeedIndex)("Feedbank"))
-                    bCompositeSaved = SaveCompositeToEachFeedbank(oFeedbank)
+                    bCompositeSaved = SaveCompositeToEachFeedbank(oFeedbank) AndAlso bCompositeSaved
                 Next
             End If
             ' An empty message clears the progress text raised while saving.
@@ -525,6 +528,7 @@ Partial Public Class cComposite_UserFeedbank
         Dim sSQLChemicalsIII As String = ""
         Dim bTransFlag As Boolean = False
         Dim bCanCommitFlag As Boolean = False
+        Dim bAllCompositesSaved As Boolean = True
         Dim iComposite As Integer = 0
         Dim iFeedNo As Integer = 0
 
@@ -598,9 +602,10 @@ Partial Public Class cComposite_UserFeedbank
                         End If
 
                         If bCompositeNumberSaved Then
-                            ' Each builder fills its ByRef SQL string. The chain stops at the
-                            ' first builder that returns False, and then nothing is executed for
-                            ' this feed.
+                            ' Each builder fills its ByRef SQL string. The flag is cleared first,
+                            ' so the chain stops at the first builder that returns False, and then
+                            ' nothing is executed for this feed.
+                            bCompositeNumberSaved = False
                             If GenerateSQLFor_Header(sSQLHeader, iComposite, iFeedNo, True) Then
                                 If GenerateSQLFor_FeedChemicalComponents(sSQLChemicals, sSQLChemicalsII, iComposite, iFeedNo, True) Then
                                     If GenerateSQLFor_FeedChemicalComponentsII(sSQLMinerals_III, iComposite, iFeedNo, True) Then
@@ -657,6 +662,9 @@ Partial Public Class cComposite_UserFeedbank
                                 msErrorMessage = mGlobal.GetLangString(StringID.Failure_Composite_Save)
                             End If
                         End If
+                        ' A feed that fails ends the composite's feeds, so its flag stays False
+                        ' and the composite is rolled back below.
+                        If Not bCompositeNumberSaved Then Exit For
                     Next
                     If bTransFlag Then
                         If bCompositeNumberSaved Then
@@ -666,6 +674,7 @@ Partial Public Class cComposite_UserFeedbank
                             Call cInit.UserLog.AddChangedFileToLog(oUserFeedbank.FeedbankName(0))
                         Else
                             oDatabase.RollbackTrans()
+                            bAllCompositesSaved = False
                         End If
                     Else
                     End If
@@ -676,6 +685,9 @@ Partial Public Class cComposite_UserFeedbank
                 If bCompositeNumberSaved Then
                     bCompositeNumberSaved = SaveCompositeAsFeed()
                 End If
+                ' A composite rolled back above leaves the result False, though the composites
+                ' after it were committed.
+                bCompositeNumberSaved = bCompositeNumberSaved AndAlso bAllCompositesSaved
 
             End If
             oDatabase = Nothing
