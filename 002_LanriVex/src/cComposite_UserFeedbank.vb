@@ -457,13 +457,11 @@ Partial Public Class cComposite_UserFeedbank
         Try
             msErrorMessage = ""
             If moFeedBanksToGetComposites.Rows.Count > 0 Then
-                ' A feedbank that fails leaves the result False; the feedbanks after it are still
-                ' saved.
-                bCompositeSaved = True
                 For iFeedIndex = 0 To moFeedBanksToGetComposites.Rows.Count - 1
                     ' Each row must have a "Feedbank" column identifying the user feedbank.
                     oFeedbank = GetUserFeedbankPath(moFeedBanksToGetComposites.Rows(iFeedIndex)("Feedbank"))
-                    bCompositeSaved = SaveCompositeToEachFeedbank(oFeedbank) AndAlso bCompositeSaved
+                    ' Every feedbank is saved, and the result is False if any save fails.
+                    bCompositeSaved = SaveCompositeToEachFeedbank(oFeedbank) AndAlso (iFeedIndex = 0 OrElse bCompositeSaved)
                 Next
             End If
             ' An empty message clears the progress text raised while saving.
