@@ -107,9 +107,11 @@ Public Class JobsSettingsTests
         oGrid.ClearSelection()
         oGrid.Rows(0).Selected = True
         Assert.Single(Answered(Sub() Invoke(oPasswords, "tsbDelete_Click"), Sub(f) Reply(f, DialogResult.Yes)))
+        TypeIn(oGrid, 0, 1, "pw B") ' the label left after the delete takes its new password
+        Assert.Empty(Answered(Sub() Invoke(oPasswords, "btnAccept_Click")))
         Dim oLabels As New cPasswordLabel
         Assert.True(oLabels.GetPasswordLabels(True))
-        Assert.Equal({"Lab B:" & oLabels.GetHashPassword("pw Lab B")}, Enumerable.Range(0, oLabels.NoOfPasswordLabels).Select(Function(i) oLabels.PasswordLabel(i) & ":" & oLabels.Password(i)))
+        Assert.Equal({"Lab B:" & oLabels.GetHashPassword("pw B")}, Enumerable.Range(0, oLabels.NoOfPasswordLabels).Select(Function(i) oLabels.PasswordLabel(i) & ":" & oLabels.Password(i)))
         oTypes.Dispose()
         oPasswords.Dispose()
     End Sub
@@ -284,5 +286,21 @@ Public Class JobsSettingsTests
     Public Sub AdminUser_FoundBeforeUsersLoaded()
         StartJobs()
         Assert.True(New cUser().CheckAdminUserExists())
+    End Sub
+
+    ' After a label is deleted, a label added takes the password set at the index it returns.
+    <Fact>
+    Public Sub PasswordLabel_AddedAfterADeleteTakesItsPassword()
+        StartJobs()
+        Dim oLabels As New cPasswordLabel, i As Integer
+        Assert.True(oLabels.GetPasswordLabels(True))
+        For Each sLabel As String In {"Lab A", "Lab B"}
+            Assert.True(oLabels.AddPasswordLabel(i, sLabel))
+            oLabels.Password(i) = "pw " & sLabel
+        Next
+        Assert.True(oLabels.SavePassowrdLabel() AndAlso oLabels.GetPasswordLabels(True) AndAlso oLabels.DeletePassword("Lab A") AndAlso oLabels.AddPasswordLabel(i, "Lab C"), oLabels.ErrorMessage)
+        oLabels.Password(i) = "pw"
+        Assert.True(oLabels.SavePassowrdLabel(), oLabels.ErrorMessage)
+        Assert.Equal(oLabels.GetHashPassword("pw"), Query("SELECT Password FROM FeedPasswordLabel WHERE PasswordLabel='Lab C'"))
     End Sub
 End Class

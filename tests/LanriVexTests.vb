@@ -265,4 +265,94 @@ Public Class LanriVexTests
             Assert.Equal({2.0F, 150.0F, 70.0F}, {.Rates_CHO_C_kd, .Rates_PRT_A_kd, .IDFA_C14_0})
         End With
     End Sub
+
+    ' The user feedbank's upgrade on a copy of the shipped sample feedbank, current but for the
+    ' step whose DBInfo key sKey is taken out; asSql run on it first. Gives ValidateDBVersion's
+    ' result, and its message in sMsg.
+    Private Function UpgradeUserFeedbank(ByRef sMsg As String, ByVal sKey As String, ParamArray asSql() As String) As Boolean
+        cInit.Database.MDBPath = Path.Combine(msDir, "Farm.jalnenex_feedbank")
+        File.Copy(Path.Combine(msDbDir, "SAMPLE Feedbank.jalnenex_feedbank"), cInit.Database.MDBPath)
+        Exec({"DELETE FROM DBInfo WHERE DBKey='" & sKey & "'"}.Concat(asSql).ToArray)
+        Return New cCheckDBVersion With {.DatabaseToValidate = cInit.Database, .ValidateForUserFeedbank = True}.ValidateDBVersion(sMsg)
+    End Function
+
+    ' A step that fails on the database ends the upgrade and is reported, not taken as current.
+    <Fact>
+    Public Sub UserFeedbankUpgrade_FailingStepReported()
+        Dim sMsg As String = ""
+        Assert.True(UpgradeUserFeedbank(sMsg, "AlterFeedsTbl")) ' its column is gone already
+        Assert.NotEqual("", sMsg)
+    End Sub
+
+    ' With no feeds, the composites' DHA and EPA still reach CompositeFeeds_Chemical before their old columns go.
+    <Fact>
+    Public Sub UserFeedbankUpgrade_CompositeDHAAndEPAKeptWithNoFeeds()
+        Dim sMsg As String = "", sKeys As String = "'Src', 'S1', 'M1', 'Mix', 'FSrc', 'F1', 'Corn', 'M1'"
+        Assert.False(UpgradeUserFeedbank(sMsg, "AlterDHAEPAC", "ALTER TABLE CompositeFeeds_Chemical_II ADD COLUMN DHA Single", "ALTER TABLE CompositeFeeds_Chemical_II ADD COLUMN EPA Single",
+                                         "INSERT INTO CompositeFeeds_Chemical (Source, SourceID, Mill_ID, CompositeName, FeedSource, FeedSourceID, FeedName, FeedMill_ID) VALUES (" & sKeys & ")",
+                                         "INSERT INTO CompositeFeeds_Chemical_II (Source, SourceID, Mill_ID, CompositeName, FeedSource, FeedSourceID, FeedName, FeedMill_ID, DHA, EPA) VALUES (" & sKeys & ", 2, 3)"), sMsg)
+        Assert.Equal({2.0, 3.0}, {CDbl(Query("SELECT DHA FROM CompositeFeeds_Chemical")), CDbl(Query("SELECT EPA FROM CompositeFeeds_Chemical"))})
+    End Sub
+
+    ' Emptying a user feedbank whose composite chemical III table is missing fails at that
+    ' delete: the feed deletes before it are rolled back and False is returned.
+    <Fact>
+    Public Sub UserFeedbank_NotEmptiedWhenACompositeTableDeleteFails()
+        mGlobal.gnFeedbankVersion = 18
+        Dim oBank As New cFeedbank, iBank As Integer, oUser As New cFeed_UserFeedBank
+        cInit.DefaultUserFeedbankPath = Path.Combine(msDbDir, "SAMPLE Feedbank.jalnenex_feedbank")
+        Exec("UPDATE ProgramSettings SET SettingValue='" & msDir & "' WHERE SettingID=3")
+        Assert.True(oBank.CreateFeedbank(iBank, "Farm"), oBank.ErrorMessage)
+        Dim oFarm As cFeedbank = Invoke(oUser, "GetUserFeedbankPath", "Farm")
+        With oFarm.UserFeedbankConnectionObject(0)
+            Assert.True(.OpenConnection(), .ErrorMsg)
+            .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, "INSERT INTO Feeds (FeedName, Source, SourceID, Mill_ID) VALUES ('Corn', 'TST', 'SCorn', 'M1')")
+            .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, "DROP TABLE CompositeFeeds_Chemical_III")
+            Assert.True(.ErrorMsg = "", .ErrorMsg)
+            .CloseConnection()
+            Assert.False(Invoke(oUser, "DeleteAllFeedsAndcompositeFromUserFeedbank", oFarm))
+            Assert.True(.OpenConnection(), .ErrorMsg)
+            Assert.Equal(1, CInt(.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, "SELECT COUNT(*) FROM Feeds")))
+            .CloseConnection()
+        End With
+    End Sub
+
+    ' A feed type saved, then another added and saved, each stored once.
+    <Fact>
+    Public Sub FeedTypes_SavedOneAfterAnotherStoredOnce()
+        Dim oTypes As New cFeedTypes, i As Integer
+        Assert.True(oTypes.GetFeedTypes(True) AndAlso oTypes.AddFeedType(i, "Silage") AndAlso oTypes.SaveFeedTypes(), oTypes.ErrorMessage)
+        Assert.True(oTypes.AddFeedType(i, "Hay") AndAlso oTypes.SaveFeedTypes(), oTypes.ErrorMessage)
+        Assert.Equal({1, 1}, {CInt(Query("SELECT COUNT(*) FROM FeedType WHERE FeedType='Silage'")), CInt(Query("SELECT COUNT(*) FROM FeedType WHERE FeedType='Hay'"))})
+    End Sub
+
+    ' A new feed that another save stored first fails and is reported so; a feed added after it
+    ' is then saved in all its tables.
+    <Fact>
+    Public Sub MasterFeeds_FailedSaveReportedAndNotResent()
+        Dim oFeeds As New cFeed_Master, i As Integer
+        Assert.True(oFeeds.AddFeed(i, "Corn", "SCorn", "M1"))
+        oFeeds.IsFeedEdited(i) = True
+        SaveFeeds()
+        Assert.False(oFeeds.SaveFeedDetails())
+        Assert.True(oFeeds.AddFeed(i, "Oats", "SOats", "M1"))
+        oFeeds.IsFeedEdited(i) = True
+        Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+        Assert.Equal(1, CInt(Query("SELECT COUNT(*) FROM Feeds_Data_3 WHERE Name='Oats'")))
+    End Sub
+
+    ' A second Mix under the saved Mix's name, mill and source ID is refused by the table's key: the
+    ' save is rolled back and reported as failed, and the rows it holds are written once the old Mix is gone.
+    <Fact>
+    Public Sub Composite_SaveRolledBack_ReportedAsFailed()
+        SaveMix()
+        Dim oMix As New cComposite_Master, iComp, iFeed As Integer
+        Assert.True(oMix.AddComposite(iComp, "Mix", "M1", "SMix") AndAlso oMix.AddFeedInComposite(iComp, iFeed, "Soy", "M1", "SSoy"), oMix.ErrorMessage)
+        oMix.FeedDetails(iComp).FeedPercentageValue_DM(iFeed) = 100
+        oMix.IsCompositeEdited(iComp) = True
+        Assert.False(oMix.SaveComposites())
+        Exec("DELETE FROM Composite_Feeds_Data")
+        Assert.True(oMix.SaveComposites(), oMix.ErrorMessage)
+        Assert.Equal("Soy", Query("SELECT group_concat(FeedName) FROM Composite_Feeds_Data WHERE Name='Mix'"))
+    End Sub
 End Class

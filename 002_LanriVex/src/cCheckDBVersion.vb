@@ -70,10 +70,10 @@ Public Class cCheckDBVersion
     End Property
 
     ''' <summary>
-    ''' Returns True only when the stored version is below the expected one and no automatic version
-    ''' update applied; sErrormsg then holds the message for the user. A stored version equal to or
-    ''' above the expected one returns False, and for the user library this also runs the upgrade
-    ''' chain.
+    ''' Returns True when the stored version is below the expected one and no automatic version
+    ''' update applied, or when a step of the user library's upgrade chain failed; sErrormsg then
+    ''' holds the message for the user. Otherwise a stored version equal to or above the expected
+    ''' one returns False, and for the user library this also runs the upgrade chain.
     ''' </summary>
     Private Function CheckDbVersion(ByRef sErrormsg As String) As Boolean
         Dim bReturnVal As Boolean = False
@@ -250,6 +250,12 @@ Public Class cCheckDBVersion
                             End If
                         End If
                     End If
+                    ' A step that failed leaves its text in sStepErrorMsg. The database is then
+                    ' reported as not current, with that text.
+                    If sStepErrorMsg <> "" Then
+                        sErrormsg = sStepErrorMsg
+                        bReturnVal = True
+                    End If
                     ' A step whose key is already set leaves the connection open, so it is closed here
                     ' once the chain has run.
                     moDatabse.CloseConnection()
@@ -372,6 +378,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             AlterFeedsTableMFFeed_JALNENEX_ID = bReturnVal
@@ -464,6 +471,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             AlterCompositeFeedsTableMFAMTS_ID = bReturnVal
@@ -559,6 +567,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             AlterFeedsTableMFDisplay_Nutrient_Specs = bReturnVal
@@ -750,6 +759,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDefaultJALNENEXSourceIDAndName = bReturnVal
@@ -855,6 +865,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDefaultCompositeFeedsJALNENEXSourceIDAndName = bReturnVal
@@ -934,6 +945,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDefaultTAGAndProductType = bReturnVal
@@ -1013,6 +1025,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDefaultProductTypeInFeeds = bReturnVal
@@ -1107,6 +1120,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateNewNutrientValues = bReturnVal
@@ -1246,6 +1260,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             AlterFeeds_Chemical_II = bReturnVal
@@ -1274,11 +1289,11 @@ Public Class cCheckDBVersion
                     sDBValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" Then
-                        'Check if there are any records in the Feeds table and then update the values
+                        'Check if there are any records in the CompositeFeeds_Chemical_II table and then update the values
                         Dim nvCount As Integer
-                        sSelect = "SELECT COUNT(*) FROM Feeds"
-                        ' The gate counts Feeds, not CompositeFeeds. With Feeds empty, the
-                        ' composite values are not copied before the drop.
+                        sSelect = "SELECT COUNT(*) FROM CompositeFeeds_Chemical_II"
+                        ' With no composite rows, the copies are skipped and the columns are
+                        ' dropped straight away.
                         nvCount = moGlobalGen.CInt1(.ExecuteQuery(CommandType.ExecuteScalar, sSelect))
                         If nvCount > 0 Then
 
@@ -1377,6 +1392,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             AlterCompositeFeeds_Chemical_II = bReturnVal
@@ -1518,6 +1534,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDHAAndEPAValuesToPerTFA = bReturnVal
@@ -1644,6 +1661,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDHAAndEPACompositeFeedsValues = bReturnVal
@@ -1772,6 +1790,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateMasterFeedbank_IDFAs_Values = bReturnVal
@@ -1905,6 +1924,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDefaultValuesToNewNutrient = bReturnVal
@@ -2034,6 +2054,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateOtherLipidValues = bReturnVal
@@ -2151,6 +2172,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateStringColumnsAllowZeroLength = bReturnVal
@@ -2233,6 +2255,7 @@ Public Class cCheckDBVersion
             End With
         Catch ex As Exception
             bReturnVal = False
+            sErrorMsg = ex.Message
             moException.HandleException(ex)
         Finally
             UpdateDisplayFormulaInCompositeFeeds = bReturnVal
@@ -2240,8 +2263,9 @@ Public Class cCheckDBVersion
     End Function
 
     ''' <summary>
-    ''' Public entry point. True means the database is older than expected and sErrorMsg explains
-    ''' why. False means the database is current or was handled, or that an exception occurred.
+    ''' Public entry point. True means the database is older than expected, or an upgrade step
+    ''' failed, and sErrorMsg explains why. False means the database is current or was handled, or
+    ''' that an exception occurred.
     ''' </summary>
     Public Function ValidateDBVersion(ByRef sErrorMsg As String) As Boolean
 
