@@ -37,6 +37,15 @@ Public Class JobsImportTests
         Click(AddMillM1.Rows(1).Cells(6))
     End Function
 
+    ' Shows frmImportData and loads the test folder's feeds.XML with the mapping map.FBM.
+    Private Sub LoadXML(ByVal oForm As Form)
+        oForm.Show()
+        Field(oForm, "optXML").Checked = True
+        Field(oForm, "lblSelectedFile").Text = Path.Combine(msDir, "feeds.XML")
+        Field(oForm, "lblMappingFile").Text = Path.Combine(msDir, "map.FBM")
+        Assert.Empty(Answered(Sub() Invoke(oForm, "btnLoad_Click")))
+    End Sub
+
     ' An XML file of Corn (matching master Corn by its code) and Wheat (matching none) imported at mill M1
     ' with a mapping CP = 2 x the file's CP; Wheat is given Soy's values in frmMissingFeeds and added as a new feed.
     <Fact>
@@ -45,11 +54,7 @@ Public Class JobsImportTests
         File.WriteAllText(Path.Combine(msDir, "feeds.XML"), "<?xml version=""1.0""?><FormulationML><IngredientList>" & sIngredients & "</IngredientList></FormulationML>")
         File.WriteAllText(Path.Combine(msDir, "map.FBM"), "CP|CP|%|*2|" & mGlobal.GetLangString(29))
         Using oForm As New TalriLio.frmImportData
-            oForm.Show()
-            Field(oForm, "optXML").Checked = True
-            Field(oForm, "lblSelectedFile").Text = Path.Combine(msDir, "feeds.XML")
-            Field(oForm, "lblMappingFile").Text = Path.Combine(msDir, "map.FBM")
-            Assert.Empty(Answered(Sub() Invoke(oForm, "btnLoad_Click")))
+            LoadXML(oForm)
             Dim oGrid As DataGridView = AddMillM1(oForm)
             Assert.Equal({"frmMissingFeeds[]", "frmLookup[]"}, Answered(Sub() Invoke(oForm, "lnklblMissMatch_LinkClicked", Nothing, Nothing),
                 Sub(f)
@@ -111,11 +116,7 @@ Public Class JobsImportTests
         File.WriteAllText(Path.Combine(msDir, "feeds.XML"), "<FormulationML><IngredientList><Ingredient><IngredientCode>SWheat</IngredientCode><IngredientDescription>Wheat</IngredientDescription><PlantCode>M1</PlantCode></Ingredient></IngredientList></FormulationML>")
         File.WriteAllText(Path.Combine(msDir, "map.FBM"), "CP|CP|%|*2|" & mGlobal.GetLangString(29))
         Using oImport As New TalriLio.frmImportData
-            oImport.Show()
-            Field(oImport, "optXML").Checked = True
-            Field(oImport, "lblSelectedFile").Text = Path.Combine(msDir, "feeds.XML")
-            Field(oImport, "lblMappingFile").Text = Path.Combine(msDir, "map.FBM")
-            Assert.Empty(Answered(Sub() Invoke(oImport, "btnLoad_Click")))
+            LoadXML(oImport)
             Using oForm As New TalriLio.frmMissingFeeds With {.ImportData = Field(oImport, "moImportData")}
                 oForm.Show()
                 Assert.Single(Answered(Sub() Invoke(oForm, "grdFeedLibrary_CellClick", Nothing, New DataGridViewCellEventArgs(6, 0)), Sub(f)

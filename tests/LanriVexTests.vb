@@ -202,15 +202,20 @@ Public Class LanriVexTests
         Assert.Equal(20.0, CDbl(Query("SELECT CP FROM Feeds_Chemical WHERE FeedName='Soy'")))
     End Sub
 
-    ' Emptying a user feedbank before its refill from the feed list commits its one transaction once.
-    <Fact>
-    Public Sub UserFeedbank_EmptiedWithOneCommit()
+    ' The user feedbank "Farm", made in the test folder from the shipped sample feedbank, as oUser finds it.
+    Private Function CreateFarmFeedbank(ByVal oUser As cFeed_UserFeedBank) As cFeedbank
         mGlobal.gnFeedbankVersion = 18
-        Dim oBank As New cFeedbank, iBank As Integer, oUser As New cFeed_UserFeedBank
+        Dim oBank As New cFeedbank, iBank As Integer
         cInit.DefaultUserFeedbankPath = Path.Combine(msDbDir, "SAMPLE Feedbank.jalnenex_feedbank")
         Exec("UPDATE ProgramSettings SET SettingValue='" & msDir & "' WHERE SettingID=3")
         Assert.True(oBank.CreateFeedbank(iBank, "Farm"), oBank.ErrorMessage)
-        Dim oFarm As cFeedbank = Invoke(oUser, "GetUserFeedbankPath", "Farm")
+        Return Invoke(oUser, "GetUserFeedbankPath", "Farm")
+    End Function
+
+    ' Emptying a user feedbank before its refill from the feed list commits its one transaction once.
+    <Fact>
+    Public Sub UserFeedbank_EmptiedWithOneCommit()
+        Dim oUser As New cFeed_UserFeedBank, oFarm As cFeedbank = CreateFarmFeedbank(oUser)
         Assert.True(Invoke(oUser, "DeleteAllFeedsAndcompositeFromUserFeedbank", oFarm))
         Assert.Equal("", oFarm.UserFeedbankConnectionObject(0).ErrorMsg)
     End Sub
@@ -298,12 +303,7 @@ Public Class LanriVexTests
     ' delete: the feed deletes before it are rolled back and False is returned.
     <Fact>
     Public Sub UserFeedbank_NotEmptiedWhenACompositeTableDeleteFails()
-        mGlobal.gnFeedbankVersion = 18
-        Dim oBank As New cFeedbank, iBank As Integer, oUser As New cFeed_UserFeedBank
-        cInit.DefaultUserFeedbankPath = Path.Combine(msDbDir, "SAMPLE Feedbank.jalnenex_feedbank")
-        Exec("UPDATE ProgramSettings SET SettingValue='" & msDir & "' WHERE SettingID=3")
-        Assert.True(oBank.CreateFeedbank(iBank, "Farm"), oBank.ErrorMessage)
-        Dim oFarm As cFeedbank = Invoke(oUser, "GetUserFeedbankPath", "Farm")
+        Dim oUser As New cFeed_UserFeedBank, oFarm As cFeedbank = CreateFarmFeedbank(oUser)
         With oFarm.UserFeedbankConnectionObject(0)
             Assert.True(.OpenConnection(), .ErrorMsg)
             .ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, "INSERT INTO Feeds (FeedName, Source, SourceID, Mill_ID) VALUES ('Corn', 'TST', 'SCorn', 'M1')")
