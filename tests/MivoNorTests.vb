@@ -115,6 +115,24 @@ Public Class MivoNorTests
         Assert.False(oCheck.ValidReportDataVersion("1.1"))
     End Sub
 
+    ' A master with two versions of type T, whose older one equals the only version of type U, and
+    ' no system report of type U: T is copied once, and U gets no rows of T's.
+    <Fact>
+    Public Sub DBCheck_CopiesEachPairOnceAndNothingForAPairWithoutReport()
+        Dim sClient As String = NewDb("client2.mdb"), sMaster As String = NewDb("master2.mdb")
+        Dim oDb As cDatabase = Open("client2.mdb")
+        Exec(oDb, "UPDATE tblReportName SET SystemReport = 'N'")
+        oDb.CloseConnection()
+        oDb = Open("master2.mdb")
+        Exec(oDb, "INSERT INTO UpDatedReports VALUES ('JALNENEX', 'T', 1), ('JALNENEX', 'T', 2), ('JALNENEX', 'U', 1)")
+        oDb.CloseConnection()
+        Assert.True(New cDBCheck With {.ClientDatabasePath = sClient, .MasterDatabasePath = sMaster, .ReportDataVersion = "1.0"}.UpdateReportData())
+        oDb = Open("client2.mdb")
+        Assert.Equal("1 2", Exec(oDb, "SELECT COUNT(*) FROM tblReportName WHERE SystemReport = 'Y'", mCommonGlobals.CommandType.ExecuteScalar) & " " &
+                     Exec(oDb, "SELECT COUNT(*) FROM tblGeneral", mCommonGlobals.CommandType.ExecuteScalar))
+        oDb.CloseConnection()
+    End Sub
+
     ' A same-row section in the page header keeps each whole-number OrderNo group there;
     ' the first group went into the body, which the document clears when it starts.
     <Fact>

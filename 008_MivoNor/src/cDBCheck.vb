@@ -296,9 +296,9 @@ Public Class cDBCheck
                     'Find Out the Datatables for which Report Updates are required..
                     Updates = New UpdatedReport(iEnd) {}
                     ' A row qualifies only when it is newer than anything the client has applied
-                    ' and its version is the latest of some AppName/ReportType group in the
+                    ' and its version is the latest of its own AppName/ReportType pair in the
                     ' master.
-                    sSQL = "SELECT * FROM UpDatedReports WHERE UpdateVersion > " & lDBReportDataVersion & " AND UpdateVersion IN(SELECT MAX(UpdateVersion) FROM UpDatedReports GROUP BY AppName,ReportType)"
+                    sSQL = "SELECT * FROM UpDatedReports WHERE UpdateVersion > " & lDBReportDataVersion & " AND UpdateVersion IN(SELECT MAX(UpdateVersion) FROM UpDatedReports AS U WHERE U.AppName=UpDatedReports.AppName AND U.ReportType=UpDatedReports.ReportType)"
                     dt = oMasterDbComm.GetDataTableUsingDataReader(sSQL, "ReportData")
 
                     If dt IsNot Nothing Then
@@ -333,6 +333,8 @@ Public Class cDBCheck
                                 lReportId = lReportId + 1
                                 sAppName = Updates(i).sAppName
                                 sReportType = Updates(i).sReportType
+                                ' A pair with no system report in the master copies no detail rows.
+                                lOldReportId = 0
 
                                 sSQL = "SELECT *  FROM tblReportName WHERE Application_Name=" & moGlobalGen.QuotedString(sAppName) _
                                         & " AND ReportType=" & moGlobalGen.QuotedString(sReportType) & " AND SystemReport=" & moGlobalGen.QuotedString("Y")
