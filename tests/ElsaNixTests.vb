@@ -128,6 +128,26 @@ Public Class ElsaNixTests
         Assert.False(oCheck.ValidReportDataVersion("1.1"))
     End Sub
 
+    ' Master updates where T's older version equals U's newest, and U has no system report in the master:
+    ' T is copied once, and nothing is copied for U.
+    <Fact>
+    Public Sub DBCheck_CopiesEachUpdatedTypeOnceAndNothingForATypeWithoutReport()
+        Dim sClient As String = NewDb("client.mdb"), sMaster As String = NewDb("master.mdb")
+        Dim oDb As cDatabase = Open("client.mdb")
+        Exec(oDb, "UPDATE tblReportName SET SystemReport = 'N'")
+        oDb.CloseConnection()
+        oDb = Open("master.mdb")
+        For Each sRow As String In {"'T', 1", "'T', 2", "'U', 1"}
+            Exec(oDb, "INSERT INTO UpDatedReports VALUES ('JALNENEX', " & sRow & ")")
+        Next
+        oDb.CloseConnection()
+        Assert.True(New cDBCheck With {.ClientDatabasePath = sClient, .MasterDatabasePath = sMaster, .ReportDataVersion = "1.0"}.UpdateReportData())
+        oDb = Open("client.mdb")
+        Assert.Equal("2 2", Exec(oDb, "SELECT COUNT(*) FROM tblReportName", mCommonGlobals.CommandType.ExecuteScalar) & " " &
+                     Exec(oDb, "SELECT COUNT(*) FROM tblGeneral", mCommonGlobals.CommandType.ExecuteScalar))
+        oDb.CloseConnection()
+    End Sub
+
     <Fact>
     Public Sub TemplateIsAddedCopiedAndDeleted()
         Dim sDb As String = NewDb("tpl.mdb")

@@ -359,7 +359,7 @@ ErrHandler:
                     ' Only the newest UpdateVersion per AppName and ReportType pair is taken, and
                     ' only when it is above the client's highest recorded version, so each report
                     ' type is copied at most once per run.
-                    sSQL = sSQL & " AND " & msField_UpdateVersion & " IN(SELECT MAX(" & msField_UpdateVersion & ") FROM " & msTable_UpDatedReports & " GROUP BY " & msField_AppName & "," & msField_ReportType & ")"
+                    sSQL = sSQL & " AND " & msField_UpdateVersion & " IN(SELECT MAX(" & msField_UpdateVersion & ") FROM " & msTable_UpDatedReports & " AS U WHERE U." & msField_AppName & "=" & msTable_UpDatedReports & "." & msField_AppName & " AND U." & msField_ReportType & "=" & msTable_UpDatedReports & "." & msField_ReportType & ")"
                     masterTable = oMasterDb.GetDataTableUsingDataReader(sSQL, "ReportData")
 
                     If Not (masterTable Is Nothing) Then
@@ -413,6 +413,8 @@ ErrHandler:
                                 sUpdatedReportType = UpdatedReports(iIndex).sReportType
 
                                 'Get The Application Name and Report Type Entry From the Master DB
+                                ' With no master row for the pair, no child rows are copied either.
+                                lngReportID = 0
                                 sSQL = "SELECT *  FROM " & msTable_tblReportName & " WHERE " & msField_Application_Name & "=" & moGlobalGen.QuotedString(sUpdatedAppName, False) & " AND " & msField_ReportType & "=" & moGlobalGen.QuotedString(sUpdatedReportType, False) & " AND " & msField_SystemReport & "=" & moGlobalgen.QuotedString("Y", False)
                                 AppReportTypeDR = oMasterDb.GetDataTableUsingDataReader(sSQL, "SourceData")
                                 'Get The DestTable
