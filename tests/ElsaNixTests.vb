@@ -148,6 +148,16 @@ Public Class ElsaNixTests
         oDb.CloseConnection()
     End Sub
 
+    ' The width left inside the margins is that of the paper size chosen, across the page as turned.
+    <Fact>
+    Public Sub PageWidth_FollowsThePaperSize()
+        Dim oPage As New cPageSetting With {.PageType = EnumPaperSize.PaperSize_Legal, .Orientation = EnumPageOrientation.Landscape}
+        Dim nLegal As Single = oPage.AvailablePageWidth
+        oPage.PageType = EnumPaperSize.PaperSize_Tabloid
+        oPage.Orientation = EnumPageOrientation.Potrait
+        Assert.Equal("13 10", nLegal & " " & oPage.AvailablePageWidth)
+    End Sub
+
     <Fact>
     Public Sub TemplateIsAddedCopiedAndDeleted()
         Dim sDb As String = NewDb("tpl.mdb")

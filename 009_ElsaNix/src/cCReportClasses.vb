@@ -127,57 +127,57 @@ Public Class cPageSetting
                 End If
             Case mEnumerations.EnumPaperSize.PaperSize_A4
                 If muOrientation = mEnumerations.EnumPageOrientation.Potrait Then
-                    GetAvailableWidth = 8.5
+                    GetAvailableWidth = 8.27
                 Else
-                    GetAvailableWidth = 11
+                    GetAvailableWidth = 11.69
                 End If
             Case mEnumerations.EnumPaperSize.PaperSize_A3
                 If muOrientation = mEnumerations.EnumPageOrientation.Potrait Then
-                    GetAvailableWidth = 8.5
+                    GetAvailableWidth = 11.69
                 Else
-                    GetAvailableWidth = 11
+                    GetAvailableWidth = 16.54
                 End If
             Case mEnumerations.EnumPaperSize.PaperSize_B4_JIS
                 If muOrientation = mEnumerations.EnumPageOrientation.Potrait Then
-                    GetAvailableWidth = 8.5
+                    GetAvailableWidth = 10.12
                 Else
-                    GetAvailableWidth = 11
+                    GetAvailableWidth = 14.33
                 End If
             Case mEnumerations.EnumPaperSize.PaperSize_B5_JIS
                 If muOrientation = mEnumerations.EnumPageOrientation.Potrait Then
-                    GetAvailableWidth = 8.5
+                    GetAvailableWidth = 7.17
                 Else
-                    GetAvailableWidth = 11
+                    GetAvailableWidth = 10.12
                 End If
             Case mEnumerations.EnumPaperSize.PaperSize_Envelope
                 If muOrientation = mEnumerations.EnumPageOrientation.Potrait Then
-                    GetAvailableWidth = 8.5
+                    GetAvailableWidth = 4.125
                 Else
-                    GetAvailableWidth = 11
+                    GetAvailableWidth = 9.5
                 End If
             Case mEnumerations.EnumPaperSize.PaperSize_Executive
                 If muOrientation = mEnumerations.EnumPageOrientation.Potrait Then
-                    GetAvailableWidth = 8.5
+                    GetAvailableWidth = 7.25
                 Else
-                    GetAvailableWidth = 11
+                    GetAvailableWidth = 10.5
                 End If
             Case mEnumerations.EnumPaperSize.PaperSize_Legal
                 If muOrientation = mEnumerations.EnumPageOrientation.Potrait Then
                     GetAvailableWidth = 8.5
                 Else
-                    GetAvailableWidth = 11
+                    GetAvailableWidth = 14
                 End If
             Case mEnumerations.EnumPaperSize.PaperSize_MonarchEnvelope
                 If muOrientation = mEnumerations.EnumPageOrientation.Potrait Then
-                    GetAvailableWidth = 8.5
+                    GetAvailableWidth = 3.875
                 Else
-                    GetAvailableWidth = 11
+                    GetAvailableWidth = 7.5
                 End If
             Case mEnumerations.EnumPaperSize.PaperSize_Tabloid
                 If muOrientation = mEnumerations.EnumPageOrientation.Potrait Then
-                    GetAvailableWidth = 8.5
-                Else
                     GetAvailableWidth = 11
+                Else
+                    GetAvailableWidth = 17
                 End If
         End Select
 
