@@ -303,4 +303,23 @@ Public Class JobsSettingsTests
         Assert.True(oLabels.SavePassowrdLabel(), oLabels.ErrorMessage)
         Assert.Equal(oLabels.GetHashPassword("pw"), Query("SELECT Password FROM FeedPasswordLabel WHERE PasswordLabel='Lab C'"))
     End Sub
+
+    ' After a user is deleted, the index AddUser returns for an existing user and for a new one is that
+    ' user's, and a password edited before the delete is still saved.
+    <Fact>
+    Public Sub Users_AddedAndEditedAroundADeleteAreSaved()
+        StartJobs()
+        Dim oUser As New cUser, i As Integer
+        Assert.True(oUser.GetUsers(True))
+        For Each sUser As String In {"clerk", "typist"}
+            Assert.True(oUser.AddUser(i, sUser))
+            oUser.UserType(i) = "U"
+        Next
+        Assert.True(oUser.SaveUsers() AndAlso oUser.GetUsers(True), oUser.ErrorMessage)
+        oUser.UserPassword(0) = "new pw"
+        Assert.True(oUser.DeleteUser("clerk") AndAlso Not oUser.AddUser(i, "typist") AndAlso oUser.UserName(i) = "typist" AndAlso oUser.AddUser(i, "porter"), oUser.ErrorMessage)
+        oUser.UserType(i) = "U"
+        Assert.True(oUser.SaveUsers() AndAlso oUser.GetUsers(True), oUser.ErrorMessage)
+        Assert.Equal({"tester:A:new pw", "typist:U:", "porter:U:"}, Enumerable.Range(0, oUser.NoOfUsers).Select(Function(j) oUser.UserName(j) & ":" & oUser.UserType(j) & ":" & oUser.UserPassword(j)))
+    End Sub
 End Class

@@ -321,7 +321,7 @@ Public Class cUser
     ''' </summary>
     Public Function AddUser(ByRef iUserIndex As Integer, ByVal sUserName As String) As Boolean
         ' Returns True only when a row was added. For an existing name, iUserIndex receives that
-        ' row's Index value and the result is False.
+        ' row's position and the result is False.
         Dim aUserFound As DataRow() = Nothing
         Dim sFilter As String = ""
         Dim oUserRow As DataRow = Nothing
@@ -334,7 +334,7 @@ Public Class cUser
 
                 If Not (aUserFound Is Nothing) Then
                     If aUserFound.Length > 0 Then
-                        iUserIndex = moGlobalGen.CInt1("" & aUserFound(0).Item(msIndex))
+                        iUserIndex = moUserData.Rows.IndexOf(aUserFound(0))
                         bFound = False
                     Else
                         bFound = True
@@ -365,6 +365,9 @@ Public Class cUser
                 oUserRow.Item(msUserType) = ""
                 oUserRow.Item(msPermissions) = ""
                 moUserData.Rows.Add(oUserRow)
+                ' iUserIndex returns the new row's position, which the accessors take; after a
+                ' delete it is below the Index just set.
+                iUserIndex = moUserData.Rows.Count - 1
             End If
         Catch ex As Exception
             bFound = False
@@ -447,16 +450,14 @@ Public Class cUser
                             If Not (adelteRow Is Nothing) Then
                                 If adelteRow.Length > 0 Then
 
-                                    adelteRow(0).Delete()
+                                    ' Removing the row alone keeps the other unsaved edits pending
+                                    ' for SaveUsers, which does not issue this delete again.
+                                    moUserData.Rows.Remove(adelteRow(0))
                                     cInit.UserLog.AddChangedFileToLog(gsMasterFeedbank)
                                 End If
                             End If
                             ' Returns True even when the name was not present in the loaded table.
                             bDeleteUser = True
-                            ' Detaches the deleted row so SaveUsers does not issue the delete
-                            ' again. It also marks any other unsaved edits as unchanged, so
-                            ' SaveUsers will not write them.
-                            moUserData.AcceptChanges()
                         Else
                             bDeleteUser = False
                             msErrorMessage = GetLangString(26)
