@@ -244,16 +244,41 @@ Public Class JobsSettingsTests
         oSecurity.Dispose()
     End Sub
 
-    ' User Security opens with its user lookup, where the user is picked.
-    Private Function ShowUserSecurity(ByVal sUser As String) As TalriLio.frmUserSecurity
-        Dim oSecurity As New TalriLio.frmUserSecurity
-        Answered(Sub() oSecurity.Show(), Sub(f)
+    ' User Security opens with its user lookup, where the user is picked; an open oSecurity has the user
+    ' picked in its select button's lookup, and a question raised is answered Yes.
+    Private Function ShowUserSecurity(ByVal sUser As String, Optional ByVal oSecurity As TalriLio.frmUserSecurity = Nothing) As TalriLio.frmUserSecurity
+        If oSecurity Is Nothing Then oSecurity = New TalriLio.frmUserSecurity
+        Answered(Sub() If oSecurity.Visible Then Invoke(oSecurity, "btnSelectUserId_Click") Else oSecurity.Show(), Sub(f)
+                                             If f.GetType().Name <> "frmLookup" Then Reply(f, DialogResult.Yes) : Return
                                              Dim oLookup As DataGridView = Field(f, "grdLookup")
                                              MouseClick(oLookup(Field(f, "miSelect"), oLookup.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) sUser.Equals(c.Value))).Index))
                                              CType(Field(f, "btnAccept"), Button).PerformClick()
                                          End Sub)
         Return oSecurity
     End Function
+
+    ' The user picked again while an access level edit is pending is reloaded with its stored levels; the
+    ' reload's blanked grid is not saved over them.
+    <Fact>
+    Public Sub UserSecurity_UserPickedAgainKeepsItsLevels()
+        StartJobs()
+        Dim oUser As New cUser, oLevels As New cUserSecurity(100) With {.UserId = "clerk"}, i As Integer
+        Assert.True(oUser.GetUsers(True) AndAlso oUser.AddUser(i, "clerk"))
+        oUser.UserType(i) = "U"
+        For iIndex As Integer = 0 To 99
+            oLevels.UserPermissions(iIndex) = 4
+        Next
+        Assert.True(oUser.SaveUsers() AndAlso oLevels.SaveUserSecurity(), oLevels.ErrorMsg)
+        Dim oSecurity As TalriLio.frmUserSecurity = ShowUserSecurity("clerk")
+        Dim oGrid As DataGridView = Field(oSecurity, "grdUserSecurity")
+        MouseClick(oGrid(3, 2))
+        MouseClick(oGrid(3, 2))
+        CType(oGrid.EditingControl, ComboBox).SelectedValue = "1"
+        ShowUserSecurity("clerk", oSecurity)
+        Assert.True(oLevels.GetUserSecurity())
+        Assert.Equal({4, 4}, {oLevels.UserPermissions(1), oLevels.UserPermissions(3)})
+        oSecurity.Dispose()
+    End Sub
 
     ' The administrator's delete is refused with message 138; deleting another user after that asks only
     ' its question, with no error left over from the refused delete.

@@ -219,6 +219,9 @@ Public Class frmUserSecurity
         ' set user security object
         mocUserSecurity.UserId = Trim(txtUserId.Text)
         ClearControls()
+        ' The blanked grid holds no edits now, so setting the id below raises no save prompt,
+        ' which would read the blanks as level 0 and save them over the user's levels.
+        ChangesDone(False)
         mocUserSecurity.NoOfSecurity = 100
         If mocUserSecurity.GetUserSecurity Then
           ' set user id
