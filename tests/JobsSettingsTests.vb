@@ -82,6 +82,18 @@ Public Class JobsSettingsTests
         Assert.True(oMill.GetMills(False) AndAlso oMill.NoOfMills = 1 AndAlso oMill.MillID(0) = "M1", oMill.ErrorMessage)
     End Sub
 
+    ' A mill added after another takes the name set at the index AddMill returns.
+    <Fact>
+    Public Sub Mill_AddedAfterAnotherTakesItsName()
+        StartJobs()
+        AddDefaultMill()
+        Dim oMill As New cMill, i As Integer
+        Assert.True(oMill.AddMill(i, "M2"), oMill.ErrorMessage)
+        oMill.MillName(i) = "Second"
+        Assert.True(oMill.SaveMills(), oMill.ErrorMessage)
+        Assert.Equal("Second", Query("SELECT Mill FROM Mills WHERE Mill_ID='M2'"))
+    End Sub
+
     ' A product type added and named, another deleted; feed password labels added and one deleted.
     <Fact>
     Public Sub ProductTypesAndPasswordLabels_AddedAndDeleted()

@@ -307,10 +307,10 @@ Public Class cMill
     End Function
 
     ''' <summary>
-    ''' Returns False and sets iMillIndex to the existing row's Index when sMillID is already
+    ''' Returns False and sets iMillIndex to the existing row's position when sMillID is already
     ''' present. Otherwise adds a row with blank name and plant code, both flags False, and Index
-    ''' equal to the current maximum plus one. On that path iMillIndex returns the previous maximum,
-    ''' not the new row's Index.
+    ''' equal to the current maximum plus one. On that path iMillIndex returns the new row's
+    ''' position, which the indexed properties take.
     ''' </summary>
     Public Function AddMill(ByRef iMillIndex As Integer, ByVal sMillID As String) As Boolean
 
@@ -338,7 +338,7 @@ Public Class cMill
 
                 If Not myRows Is Nothing Then
                     If myRows.Length > 0 Then
-                        iMillIndex = moGlobalGen.CInt1("" & myRows(0)(msIndex))
+                        iMillIndex = moMillData.Rows.IndexOf(myRows(0))
                         bAdded = False
                     Else
                         bAdded = True
@@ -375,6 +375,7 @@ Public Class cMill
 
                 ' Added only in memory; SaveMills writes it to the database.
                 moMillData.Rows.Add(myNewMillRow)
+                iMillIndex = moMillData.Rows.Count - 1
 
             End If
 
