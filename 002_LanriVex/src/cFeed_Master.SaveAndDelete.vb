@@ -55,7 +55,8 @@ Partial Public Class cFeed_Master
 
             With cInit.Database
 
-                If .OpenConnection() Then
+                bOpenConnectionSuccess = .OpenConnection()
+                If bOpenConnectionSuccess Then
                     If (cInit.Database.DatabaseType = DataSourceType.SQLServer) Then
                         If Not IsNothing(moFeed_Data3) Then
                             If (moFeed_Data3.Columns.Contains("Mill_ID1")) Then
