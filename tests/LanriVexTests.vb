@@ -327,7 +327,7 @@ Public Class LanriVexTests
     End Sub
 
     ' A new feed that another save stored first fails and is reported so; a feed added after it
-    ' is then saved in all its tables.
+    ' is then saved in all its tables, while the first, tried again, is still reported as failed.
     <Fact>
     Public Sub MasterFeeds_FailedSaveReportedAndNotResent()
         Dim oFeeds As New cFeed_Master, i As Integer
@@ -337,8 +337,22 @@ Public Class LanriVexTests
         Assert.False(oFeeds.SaveFeedDetails())
         Assert.True(oFeeds.AddFeed(i, "Oats", "SOats", "M1"))
         oFeeds.IsFeedEdited(i) = True
-        Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+        Assert.False(oFeeds.SaveFeedDetails())
         Assert.Equal(1, CInt(Query("SELECT COUNT(*) FROM Feeds_Data_3 WHERE Name='Oats'")))
+    End Sub
+
+    ' Of two new feeds, Oats fails at its last table (a Default_Jalnenex row of it is there already)
+    ' and Rye does not: Oats's header and other rows are rolled back, and the save reports the failure.
+    <Fact>
+    Public Sub MasterFeeds_NewFeedFailingAtADetailTableRolledBackAndReported()
+        Exec("INSERT INTO Default_Jalnenex (Name, SourceID, Mill_ID) VALUES ('Oats', 'SOats', 'M1')")
+        Dim oFeeds As New cFeed_Master, i As Integer
+        For Each sFeed As String In {"Oats", "Rye"}
+            Assert.True(oFeeds.AddFeed(i, sFeed, "S" & sFeed, "M1"))
+            oFeeds.IsFeedEdited(i) = True
+        Next
+        Assert.False(oFeeds.SaveFeedDetails())
+        Assert.Equal("Rye", Query("SELECT group_concat(Name) FROM Feeds"))
     End Sub
 
     ' A second Mix under the saved Mix's name, mill and source ID is refused by the table's key: the

@@ -10,8 +10,8 @@ Partial Public Class cFeed_Master
     ''' Saves every feed in muaMasterFeeds. New feeds get a header row and four detail rows. Edited
     ''' feeds have their detail rows replaced, unless only prices are imported. Unedited feeds with
     ''' a header row are not saved. Each feed commits or rolls back on its own, and composite tables
-    ''' are updated only after the loop. The return value reflects the last feed set to be saved,
-    ''' and is True when no feed was.
+    ''' are updated only after the loop. The return value is False when any feed set to be saved
+    ''' was rolled back, and True when no feed was set to be saved.
     ''' </summary>
     Public Function SaveFeedDetails() As Boolean
         Dim bSaveSuccess As Boolean = False
@@ -36,6 +36,7 @@ Partial Public Class cFeed_Master
         Dim bIsDataEnteredinFeedForm As Boolean = False
         Dim bIsFeedDataSetForUpdate As Boolean = False
         Dim bIsAnyFeedSetForSave As Boolean = False
+        Dim bAllFeedsSaved As Boolean = True
         'Where condition to check if the record that user is trying to insert already exists
         Dim sWhereCondition As String = ""
         Dim oDataTableForCompositeTable As DataTable = Nothing
@@ -205,6 +206,12 @@ Partial Public Class cFeed_Master
 
                             'when only Feed name is null then we will not update the composite table
                             If Me(iFeedCount).Trim <> "" Then
+                                ' A new feed's header and detail rows are saved under one
+                                ' transaction too, so a failed detail table rolls back its header.
+                                If .BeginTrans() Then
+                                    bPerformRollback = True
+                                End If
+
                                 With rowFeedHeaderDetails
                                     .Item(msFeedName) = Me(iFeedCount).Trim
                                     .Item(msSourceID) = FeedSourceID(iFeedCount).Trim
@@ -346,6 +353,7 @@ Partial Public Class cFeed_Master
                             Else
                                 bIsFeedDataSetForUpdate = False
                                 bSaveSuccess = False
+                                bAllFeedsSaved = False
                                 .RollbackTrans()
                                 moFeed_Header.RejectChanges()
                             End If
@@ -583,6 +591,7 @@ Partial Public Class cFeed_Master
 
                             Else
                                 msErrorMessage = GetLangString(46)
+                                bAllFeedsSaved = False
                                 'something went wrong in saving data
                                 .RollbackTrans()
                                 moFeed_Header.RejectChanges()
@@ -610,6 +619,9 @@ Partial Public Class cFeed_Master
                         ' and is True only when no feed was set to be saved.
                         bSaveSuccess = bSaveSuccess OrElse Not bIsAnyFeedSetForSave
                     End If
+                    ' A feed rolled back above leaves the result False, though the feeds after it
+                    ' were committed.
+                    bSaveSuccess = bSaveSuccess AndAlso bAllFeedsSaved
                     .OpenConnection()
                     If (mbSaveFeedAsComposite) AndAlso (Not moCompositeAsFeed Is Nothing) Then
                         If (moCompositeAsFeed.Rows.Count > 0) Then
