@@ -167,6 +167,19 @@ Public Class StartupTests
         Assert.Equal(12.5, CDbl(Query("SELECT DHA FROM Feeds_Data_3 WHERE Name = 'Corn'")))
     End Sub
 
+    ' Start-up's plant-code step on a master with a mill whose plant code is NULL beside one with a code: it succeeds
+    ' and is marked done.
+    <Fact>
+    Public Sub PlantCodeStep_MillWithNullPlantCode_Succeeds()
+        StartOnCopy()
+        Dim aArgs() As Object = {""}
+        Query("DELETE FROM DBInfo WHERE DBKey = 'UpdatePlantCodes'")
+        Query("INSERT INTO Mills (Mill_ID, Mill, PlantCode) VALUES ('M1', 'Main', 'P1')")
+        Query("INSERT INTO Mills (Mill_ID, Mill) VALUES ('M2', 'North')")
+        Assert.True(CBool(Run(Nothing, "UpdatePlantCodeWithMillID", aArgs)), CStr(aArgs(0)))
+        Assert.Equal("True", Query("SELECT DBValue FROM DBInfo WHERE DBKey = 'UpdatePlantCodes'"))
+    End Sub
+
     ' The login refuses a wrong password, lets the user in, and the main window's menu follows the user's
     ' permissions; its Exit ends main's loop.
     <Fact>

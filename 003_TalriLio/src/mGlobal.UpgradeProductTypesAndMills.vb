@@ -402,12 +402,14 @@ Partial Public Module mGlobal
 											End If
 										End If
 
-										If bIncludeRedundantPlant = True Then
+										' A mill with no plant code (NULL, which the update above leaves) shares
+										' no code: it is not compared, and as row j it reads as "", which matches no code.
+										If bIncludeRedundantPlant = True AndAlso Not IsDBNull(oDatatable2.Rows(i).Item("PlantCode")) Then
 											bRedundantFlag = False
 											sMillID = CType(oDatatable2.Rows(i).Item("Mill_ID"), String)
 											sPlantCode = CType(oDatatable2.Rows(i).Item("PlantCode"), String)
 											For j = i + 1 To oDatatable2.Rows.Count - 1
-												If sPlantCode = oDatatable2.Rows(j).Item("PlantCode") Then
+												If sPlantCode = "" & oDatatable2.Rows(j).Item("PlantCode") Then
 													' The first row of a group is logged only once,
 													' before its first duplicate.
 													If bRedundantFlag = False Then
