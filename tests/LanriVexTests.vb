@@ -299,6 +299,18 @@ Public Class LanriVexTests
         Assert.Equal({2.0, 3.0}, {CDbl(Query("SELECT DHA FROM CompositeFeeds_Chemical")), CDbl(Query("SELECT EPA FROM CompositeFeeds_Chemical"))})
     End Sub
 
+    ' The per-TFA step whose DHA reset fails (Soy's DHA may not become 0) though the EPA statements after it would
+    ' succeed: the step is reported and Corn keeps its DHA 0.5 and EPA 0.25 for the next run, not converted.
+    <Fact>
+    Public Sub UserFeedbankUpgrade_PerTFAStepFailingMidwayReportedAndUndone()
+        Dim sMsg As String = ""
+        Assert.True(UpgradeUserFeedbank(sMsg, "2DHA Updated", "DELETE FROM DBInfo WHERE DBKey='2EPA Updated'",
+                                        "CREATE TRIGGER NoZeroDHA BEFORE UPDATE OF DHA ON Feeds_Chemical WHEN NEW.DHA = 0 BEGIN SELECT RAISE(ABORT, 'no'); END",
+                                        "INSERT INTO Feeds_Chemical (Source, SourceID, Mill_ID, FeedName, DHA, EPA, TFA_EE, EE) VALUES ('Src', 'S1', 'M1', 'Corn', 0.5, 0.25, 80, 5)",
+                                        "INSERT INTO Feeds_Chemical (Source, SourceID, Mill_ID, FeedName, DHA, EPA, TFA_EE, EE) VALUES ('Src', 'S2', 'M1', 'Soy', 1, 1, 0, 4)"))
+        Assert.Equal({0.5, 0.25}, {CDbl(Query("SELECT DHA FROM Feeds_Chemical WHERE FeedName='Corn'")), CDbl(Query("SELECT EPA FROM Feeds_Chemical WHERE FeedName='Corn'"))})
+    End Sub
+
     ' Emptying a user feedbank whose composite chemical III table is missing fails at that
     ' delete: the feed deletes before it are rolled back and False is returned.
     <Fact>

@@ -607,14 +607,16 @@ Public Class cCheckDBVersion
                             sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString(294)
                         End If
 
-                        sSelect = "UPDATE CompositeFeeds SET TAG_ID = '' WHERE TAG_ID IS NULL"
-                        .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
-                        If .ErrorMsg = "" Then
-                            bReturnVal = True
-                        Else
-                            bReturnVal = False
-                            sErrorMsg = .ErrorMsg
-                            sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString(295)
+                        If bReturnVal Then
+                            sSelect = "UPDATE CompositeFeeds SET TAG_ID = '' WHERE TAG_ID IS NULL"
+                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
+                            If .ErrorMsg = "" Then
+                                bReturnVal = True
+                            Else
+                                bReturnVal = False
+                                sErrorMsg = .ErrorMsg
+                                sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString(295)
+                            End If
                         End If
 
                         If bReturnVal Then
@@ -1429,6 +1431,9 @@ Public Class cCheckDBVersion
                     ' Runs only when neither key is TRUE. If just one of the two flags is present,
                     ' both conversions are skipped.
                     If UCase(sDBValue.Trim) <> "TRUE" And UCase(sDBEPAValue.Trim) <> "TRUE" Then
+                        ' The conversions and their flags are kept or dropped together: a conversion
+                        ' left done without the flags would be divided again on the next run.
+                        .BeginTrans()
 
                         'Query to combine the DHA nutrients from Percent EE to Percent TFA 
                         sSelect = "UPDATE Feeds_Chemical SET DHA = ((DHA / ((TFA_EE/100)* EE)) * 100) WHERE TFA_EE <> 0 and DHA <> 0 and EE <> 0"
@@ -1460,29 +1465,33 @@ Public Class cCheckDBVersion
                                 sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString("Error occured while updating DHA values 0 ")
                             End If
 
-                            'Updating percent TFa for EPA
-                            sSelect = "UPDATE Feeds_Chemical  SET EPA = ((EPA / ((TFA_EE/100)* EE)) * 100) WHERE TFA_EE <> 0 and EPA <> 0 and EE <> 0"
-                            ' Same conversion for EPA. Example: EPA 0.2, TFA_EE 50 and EE 4 give
-                            ' 0.2 / 2 × 100 = 10.
-                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
-                            If .ErrorMsg = "" Then
-                                bReturnVal = True
-                            Else
-                                bReturnVal = False
-                                sErrorMsg = .ErrorMsg
-                                sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString("Error occured while updating EPA values  ")
+                            If bReturnVal Then
+                                'Updating percent TFa for EPA
+                                sSelect = "UPDATE Feeds_Chemical  SET EPA = ((EPA / ((TFA_EE/100)* EE)) * 100) WHERE TFA_EE <> 0 and EPA <> 0 and EE <> 0"
+                                ' Same conversion for EPA. Example: EPA 0.2, TFA_EE 50 and EE 4 give
+                                ' 0.2 / 2 × 100 = 10.
+                                .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
+                                If .ErrorMsg = "" Then
+                                    bReturnVal = True
+                                Else
+                                    bReturnVal = False
+                                    sErrorMsg = .ErrorMsg
+                                    sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString("Error occured while updating EPA values  ")
+                                End If
                             End If
 
-                            ' Zero rule for EPA, run after its conversion for the same reason as
-                            ' the DHA reset.
-                            sSelect = "UPDATE Feeds_Chemical SET EPA = 0 WHERE (TFA_EE = 0 or EPA = 0 or EE = 0)"
-                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
-                            If .ErrorMsg = "" Then
-                                bReturnVal = True
-                            Else
-                                bReturnVal = False
-                                sErrorMsg = .ErrorMsg
-                                sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString("Error occured while updating DHA values 0 ")
+                            If bReturnVal Then
+                                ' Zero rule for EPA, run after its conversion for the same reason as
+                                ' the DHA reset.
+                                sSelect = "UPDATE Feeds_Chemical SET EPA = 0 WHERE (TFA_EE = 0 or EPA = 0 or EE = 0)"
+                                .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
+                                If .ErrorMsg = "" Then
+                                    bReturnVal = True
+                                Else
+                                    bReturnVal = False
+                                    sErrorMsg = .ErrorMsg
+                                    sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString("Error occured while updating DHA values 0 ")
+                                End If
                             End If
 
                         End If
@@ -1522,6 +1531,12 @@ Public Class cCheckDBVersion
                             End If
                         End If
 
+                        If bReturnVal Then
+                            bReturnVal = .CommitTrans()
+                            If Not bReturnVal Then sErrorMsg = .ErrorMsg
+                        Else
+                            .RollbackTrans()
+                        End If
                         .CloseConnection()
                     Else
                         bReturnVal = True
@@ -1568,6 +1583,9 @@ Public Class cCheckDBVersion
                     sDBEPAValue = "" & .ExecuteQuery(CommandType.ExecuteScalar, sSelect)
 
                     If UCase(sDBValue.Trim) <> "TRUE" And UCase(sDBEPAValue.Trim) <> "TRUE" Then
+                        ' The conversions and their flags are kept or dropped together: a conversion
+                        ' left done without the flags would be divided again on the next run.
+                        .BeginTrans()
 
                         'Query to combine the DHA nutrients from Percent EE to Percent TFA 
                         sSelect = "UPDATE CompositeFeeds_Chemical SET DHA = ((DHA / ((TFA_EE/100)* EE)) * 100) WHERE TFA_EE <> 0 and DHA <> 0 and EE <> 0"
@@ -1594,25 +1612,29 @@ Public Class cCheckDBVersion
                                 sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString("Error occured while updating DHA values 0 ")
                             End If
 
-                            'Updating percent TFa for EPA
-                            sSelect = "UPDATE CompositeFeeds_Chemical  SET EPA = ((EPA / ((TFA_EE/100)* EE)) * 100) WHERE TFA_EE <> 0 and EPA <> 0 and EE <> 0"
-                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
-                            If .ErrorMsg = "" Then
-                                bReturnVal = True
-                            Else
-                                bReturnVal = False
-                                sErrorMsg = .ErrorMsg
-                                sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString("Error occured while updating EPA values  ")
+                            If bReturnVal Then
+                                'Updating percent TFa for EPA
+                                sSelect = "UPDATE CompositeFeeds_Chemical  SET EPA = ((EPA / ((TFA_EE/100)* EE)) * 100) WHERE TFA_EE <> 0 and EPA <> 0 and EE <> 0"
+                                .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
+                                If .ErrorMsg = "" Then
+                                    bReturnVal = True
+                                Else
+                                    bReturnVal = False
+                                    sErrorMsg = .ErrorMsg
+                                    sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString("Error occured while updating EPA values  ")
+                                End If
                             End If
 
-                            sSelect = "UPDATE CompositeFeeds_Chemical SET EPA = 0 WHERE (TFA_EE = 0 or EPA = 0 or EE = 0)"
-                            .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
-                            If .ErrorMsg = "" Then
-                                bReturnVal = True
-                            Else
-                                bReturnVal = False
-                                sErrorMsg = .ErrorMsg
-                                sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString("Error occured while updating DHA values 0 ")
+                            If bReturnVal Then
+                                sSelect = "UPDATE CompositeFeeds_Chemical SET EPA = 0 WHERE (TFA_EE = 0 or EPA = 0 or EE = 0)"
+                                .ExecuteQuery(CommandType.ExecuteNonQuery, sSelect)
+                                If .ErrorMsg = "" Then
+                                    bReturnVal = True
+                                Else
+                                    bReturnVal = False
+                                    sErrorMsg = .ErrorMsg
+                                    sErrorMsg = sErrorMsg & vbCrLf & vbCrLf & mGlobal.GetLangString("Error occured while updating DHA values 0 ")
+                                End If
                             End If
                         End If
 
@@ -1649,6 +1671,12 @@ Public Class cCheckDBVersion
                             End If
                         End If
 
+                        If bReturnVal Then
+                            bReturnVal = .CommitTrans()
+                            If Not bReturnVal Then sErrorMsg = .ErrorMsg
+                        Else
+                            .RollbackTrans()
+                        End If
                         .CloseConnection()
                     Else
                         bReturnVal = True
