@@ -121,6 +121,26 @@ Public Class SqlServerTests
         End Try
     End Sub
 
+    ' On a SQL Server master, the one-time OtherLipid and Display_Formula steps leave rows with no match as they are: a
+    ' Feeds_Data_1 row without Feeds_Data_3 keeps OtherLipid 7, a composite not saved as a feed keeps its formula flag.
+    <Fact>
+    Public Sub SqlServer_OtherLipidAndDisplayFormulaSteps_KeepUnmatchedRows()
+        Dim aArgs() As Object = {""}
+        Try
+            StartSqlServer()
+            Query("INSERT INTO Feeds_Data_1 (Name, SourceID, Mill_ID, OtherLipid) VALUES ('Gone', 'Gone1', 'M1', 7)")
+            Query("INSERT INTO Composite_Feeds_Data (Name, SourceID, Mill_ID, FeedName, FeedSourceID, FeedMill_ID, Lab, LabSampleID, JALNENEX_SourceID, JALNENEX_Name, Display_Formula) " &
+                  "VALUES ('Mix', 'Mix1', 'M1', 'Corn', 'Corn1', 'M1', '', '', '', '', 1)")
+            Query("DELETE FROM DBInfo WHERE DBKey IN ('2OtherLipid', 'DisplayFormula')")
+            Assert.True(CBool(Invoke(Nothing, "UpdateOtherLipidValues", aArgs)), CStr(aArgs(0)))
+            Assert.True(CBool(Invoke(Nothing, "UpdateDisplayFormulaInCompositeFeedsData", aArgs)), CStr(aArgs(0)))
+            Assert.Equal({CObj(7.0F), True}, ReadFile("SELECT (SELECT OtherLipid FROM Feeds_Data_1 WHERE Name = 'Gone'), (SELECT Display_Formula FROM Composite_Feeds_Data)"))
+        Finally
+            Invoke(Nothing, "SaveKeyToConfig", "DatabaseType", "2")
+            cInit.Database.CloseConnection()
+        End Try
+    End Sub
+
     ' The server's folder cannot be made (a file holds its name): Accept shows the program's own message.
     <Fact>
     Public Sub SqlServer_UnreachableFolder_GivesProgramsMessage()

@@ -260,9 +260,10 @@ Partial Public Module mGlobal
                         sSqlStmt = "UPDATE Feeds_Data_1 INNER JOIN Feeds_Data_3 ON (Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) AND (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name)  SET OtherLipid = (100 - (C12_0 + C14_0 + C16_0+ C16_1 + C18_0 + C18_1_Trans + C18_1_Cis + C18_2+ C18_3 + C18_4 + Feeds_Data_3.DHA + Feeds_Data_3.EPA + DPA))"
                     ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
                         ' The SQL Server form uses a correlated subquery. A Feeds_Data_1 row with
-                        ' no match in Feeds_Data_3 gets NULL, and more than one match makes the
-                        ' statement fail. A NULL in any summed column also gives NULL.
-                        sSqlStmt = "UPDATE Feeds_Data_1   SET OtherLipid = (select (100 - (C12_0 + C14_0 + C16_0+ C16_1 + C18_0 + C18_1_Trans + C18_1_Cis + C18_2+ C18_3 + C18_4 + Feeds_Data_3.DHA + Feeds_Data_3.EPA + DPA)) FROM Feeds_Data_3  WHERE (Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) AND (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name)) "
+                        ' no match in Feeds_Data_3 keeps its value, as with Access, and more than
+                        ' one match makes the statement fail. A NULL in any summed column gives NULL.
+                        sSqlStmt = "UPDATE Feeds_Data_1   SET OtherLipid = (select (100 - (C12_0 + C14_0 + C16_0+ C16_1 + C18_0 + C18_1_Trans + C18_1_Cis + C18_2+ C18_3 + C18_4 + Feeds_Data_3.DHA + Feeds_Data_3.EPA + DPA)) FROM Feeds_Data_3  WHERE (Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) AND (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name)) " & _
+                            " WHERE EXISTS (select 0 FROM Feeds_Data_3 WHERE (Feeds_Data_3.Mill_ID = Feeds_Data_1.Mill_ID) AND (Feeds_Data_3.SourceID = Feeds_Data_1.SourceID) AND (Feeds_Data_3.Name = Feeds_Data_1.Name)) "
                     End If
                     ' Sent as a transaction command; whether it took effect is judged only by
                     ' ErrorMsg below.
@@ -361,10 +362,10 @@ Partial Public Module mGlobal
                         ' SourceID and Name. Unmatched composite rows keep their value.
                         sSqlStmt = "UPDATE Composite_Feeds_Data INNER JOIN Feeds  ON (Composite_Feeds_Data.Mill_ID = Feeds.Mill_ID) AND (Composite_Feeds_Data.SourceID = Feeds.SourceID) AND (Composite_Feeds_Data.Name = Feeds.Name)  SET Composite_Feeds_Data.Display_Formula = Feeds.Display_Formula"
                     ElseIf cInit.Database.DatabaseType = PriroZo.mCommonGlobals.DataSourceType.SQLServer Then
-                        ' For matched rows this does the same as the Access form. Composite rows
-                        ' with no matching Feeds row get NULL, and duplicate matches make the
-                        ' statement fail.
-                        sSqlStmt = "UPDATE Composite_Feeds_Data   SET Composite_Feeds_Data.Display_Formula = (select Display_Formula  FROM Feeds   WHERE (Feeds.Mill_ID = Composite_Feeds_Data.Mill_ID) AND (Feeds.SourceID = Composite_Feeds_Data.SourceID) AND (Feeds.Name = Composite_Feeds_Data.Name)) "
+                        ' This does the same as the Access form: composite rows with no matching
+                        ' Feeds row keep their value. Duplicate matches make the statement fail.
+                        sSqlStmt = "UPDATE Composite_Feeds_Data   SET Composite_Feeds_Data.Display_Formula = (select Display_Formula  FROM Feeds   WHERE (Feeds.Mill_ID = Composite_Feeds_Data.Mill_ID) AND (Feeds.SourceID = Composite_Feeds_Data.SourceID) AND (Feeds.Name = Composite_Feeds_Data.Name)) " & _
+                            " WHERE EXISTS (select 0 FROM Feeds WHERE (Feeds.Mill_ID = Composite_Feeds_Data.Mill_ID) AND (Feeds.SourceID = Composite_Feeds_Data.SourceID) AND (Feeds.Name = Composite_Feeds_Data.Name)) "
                     End If
                     Database.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSqlStmt)
                     If Database.ErrorMsg = "" Then
