@@ -145,12 +145,11 @@ Partial Public Class frmAddFeedsToMFB
 
                             For Each drCompositeToGetAddToFBM As DataRow In oCompositeToImportFBM.Rows
 
-                                ' Only rows still marked N match, so composites saved by an
-                                ' earlier or nested call are left out here.
+                                ' Saved rows match too, so a composite already saved by an
+                                ' earlier or nested call is found marked Y and skipped below.
                                 sFilterExpression = " Name=" & moGlobalGen.QuotedString("" & drCompositeToGetAddToFBM.Item("Name"), False) & " AND Source=" & moGlobalGen.QuotedString("" & drCompositeToGetAddToFBM.Item("Source"), False) _
                                 & " AND SourceID = " & moGlobalGen.QuotedString("" & drCompositeToGetAddToFBM.Item(msCol_SourceID), False) _
-                                & " AND Mill_ID=" & moGlobalGen.QuotedString("" & drCompositeToGetAddToFBM.Item("Mill_ID"), False) _
-                                & " AND IsCompSaved = 'N'"
+                                & " AND Mill_ID=" & moGlobalGen.QuotedString("" & drCompositeToGetAddToFBM.Item("Mill_ID"), False)
                                 oFindRows = moDT_CompositeToExport.Select(sFilterExpression)
 
                                 'Repeated composite from imported listview were giving duplicate entry to masterdatabase.
@@ -191,14 +190,15 @@ Partial Public Class frmAddFeedsToMFB
                                         End If
                                     End If
                                 Else
-                                    ' No unsaved export row matches, so the mill ID comes from the
+                                    ' No export row matches, so the mill ID comes from the
                                     ' import row itself and the row is still saved.
                                     nComID = "" & drCompositeToGetAddToFBM.Item("Mill_ID")
                                     bIsDupComp = True
                                 End If
 
                                 ' bIsDupComp True means this import row is to be copied and saved.
-                                ' It is False only when its export row index is on the skip list.
+                                ' It is False when its export row is already saved or its row index
+                                ' is on the skip list.
                                 If bIsDupComp = True Then
                                     'change to deal with the possibility of the same function being called multiple times and calling for the addition of the same duplicate composite
                                     bIsDuplicateExitComp = False
