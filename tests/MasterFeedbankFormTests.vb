@@ -68,4 +68,42 @@ Public Class MasterFeedbankFormTests
         Assert.Equal(0L, CLng(Query("SELECT COUNT(*) FROM Feeds WHERE Name='Cornmeal'")))
         Assert.Equal({"Corn,Corn1,M1", ""}, File.ReadAllLines(sList))
     End Sub
+
+    ' With ADF's limit lowered to 50, Corn's peNDF of 60 (its own limit 100) typed in and saved, then the row
+    ' copied: neither the cell's check nor the copy's holds it against ADF's limit.
+    <Fact>
+    Public Sub MasterFeedbank_PeNDFCheckedAgainstItsOwnLimit()
+        StartJobs()
+        AddDefaultMill()
+        Dim oFeeds As New cFeed_Master, i As Integer
+        oFeeds.AddFeed(i, "Corn", "Corn1", "M1")
+        oFeeds.FeedType(i) = "Energy"
+        oFeeds.FeedChemicalComponent(i).General_DM = 90
+        oFeeds.IsFeedEdited(i) = True
+        Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+        Dim oCHO = cChemicalComponent.CHO_ChemicalComponents, oADF = oCHO(cChemicalCompEnum.CHO_ADF), fMax As Single = oADF.MaxLimit
+        oADF.MaxLimit = 50
+        oCHO(cChemicalCompEnum.CHO_ADF) = oADF
+        Try
+            Using oForm As New TalriLio.frmMasterFeedbank
+                oForm.Show()
+                Dim oMills As CheckedListBox = CType(Field(oForm, "chklistMill"), CheckedListBox), oTypes As CheckedListBox = CType(Field(oForm, "chklistFeedtype"), CheckedListBox)
+                oMills.SetItemChecked(oMills.Items.IndexOf("M1"), True)
+                oTypes.SetItemChecked(0, True)
+                oTypes.SelectedIndex = 0
+                Press(oForm, "btnSearch")
+                Dim oGrid As DataGridView = CType(Field(oForm, "grdMasterFeeds"), DataGridView)
+                Assert.Empty(Answered(Sub()
+                                          TypeIn(oGrid, 0, oGrid.Columns(TalriLio.mGlobal.GetLangString(712)).Index, "60")
+                                          CType(Field(oForm, "btnSave"), Button).PerformClick()
+                                          Click(oGrid.Rows(0).Cells("Select"))
+                                      End Sub))
+                Press(oForm, "btnCopy")
+                Assert.True(CType(Field(oForm, "btnPaste"), Button).Enabled)
+            End Using
+        Finally
+            oADF.MaxLimit = fMax
+            oCHO(cChemicalCompEnum.CHO_ADF) = oADF
+        End Try
+    End Sub
 End Class

@@ -97,7 +97,7 @@ Partial Public Class frmMasterFeedbank
                         Else
                             Exit For
                         End If
-                    ElseIf grdMasterFeeds.Columns(e.ColumnIndex).Name = GetLangString(712) Then
+                    ElseIf grdMasterFeeds.Columns(e.ColumnIndex).Name = GetLangString(712) And cChemicalComponent.CHO_ChemicalComponents(lnIndex).ComponentName = cConstantsChemcalComponents.CHO_peNDF Then
                         If Validate_NutrientValue(e, cChemicalComponent.CHO_ChemicalComponents(lnIndex).MaxLimit) Then
                             Continue For
                         Else

@@ -104,7 +104,7 @@ Partial Public Class frmMasterFeedbank
                                     sNutrient = grdRow.Cells(iCol).OwningColumn.Name
                                     Exit For
                                 End If
-                            ElseIf grdRow.Cells(iCol).OwningColumn.Name = GetLangString(712) Then ' could also be OSE in column
+                            ElseIf grdRow.Cells(iCol).OwningColumn.Name = GetLangString(712) And CHO_ChemicalComponents(iI).ComponentName = LanriVex.cConstantsChemcalComponents.CHO_peNDF Then ' could also be OSE in column
                                 blnNutdataOkay = Validate_NutrientValueBeforePaste(grdRow.Cells(iCol).EditedFormattedValue, CHO_ChemicalComponents(iI).MaxLimit)
                                 If Not blnNutdataOkay Then
                                     sNutrient = grdRow.Cells(iCol).OwningColumn.Name
