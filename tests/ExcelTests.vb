@@ -82,4 +82,27 @@ Public Class ExcelTests
         Assert.Equal("Open file", "" & oSheet.Cells(1, 2).Value)
         File.Delete(sXls)
     End Sub
+
+    ' Two tables sent from row 2, column B with their header lines, by cExcel with data types (the first table has
+    ' no text column) and by cExcelClass: both fill column B, the second table below the first.
+    <Fact>
+    Public Sub TwoTablesFromRowTwoColumnB_SecondBelowFirst()
+        Dim oSet As New DataSet
+        oSet.Tables.Add("a").Columns.Add("N", GetType(Integer))
+        oSet.Tables(0).Rows.Add(7)
+        oSet.Tables.Add("b").Columns.Add("Code")
+        oSet.Tables(1).Rows.Add("007")
+        Dim asXls() As String = {"two", "twoc"}.Select(Function(s) Path.Combine(Path.GetTempPath(), s & Guid.NewGuid().ToString("N") & ".xls")).ToArray
+        Dim oExcel As New cExcel With {.ExcelExportPath = asXls(0)}
+        oExcel.LangNames(0) = "English"
+        oExcel.LangNames(1) = ""
+        Assert.True(oExcel.SendDataToExcel(oSet, 2, 2, cExcel.EnumExcelExportOptions.SaveOnly, True, False, True), oExcel.ErrorMessage)
+        Dim oClass As New PriroZo.cExcelClass With {.ExcelExportPath = asXls(1)}
+        Assert.True(oClass.SendDataToExcel(oSet, 2, 2, PriroZo.cExcelClass.EnumExcelExportOptions.SaveOnly, True), oClass.ErrorMessage)
+        For Each sXls As String In asXls
+            Dim oSheet As Microsoft.Office.Interop.Excel.Worksheet = New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(sXls).Worksheets(1)
+            Assert.Equal({"N", "7", "Code", "007"}, Enumerable.Range(2, 4).Select(Function(r) Trim("" & oSheet.Cells(r, 2).Value)))
+            File.Delete(sXls)
+        Next
+    End Sub
 End Class

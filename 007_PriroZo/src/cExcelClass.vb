@@ -704,24 +704,22 @@ Imports System.Globalization
                     Next
 
                     ' Calculate the sending sting like A1:Z200
-                    If oDataTable.Columns.Count > nColLength Then
-                        ' Builds at most a two-letter end column. Example: 28 columns give (27 \
+                    If oDataTable.Columns.Count + iStartColIndex - 1 > nColLength Then
+                        ' Builds at most a two-letter end column. Example: 28 columns from A give (27 \
                         ' 26) - 1 = 0, which is "A", then 27 Mod 26 = 1, which is "B", so the end
                         ' column is "AB". With 26 columns only "Z" is produced.
-                        sLastColumn = sAlphabatets.Substring((oDataTable.Columns.Count - 1) \ nColLength - 1, 1)
+                        sLastColumn = sAlphabatets.Substring((oDataTable.Columns.Count + iStartColIndex - 2) \ nColLength - 1, 1)
                     End If
-                    sLastColumn &= sAlphabatets.Substring((oDataTable.Columns.Count - 1) Mod nColLength, 1)
+                    sLastColumn &= sAlphabatets.Substring((oDataTable.Columns.Count + iStartColIndex - 2) Mod nColLength, 1)
                     ' Chr(64 + n) yields a single letter, so it gives a real column name only for
-                    ' n from 1 to 26. The end column is taken from the column count alone, counted
-                    ' from A.
+                    ' n from 1 to 26. The end column is counted on from the start column.
                     sStartCell = Chr(64 + iStartColIndex)
 
                     ' The "@" text format is applied before the array is written, because
                     ' NumberFormat affects only values entered after it is set.
                     If mbApplyFormating Then
-                        Dim nColIndex As Integer
+                        Dim nColIndex As Integer = iStartColIndex
                         For Each oDataColumn In oDataTable.Columns
-                            nColIndex = iStartColIndex
                             ' Put format for string then date then double and
                             ' at last integer Otherwise integer will set end
                             If oDataColumn.DataType Is System.Type.GetType("System.String") Then
@@ -746,9 +744,9 @@ Imports System.Globalization
                     oArray = Nothing
 
                     sLastColumn = ""
-                    ' The next table's start row comes from this table's row count alone, plus one
-                    ' for the header line. Every table goes to the same worksheet.
-                    iStartRowIndex = oDataTable.Rows.Count + 1
+                    ' The next table starts below this table's rows, plus one for the header line.
+                    ' Every table goes to the same worksheet.
+                    iStartRowIndex = iStartRowIndex + oDataTable.Rows.Count
                     If bPrintColumnName Then
                         iStartRowIndex = iStartRowIndex + 1
                     End If

@@ -223,7 +223,9 @@ Public Class cExcel
                     iTextDtRow = 0
                     ' first row of table represents Header name (i.e Text, Record Number, RECORD_TEXT)
 
-                    ReDim aiAryDtColPos(iAryDtColCnt)
+                    ' Each table collects its own string columns, from an empty list.
+                    iAryDtColCnt = 0
+                    ReDim aiAryDtColPos(-1)
 
                     If bPrintColumnName Then
                         ' one col of Excel
@@ -285,15 +287,15 @@ Public Class cExcel
                     Next
 
 
-                    If oDataTable.Columns.Count > iAlphaUpperAddrLen Then
-                        ' Only two-letter addresses are built. For 30 columns, (29 \ 26) - 1 = 0
+                    If oDataTable.Columns.Count + iStartColIndex - 1 > iAlphaUpperAddrLen Then
+                        ' Only two-letter addresses are built. For 30 columns from A, (29 \ 26) - 1 = 0
                         ' gives "A" and 29 Mod 26 = 3 gives "D", so the last column is "AD". This
                         ' holds up to 702 columns ("ZZ").
-                        sCellAddress = sAlphaUpperAddr.Substring(((oDataTable.Columns.Count - 1) \ iAlphaUpperAddrLen) - 1, 1)
+                        sCellAddress = sAlphaUpperAddr.Substring(((oDataTable.Columns.Count + iStartColIndex - 2) \ iAlphaUpperAddrLen) - 1, 1)
                     End If
 
                     ' adds AA  or AB  for excess number of cols
-                    sCellAddress = sCellAddress & sAlphaUpperAddr.Substring((oDataTable.Columns.Count - 1) Mod iAlphaUpperAddrLen, 1)
+                    sCellAddress = sCellAddress & sAlphaUpperAddr.Substring((oDataTable.Columns.Count + iStartColIndex - 2) Mod iAlphaUpperAddrLen, 1)
 
                     'used mod operator to compute col addr i.e A....'AB'....'AC...
 
@@ -334,8 +336,8 @@ Public Class cExcel
 
                     ' reset of cell address to be empty
                     sCellAddress = ""
-                    ' start printing on next table from 1 (since first row will have header name)
-                    iStartRowIndex = oDataTable.Rows.Count + 1
+                    ' start printing on next table below this one (since first row will have header name)
+                    iStartRowIndex = iStartRowIndex + oDataTable.Rows.Count
                     ' if first row has table name then reserve it and start printing from second row
                     If bPrintColumnName Then
                         ' With a first start row of 1 and 10 rows plus a header, the next table
