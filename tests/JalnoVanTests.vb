@@ -81,6 +81,9 @@ Public Class JalnoVanTests
             Assert.Equal(3300.0, x.NutrientValue(0, 0))
             Assert.Equal(New Date(2024, 1, 15), x.IngredientStoredDate(0))
         Next
+        ' Imported again on the same instance, the file's one ingredient is not added to the earlier import's.
+        Assert.True(o.ImportFile())
+        Assert.Equal(1, o.NoOfIngredients)
     End Sub
 
     <Fact>

@@ -823,6 +823,9 @@ Public Class cIngredientImportExport
         Dim bDataStart As Boolean = False
 
         Try
+            ' As in ImportXF1, an earlier import's ingredients are not kept or counted again.
+            mlIngIndex = 0
+            miNoOfIngredients = 0
             mbFirstLog = True
             WriteLog("----------------------------------------------------------", mlIngredientLIneNo)
             WriteLog(mGlobal.GetLangString("Imported Started on ") & Now.Date & mGlobal.GetLangString(" at ") & Now.ToLongTimeString, mlIngredientLIneNo)
