@@ -1,4 +1,5 @@
 Imports System.IO
+Imports Mono.Data.Sqlite
 Imports Xunit
 Imports DBModifyNet
 
@@ -64,5 +65,24 @@ Public Class DBModifyTests
         Assert.Equal({"Id", "Extra"}, oDb.GetDataSet("SELECT * FROM Customer WHERE 1=0", "Customer").Tables(0).Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
         Assert.Equal("2.10", oDb.ExecuteQuery(PriroZo.CommandType.ExecuteScalar, "SELECT DBValue FROM DBINFO WHERE DBKey = 'DBVersion'"))
         oDb.CloseConnection()
+    End Sub
+
+    ' On SQL Server (the SqlClient stand-in) each column of a composite primary key is made NOT NULL before the key is
+    ' added, as SQL Server refuses a key on a column that allows nulls.
+    <Fact>
+    Public Sub SqlServer_CompositePrimaryKeyColumnsMadeNotNull()
+        Dim sDb As String = "DBM" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        File.WriteAllLines(Path.Combine(msDir, "s.dat"), {"v1.0,2024-01-15,AT,Pair", "v1.0,2024-01-15,AF,Pair,A,NVarChar,10",
+                                                          "v1.0,2024-01-15,AF,Pair,B,NVarChar,10", "v1.0,2024-01-15,AP,Pair,PK_Pair,A,B"})
+        cModifyDatabase.DatabaseType = EnumDatabaseType.SqlServer
+        Dim o As New cModifyDatabase With {.ServerName = "S", .LoginId = "sa", .DatabaseFilePath = sDb, .DatFilePath = Path.Combine(msDir, "s.dat"), .LogFileName = msLog}
+        Assert.True(o.StartDBModification(False))
+        File.Delete(Path.Combine(Application.StartupPath, msLog))
+        Using oFile As New SqliteConnection("Data Source=" & Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "SqlServer", sDb & ".sqlite") & ";Journal Mode=WAL")
+            oFile.Open()
+            Using oCommand As New SqliteCommand("SELECT group_concat(name || [notnull] || pk) FROM pragma_table_info('Pair')", oFile)
+                Assert.Equal("A11,B12", oCommand.ExecuteScalar())
+            End Using
+        End Using
     End Sub
 End Class

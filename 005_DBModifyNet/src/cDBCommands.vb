@@ -1621,6 +1621,16 @@ Public Class cDBCommands
                         If sSplitValue.Length > 1 Then
                             bFoundField = True
                         End If
+                        ' SQL Server refuses a primary key on a column that allows nulls, so each
+                        ' key column is made NOT NULL on its own, as a single-column key is below.
+                        For lp = 1 To sSplitValue.Length - 1
+                            For Each oColumn As DataColumn In rsTemp.Tables(0).Columns
+                                If UCase$(oColumn.ColumnName) = UCase(sSplitValue(lp)) Then
+                                    Call SettingNotNullProperty(sDBTableName, sSplitValue(lp), cModifyDatabase.GetDataType(oColumn.DataType.Name), If(oColumn.DataType.Name.Equals(msConst_String), oColumn.MaxLength, 0))
+                                    Exit For
+                                End If
+                            Next
+                        Next
                     Else
                         Dim iSearch As Int16
 
@@ -1647,7 +1657,9 @@ Public Class cDBCommands
                 If bFoundField Then
 
                     'PROBLEM IN SQL SERVER IF Primary key FIELD ALLOWS NULL VALUE
-                    Call SettingNotNullProperty(sDBTableName, sPKField, iFieldDataType, iFieldSize)
+                    If sSplitValue.Length = 1 Then
+                        Call SettingNotNullProperty(sDBTableName, sPKField, iFieldDataType, iFieldSize)
+                    End If
 
                     ' A name wrapped in double quotes loses them before the square brackets are
                     ' added, so "\"Order Id\"" ends up as [Order Id].
