@@ -138,6 +138,9 @@ Public Class JalnoVanTests
             Assert.Equal({500.0, 40.0}, {x.BatchSize(0), x.IngredientAmountValues(0, 0)})
             Assert.Equal(New Date(2024, 1, 15), x.StoredDate(0))
         Next
+        ' Imported again on the same instance, the file's one formula is not added to the earlier import's.
+        Assert.True(o.ImportFile())
+        Assert.Equal(1, o.NoOfFormulas)
     End Sub
 
     ' XML recipes carry no cost element; under a comma-decimal culture the header must still be copied whole.

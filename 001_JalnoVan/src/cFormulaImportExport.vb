@@ -679,6 +679,9 @@ Public Class cFormulaImportExport
 
         ImportXML = False
         Try
+            ' As in ImportXF1, an earlier import's formulas are not kept or counted again.
+            mlformulaIndex = 0
+            miNoOfFormulas = 0
             mbFirstLog = True
             WriteLog("----------------------------------------------------------", mlFormulaLineNo)
             WriteLog(mGlobal.GetLangString("Imported Started on ") & Now.Date & mGlobal.GetLangString(" at ") & Now.ToLongTimeString, mlFormulaLineNo)
