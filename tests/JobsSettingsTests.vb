@@ -82,6 +82,18 @@ Public Class JobsSettingsTests
         Assert.True(oMill.GetMills(False) AndAlso oMill.NoOfMills = 1 AndAlso oMill.MillID(0) = "M1", oMill.ErrorMessage)
     End Sub
 
+    ' A mill added after another takes the name set at the index AddMill returns.
+    <Fact>
+    Public Sub Mill_AddedAfterAnotherTakesItsName()
+        StartJobs()
+        AddDefaultMill()
+        Dim oMill As New cMill, i As Integer
+        Assert.True(oMill.AddMill(i, "M2"), oMill.ErrorMessage)
+        oMill.MillName(i) = "Second"
+        Assert.True(oMill.SaveMills(), oMill.ErrorMessage)
+        Assert.Equal("Second", Query("SELECT Mill FROM Mills WHERE Mill_ID='M2'"))
+    End Sub
+
     ' A product type added and named, another deleted; feed password labels added and one deleted.
     <Fact>
     Public Sub ProductTypesAndPasswordLabels_AddedAndDeleted()
@@ -244,16 +256,41 @@ Public Class JobsSettingsTests
         oSecurity.Dispose()
     End Sub
 
-    ' User Security opens with its user lookup, where the user is picked.
-    Private Function ShowUserSecurity(ByVal sUser As String) As TalriLio.frmUserSecurity
-        Dim oSecurity As New TalriLio.frmUserSecurity
-        Answered(Sub() oSecurity.Show(), Sub(f)
+    ' User Security opens with its user lookup, where the user is picked; an open oSecurity has the user
+    ' picked in its select button's lookup, and a question raised is answered Yes.
+    Private Function ShowUserSecurity(ByVal sUser As String, Optional ByVal oSecurity As TalriLio.frmUserSecurity = Nothing) As TalriLio.frmUserSecurity
+        If oSecurity Is Nothing Then oSecurity = New TalriLio.frmUserSecurity
+        Answered(Sub() If oSecurity.Visible Then Invoke(oSecurity, "btnSelectUserId_Click") Else oSecurity.Show(), Sub(f)
+                                             If f.GetType().Name <> "frmLookup" Then Reply(f, DialogResult.Yes) : Return
                                              Dim oLookup As DataGridView = Field(f, "grdLookup")
                                              MouseClick(oLookup(Field(f, "miSelect"), oLookup.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) sUser.Equals(c.Value))).Index))
                                              CType(Field(f, "btnAccept"), Button).PerformClick()
                                          End Sub)
         Return oSecurity
     End Function
+
+    ' The user picked again while an access level edit is pending is reloaded with its stored levels; the
+    ' reload's blanked grid is not saved over them.
+    <Fact>
+    Public Sub UserSecurity_UserPickedAgainKeepsItsLevels()
+        StartJobs()
+        Dim oUser As New cUser, oLevels As New cUserSecurity(100) With {.UserId = "clerk"}, i As Integer
+        Assert.True(oUser.GetUsers(True) AndAlso oUser.AddUser(i, "clerk"))
+        oUser.UserType(i) = "U"
+        For iIndex As Integer = 0 To 99
+            oLevels.UserPermissions(iIndex) = 4
+        Next
+        Assert.True(oUser.SaveUsers() AndAlso oLevels.SaveUserSecurity(), oLevels.ErrorMsg)
+        Dim oSecurity As TalriLio.frmUserSecurity = ShowUserSecurity("clerk")
+        Dim oGrid As DataGridView = Field(oSecurity, "grdUserSecurity")
+        MouseClick(oGrid(3, 2))
+        MouseClick(oGrid(3, 2))
+        CType(oGrid.EditingControl, ComboBox).SelectedValue = "1"
+        ShowUserSecurity("clerk", oSecurity)
+        Assert.True(oLevels.GetUserSecurity())
+        Assert.Equal({4, 4}, {oLevels.UserPermissions(1), oLevels.UserPermissions(3)})
+        oSecurity.Dispose()
+    End Sub
 
     ' The administrator's delete is refused with message 138; deleting another user after that asks only
     ' its question, with no error left over from the refused delete.
@@ -302,5 +339,24 @@ Public Class JobsSettingsTests
         oLabels.Password(i) = "pw"
         Assert.True(oLabels.SavePassowrdLabel(), oLabels.ErrorMessage)
         Assert.Equal(oLabels.GetHashPassword("pw"), Query("SELECT Password FROM FeedPasswordLabel WHERE PasswordLabel='Lab C'"))
+    End Sub
+
+    ' After a user is deleted, the index AddUser returns for an existing user and for a new one is that
+    ' user's, and a password edited before the delete is still saved.
+    <Fact>
+    Public Sub Users_AddedAndEditedAroundADeleteAreSaved()
+        StartJobs()
+        Dim oUser As New cUser, i As Integer
+        Assert.True(oUser.GetUsers(True))
+        For Each sUser As String In {"clerk", "typist"}
+            Assert.True(oUser.AddUser(i, sUser))
+            oUser.UserType(i) = "U"
+        Next
+        Assert.True(oUser.SaveUsers() AndAlso oUser.GetUsers(True), oUser.ErrorMessage)
+        oUser.UserPassword(0) = "new pw"
+        Assert.True(oUser.DeleteUser("clerk") AndAlso Not oUser.AddUser(i, "typist") AndAlso oUser.UserName(i) = "typist" AndAlso oUser.AddUser(i, "porter"), oUser.ErrorMessage)
+        oUser.UserType(i) = "U"
+        Assert.True(oUser.SaveUsers() AndAlso oUser.GetUsers(True), oUser.ErrorMessage)
+        Assert.Equal({"tester:A:new pw", "typist:U:", "porter:U:"}, Enumerable.Range(0, oUser.NoOfUsers).Select(Function(j) oUser.UserName(j) & ":" & oUser.UserType(j) & ":" & oUser.UserPassword(j)))
     End Sub
 End Class

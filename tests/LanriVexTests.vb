@@ -299,6 +299,18 @@ Public Class LanriVexTests
         Assert.Equal({2.0, 3.0}, {CDbl(Query("SELECT DHA FROM CompositeFeeds_Chemical")), CDbl(Query("SELECT EPA FROM CompositeFeeds_Chemical"))})
     End Sub
 
+    ' The per-TFA step whose DHA reset fails (Soy's DHA may not become 0) though the EPA statements after it would
+    ' succeed: the step is reported and Corn keeps its DHA 0.5 and EPA 0.25 for the next run, not converted.
+    <Fact>
+    Public Sub UserFeedbankUpgrade_PerTFAStepFailingMidwayReportedAndUndone()
+        Dim sMsg As String = ""
+        Assert.True(UpgradeUserFeedbank(sMsg, "2DHA Updated", "DELETE FROM DBInfo WHERE DBKey='2EPA Updated'",
+                                        "CREATE TRIGGER NoZeroDHA BEFORE UPDATE OF DHA ON Feeds_Chemical WHEN NEW.DHA = 0 BEGIN SELECT RAISE(ABORT, 'no'); END",
+                                        "INSERT INTO Feeds_Chemical (Source, SourceID, Mill_ID, FeedName, DHA, EPA, TFA_EE, EE) VALUES ('Src', 'S1', 'M1', 'Corn', 0.5, 0.25, 80, 5)",
+                                        "INSERT INTO Feeds_Chemical (Source, SourceID, Mill_ID, FeedName, DHA, EPA, TFA_EE, EE) VALUES ('Src', 'S2', 'M1', 'Soy', 1, 1, 0, 4)"))
+        Assert.Equal({0.5, 0.25}, {CDbl(Query("SELECT DHA FROM Feeds_Chemical WHERE FeedName='Corn'")), CDbl(Query("SELECT EPA FROM Feeds_Chemical WHERE FeedName='Corn'"))})
+    End Sub
+
     ' Emptying a user feedbank whose composite chemical III table is missing fails at that
     ' delete: the feed deletes before it are rolled back and False is returned.
     <Fact>
@@ -327,7 +339,7 @@ Public Class LanriVexTests
     End Sub
 
     ' A new feed that another save stored first fails and is reported so; a feed added after it
-    ' is then saved in all its tables.
+    ' is then saved in all its tables, while the first, tried again, is still reported as failed.
     <Fact>
     Public Sub MasterFeeds_FailedSaveReportedAndNotResent()
         Dim oFeeds As New cFeed_Master, i As Integer
@@ -337,8 +349,22 @@ Public Class LanriVexTests
         Assert.False(oFeeds.SaveFeedDetails())
         Assert.True(oFeeds.AddFeed(i, "Oats", "SOats", "M1"))
         oFeeds.IsFeedEdited(i) = True
-        Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+        Assert.False(oFeeds.SaveFeedDetails())
         Assert.Equal(1, CInt(Query("SELECT COUNT(*) FROM Feeds_Data_3 WHERE Name='Oats'")))
+    End Sub
+
+    ' Of two new feeds, Oats fails at its last table (a Default_Jalnenex row of it is there already)
+    ' and Rye does not: Oats's header and other rows are rolled back, and the save reports the failure.
+    <Fact>
+    Public Sub MasterFeeds_NewFeedFailingAtADetailTableRolledBackAndReported()
+        Exec("INSERT INTO Default_Jalnenex (Name, SourceID, Mill_ID) VALUES ('Oats', 'SOats', 'M1')")
+        Dim oFeeds As New cFeed_Master, i As Integer
+        For Each sFeed As String In {"Oats", "Rye"}
+            Assert.True(oFeeds.AddFeed(i, sFeed, "S" & sFeed, "M1"))
+            oFeeds.IsFeedEdited(i) = True
+        Next
+        Assert.False(oFeeds.SaveFeedDetails())
+        Assert.Equal("Rye", Query("SELECT group_concat(Name) FROM Feeds"))
     End Sub
 
     ' A second Mix under the saved Mix's name, mill and source ID is refused by the table's key: the
