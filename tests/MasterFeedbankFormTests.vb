@@ -16,8 +16,8 @@ Public Class MasterFeedbankFormTests
         CType(Field(oDialog, "btnAccept"), Button).PerformClick()
     End Sub
 
-    <Fact>
-    Public Sub MasterFeedbank_SearchedEditedPastedNotedDatedDeletedAndListed()
+    ' JobSetup's start-up with the three feeds Corn, Cornmeal and Soy saved at M1.
+    Private Shared Sub AddFeeds()
         StartJobs()
         AddDefaultMill()
         Dim oFeeds As New cFeed_Master, i As Integer
@@ -29,6 +29,11 @@ Public Class MasterFeedbankFormTests
             oFeeds.IsFeedEdited(i) = True
         Next
         Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+    End Sub
+
+    <Fact>
+    Public Sub MasterFeedbank_SearchedEditedPastedNotedDatedDeletedAndListed()
+        AddFeeds()
         Dim sList As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dat")
         Using oForm As New TalriLio.frmMasterFeedbank
             oForm.Show()
@@ -69,18 +74,11 @@ Public Class MasterFeedbankFormTests
         Assert.Equal({"Corn,Corn1,M1", ""}, File.ReadAllLines(sList))
     End Sub
 
-    ' With ADF's limit lowered to 50, Corn's peNDF of 60 (its own limit 100) typed in and saved, then the row
+    ' With ADF's limit lowered to 50, the first feed's peNDF of 60 (its own limit 100) typed in and saved, then the row
     ' copied: neither the cell's check nor the copy's holds it against ADF's limit.
     <Fact>
     Public Sub MasterFeedbank_PeNDFCheckedAgainstItsOwnLimit()
-        StartJobs()
-        AddDefaultMill()
-        Dim oFeeds As New cFeed_Master, i As Integer
-        oFeeds.AddFeed(i, "Corn", "Corn1", "M1")
-        oFeeds.FeedType(i) = "Energy"
-        oFeeds.FeedChemicalComponent(i).General_DM = 90
-        oFeeds.IsFeedEdited(i) = True
-        Assert.True(oFeeds.SaveFeedDetails(), oFeeds.ErrorMessage)
+        AddFeeds()
         Dim oCHO = cChemicalComponent.CHO_ChemicalComponents, oADF = oCHO(cChemicalCompEnum.CHO_ADF), fMax As Single = oADF.MaxLimit
         oADF.MaxLimit = 50
         oCHO(cChemicalCompEnum.CHO_ADF) = oADF
