@@ -12,7 +12,7 @@ Public Class cColumn : Implements ICloneable
 
     ''' <summary>
     ''' SetDefaults writes the fields directly rather than through the properties, so a fresh
-    ''' column keeps Status OSS_New.
+    ''' column keeps Status NEW_RCD.
     ''' </summary>
     Public Sub New()
         SetDefaults()
@@ -246,7 +246,7 @@ Public Class cColumn : Implements ICloneable
         mnWidth = 0.5
         msFormat = "String"
         mbVisible = True
-        ' New columns start as OSS_New, which UpdateStatus leaves unchanged.
+        ' New columns start as NEW_RCD, which UpdateStatus leaves unchanged.
         muStatus = ModifyStatus.NEW_RCD
     End Sub
 
