@@ -395,6 +395,11 @@ Public Class cExcel
                 msErrorMsg += "See log file for details."
             End If
             moException.HandleException(excExcep)
+            ' The failed export is neither shown nor saved, so the hidden Excel it started is quit.
+            If Not moExcelApp Is Nothing Then
+                moExcelApp.Quit()
+                moExcelApp = Nothing
+            End If
 
         End Try
     End Function
