@@ -146,6 +146,7 @@ Public Class cJALNENEXUserFeedbankDetails
             End With
 
         Catch ex As Exception
+            moException.HandleException(ex)
         Finally
             ' Runs on every path, so an exception during the read returns Nothing instead of
             ' propagating.
@@ -224,10 +225,12 @@ Public Class cJALNENEXUserFeedbankDetails
     End Function
 
     ''' <summary>
-    ''' Adds the rows read for one feed to those read for the feeds before it.
+    ''' Adds the rows read for one feed to those read for the feeds before it. A read that failed
+    ''' (Nothing) throws, so the caller fails before it deletes rows it could not keep.
     ''' </summary>
     Private Function Gather(ByVal oAll As DataTable, ByVal oRows As DataTable) As DataTable
-        If oAll Is Nothing OrElse oRows Is Nothing Then Return If(oAll, oRows)
+        If oRows Is Nothing Then Throw New DataException(msErrorMsg)
+        If oAll Is Nothing Then Return oRows
         oAll.Merge(oRows)
         Return oAll
     End Function
@@ -242,7 +245,7 @@ Public Class cJALNENEXUserFeedbankDetails
         ' For each Feeds row whose Name starts with spaces, caches the matching rows of the
         ' related tables and then deletes them together with the Feeds row. It must run inside the
         ' caller's open connection and transaction, and moGlobalGen must already exist. It returns
-        ' False when no such feed exists.
+        ' False when no such feed exists or a read fails.
         Dim sWhere As String = ""
         Dim bSuccess As Boolean = False
 
@@ -363,7 +366,8 @@ Public Class cJALNENEXUserFeedbankDetails
                     'Inserting data from Feed tables into Database table after removing feed name containing leading spaces ---start---------
 
                     If moData_Feeds_Data_1 IsNot Nothing Then
-                        ' A related table that could not be read is Nothing and is skipped.
+                        ' GetAndDeleteFeedsData fails on a related table that could not be read, so none
+                        ' is Nothing here.
                         bSuccess = InsertWithoutLeadingSpace(moData_Feeds_Data_1, ms_Feeds_Data_1) And bSuccess
                     End If
 
@@ -634,7 +638,7 @@ Public Class cJALNENEXUserFeedbankDetails
     ''' <remarks></remarks>
     Public Function UpdateFeedNamesWithLeadingSpace() As Boolean
         ' Trims leading spaces from feed names by deleting each affected feed and its related rows
-        ' and then inserting trimmed copies, all in one transaction. If no feed needs trimming, the
+        ' and then inserting trimmed copies, all in one transaction. If no feed needs trimming, a
         ' read fails or a trimmed copy cannot be inserted, the transaction is rolled back and False
         ' is returned.
         Dim sMsg As String = ""
