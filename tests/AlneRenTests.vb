@@ -15,17 +15,22 @@ Public Class AlneRenTests
         Return String.Join(",", oTable.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
     End Function
 
-    <Fact>
-    Public Sub Feedbanks_ListSaveClear_AndFeedNamesLoseLeadingSpaces()
+    ' A new master holding the feed tables, empty.
+    Private Sub NewMasterWithFeedTables()
         File.WriteAllBytes(Path.Combine(msDir, "master.mdb"), {})
         moDb = New PriroZo.cDatabase With {.DatabaseType = PriroZo.DataSourceType.Access, .MDBPath = Path.Combine(msDir, "master.mdb"), .DatabaseName = "master.mdb"}
-        RunSql("CREATE TABLE UserFeedbankDetails (Feedbank_Id Long CONSTRAINT PK_UFB PRIMARY KEY, Feedbank_Name Text(50), Feedbank_Path Text(255), [Index] Long)")
-        RunSql("INSERT INTO UserFeedbankDetails VALUES (1, 'North', 'C:\FB\North.mdb', 1)")
-        RunSql("INSERT INTO UserFeedbankDetails VALUES (2, 'South', 'C:\FB\South.mdb', 2)")
         For Each sTable As String In {"Feeds", "Feeds_Data_1", "Feeds_Data_2", "Feeds_Data_3", "Default_Jalnenex", "Composite_Feeds_Data"}
             RunSql("CREATE TABLE " & sTable & " (Name Text(50), Mill_ID Text(10), SourceID Text(10), CONSTRAINT PK_" & sTable & " PRIMARY KEY (Name, Mill_ID, SourceID))")
         Next
         RunSql("CREATE TABLE Composite_Feeds (Name Text(50), FeedName Text(50), Mill_ID Text(10), SourceID Text(10), CONSTRAINT PK_CF PRIMARY KEY (Name, FeedName, Mill_ID, SourceID))")
+    End Sub
+
+    <Fact>
+    Public Sub Feedbanks_ListSaveClear_AndFeedNamesLoseLeadingSpaces()
+        NewMasterWithFeedTables()
+        RunSql("CREATE TABLE UserFeedbankDetails (Feedbank_Id Long CONSTRAINT PK_UFB PRIMARY KEY, Feedbank_Name Text(50), Feedbank_Path Text(255), [Index] Long)")
+        RunSql("INSERT INTO UserFeedbankDetails VALUES (1, 'North', 'C:\FB\North.mdb', 1)")
+        RunSql("INSERT INTO UserFeedbankDetails VALUES (2, 'South', 'C:\FB\South.mdb', 2)")
         For Each sFeed As String In {"  Corn", " Soy", "Wheat"}
             RunSql("INSERT INTO Feeds VALUES ('" & sFeed & "', 'M1', 'S1')")
             RunSql("INSERT INTO Feeds_Data_1 VALUES ('" & sFeed & "', 'M1', 'S1')")
@@ -49,19 +54,24 @@ Public Class AlneRenTests
         Assert.Equal("Corn", RunSql("SELECT FeedName FROM Composite_Feeds WHERE Name = 'Corn'"))
     End Sub
 
-    ' " Corn" is to be trimmed but a feed Corn is already at its mill and source, so its reinsert fails: nothing is
-    ' deleted and False is returned.
+    ' " Corn" is to be trimmed but a feed Corn is already at its mill and source, so its reinsert fails; then, Corn
+    ' gone, the database refuses to delete " Corn"'s Feeds_Data_1 row. Each time nothing changes and False is returned.
     <Fact>
-    Public Sub FeedNamesLeadingSpaces_TrimmedNameTaken_NothingLost()
-        File.WriteAllBytes(Path.Combine(msDir, "master.mdb"), {})
-        moDb = New PriroZo.cDatabase With {.DatabaseType = PriroZo.DataSourceType.Access, .MDBPath = Path.Combine(msDir, "master.mdb"), .DatabaseName = "master.mdb"}
+    Public Sub FeedNamesLeadingSpaces_StepFails_NothingLost()
+        NewMasterWithFeedTables()
         For Each sTable As String In {"Feeds", "Feeds_Data_1"}
-            RunSql("CREATE TABLE " & sTable & " (Name Text(50), Mill_ID Text(10), SourceID Text(10), CONSTRAINT PK_" & sTable & " PRIMARY KEY (Name, Mill_ID, SourceID))")
             RunSql("INSERT INTO " & sTable & " VALUES (' Corn', 'M1', 'S1')")
         Next
         RunSql("INSERT INTO Feeds VALUES ('Corn', 'M1', 'S1')")
         Assert.False(New cJALNENEXUserFeedbankDetails With {.Database = moDb}.UpdateFeedNamesWithLeadingSpace())
         Assert.Equal(" Corn,Corn", RunSql("SELECT Name FROM Feeds ORDER BY Name"))
+        Assert.Equal(" Corn", RunSql("SELECT Name FROM Feeds_Data_1"))
+        RunSql("DELETE FROM Feeds WHERE Name = 'Corn'")
+        RunSql("CREATE TRIGGER NoDelete BEFORE DELETE ON Feeds_Data_1 BEGIN SELECT RAISE(ABORT, 'in use'); END")
+        Dim o As New cJALNENEXUserFeedbankDetails With {.Database = moDb}
+        Assert.False(o.UpdateFeedNamesWithLeadingSpace())
+        Assert.NotEqual("", o.ErrorMessage)
+        Assert.Equal(" Corn", RunSql("SELECT Name FROM Feeds"))
         Assert.Equal(" Corn", RunSql("SELECT Name FROM Feeds_Data_1"))
     End Sub
 

@@ -245,7 +245,7 @@ Public Class cJALNENEXUserFeedbankDetails
         ' For each Feeds row whose Name starts with spaces, caches the matching rows of the
         ' related tables and then deletes them together with the Feeds row. It must run inside the
         ' caller's open connection and transaction, and moGlobalGen must already exist. It returns
-        ' False when no such feed exists or a read fails.
+        ' False when no such feed exists or a read or delete fails.
         Dim sWhere As String = ""
         Dim bSuccess As Boolean = False
 
@@ -285,23 +285,23 @@ Public Class cJALNENEXUserFeedbankDetails
 
                                 ' Feeds shares this condition and is deleted last, after the four
                                 ' tables that use it.
-                                DeleteRecordsFromTables(ms_Feeds_Data_1, sWhere)
-                                DeleteRecordsFromTables(ms_Feeds_Data_2, sWhere)
-                                DeleteRecordsFromTables(ms_Feeds_Data_3, sWhere)
-                                DeleteRecordsFromTables(ms_Default_Jalnenex, sWhere)
-                                DeleteRecordsFromTables(ms_Feeds, sWhere)
+                                bSuccess = DeleteRecordsFromTables(ms_Feeds_Data_1, sWhere) And bSuccess
+                                bSuccess = DeleteRecordsFromTables(ms_Feeds_Data_2, sWhere) And bSuccess
+                                bSuccess = DeleteRecordsFromTables(ms_Feeds_Data_3, sWhere) And bSuccess
+                                bSuccess = DeleteRecordsFromTables(ms_Default_Jalnenex, sWhere) And bSuccess
+                                bSuccess = DeleteRecordsFromTables(ms_Feeds, sWhere) And bSuccess
 
                                 ' Composite_Feeds additionally requires FeedName to start with
                                 ' spaces and to trim to the feed's name.
                                 sWhere = "Name <> ltrim(Name) and FeedName <> ltrim(FeedName) and ltrim(FeedName) = " & moGlobalGen.QuotedString(dRow(ms_Name), False) & " and Mill_ID=" & moGlobalGen.QuotedString(dRow(ms_Mill_ID), False) & " and SourceID = " & moGlobalGen.QuotedString(dRow(ms_SourceID), False)
 
-                                DeleteRecordsFromTables(ms_Composite_Feeds, sWhere)
+                                bSuccess = DeleteRecordsFromTables(ms_Composite_Feeds, sWhere) And bSuccess
 
                                 ' Restores the Name-only condition replaced above, the same one
                                 ' used to read Composite_Feeds_Data.
                                 sWhere = "Name <> ltrim(Name) and ltrim(Name) = " & moGlobalGen.QuotedString(dRow(ms_Name), False) & " and Mill_ID=" & moGlobalGen.QuotedString(dRow(ms_Mill_ID), False) & " and SourceID = " & moGlobalGen.QuotedString(dRow(ms_SourceID), False)
 
-                                DeleteRecordsFromTables(ms_Composite_Feeds_Data, sWhere)
+                                bSuccess = DeleteRecordsFromTables(ms_Composite_Feeds_Data, sWhere) And bSuccess
 
                             Next
 
@@ -424,6 +424,7 @@ Public Class cJALNENEXUserFeedbankDetails
                     bSuccess = True
                 Else
                     bSuccess = False
+                    msErrorMsg = .ErrorMsg
                 End If
 
             End With
@@ -639,8 +640,8 @@ Public Class cJALNENEXUserFeedbankDetails
     Public Function UpdateFeedNamesWithLeadingSpace() As Boolean
         ' Trims leading spaces from feed names by deleting each affected feed and its related rows
         ' and then inserting trimmed copies, all in one transaction. If no feed needs trimming, a
-        ' read fails or a trimmed copy cannot be inserted, the transaction is rolled back and False
-        ' is returned.
+        ' read or delete fails or a trimmed copy cannot be inserted, the transaction is rolled back
+        ' and False is returned.
         Dim sMsg As String = ""
         Dim bSuccess As Boolean = False
         Dim sSql As String = ""
