@@ -34,6 +34,7 @@ Public Class DBModifyTests
             "v1.0,2024-01-15,AT,Customer",
             "v1.0,2024-01-15,AF,Customer,Id,Long Integer,NOT NULL",
             "v1.0,2024-01-15,AF,Customer,Name,Text,50,NULL",
+            "v1.0,2024-01-15,AF,Customer,Code,Text,10,NOT NULL,UNIQUE",
             "v1.0,2024-01-15,AP,Customer,PK_Customer,Id",
             "v1.1,2024-01-16,AI,Customer,IX_Name,Name")
         Dim sLog As String = Run(sMdb,
@@ -44,7 +45,7 @@ Public Class DBModifyTests
         Dim oDb As New PriroZo.cDatabase With {.DatabaseType = PriroZo.DataSourceType.Access, .MDBPath = sMdb, .DatabaseName = "m.mdb"}
         Assert.True(oDb.OpenConnection())
         Dim asCols = oDb.GetDataSet("SELECT * FROM Customer WHERE 1=0", "Customer").Tables(0).Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName)
-        Assert.Equal({"Id", "Name", "Extra"}, asCols)
+        Assert.Equal({"Id", "Name", "Code", "Extra"}, asCols)
         Assert.Contains(oDb.AccessConnection.GetSchema("Indexes").Rows.Cast(Of DataRow), Function(r) CStr(r("INDEX_NAME")) = "IX_Name")
         Assert.Equal("1.2", oDb.ExecuteQuery(PriroZo.CommandType.ExecuteScalar, "SELECT DBValue FROM DBINFO WHERE DBKey = 'DBVersion'"))
         oDb.CloseConnection()

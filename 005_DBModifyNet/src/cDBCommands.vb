@@ -985,8 +985,8 @@ Public Class cDBCommands
 
     ''' <summary>
     ''' Turns the property entries into the text that follows the column type. Names are trimmed and
-    ''' matched ignoring case, and unknown names are skipped. The output is plain concatenation in
-    ''' array order.
+    ''' matched ignoring case, and unknown names are skipped. The output is concatenated in array
+    ''' order, each keyword after a space.
     ''' </summary>
     Private Shared Function SetProperty(ByVal PropertiesOfFldArray() As PropertiesOfFld) As String
 
@@ -1008,7 +1008,7 @@ Public Class cDBCommands
 
                     Case "IDENTITY"
                         bIdentityFld = True
-                        sReturnProperty &= PropertiesOfFldArray(iCount).sPropertyName
+                        sReturnProperty &= " " & PropertiesOfFldArray(iCount).sPropertyName
 
                     ' The seed case writes the opening parenthesis and the increment case writes
                     ' the comma and the closing one, so the entries must come in the order
@@ -1021,7 +1021,7 @@ Public Class cDBCommands
                         sReturnProperty &= "," & PropertiesOfFldArray(iCount).sPropertyValue & ")"
 
                     Case "NULL", "NOT NULL"
-                        sReturnProperty &= PropertiesOfFldArray(iCount).sPropertyName
+                        sReturnProperty &= " " & PropertiesOfFldArray(iCount).sPropertyName
 
                     Case "DEFAULT"
                         sReturnProperty &= " DEFAULT " & PropertiesOfFldArray(iCount).sPropertyValue & " "
@@ -1030,7 +1030,7 @@ Public Class cDBCommands
                     ' separate unique index through SettingUniqueProperty once the column
                     ' statement succeeds.
                     Case "UNIQUE"
-                        sReturnProperty &= "UNIQUE"
+                        sReturnProperty &= " UNIQUE"
                         If cModifyDatabase.DatabaseType = mGlobal.EnumDatabaseType.Access Then
                             mbUnique = True
                         End If
