@@ -64,11 +64,13 @@ Public Class JalnoVanTests
         Assert.Equal(7.25, o.NutrientValue(0, 1))
     End Sub
 
+    ' A nutrient entry with no itemNumber attribute is imported and exported too.
     <Fact>
     Public Sub IngredientXML_ImportThenExportRoundTrips()
         WriteTempFile("ing.xml", "<FormulationML><IngredientList><Ingredient><IngredientCode>ING9</IngredientCode>" &
           "<PlantCode>P1</PlantCode><DateCreated>2024-01-15</DateCreated><NutrientAnalysisList>" &
           "<NutrientAnalysis itemNumber=""1""><NutrientCode>ME</NutrientCode><NutAnalysis><Value>3300</Value><Units>kcal</Units></NutAnalysis></NutrientAnalysis>" &
+          "<NutrientAnalysis><NutrientCode>CP</NutrientCode><NutAnalysis><Value>20</Value><Units>%</Units></NutAnalysis></NutrientAnalysis>" &
           "</NutrientAnalysisList></Ingredient></IngredientList></FormulationML>")
         Dim o = NewIng("ing.xml", IngFmt.XML)
         Assert.True(o.ImportFile())
@@ -76,8 +78,8 @@ Public Class JalnoVanTests
         Dim r = NewIng("out.xml", IngFmt.XML)
         Assert.True(r.ImportFile())
         For Each x In {o, r}
-            Assert.Equal({"ING9", "P1", "ME", "kcal"}, {x.IngredientCode(0), x.PlantCode(0), x.NutrientCode(0, 0), x.NutrientUnit(0, 0)})
-            Assert.Equal({1, 1, 1}, {x.NoOfIngredients, x.NoOfNutriennts(0), x.NutrientNo(0, 0)})
+            Assert.Equal({"ING9", "P1", "ME", "kcal", "CP"}, {x.IngredientCode(0), x.PlantCode(0), x.NutrientCode(0, 0), x.NutrientUnit(0, 0), x.NutrientCode(0, 1)})
+            Assert.Equal({1, 2, 1}, {x.NoOfIngredients, x.NoOfNutriennts(0), x.NutrientNo(0, 0)})
             Assert.Equal(3300.0, x.NutrientValue(0, 0))
             Assert.Equal(New Date(2024, 1, 15), x.IngredientStoredDate(0))
         Next

@@ -1105,7 +1105,7 @@ Public Class cIngredientImportExport
                 oXmlWriter.WriteStartElement(msConst_NutrientAnalysisList)
                 For iNutIndex As Integer = 0 To (muIngredients(iIngIndex).sNoOfNutrients) - 1
                     oXmlWriter.WriteStartElement(msConst_NutrientAnalysis)
-                    oXmlWriter.WriteAttributeString(msConst_itemNumber, muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientNo.Trim)
+                    oXmlWriter.WriteAttributeString(msConst_itemNumber, ("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientNo).Trim)
 
                     oXmlWriter.WriteStartElement(msConst_NutrientCode)
                     oXmlWriter.WriteValue(("" & muIngredients(iIngIndex).uNutrients(iNutIndex).sNutrientCode).Trim)
