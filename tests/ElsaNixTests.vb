@@ -115,6 +115,8 @@ Public Class ElsaNixTests
         oDb.CloseConnection()
         Dim oCheck As New cDBCheck With {.ClientDatabasePath = sClient, .MasterDatabasePath = sMaster, .ReportDataVersion = "1.0"}
         Assert.True(oCheck.UpdateReportData())
+        ' No connection is left open: SQLite keeps a file's -wal only while one is.
+        Assert.False(File.Exists(sClient & "-wal") OrElse File.Exists(sMaster & "-wal"))
         Dim sVersion As String = ""
         Assert.True(oCheck.GetReportDataVersion(sVersion))
         Assert.Equal("1.0", sVersion)

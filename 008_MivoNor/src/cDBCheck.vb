@@ -468,6 +468,10 @@ Public Class cDBCheck
             bSuccess = False
 
         Finally
+            ' Closing the client connection also undoes its transaction when an error came before
+            ' the commit.
+            If Not oSsiDbComm Is Nothing Then oSsiDbComm.CloseConnection()
+            If Not oMasterDbComm Is Nothing Then oMasterDbComm.CloseConnection()
             UpdateReportData = bSuccess
         End Try
     End Function
@@ -689,6 +693,7 @@ Public Class cDBCheck
                         Else
                             bReturn = False
                         End If
+                        .CloseConnection()
                     End If
                 Else
                     bReturn = True

@@ -553,6 +553,10 @@ ErrHandler:
         Catch ex As Exception
             bSuccess = False
         Finally
+            ' Closing the client connection also undoes its transaction when an error came before
+            ' the commit.
+            If Not oClientdb Is Nothing Then oClientdb.CloseConnection()
+            If Not oMasterDb Is Nothing Then oMasterDb.CloseConnection()
             UpdateReportData = bSuccess
         End Try
 
@@ -828,6 +832,7 @@ ErrHandler:
                         Else
                             bSuccess = False
                         End If
+                        .CloseConnection()
                     End If
                 Else
                     bSuccess = True
@@ -1068,6 +1073,7 @@ ErrHandler:
                         Else
                             bSuccess = False
                         End If
+                        .CloseConnection()
                     End If
                 Else
                     bSuccess = True
@@ -1151,6 +1157,7 @@ ErrHandler:
                     Else
                         bSuccess = False
                     End If
+                    .CloseConnection()
                 End If
             End With
 
