@@ -323,6 +323,13 @@ Public Class cDBCheck
                                      " AND ReportType=" & moGlobalGen.QuotedString(Updates(i).sReportType) & " AND SystemReport=" & moGlobalGen.QuotedString("Y")
                                 oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
                             Next
+                            ' The detail rows of the system reports just removed, and any others
+                            ' left without a report-name row, go too, so that no new ID taken
+                            ' below inherits them.
+                            For j = 0 To asUpadateTables.Length - 1
+                                sSQL = "DELETE FROM " & asUpadateTables(j) & " WHERE ReportID NOT IN (SELECT ReportID FROM tblReportName)"
+                                oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteNonQuery, sSQL)
+                            Next
 
                             sSQL = "SELECT MAX(ReportID) as MaxReportId FROM tblReportName"
                             lReportId = moGlobalGen.CLng1(oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL))

@@ -397,6 +397,13 @@ ErrHandler:
                                         " AND " & msField_SystemReport & "=" & moGlobalgen.QuotedString("Y", False)
                                 oClientdb.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
                             Next iIndex
+                            ' The child rows of the system reports just removed, and any others
+                            ' left without a tblReportName row, go too, so that no new ID taken
+                            ' below inherits them.
+                            For iType = 0 To oaryTableNames.Length - 1
+                                sSQL = "DELETE FROM " & oaryTableNames(iType) & " WHERE " & msField_ReportID & " NOT IN (SELECT " & msField_ReportID & " FROM " & msTable_tblReportName & ")"
+                                oClientdb.ExecuteQuery(CommandType.ExecuteNonQuery, sSQL)
+                            Next
 
                             'Find Out the Maximum ReportId FromThe Client DB
                             sSQL = "SELECT MAX(" & msField_ReportID & ") as MaxReportId FROM " & msTable_tblReportName
