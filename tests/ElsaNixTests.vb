@@ -130,23 +130,30 @@ Public Class ElsaNixTests
         Assert.False(oCheck.ValidReportDataVersion("1.1"))
     End Sub
 
-    ' Master updates where T's older version equals U's newest, and U has no system report in the master:
-    ' T is copied once, and nothing is copied for U.
+    ' Master updates where T's older version equals U's newest, T has two system reports and U none in the
+    ' master, over a client whose old system report of T has the highest ID: T's reports are copied once,
+    ' each under its own ID with its own rows and none of the old report's, and nothing is copied for U.
     <Fact>
     Public Sub DBCheck_CopiesEachUpdatedTypeOnceAndNothingForATypeWithoutReport()
         Dim sClient As String = NewDb("client.mdb"), sMaster As String = NewDb("master.mdb")
         Dim oDb As cDatabase = Open("client.mdb")
         Exec(oDb, "UPDATE tblReportName SET SystemReport = 'N'")
+        Exec(oDb, "INSERT INTO tblReportName VALUES (2, 'Old', 'JALNENEX', 'T', 'Y', 'N')")
+        Exec(oDb, "INSERT INTO tblGeneral (ReportId, Title) VALUES (2, 'Old title')")
         oDb.CloseConnection()
         oDb = Open("master.mdb")
         For Each sRow As String In {"'T', 1", "'T', 2", "'U', 1"}
             Exec(oDb, "INSERT INTO UpDatedReports VALUES ('JALNENEX', " & sRow & ")")
         Next
+        Exec(oDb, "INSERT INTO tblReportName VALUES (5, 'Tpl2', 'JALNENEX', 'T', 'Y', 'N')")
+        Exec(oDb, "INSERT INTO tblGeneral (ReportId, Title) VALUES (5, 'Second')")
         oDb.CloseConnection()
         Assert.True(New cDBCheck With {.ClientDatabasePath = sClient, .MasterDatabasePath = sMaster, .ReportDataVersion = "1.0"}.UpdateReportData())
         oDb = Open("client.mdb")
-        Assert.Equal("2 2", Exec(oDb, "SELECT COUNT(*) FROM tblReportName", mCommonGlobals.CommandType.ExecuteScalar) & " " &
+        Assert.Equal("3 3", Exec(oDb, "SELECT COUNT(*) FROM tblReportName", mCommonGlobals.CommandType.ExecuteScalar) & " " &
                      Exec(oDb, "SELECT COUNT(*) FROM tblGeneral", mCommonGlobals.CommandType.ExecuteScalar))
+        Assert.Equal({"Tpl Feed report", "Tpl2 Second"}, oDb.GetDataTableUsingDataReader("SELECT ReportName, Title FROM tblReportName INNER JOIN tblGeneral ON tblReportName.ReportId = tblGeneral.ReportId " &
+                     "WHERE SystemReport = 'Y' ORDER BY tblReportName.ReportId", "t").Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1)))
         oDb.CloseConnection()
     End Sub
 

@@ -117,21 +117,29 @@ Public Class MivoNorTests
         Assert.False(oCheck.ValidReportDataVersion("1.1"))
     End Sub
 
-    ' A master with two versions of type T, whose older one equals the only version of type U, and
-    ' no system report of type U: T is copied once, and U gets no rows of T's.
+    ' A master with two versions of type T, whose older one equals the only version of type U, two
+    ' system reports of type T and none of type U, over a client whose old system report of T has
+    ' the highest ID: T's reports are copied once, each under its own ID with its own rows and none
+    ' of the old report's, and U gets no rows of T's.
     <Fact>
     Public Sub DBCheck_CopiesEachPairOnceAndNothingForAPairWithoutReport()
         Dim sClient As String = NewDb("client2.mdb"), sMaster As String = NewDb("master2.mdb")
         Dim oDb As cDatabase = Open("client2.mdb")
         Exec(oDb, "UPDATE tblReportName SET SystemReport = 'N'")
+        Exec(oDb, "INSERT INTO tblReportName VALUES (2, 'Old', 'JALNENEX', 'T', 'Y', 'N')")
+        Exec(oDb, "INSERT INTO tblGeneral (ReportId, Title) VALUES (2, 'Old title')")
         oDb.CloseConnection()
         oDb = Open("master2.mdb")
         Exec(oDb, "INSERT INTO UpDatedReports VALUES ('JALNENEX', 'T', 1), ('JALNENEX', 'T', 2), ('JALNENEX', 'U', 1)")
+        Exec(oDb, "INSERT INTO tblReportName VALUES (5, 'Tpl2', 'JALNENEX', 'T', 'Y', 'N')")
+        Exec(oDb, "INSERT INTO tblGeneral (ReportId, Title) VALUES (5, 'Second')")
         oDb.CloseConnection()
         Assert.True(New cDBCheck With {.ClientDatabasePath = sClient, .MasterDatabasePath = sMaster, .ReportDataVersion = "1.0"}.UpdateReportData())
         oDb = Open("client2.mdb")
-        Assert.Equal("1 2", Exec(oDb, "SELECT COUNT(*) FROM tblReportName WHERE SystemReport = 'Y'", mCommonGlobals.CommandType.ExecuteScalar) & " " &
+        Assert.Equal("2 3", Exec(oDb, "SELECT COUNT(*) FROM tblReportName WHERE SystemReport = 'Y'", mCommonGlobals.CommandType.ExecuteScalar) & " " &
                      Exec(oDb, "SELECT COUNT(*) FROM tblGeneral", mCommonGlobals.CommandType.ExecuteScalar))
+        Assert.Equal({"Tpl Feed report", "Tpl2 Second"}, oDb.GetDataTableUsingDataReader("SELECT ReportName, Title FROM tblReportName INNER JOIN tblGeneral ON tblReportName.ReportId = tblGeneral.ReportId " &
+                     "WHERE SystemReport = 'Y' ORDER BY tblReportName.ReportId", "t").Rows.Cast(Of DataRow).Select(Function(r) r(0) & " " & r(1)))
         oDb.CloseConnection()
     End Sub
 

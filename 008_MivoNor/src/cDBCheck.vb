@@ -245,6 +245,7 @@ Public Class cDBCheck
         Dim dtDestination As DataTable
         Dim dtMasterData As DataTable
         Dim drData As DataRow
+        Dim drMaster As DataRow
         Dim i As Integer
         Dim j As Integer
         Dim k As Integer
@@ -333,76 +334,75 @@ Public Class cDBCheck
 
                             sSQL = "SELECT MAX(ReportID) as MaxReportId FROM tblReportName"
                             lReportId = moGlobalGen.CLng1(oSsiDbComm.ExecuteQuery(PriroZo.mCommonGlobals.CommandType.ExecuteScalar, sSQL))
-                            ' New IDs continue from the client's highest ReportID, one per pair.
-                            ' For example, with a client maximum of 40 and two pairs, the pairs
-                            ' get 41 and 42.
+                            ' New IDs continue from the client's highest ReportID, one per master
+                            ' system report copied. For example, with a client maximum of 40 and
+                            ' two reports, they get 41 and 42.
                             For i = 0 To iEnd - 1
-                                lReportId = lReportId + 1
                                 sAppName = Updates(i).sAppName
                                 sReportType = Updates(i).sReportType
-                                ' A pair with no system report in the master copies no detail rows.
-                                lOldReportId = 0
 
                                 sSQL = "SELECT *  FROM tblReportName WHERE Application_Name=" & moGlobalGen.QuotedString(sAppName) _
                                         & " AND ReportType=" & moGlobalGen.QuotedString(sReportType) & " AND SystemReport=" & moGlobalGen.QuotedString("Y")
 
 
+                                ' A pair with no system report in the master copies nothing. Each
+                                ' of its system reports is copied in turn under a new ID of its
+                                ' own: its report-name row, then its detail rows.
                                 dtMasterReportNames = oMasterDbComm.GetDataTableUsingDataReader(sSQL, "SourceData")
                                 If dtMasterReportNames IsNot Nothing Then
-                                    'Get the Table Layout from Front End Database.
-                                    sSQL = "SELECT * from tblReportName"
-                                    dtReportNames = oSsiDbComm.GetDataTableUsingDataReader(sSQL, "DestiData")
-                                    If dtReportNames IsNot Nothing Then
-                                        For Each drData In dtMasterReportNames.Rows
+                                    For Each drMaster In dtMasterReportNames.Rows
+                                        lReportId = lReportId + 1
+                                        'Get the Table Layout from Front End Database.
+                                        sSQL = "SELECT * from tblReportName"
+                                        dtReportNames = oSsiDbComm.GetDataTableUsingDataReader(sSQL, "DestiData")
+                                        If dtReportNames IsNot Nothing Then
                                             drCurReport = dtReportNames.NewRow
 
                                             ' Copying ItemArray by position requires tblReportName
                                             ' to have the same columns in the same order in both
                                             ' databases. Only ReportID is then replaced.
-                                            drCurReport.ItemArray = drData.ItemArray
-                                            ' Every master row copied for this pair gets the same
-                                            ' new ID.
+                                            drCurReport.ItemArray = drMaster.ItemArray
                                             drCurReport(msField_ReportID) = lReportId
                                             ' The detail tables below are read from the master by
-                                            ' this ID, so it is the master ID of the last
-                                            ' report-name row copied for this pair.
-                                            lOldReportId = CLng(drData(msField_ReportID))
+                                            ' this report's master ID.
+                                            lOldReportId = CLng(drMaster(msField_ReportID))
 
                                             dtReportNames.Rows.Add(drCurReport)
-                                        Next
-                                        'Save Changes to the Database.
-                                        oSsiDbComm.Save_To_Database(dtReportNames.GetChanges, sSQL)
-                                    End If
-                                End If
-
-                                ' Detail rows are copied in this table order and are renumbered to
-                                ' the new ReportID, just as the report-name rows are.
-                                For j = 0 To asUpadateTables.Length - 1
-
-                                    sTableName = asUpadateTables(j)
-                                    'First Get the Data from MasterDb for the ReportID 
-
-                                    sSQL = "SELECT * FROM " & sTableName & " WHERE ReportID =" & lOldReportId
-
-                                    dtMasterData = oMasterDbComm.GetDataTableUsingDataReader(sSQL, "TableData")
-
-                                    If dtMasterData IsNot Nothing Then
-
-                                        'Get the Layout of Table from the FrontEnd.
-                                        sSQL = "SELECT * FROM " & sTableName
-                                        dtDestination = oSsiDbComm.GetDataTableUsingDataReader(sSQL, "DestiData")
-                                        If dtDestination IsNot Nothing Then
-                                            For Each drData In dtMasterData.Rows
-                                                drCurReport = dtDestination.NewRow
-                                                drCurReport.ItemArray = drData.ItemArray
-                                                drCurReport(msField_ReportID) = lReportId
-                                                dtDestination.Rows.Add(drCurReport)
-                                            Next
                                             'Save Changes to the Database.
-                                            oSsiDbComm.Save_To_Database(dtDestination.GetChanges, sSQL)
+                                            oSsiDbComm.Save_To_Database(dtReportNames.GetChanges, sSQL)
+
+                                            ' Detail rows are copied in this table order and are
+                                            ' renumbered to the new ReportID, just as the
+                                            ' report-name row is.
+                                            For j = 0 To asUpadateTables.Length - 1
+
+                                                sTableName = asUpadateTables(j)
+                                                'First Get the Data from MasterDb for the ReportID 
+
+                                                sSQL = "SELECT * FROM " & sTableName & " WHERE ReportID =" & lOldReportId
+
+                                                dtMasterData = oMasterDbComm.GetDataTableUsingDataReader(sSQL, "TableData")
+
+                                                If dtMasterData IsNot Nothing Then
+
+                                                    'Get the Layout of Table from the FrontEnd.
+                                                    sSQL = "SELECT * FROM " & sTableName
+                                                    dtDestination = oSsiDbComm.GetDataTableUsingDataReader(sSQL, "DestiData")
+                                                    If dtDestination IsNot Nothing Then
+                                                        For Each drData In dtMasterData.Rows
+                                                            drCurReport = dtDestination.NewRow
+                                                            drCurReport.ItemArray = drData.ItemArray
+                                                            drCurReport(msField_ReportID) = lReportId
+                                                            dtDestination.Rows.Add(drCurReport)
+                                                        Next
+                                                        'Save Changes to the Database.
+                                                        oSsiDbComm.Save_To_Database(dtDestination.GetChanges, sSQL)
+                                                    End If
+                                                End If
+                                            Next j
                                         End If
-                                    End If
-                                Next j
+                                    Next
+                                End If
 
                             Next i
                             'Here - We need to Check whether there is any duplicate default Reports exists..

@@ -413,76 +413,73 @@ ErrHandler:
 
                             'Loop Through Each Updated Feature and Update the Entries In the Reports Database
                             For iIndex = 0 To iUpdatedReportsCount - 1
-                                iMaxReportId = iMaxReportId + 1
 
                                 'Set The Updated Report's Application Name and Report Type
                                 sUpdatedAppName = UpdatedReports(iIndex).sAppName
                                 sUpdatedReportType = UpdatedReports(iIndex).sReportType
 
                                 'Get The Application Name and Report Type Entry From the Master DB
-                                ' With no master row for the pair, no child rows are copied either.
-                                lngReportID = 0
+                                ' With no master row for the pair, nothing is copied.
                                 sSQL = "SELECT *  FROM " & msTable_tblReportName & " WHERE " & msField_Application_Name & "=" & moGlobalGen.QuotedString(sUpdatedAppName, False) & " AND " & msField_ReportType & "=" & moGlobalGen.QuotedString(sUpdatedReportType, False) & " AND " & msField_SystemReport & "=" & moGlobalgen.QuotedString("Y", False)
                                 AppReportTypeDR = oMasterDb.GetDataTableUsingDataReader(sSQL, "SourceData")
                                 'Get The DestTable
                                 If Not (AppReportTypeDR Is Nothing) Then
-                                    'Get The DestTable
-                                    sSQL = "SELECT * from tblReportName"
-                                    ReportDataTable = oClientdb.GetDataTableUsingDataReader(sSQL, "DestiData")
-                                    If Not (ReportDataTable Is Nothing) Then
-                                        'Insert The Result From Source Table to Dest Table. Change The ReportId Before Update
-                                        For Each masterDR In AppReportTypeDR.Rows
+                                    ' Each master row of the pair is copied in turn under a new ID
+                                    ' of its own: its tblReportName row, then its child rows. For
+                                    ' example, with a client maximum of 40 and three master rows
+                                    ' to copy, the new IDs are 41, 42 and 43.
+                                    For Each masterDR In AppReportTypeDR.Rows
+                                        iMaxReportId = iMaxReportId + 1
+                                        'Get The DestTable
+                                        sSQL = "SELECT * from tblReportName"
+                                        ReportDataTable = oClientdb.GetDataTableUsingDataReader(sSQL, "DestiData")
+                                        If Not (ReportDataTable Is Nothing) Then
+                                            'Insert The Result From Source Table to Dest Table. Change The ReportId Before Update
                                             oClientDR = ReportDataTable.NewRow
                                             oClientDR.ItemArray = masterDR.ItemArray
-                                            ' Every row copied for one AppName and ReportType pair
-                                            ' gets the same new ID. For example, with a client
-                                            ' maximum of 40 and three updated reports, the new IDs
-                                            ' are 41, 42 and 43.
                                             oClientDR.Item(msField_ReportID) = iMaxReportId
                                             ' Child rows below are read with this master ReportID.
-                                            ' When several master rows match the pair, the ID of
-                                            ' the last row read is the one used.
                                             lngReportID = CLng(masterDR.Item(msField_ReportID))
                                             ReportDataTable.Rows.Add(oClientDR)
-                                        Next
-                                        ' Only the newly added rows are passed on, through
-                                        ' GetChanges. The full client table is loaded only to give
-                                        ' NewRow its schema.
-                                        oClientdb.Save_To_Database(ReportDataTable.GetChanges, sSQL)
-                                    End If
-                                End If 'IF Not AppReportTypeDS Is Nothing 
+                                            ' Only the newly added row is passed on, through
+                                            ' GetChanges. The full client table is loaded only to
+                                            ' give NewRow its schema.
+                                            oClientdb.Save_To_Database(ReportDataTable.GetChanges, sSQL)
 
-                                'FROM MASTER COPY THE TABLES spefied in ARRAY oaryTableNames
-                                For iType = 0 To oaryTableNames.Length - 1
-                                    sTableName = oaryTableNames(iType)
+                                            'FROM MASTER COPY THE TABLES spefied in ARRAY oaryTableNames
+                                            For iType = 0 To oaryTableNames.Length - 1
+                                                sTableName = oaryTableNames(iType)
 
-                                    'Get the Specific Report's Information from Source Table
-                                    sSQL = "SELECT * FROM " & sTableName & " WHERE " & msField_ReportID & " =" & lngReportID
-                                    'Filter By Report ID Also
-                                    'Change The Report ID  And Set The New Report ID In The Destiantion Table  
-                                    oMasterDT = oMasterDb.GetDataTableUsingDataReader(sSQL, "TableData")
+                                                'Get the Specific Report's Information from Source Table
+                                                sSQL = "SELECT * FROM " & sTableName & " WHERE " & msField_ReportID & " =" & lngReportID
+                                                'Filter By Report ID Also
+                                                'Change The Report ID  And Set The New Report ID In The Destiantion Table  
+                                                oMasterDT = oMasterDb.GetDataTableUsingDataReader(sSQL, "TableData")
 
-                                    If Not (oMasterDT Is Nothing) Then
-                                        'Get The DestTable
-                                        sSQL = "SELECT * FROM " & sTableName
-                                        clientTable = oClientdb.GetDataTableUsingDataReader(sSQL, "DestiData")
-                                        If Not (clientTable Is Nothing) Then
-                                            'Insert The Result From Source Table to Dest Table. Change The ReportId Before Update
-                                            For Each oMasterDR In oMasterDT.Rows
-                                                oClientDR = clientTable.NewRow
-                                                oClientDR.ItemArray = oMasterDR.ItemArray
-                                                ' Child rows are given the new client ID so they
-                                                ' point at the tblReportName row inserted above
-                                                ' rather than at the master's ID.
-                                                oClientDR.Item(msField_ReportID) = iMaxReportId
-                                                clientTable.Rows.Add(oClientDR)
+                                                If Not (oMasterDT Is Nothing) Then
+                                                    'Get The DestTable
+                                                    sSQL = "SELECT * FROM " & sTableName
+                                                    clientTable = oClientdb.GetDataTableUsingDataReader(sSQL, "DestiData")
+                                                    If Not (clientTable Is Nothing) Then
+                                                        'Insert The Result From Source Table to Dest Table. Change The ReportId Before Update
+                                                        For Each oMasterDR In oMasterDT.Rows
+                                                            oClientDR = clientTable.NewRow
+                                                            oClientDR.ItemArray = oMasterDR.ItemArray
+                                                            ' Child rows are given the new client ID so they
+                                                            ' point at the tblReportName row inserted above
+                                                            ' rather than at the master's ID.
+                                                            oClientDR.Item(msField_ReportID) = iMaxReportId
+                                                            clientTable.Rows.Add(oClientDR)
+                                                        Next
+
+                                                        oClientdb.Save_To_Database(clientTable.GetChanges, sSQL)
+                                                    End If
+                                                End If
+
                                             Next
-
-                                            oClientdb.Save_To_Database(clientTable.GetChanges, sSQL)
                                         End If
-                                    End If
-
-                                Next
+                                    Next
+                                End If 'IF Not AppReportTypeDS Is Nothing 
 
                             Next iIndex
 
