@@ -105,4 +105,20 @@ Public Class ExcelTests
             File.Delete(sXls)
         Next
     End Sub
+    ' cExcelClass in one session: a 2-D array sent to row 2, column C fills C2:D3, and the two date formats
+    ' keep a date a date.
+    <Fact>
+    Public Sub ExcelClass_ArrayAtStartColumnAndDateFormats()
+        Dim oClass As New PriroZo.cExcelClass
+        Assert.True(oClass.InitExcel(), oClass.ErrorMessage)
+        oClass.SendDataToExcel(New Object(,) {{"a", "b"}, {"c", "d"}}, 2, 3)
+        oClass.RangeFormat = PriroZo.cExcelClass.XLCellFormat.Date_Format
+        oClass.PutValueInCell(1, 1, #2/14/2027#)
+        oClass.RangeFormat = PriroZo.cExcelClass.XLCellFormat.Date_Format_Short
+        oClass.PutValueInCell(1, 2, #2/14/2027#)
+        Dim oCells As Object = oClass.XlsWorkSheet.Cells
+        Assert.Equal({"a", "b", "c", "d"}, {oCells(2, 3).Value, oCells(2, 4).Value, oCells(3, 3).Value, oCells(3, 4).Value})
+        Assert.Equal({#2/14/2027#, #2/14/2027#}, {oCells(1, 1).Value, oCells(1, 2).Value})
+        oClass.EndExcel()
+    End Sub
 End Class

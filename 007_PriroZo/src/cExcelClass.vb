@@ -631,9 +631,9 @@ Imports System.Globalization
 
 
         Dim oRngObj As Excel.Range
-        oRngObj = moWorkSheet.Cells(nStartRowIndex, 1)
+        oRngObj = moWorkSheet.Range(moWorkSheet.Cells(nStartRowIndex, iStartColIndex), moWorkSheet.Cells(nStartRowIndex + nRowCount, iStartColIndex + nColCount))
         ' oArray is late-bound, so it must be a two-dimensional array. GetUpperBound(1) fails on
-        ' anything else.
+        ' anything else. The range spans the array from the start cell, taking it as 0-based.
         oRngObj.Value2 = oArray
 
 
@@ -908,9 +908,10 @@ Imports System.Globalization
                 Case XLCellFormat.Numeric_Format
                     msFormat = "#0.00"
                 Case XLCellFormat.Date_Format
-                    msFormat = DateString
+                    msFormat = "mm-dd-yyyy"
                 Case XLCellFormat.Date_Format_Short
-                    msFormat = DateFormat.ShortDate
+                    ' Excel's built-in short date, shown in the system's short date form.
+                    msFormat = "m/d/yy"
                 Case XLCellFormat.Numeric_Format3
                     msFormat = "#0.000"
                 Case XLCellFormat.Numeric_Format4
