@@ -1100,7 +1100,7 @@ Imports System.Globalization
             moWorkSheet = Value
         End Set
     End Property
-    Public ReadOnly Property XlsWorkbook() As Excel.Application
+    Public ReadOnly Property XlsWorkbook() As Excel.Workbook
         Get
             Return moWorkBook
         End Get
