@@ -4,9 +4,7 @@
 ' memory until it is saved. Written from those callers, with only the members they use.
 Namespace Microsoft.Office.Interop.Excel
 
-    ' An interface, as the callers use it: New Excel.Application gives an ApplicationClass, and
-    ' cExcelClass.XlsWorkbook hands its Workbook back as an Application (which compiles only against
-    ' an interface; that cast then fails at run time, as it does with Excel).
+    ' An interface, as the callers use it: New Excel.Application gives an ApplicationClass.
     <System.Runtime.InteropServices.CoClass(GetType(ApplicationClass))>
     Public Interface Application
         Property DisplayAlerts As Boolean
