@@ -121,4 +121,27 @@ Public Class ExcelTests
         Assert.Equal({#2/14/2027#, #2/14/2027#}, {oCells(1, 1).Value, oCells(1, 2).Value})
         oClass.EndExcel()
     End Sub
+
+    ' cExcelClass: FastExport writes a file that did not exist yet; an import of a sheet the file lacks and a save
+    ' with no path fail and leave the caller's culture as it was.
+    <Fact>
+    Public Sub ExcelClass_FastExportToNewFileAndFailuresKeepCulture()
+        Dim sTxt As String = Path.Combine(Path.GetTempPath(), "fx" & Guid.NewGuid().ToString("N") & ".txt")
+        Dim oClass As New PriroZo.cExcelClass
+        oClass.FastExport(sTxt, New Object(,) {{"ID", "Message"}, {"1", "Open file"}}, 2)
+        Assert.Equal({"ID" & vbTab & "Message" & vbTab, "1" & vbTab & "Open file" & vbTab}, File.ReadAllLines(sTxt))
+        File.Delete(sTxt)
+        Dim sXls As String = Path.ChangeExtension(sTxt, ".xls")
+        Call New Microsoft.Office.Interop.Excel.Application().Workbooks.Add().Worksheets(1).SaveAs(sXls)
+        Dim oCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.False(oClass.FastImport(sXls, Nothing, 2))
+            Assert.False(oClass.SendDataToExcel(New DataSet, 1, 1, PriroZo.cExcelClass.EnumExcelExportOptions.SaveOnly))
+            Assert.Equal("de-DE", Globalization.CultureInfo.CurrentCulture.Name)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oCulture
+            File.Delete(sXls)
+        End Try
+    End Sub
 End Class

@@ -793,9 +793,6 @@ Imports System.Globalization
                 bSaveChanges = False
             End If
 
-            ' Excel is started, and the culture switched, before the path checks run. So the
-            ' session already exists even when this function then returns False.
-            ValidateSendToExcel = InitExcel()
             If ValidateSendToExcel Then
                 If bSaveChanges And msExcelExportPath = "" Then
                     ValidateSendToExcel = False
@@ -816,6 +813,8 @@ Imports System.Globalization
 
                 End If
             End If
+            ' Excel is started, and the culture switched, only after the path checks passed.
+            If ValidateSendToExcel Then ValidateSendToExcel = InitExcel()
         Catch ex As Exception
             ValidateSendToExcel = False
             msErrorMsg = GetLangString(115)
@@ -1430,39 +1429,34 @@ Imports System.Globalization
         Try
             sData = ""
             bFileCreated = False
-            Dim bFileExist As Boolean = False
-            bFileExist = System.IO.File.Exists(sFileNameWithPath)
-            If bFileExist Then
-                ' Writes only when the file already exists. FileMode.Create then truncates it, and
-                ' a missing file produces nothing and no error.
-                oFileStream = System.IO.File.Open(sFileNameWithPath, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-                oStreamWriter = New System.IO.StreamWriter(oFileStream)
-                bFileCreated = True
-                ' write the column name in the file 
-                For nCol = 0 To oArray.GetUpperBound(1)
-                    ' Row 0 of the array is written first as the column-name line. Every field,
-                    ' including the last one, is followed by a tab.
-                    sData &= oArray(0, nCol).ToString & vbTab
-                Next
-                oStreamWriter.WriteLine(sData)
+            ' FileMode.Create makes the file, or truncates one that exists.
+            oFileStream = System.IO.File.Open(sFileNameWithPath, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+            oStreamWriter = New System.IO.StreamWriter(oFileStream)
+            bFileCreated = True
+            ' write the column name in the file 
+            For nCol = 0 To oArray.GetUpperBound(1)
+                ' Row 0 of the array is written first as the column-name line. Every field,
+                ' including the last one, is followed by a tab.
+                sData &= oArray(0, nCol).ToString & vbTab
+            Next
+            oStreamWriter.WriteLine(sData)
 
-                sData = ""
-                ' now insert data
-                iStartRowIndex = iStartRowIndex - 1
-                ' iStartRowIndex is 1-based against the 0-based array. Example: 2 starts the data
-                ' at row 1, and 1 becomes 0, so no data rows are written.
-                If iStartRowIndex >= 1 Then
-                    For nRowCount = iStartRowIndex To oArray.GetUpperBound(0)
-                        For nCol = 0 To oArray.GetUpperBound(1)
-                            ' An element that is Nothing makes ToString fail. The catch then
-                            ' reports it, and Finally still closes the file, leaving the lines
-                            ' written so far.
-                            sData &= oArray(nRowCount, nCol).ToString & vbTab
-                        Next
-                        oStreamWriter.WriteLine(sData)
-                        sData = ""
+            sData = ""
+            ' now insert data
+            iStartRowIndex = iStartRowIndex - 1
+            ' iStartRowIndex is 1-based against the 0-based array. Example: 2 starts the data
+            ' at row 1, and 1 becomes 0, so no data rows are written.
+            If iStartRowIndex >= 1 Then
+                For nRowCount = iStartRowIndex To oArray.GetUpperBound(0)
+                    For nCol = 0 To oArray.GetUpperBound(1)
+                        ' An element that is Nothing makes ToString fail. The catch then
+                        ' reports it, and Finally still closes the file, leaving the lines
+                        ' written so far.
+                        sData &= oArray(nRowCount, nCol).ToString & vbTab
                     Next
-                End If
+                    oStreamWriter.WriteLine(sData)
+                    sData = ""
+                Next
             End If
         Catch ex As Exception
             moException.ShowMessage = True
@@ -1494,6 +1488,7 @@ Imports System.Globalization
         Dim oDataRow As DataRow
         Dim Row As Integer
         Dim Column As Integer
+        Dim oExcel As Excel.Application = Nothing
 
         Try
             FastImport = True
@@ -1502,7 +1497,7 @@ Imports System.Globalization
                 ChangeCurrentCulureToEnglish()
 
                 ' create a new instance of excel
-                Dim oExcel As Excel.Application = New Excel.ApplicationClass
+                oExcel = New Excel.ApplicationClass
                 oExcel.DisplayAlerts = False
 
                 ' open workbook from the file path 
@@ -1582,7 +1577,13 @@ Imports System.Globalization
 
             moException.HandleException(ex)
         Finally
-
+            ' Reached with Excel still open only when an error stopped the import after it started.
+            If oExcel Is Nothing = False Then
+                oExcel.Quit()
+                oExcel = Nothing
+                GC.Collect()
+                SetCurrentCulureToOriginal()
+            End If
         End Try
 
     End Function
